@@ -1,0 +1,57 @@
+Partial Class Dialog_SettingReadDataStyle
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents OK_Button As System.Windows.Forms.Button
+    Friend WithEvents Cancel_Button As System.Windows.Forms.Button
+    Friend WithEvents NUD_TitleRowCount As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Lbl_01 As System.Windows.Forms.Label
+    Friend WithEvents DGV_CSV_1 As System.Windows.Forms.DataGridView
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents DGV_2 As System.Windows.Forms.DataGridView
+    Friend WithEvents Btn_R01 As System.Windows.Forms.Button
+    Friend WithEvents Btn_DelCol As System.Windows.Forms.Button
+    Friend WithEvents Btn_AddCol As System.Windows.Forms.Button
+    Friend WithEvents Lbl_02 As System.Windows.Forms.Label
+    Friend WithEvents Cmb_StdFile As System.Windows.Forms.ComboBox
+    Friend WithEvents P_Std02 As System.Windows.Forms.Panel
+    Friend WithEvents P_Std01 As System.Windows.Forms.Panel
+    Friend WithEvents Lbl_02_1 As System.Windows.Forms.Label
+    Friend WithEvents Btn_StdChange As System.Windows.Forms.Button
+    Friend WithEvents Btn_FDetail As System.Windows.Forms.Button
+    Friend WithEvents Btn_OutSample As System.Windows.Forms.Button
+    Friend WithEvents Btn_MoveLeftCol As System.Windows.Forms.Button
+    Friend WithEvents Btn_MoveRightCol As System.Windows.Forms.Button
+    Friend WithEvents Btn_InsertCol As System.Windows.Forms.Button
+    Friend WithEvents Btn_GetDataLayoutInfo As System.Windows.Forms.Button
+    Friend WithEvents Txt_CsvFile As System.Windows.Forms.TextBox
+    Friend WithEvents Btn_ReturnStd As System.Windows.Forms.Button
+    Friend WithEvents Btn_DelAllCol As System.Windows.Forms.Button
+    Friend WithEvents P_CSV As Panel
+    Friend WithEvents GB_FileStyle As GroupBox
+    Friend WithEvents RB_FileStyle2 As RadioButton
+    Friend WithEvents RB_FileStyle1 As RadioButton
+    Friend WithEvents GB_HeaderMeisaiStyle As GroupBox
+    Friend WithEvents RB_HeaderMeisaiStyle2 As RadioButton
+    Friend WithEvents RB_HeaderMeisaiStyle1 As RadioButton
+    Friend WithEvents P_CSV_HeaderMeisai2 As Panel
+    Friend WithEvents TabControl2 As TabControl
+    Friend WithEvents TabPage3 As TabPage
+    Friend WithEvents TabPage4 As TabPage
+    Friend WithEvents P_CSV_HeaderMeisai1 As Panel
+    Friend WithEvents RB_HeaderMeisaiStyle3 As RadioButton
+    Friend WithEvents DGV_CSV_2_Header As DataGridView
+    Friend WithEvents DGV_CSV_2_Meisai As DataGridView
+    Friend WithEvents TabPage5 As TabPage
+    Friend WithEvents DGV_CSV_2_Footer As DataGridView
+    Friend WithEvents Btn_Property As Button
+    Friend WithEvents P_Recode As Panel
+    Friend WithEvents Cmb_Recode_CRLF As ComboBox
+    Friend WithEvents Lbl_Recode_CRLF As Label
+    Friend WithEvents NUD_Recode_SkipCount As NumericUpDown
+    Friend WithEvents Lbl_Recode_SkipCount As Label
+    Friend WithEvents Cmb_Recode_Size As ComboBox
+    Friend WithEvents Lbl_Recode_Size As Label
+End Class

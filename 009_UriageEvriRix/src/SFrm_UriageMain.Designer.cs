@@ -1,0 +1,20 @@
+namespace Uriage_EvriRix
+{
+    [global::Microsoft.VisualBasic.CompilerServices.DesignerGenerated()]
+    public partial class SFrm_UriageMain : System.Windows.Forms.Form
+    {
+        private void Btn_Write_Click(object sender, System.EventArgs e)
+        {
+            try
+            {
+                WriteData();
+            }
+            catch (System.Exception e_Write_Err)
+            {
+                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(e_Write_Err);
+                var Err = e_Write_Err;
+                Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
+            }
+        }
+    }
+}
