@@ -1,6 +1,6 @@
 namespace Menu {
 	using Microsoft.VisualBasic.CompilerServices;
-	using NsdCtrl;
+	using NSDCtrl;
 	using System.Windows.Forms;
 	
 	public partial class SFrm_HelpList : Form {

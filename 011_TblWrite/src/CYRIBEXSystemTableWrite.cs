@@ -1,18 +1,6 @@
 using System;
 using System.Windows.Forms;
 
-using Db_Action;
-using insDef;
-using insCls;
-using Utility;
-using CountrySet;
-using CYRIBEXCtrl;
-using ExpCommon;
-using BasePageForm;
-using Search;
-using CommonTteblSearch;
-using Func;
-using GetTaxingOrder;
 
 namespace TblWrite
 {

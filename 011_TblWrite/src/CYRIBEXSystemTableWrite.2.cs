@@ -1,0 +1,11 @@
+using System;
+
+namespace TblWrite
+{
+    public partial class CYRIBEXSystemTableWrite : IDisposable
+    {
+        public void Dispose()
+        {
+        }
+    }
+}
