@@ -1,0 +1,56 @@
+Partial Public Class NSDSystemTable
+
+    ''' <summary>取引先グループ情報: グループNo(0～255)毎の名称と計算・印字の設定</summary>
+    Public Class NSDCustomerGroup_Info
+
+        ''' <summary>端数処理</summary>
+        Public Enum NSD_CalcPrint_HasuuStyle As Integer
+            Style_Cut = 0
+            Style_4Down5Up
+            Style_Up
+            Style_OtherSet
+        End Enum
+
+        ''' <summary>訂正合計の計算方法</summary>
+        Public Enum NSD_CalcPrint_TotalTeiseiStyle As Integer
+            Style_Teisei = 0
+            Style_TeiseiAndSuu
+        End Enum
+
+        ''' <summary>計算と印字の設定</summary>
+        Public Class NSDCalcPrintInfo
+            Public Int_HasuuStyle As NSD_CalcPrint_HasuuStyle = NSD_CalcPrint_HasuuStyle.Style_Cut
+            Public Int_TotalTeiseiCalcStyle As NSD_CalcPrint_TotalTeiseiStyle = NSD_CalcPrint_TotalTeiseiStyle.Style_Teisei
+
+            Public Function Clone() As NSDCalcPrintInfo
+                Return CType(MemberwiseClone(), NSDCalcPrintInfo)
+            End Function
+        End Class
+
+        ''' <summary>取引先グループ1件(取引先グループ台帳の1レコード)</summary>
+        Public Class NSDCustomerGroupItem_Info
+            Public Int_GroupNo As Integer
+            Public Str_Name As String
+            Public Int_HasuuStyle As NSD_CalcPrint_HasuuStyle
+            Public Int_TotalTeiseiCalcStyle As NSD_CalcPrint_TotalTeiseiStyle
+
+            ''' <summary>このグループの計算と印字の設定</summary>
+            Public ReadOnly Property Cls_CalcPrintInfo() As NSDCalcPrintInfo
+                Get
+                    Return New NSDCalcPrintInfo With {.Int_HasuuStyle = Int_HasuuStyle, .Int_TotalTeiseiCalcStyle = Int_TotalTeiseiCalcStyle}
+                End Get
+            End Property
+        End Class
+
+        ''' <summary>グループNo を添字とするグループ(台帳に無いNoは名称なし)</summary>
+        Public Cls_Item(255) As NSDCustomerGroupItem_Info
+
+        Public Sub New()
+            For IntLoopCnt As Integer = 0 To Cls_Item.Length - 1
+                Cls_Item(IntLoopCnt) = New NSDCustomerGroupItem_Info With {.Int_GroupNo = IntLoopCnt}
+            Next
+        End Sub
+
+    End Class
+
+End Class

@@ -1,0 +1,76 @@
+Partial Public Class NSDSystemTable
+
+    Private ClsCls_MyCompanyInfo As NSDMyCompany_Info = Nothing
+    Private ClsCls_MyCustomerGroupInfo As NSDCustomerGroup_Info = Nothing
+
+    ''' <summary>全レコード(ClsPub_DataFile から、レコードNo順)</summary>
+    Private Shared Function ReadAll(ByVal IntVal_TableNo As TableNo) As List(Of Object)
+        Return Mdl_Common.ClsPub_DataFile.ReadAllData(IntVal_TableNo)
+    End Function
+
+    ''' <summary>自社情報(初めて使うとき自社台帳から読む)</summary>
+    Public ReadOnly Property MyCompanyInfo() As NSDMyCompany_Info
+        Get
+            If ClsCls_MyCompanyInfo Is Nothing Then
+                ClsCls_MyCompanyInfo = New NSDMyCompany_Info
+                ClsCls_MyCompanyInfo.Cls_MyName = ReadAll(TableNo.Tbl_ServerKanri).Cast(Of NSDMyCompany_Info.NSDMyInfo_MyName).ToArray()
+            End If
+            Return ClsCls_MyCompanyInfo
+        End Get
+    End Property
+
+    ''' <summary>取引先グループ情報(初めて使うとき取引先グループ台帳から読む)</summary>
+    Public ReadOnly Property MyCustomerGroupInfo() As NSDCustomerGroup_Info
+        Get
+            If ClsCls_MyCustomerGroupInfo Is Nothing Then
+                ClsCls_MyCustomerGroupInfo = New NSDCustomerGroup_Info
+                For Each ClsItem As NSDCustomerGroup_Info.NSDCustomerGroupItem_Info In ReadAll(TableNo.Tbl_CustomerGroup)
+                    If ClsItem.Int_GroupNo >= 0 AndAlso ClsItem.Int_GroupNo < ClsCls_MyCustomerGroupInfo.Cls_Item.Length Then
+                        ClsCls_MyCustomerGroupInfo.Cls_Item(ClsItem.Int_GroupNo) = ClsItem
+                    End If
+                Next
+            End If
+            Return ClsCls_MyCustomerGroupInfo
+        End Get
+    End Property
+
+    ''' <summary>自社情報: 自社が使う伝票(自社台帳の1レコードが1伝票)</summary>
+    Public Class NSDMyCompany_Info
+
+        ''' <summary>自社が使う伝票の名称と種類</summary>
+        Public Class NSDMyInfo_MyName
+            ''' <summary>伝票名</summary>
+            Public DenpyouName As String
+            ''' <summary>専用伝票の大分類(NSD_EXCLUSIVE_DENPYOU_LARGE_KIND_NO)</summary>
+            Public DenpyouLargeStyle As Integer
+            ''' <summary>売上伝票ヘッダーの種類(NSD_URIAGE_DENPYOU_HEADER_KIND)</summary>
+            Public UriageDenpyouHeaderStyle As Integer
+            ''' <summary>使用する</summary>
+            Public Bln_Use As Boolean = True
+        End Class
+
+        Public Cls_MyName() As NSDMyInfo_MyName = New NSDMyInfo_MyName() {}
+
+        ''' <summary>i 番目の伝票を使うか</summary>
+        Default Public ReadOnly Property Item(ByVal IntVal_Index As Integer) As Boolean
+            Get
+                Return Cls_MyName(IntVal_Index).Bln_Use
+            End Get
+        End Property
+
+        ''' <summary>ヘッダーの種類(NSD_URIAGE_DENPYOU_HEADER_KIND の値を添字)毎に、使う伝票があるか</summary>
+        Public ReadOnly Property DenpyouUsedHeader() As Boolean()
+            Get
+                Dim BlnUsed(StrCst_Kinds.Length) As Boolean
+                For Each ClsName As NSDMyInfo_MyName In Cls_MyName
+                    If ClsName.Bln_Use AndAlso ClsName.UriageDenpyouHeaderStyle > 0 AndAlso ClsName.UriageDenpyouHeaderStyle < BlnUsed.Length Then
+                        BlnUsed(ClsName.UriageDenpyouHeaderStyle) = True
+                    End If
+                Next
+                Return BlnUsed
+            End Get
+        End Property
+
+    End Class
+
+End Class
