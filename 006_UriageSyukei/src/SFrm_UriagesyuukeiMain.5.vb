@@ -41,7 +41,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
                 ' One date is enough: with only the start given, the count is 1 and the end slot
                 ' stays Nothing.
                 If IntLcl_DateCount = 0 Then
-                    Mdl_Msg.CYRIBEXMsgBox("開始請求日または終了請求日のどちらかは、指定してください。", MessageBoxButtons.OK, Nothing, MessageBoxIcon.None, MessageBoxDefaultButton.Button1, Nothing)
+                    Mdl_Msg.NSDMsgBox("開始請求日または終了請求日のどちらかは、指定してください。", MessageBoxButtons.OK, Nothing, MessageBoxIcon.None, MessageBoxDefaultButton.Button1, Nothing)
                     Exit Sub
                 End If
 
@@ -74,7 +74,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
                     With Cls_SearchArgInfo
                         ' This is set after SetSearchArgumentInfo, so the equal-match style is
                         ' what the search below uses.
-                        .IntCls_GetStyle(0) = CYRIBEXDataFile.CYRIBEX_SEARCH_GET_STYLE.GET_EQUAL
+                        .IntCls_GetStyle(0) = NSDDataFile.NSD_SEARCH_GET_STYLE.GET_EQUAL
                     End With
 
                     Dim IntLcl_GetMaxCount As Integer = 1
@@ -87,7 +87,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
                         AddHandler Mdl_Common.ClsPub_DataFile.Event_SearchOneDataCheck, AddressOf SearchOneDataCheckEventHandler
                         AddHandler Mdl_Common.ClsPub_DataFile.Event_SearchGetOneData, AddressOf SearchGetCustomerOneDataEventHandler
                         Try
-                            BlnLcl_GetResult = Mdl_Common.ClsPub_DataFile.GetInputSearchKeyData(.Cls_SearchArgumentInfo, .IntCls_GetStyle, .IntCls_GetEndStyle, .Cls_FSearchInfo, .IntCls_SearchInfoNo, .Cls_SearchKeyList, IntLcl_GetMaxCount, CYRIBEXDataFile.CYRIBEX_SEARCH_GET_STYLE_LARGE_SAMLL.STYLE_SMALL, False)
+                            BlnLcl_GetResult = Mdl_Common.ClsPub_DataFile.GetInputSearchKeyData(.Cls_SearchArgumentInfo, .IntCls_GetStyle, .IntCls_GetEndStyle, .Cls_FSearchInfo, .IntCls_SearchInfoNo, .Cls_SearchKeyList, IntLcl_GetMaxCount, NSDDataFile.NSD_SEARCH_GET_STYLE_LARGE_SAMLL.STYLE_SMALL, False)
                         Catch ex As Exception
                         Finally
                             RemoveHandler Mdl_Common.ClsPub_DataFile.Event_SearchGetOneData, AddressOf SearchGetCustomerOneDataEventHandler
@@ -165,13 +165,13 @@ Partial Public Class SFrm_UriagesyuukeiMain
 
     Private Sub SubFormClose(ByVal sender As Object)
         Try
-            With CType(sender, CYRIBEXTextBox)
+            With CType(sender, NSDTextBox)
                 ' This only applies to calendar dialogs. The replacement gets its month calendar
                 ' as Tag, so the same check holds on the next close.
-                If .SetDialogForm IsNot Nothing AndAlso .SetDialogForm.Tag IsNot Nothing AndAlso TypeOf .SetDialogForm.Tag Is CYRIBEXCtrl.CYRIBEXCalendar.CYRIBEXMonthCalendar Then
-                    Dispose_SubForm(CType(sender, CYRIBEXTextBox))
-                    .SetDialogForm = New CYRIBEXCtrl.Dialog_Calender()
-                    .SetDialogForm.Tag = CType(.SetDialogForm, CYRIBEXCtrl.Dialog_Calender).Month_Calender
+                If .SetDialogForm IsNot Nothing AndAlso .SetDialogForm.Tag IsNot Nothing AndAlso TypeOf .SetDialogForm.Tag Is NSDCtrl.NSDCalendar.NSDMonthCalendar Then
+                    Dispose_SubForm(CType(sender, NSDTextBox))
+                    .SetDialogForm = New NSDCtrl.Dialog_Calender()
+                    .SetDialogForm.Tag = CType(.SetDialogForm, NSDCtrl.Dialog_Calender).Month_Calender
                 End If
             End With
         Catch ex As Exception

@@ -269,10 +269,10 @@ Partial Public Class SFrm_UriagesyuukeiMain
                                   ByRef ClsRef_TotalInfo As CYRIBEX_PG_OutTotalInfo, _
                                   ByVal BlnVal_CheckBeforeEqualItem As Boolean)
 
-        Dim ClsLoop_DateCheck As CYRIBEXDate.CYRIBEXDateCheck = Nothing
+        Dim ClsLoop_DateCheck As NSDDate.NSDDateCheck = Nothing
 
         Try
-            ClsLoop_DateCheck = New CYRIBEXDate.CYRIBEXDateCheck
+            ClsLoop_DateCheck = New NSDDate.NSDDateCheck
 
             Select Case Me.Cmb_Pattern.SelectedIndex
                 '==請求年月日順==、'== 顧客別順==
@@ -494,9 +494,9 @@ Partial Public Class SFrm_UriagesyuukeiMain
                     For IntLoopCnt = 0 To .IntCls_GetStyle.Length - 1
                         Select Case IntLoopCnt
                             Case 0
-                                .IntCls_GetStyle(IntLoopCnt) = CYRIBEXDataFile.CYRIBEX_SEARCH_GET_STYLE.GET_EQUAL
+                                .IntCls_GetStyle(IntLoopCnt) = NSDDataFile.NSD_SEARCH_GET_STYLE.GET_EQUAL
                             Case Else
-                                .IntCls_GetStyle(IntLoopCnt) = CYRIBEXDataFile.CYRIBEX_SEARCH_GET_STYLE.GET_GT_EQUAL
+                                .IntCls_GetStyle(IntLoopCnt) = NSDDataFile.NSD_SEARCH_GET_STYLE.GET_GT_EQUAL
                         End Select
                     Next
 
@@ -506,9 +506,9 @@ Partial Public Class SFrm_UriagesyuukeiMain
                     For IntLoopCnt2 = 0 To .IntCls_GetStyle.Length - 1
                         Select Case IntLoopCnt2
                             Case 0
-                                .IntCls_GetEndStyle(IntLoopCnt2) = CYRIBEXDataFile.CYRIBEX_SEARCH_GET_STYLE.GET_EQUAL
+                                .IntCls_GetEndStyle(IntLoopCnt2) = NSDDataFile.NSD_SEARCH_GET_STYLE.GET_EQUAL
                             Case Else
-                                .IntCls_GetEndStyle(IntLoopCnt2) = CYRIBEXDataFile.CYRIBEX_SEARCH_GET_STYLE.GET_LT_EQUAL
+                                .IntCls_GetEndStyle(IntLoopCnt2) = NSDDataFile.NSD_SEARCH_GET_STYLE.GET_LT_EQUAL
 
                         End Select
                     Next
@@ -543,12 +543,12 @@ Partial Public Class SFrm_UriagesyuukeiMain
 
                     ' Only field 0 is set here. Any other fields keep the GET_GT_EQUAL that
                     ' SetSearchArgumentInfo filled in.
-                    .IntCls_GetStyle(0) = CYRIBEXDataFile.CYRIBEX_SEARCH_GET_STYLE.GET_GT_EQUAL
+                    .IntCls_GetStyle(0) = NSDDataFile.NSD_SEARCH_GET_STYLE.GET_GT_EQUAL
 
                     '== 終了条件の取得状態指定 ==
                     ReDim .IntCls_GetEndStyle(.IntCls_GetStyle.Length - 1)
 
-                    .IntCls_GetEndStyle(0) = CYRIBEXDataFile.CYRIBEX_SEARCH_GET_STYLE.GET_LT_EQUAL
+                    .IntCls_GetEndStyle(0) = NSDDataFile.NSD_SEARCH_GET_STYLE.GET_LT_EQUAL
 
                 End With
 
@@ -586,7 +586,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
                 Me.SetWaiteAnimeStop(False)
                 ' The prompt appears only after cancel is pressed and before a stop is confirmed.
                 ' Yes stops both the data file search and the output.
-                If CYRIBEXMsgBox("出力を中止します。" & vbCrLf & "よろしいですか？", MessageBoxButtons.YesNo, Nothing, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1, Nothing) = Windows.Forms.DialogResult.Yes Then
+                If NSDMsgBox("出力を中止します。" & vbCrLf & "よろしいですか？", MessageBoxButtons.YesNo, Nothing, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1, Nothing) = Windows.Forms.DialogResult.Yes Then
                     ClsPub_DataFile.SearchStop = True       '== データ取得の中止 ==
                     Me.BlnCls_SearchStop = True             '== 印刷処理の中止 ==
                 Else
@@ -627,23 +627,23 @@ Partial Public Class SFrm_UriagesyuukeiMain
             With ClsRef_AInfo
 
                 '== イベント用既定の処理を追加 ==
-                AddHandler ClsPub_DataFile.Event_SearchOneDataCheck, New CYRIBEXDataFile.SearchOneDataCheckEventHandler(AddressOf SearchOneDataCheckEventHandler)
+                AddHandler ClsPub_DataFile.Event_SearchOneDataCheck, New NSDDataFile.SearchOneDataCheckEventHandler(AddressOf SearchOneDataCheckEventHandler)
                 ' The handlers are attached only for this call and removed in Finally, so they do
                 ' not pile up on the shared ClsPub_DataFile across searches.
-                AddHandler ClsPub_DataFile.Event_SearchGetOneData, New CYRIBEXDataFile.SearchGetOneDataEventHandler(AddressOf SearchGetOneDataEventHandler)
+                AddHandler ClsPub_DataFile.Event_SearchGetOneData, New NSDDataFile.SearchGetOneDataEventHandler(AddressOf SearchGetOneDataEventHandler)
 
                 Try
 
                     '== データ抽出(ファイルデータより抽出)  ==
-                    GetOneSearchList = ClsPub_DataFile.GetInputSearchKeyData(.Cls_SearchArgumentInfo, .IntCls_GetStyle, .IntCls_GetEndStyle, .Cls_FSearchInfo, .IntCls_SearchInfoNo, .Cls_SearchKeyList, IntVal_GetCount, CYRIBEXDataFile.CYRIBEX_SEARCH_GET_STYLE_LARGE_SAMLL.STYLE_SMALL)
+                    GetOneSearchList = ClsPub_DataFile.GetInputSearchKeyData(.Cls_SearchArgumentInfo, .IntCls_GetStyle, .IntCls_GetEndStyle, .Cls_FSearchInfo, .IntCls_SearchInfoNo, .Cls_SearchKeyList, IntVal_GetCount, NSDDataFile.NSD_SEARCH_GET_STYLE_LARGE_SAMLL.STYLE_SMALL)
 
                 Catch ex As Exception
                 Finally
                     '== イベント用既定の処理を解除 ==
-                    RemoveHandler ClsPub_DataFile.Event_SearchGetOneData, New CYRIBEXDataFile.SearchGetOneDataEventHandler(AddressOf SearchGetOneDataEventHandler)
+                    RemoveHandler ClsPub_DataFile.Event_SearchGetOneData, New NSDDataFile.SearchGetOneDataEventHandler(AddressOf SearchGetOneDataEventHandler)
                     ' A new delegate works for removal because delegates compare equal by target
                     ' and method.
-                    RemoveHandler ClsPub_DataFile.Event_SearchOneDataCheck, New CYRIBEXDataFile.SearchOneDataCheckEventHandler(AddressOf SearchOneDataCheckEventHandler)
+                    RemoveHandler ClsPub_DataFile.Event_SearchOneDataCheck, New NSDDataFile.SearchOneDataCheckEventHandler(AddressOf SearchOneDataCheckEventHandler)
                 End Try
             End With
 
@@ -667,9 +667,9 @@ Partial Public Class SFrm_UriagesyuukeiMain
             End If
 
             Dim IntSearchFieldLen As Integer
-            Dim ClsLoop_Data() As CYRIBEXDataFile.CYRIBEX_SEARCH_KEY_FIELDS_INFO
+            Dim ClsLoop_Data() As NSDDataFile.NSD_SEARCH_KEY_FIELDS_INFO
             Dim IntLoopCnt As Integer
-            Dim Cls_UseKindKeyCode As CYRIBEXDataFile.CYRIBEX_DATA_USE_KIND
+            Dim Cls_UseKindKeyCode As NSDDataFile.NSD_DATA_USE_KIND
             Dim IntLoop_UseKind As Integer
             Dim Ary_SetFSearch() As Object
             Dim StrLoop_UseKind() As String
@@ -683,11 +683,11 @@ Partial Public Class SFrm_UriagesyuukeiMain
                 ReDim .IntCls_GetStyle(IntSearchFieldLen - 1)
                 ' Every field defaults to GET_GT_EQUAL, and callers override this after the call.
                 For IntLoopCnt = 0 To .IntCls_GetStyle.Length - 1
-                    .IntCls_GetStyle(IntLoopCnt) = CYRIBEXDataFile.CYRIBEX_SEARCH_GET_STYLE.GET_GT_EQUAL
+                    .IntCls_GetStyle(IntLoopCnt) = NSDDataFile.NSD_SEARCH_GET_STYLE.GET_GT_EQUAL
                 Next
 
                 '== 利用区分の取得 ==
-                Cls_UseKindKeyCode = CYRIBEXDataFile.CYRIBEX_DATA_USE_KIND.USE_OK
+                Cls_UseKindKeyCode = NSDDataFile.NSD_DATA_USE_KIND.USE_OK
 
                 ' With no file class the use kind stays USE_OK. If the class lacks the use-kind
                 ' field, it becomes USE_UNKNOWN.
@@ -703,10 +703,10 @@ Partial Public Class SFrm_UriagesyuukeiMain
                     End If
 
                     If sLoop_UseKind IsNot Nothing Then
-                        Cls_UseKindKeyCode = CYRIBEXDataFile.CYRIBEX_DATA_USE_KIND.USE_OK
+                        Cls_UseKindKeyCode = NSDDataFile.NSD_DATA_USE_KIND.USE_OK
 
                     Else
-                        Cls_UseKindKeyCode = CYRIBEXDataFile.CYRIBEX_DATA_USE_KIND.USE_UNKNOWN
+                        Cls_UseKindKeyCode = NSDDataFile.NSD_DATA_USE_KIND.USE_UNKNOWN
                     End If
                 End If
 
@@ -724,11 +724,11 @@ Partial Public Class SFrm_UriagesyuukeiMain
                 ReDim ClsLoop_Data(IntPub_EndCount)
                 For IntLoopCnt = 0 To ClsLoop_Data.Length - 1
                     '== フィールド数分セット ==
-                    ClsLoop_Data(IntLoopCnt) = New CYRIBEXDataFile.CYRIBEX_SEARCH_KEY_FIELDS_INFO
+                    ClsLoop_Data(IntLoopCnt) = New NSDDataFile.NSD_SEARCH_KEY_FIELDS_INFO
                     ReDim ClsLoop_Data(IntLoopCnt).Item(IntSearchFieldLen - 1)
 
                     For IntLoop_UseKind = 0 To IntSearchFieldLen - 1
-                        ClsLoop_Data(IntLoopCnt).Item(IntLoop_UseKind) = New CYRIBEXDataFile.CYRIBEX_SEARCH_KEY_FIELD_INFO
+                        ClsLoop_Data(IntLoopCnt).Item(IntLoop_UseKind) = New NSDDataFile.NSD_SEARCH_KEY_FIELD_INFO
 
                         With ClsLoop_Data(IntLoopCnt).Item(IntLoop_UseKind)
 
@@ -775,7 +775,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
                 End If
 
                 '== フィールド情報 ==
-                .Cls_SearchArgumentInfo = New CYRIBEXDataFile.CYRIBEX_SEARCH_ARGUMENT_INFO
+                .Cls_SearchArgumentInfo = New NSDDataFile.NSD_SEARCH_ARGUMENT_INFO
                 If BlnVal_SetEnd = True Then
                     .Cls_SearchArgumentInfo = ClsPub_DataFile.GetArgumentInfo(.Cls_FileInfo, .IntCls_SearchInfoNo, 0, Ary_SetFSearch(0), .Cls_FSearchInfo, Ary_SetFSearch(IntPub_EndCount), -1)
                 Else

@@ -419,7 +419,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
 
         Catch ex As Exception
         Finally
-            If Not ObjWk_RangeBorder Is Nothing Then
+            If Not ObjWk_RangeBorder Is Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(ObjWk_RangeBorder) Then
                 Call System.Runtime.InteropServices.Marshal.ReleaseComObject(ObjWk_RangeBorder)
             End If
             ObjWk_RangeBorder = Nothing
@@ -460,7 +460,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
 
         Catch ex As Exception
         Finally
-            If Not ObjWk_Range Is Nothing Then
+            If Not ObjWk_Range Is Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(ObjWk_Range) Then
                 Call System.Runtime.InteropServices.Marshal.ReleaseComObject(ObjWk_Range)
             End If
             ObjWk_Range = Nothing

@@ -44,7 +44,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
     End Enum
 
     ''' <summary>テキストボックス検索インデックス</summary>
-    Private Enum CYRIBEX_PG_TextBox_Index
+    Friend Enum CYRIBEX_PG_TextBox_Index
 
         ''' <summary>請求日開始</summary>
         Index_SeikyuDay1 = 0
@@ -136,8 +136,8 @@ Partial Public Class SFrm_UriagesyuukeiMain
     ''' </summary>
     Private Sub SetChecked_TSMI_Visible_Info()
 
-        Dim TmpClassStyleInfo As CYRIBEXClass.CYRIBEX_ControlStateInfo.CYRIBEX_CONTROL_STATE_STYLE
-        Dim TmpInputTextSize As CYRIBEXTextBox.CYRIBEX_TEXT_INPUT_TEXT_SIZE
+        Dim TmpClassStyleInfo As NSDClass.NSD_ControlStateInfo.NSD_CONTROL_STATE_STYLE
+        Dim TmpInputTextSize As NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE
 
         Dim StyleMax As Integer
         Dim StyleMax2 As Integer
@@ -199,11 +199,11 @@ Partial Public Class SFrm_UriagesyuukeiMain
             TSMI_InputTxtSize_01.Text = "標準"
 
             '入力テキストサイズ
-            TSMI_InputTxtSize_02.Text = GetTextFontSize(TmpClassStyleInfo, CYRIBEXTextBox.CYRIBEX_TEXT_INPUT_TEXT_SIZE.SIZE_01).ToString & "Point"
-            TSMI_InputTxtSize_03.Text = GetTextFontSize(TmpClassStyleInfo, CYRIBEXTextBox.CYRIBEX_TEXT_INPUT_TEXT_SIZE.SIZE_02).ToString & "Point"
-            TSMI_InputTxtSize_04.Text = GetTextFontSize(TmpClassStyleInfo, CYRIBEXTextBox.CYRIBEX_TEXT_INPUT_TEXT_SIZE.SIZE_03).ToString & "Point"
-            TSMI_InputTxtSize_05.Text = GetTextFontSize(TmpClassStyleInfo, CYRIBEXTextBox.CYRIBEX_TEXT_INPUT_TEXT_SIZE.SIZE_04).ToString & "Point"
-            TSMI_InputTxtSize_06.Text = GetTextFontSize(TmpClassStyleInfo, CYRIBEXTextBox.CYRIBEX_TEXT_INPUT_TEXT_SIZE.SIZE_05).ToString & "Point"
+            TSMI_InputTxtSize_02.Text = GetTextFontSize(TmpClassStyleInfo, NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE.SIZE_01).ToString & "Point"
+            TSMI_InputTxtSize_03.Text = GetTextFontSize(TmpClassStyleInfo, NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE.SIZE_02).ToString & "Point"
+            TSMI_InputTxtSize_04.Text = GetTextFontSize(TmpClassStyleInfo, NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE.SIZE_03).ToString & "Point"
+            TSMI_InputTxtSize_05.Text = GetTextFontSize(TmpClassStyleInfo, NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE.SIZE_04).ToString & "Point"
+            TSMI_InputTxtSize_06.Text = GetTextFontSize(TmpClassStyleInfo, NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE.SIZE_05).ToString & "Point"
 
             TSMI_InputTxtSize_01.Checked = Bln(0)
             TSMI_InputTxtSize_02.Checked = Bln(1)
@@ -226,7 +226,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
             ReadProgramIni(StrPub_ProgramIniFileName, StrPub_SystemIniFileName, ClsPub_PgInfo)
             ' The clicked item's Tag must hold a value of the input-size enum. A missing or
             ' non-numeric Tag throws, and the catch drops the change without saving.
-            ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_DispSize.Int_InputTextSize = CType(CType(sender, System.Windows.Forms.ToolStripMenuItem).Tag, CYRIBEXTextBox.CYRIBEX_TEXT_INPUT_TEXT_SIZE)
+            ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_DispSize.Int_InputTextSize = CType(CType(sender, System.Windows.Forms.ToolStripMenuItem).Tag, NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE)
             WriteProgramIni(ClsPub_PgInfo, StrPub_ProgramIniFileName, StrPub_SystemIniFileName, True)
             ' Unlike screen size, input size takes effect at once without a restart.
             ChangeDispFontSize()
@@ -282,13 +282,13 @@ Partial Public Class SFrm_UriagesyuukeiMain
         Try
             ' The setting is saved after the first Yes. Answering No to the restart prompt still
             ' keeps the new size for the next start.
-            If CYRIBEXMsgBox("画面サイズを変更する場合は、プログラムの再起動が必要になります。" & vbCr & vbLf & "画面サイズを変更します。よろしいですか？", MessageBoxButtons.YesNo, , MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
+            If NSDMsgBox("画面サイズを変更する場合は、プログラムの再起動が必要になります。" & vbCr & vbLf & "画面サイズを変更します。よろしいですか？", MessageBoxButtons.YesNo, , MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
 
                 ReadProgramIni(StrPub_ProgramIniFileName, StrPub_SystemIniFileName, ClsPub_PgInfo)
-                ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_DispSize.Int_DispSize = CType(CType(sender, System.Windows.Forms.ToolStripMenuItem).Tag, CYRIBEXClass.CYRIBEX_ControlStateInfo.CYRIBEX_CONTROL_STATE_STYLE)
+                ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_DispSize.Int_DispSize = CType(CType(sender, System.Windows.Forms.ToolStripMenuItem).Tag, NSDClass.NSD_ControlStateInfo.NSD_CONTROL_STATE_STYLE)
                 WriteProgramIni(ClsPub_PgInfo, StrPub_ProgramIniFileName, StrPub_SystemIniFileName, True)
 
-                If CYRIBEXMsgBox("プログラムを再起動します。" & vbCr & vbLf & "よろしいですか？", MessageBoxButtons.YesNo, , MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
+                If NSDMsgBox("プログラムを再起動します。" & vbCr & vbLf & "よろしいですか？", MessageBoxButtons.YesNo, , MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
 
                     ' Set before Restart because Restart closes the open forms, and the flag must
                     ' already be True while they close.
@@ -478,16 +478,16 @@ Partial Public Class SFrm_UriagesyuukeiMain
         Public IntCls_SearchInfoNo As Integer
 
         ''' <summary>ファイル情報クラス</summary>
-        Public Cls_FileInfo As CYRIBEXDataFile.CYRIBEX_DataFileInfo
+        Public Cls_FileInfo As NSDDataFile.NSD_DataFileInfo
 
         ''' <summary>レコードオープン用キー情報クラス</summary>
-        Public Cls_FSearchInfo As CYRIBEXDataFile.CYRIBEX_SEARCH_DATA_NAME_INFO
+        Public Cls_FSearchInfo As NSDDataFile.NSD_SEARCH_DATA_NAME_INFO
 
         ''' <summary>レコード取得位置指定情報配列</summary>
-        Public IntCls_GetStyle() As CYRIBEXDataFile.CYRIBEX_SEARCH_GET_STYLE
+        Public IntCls_GetStyle() As NSDDataFile.NSD_SEARCH_GET_STYLE
 
         ''' <summary>レコード終了取得位置指定情報配列</summary>
-        Public IntCls_GetEndStyle() As CYRIBEXDataFile.CYRIBEX_SEARCH_GET_STYLE = Nothing
+        Public IntCls_GetEndStyle() As NSDDataFile.NSD_SEARCH_GET_STYLE = Nothing
 
         ''' <summary>開始キー入力情報配列</summary>
         Public StrCls_StartData() As String = Nothing
@@ -496,10 +496,10 @@ Partial Public Class SFrm_UriagesyuukeiMain
         Public StrCls_EndData() As String = Nothing
 
         ''' <summary>キー指定の検索用ワーク以外で使用するクラス</summary>
-        Public Cls_SearchArgumentInfo As CYRIBEXDataFile.CYRIBEX_SEARCH_ARGUMENT_INFO = Nothing
+        Public Cls_SearchArgumentInfo As NSDDataFile.NSD_SEARCH_ARGUMENT_INFO = Nothing
 
         ''' <summary>検索キーリスト格納クラス</summary>
-        Public Cls_SearchKeyList() As CYRIBEXDataFile.CYRIBEX_DATA_SearchKeyInfo = Nothing
+        Public Cls_SearchKeyList() As NSDDataFile.NSD_DATA_SearchKeyInfo = Nothing
 
         Public Sub New()
 
@@ -596,16 +596,16 @@ Partial Public Class SFrm_UriagesyuukeiMain
         Public StrCls_OutData As String = Nothing
 
         ''' <summary>左罫線タイプ</summary>
-        Public Int_Boder_Left As CYRIBEXOutPg.CYRIBEX_Out_BorderStyle = CYRIBEXOutPg.CYRIBEX_Out_BorderStyle.Style_Line
+        Public Int_Boder_Left As NSDOutPg.NSD_Out_BorderStyle = NSDOutPg.NSD_Out_BorderStyle.Style_Line
 
         ''' <summary>右罫線タイプ</summary>
-        Public Int_Boder_Right As CYRIBEXOutPg.CYRIBEX_Out_BorderStyle = CYRIBEXOutPg.CYRIBEX_Out_BorderStyle.Style_Line
+        Public Int_Boder_Right As NSDOutPg.NSD_Out_BorderStyle = NSDOutPg.NSD_Out_BorderStyle.Style_Line
 
         ''' <summary>上罫線タイプ</summary>
-        Public Int_Boder_Top As CYRIBEXOutPg.CYRIBEX_Out_BorderStyle = CYRIBEXOutPg.CYRIBEX_Out_BorderStyle.Style_Line
+        Public Int_Boder_Top As NSDOutPg.NSD_Out_BorderStyle = NSDOutPg.NSD_Out_BorderStyle.Style_Line
 
         ''' <summary>下罫線タイプ</summary>
-        Public Int_Boder_Bottom As CYRIBEXOutPg.CYRIBEX_Out_BorderStyle = CYRIBEXOutPg.CYRIBEX_Out_BorderStyle.Style_Line
+        Public Int_Boder_Bottom As NSDOutPg.NSD_Out_BorderStyle = NSDOutPg.NSD_Out_BorderStyle.Style_Line
 
     End Class
 
