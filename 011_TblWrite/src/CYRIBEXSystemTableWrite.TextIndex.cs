@@ -1,0 +1,113 @@
+using System;
+
+namespace TblWrite
+{
+    public partial class CYRIBEXSystemTableWrite
+    {
+        // 項目の並びがそのまま入力コントロールと行データ(Str_+Txt_ の後ろの名前)の順になる。
+        // 先頭はどのレイアウトも伝票の番号・取引先、末尾はメモと入力更新日時。
+
+        /// <summary>売上伝票ヘッダー(Hyakaten01)</summary>
+        public enum NSD_Uriage_Header_Hyakaten01_Info_TextIndex
+        {
+            Txt_JisyaDenpyouNo = 0, Txt_AitesakiDenpyouNo, Txt_DenpyouDay, Txt_SeikyuDay, Txt_TorihikisakiCode, Txt_TorihikisakiName, Txt_DenpyouSubKind, Txt_HyakatenCode, Txt_HyakatenName, Txt_MiseBetu, Txt_HinbetuNo, Txt_Syubetu1, Txt_Syubetu2, Txt_UribaArea, Txt_NouhinArea, Txt_MisedasiArea, Txt_NaisenTEL, Txt_Tantousya, Txt_TaxKind, Txt_Tekiyo, Txt_Meisai_Field_A, Txt_Field_B, Txt_Field_C, Txt_Memo, Txt_DataInputLastDay,
+            StartIndex = Txt_JisyaDenpyouNo, MaxIndex = Txt_DataInputLastDay, TextBoxCount = MaxIndex - StartIndex + 1, CheckBoxCount = 0
+        }
+        /// <summary>売上伝票ヘッダー(Hyakaten02)</summary>
+        public enum NSD_Uriage_Header_Hyakaten02_Info_TextIndex
+        {
+            Txt_JisyaDenpyouNo = 0, Txt_AitesakiDenpyouNo, Txt_DenpyouDay, Txt_SeikyuDay, Txt_TorihikisakiCode, Txt_TorihikisakiName, Txt_HyakatenCode, Txt_HyakatenName, Txt_MiseCode, Txt_HinNo, Txt_IDCode, Txt_BR, Txt_SiireKeitai, Txt_UribaArea, Txt_NouhinArea, Txt_MisedashiArea, Txt_NaisenTEL, Txt_Tantousya, Txt_TaxKind, Txt_Nefuda, Txt_NefudaHouhou, Txt_Field_A, Txt_Field_B, Txt_Field_C, Txt_Field_D, Txt_Memo, Txt_DataInputLastDay,
+            StartIndex = Txt_JisyaDenpyouNo, MaxIndex = Txt_DataInputLastDay, TextBoxCount = MaxIndex - StartIndex + 1, CheckBoxCount = 0
+        }
+        /// <summary>売上伝票ヘッダー(Kagu)</summary>
+        public enum NSD_Uriage_Header_Kagu_Info_TextIndex
+        {
+            Txt_JisyaDenpyouNo = 0, Txt_AitesakiDenpyouNo, Txt_DenpyouDay, Txt_SeikyuDay, Txt_TorihikisakiCode, Txt_TorihikisakiName, Txt_TorihikiKbun, Txt_EigyousyoCode, Txt_EigyousyoName, Txt_OderName, Txt_CustomerName1, Txt_MeisaiBikou, Txt_Memo, Txt_DataInputLastDay,
+            StartIndex = Txt_JisyaDenpyouNo, MaxIndex = Txt_DataInputLastDay, TextBoxCount = MaxIndex - StartIndex + 1, CheckBoxCount = 0
+        }
+        /// <summary>売上伝票ヘッダー(Kashi)</summary>
+        public enum NSD_Uriage_Header_Kashi_Info_TextIndex
+        {
+            Txt_JisyaDenpyouNo = 0, Txt_AitesakiDenpyouNo, Txt_DenpyouDay, Txt_SeikyuDay, Txt_TorihikisakiCode, Txt_TorihikisakiName, Txt_TokuisakiName, Txt_1Code, Txt_3Code, Txt_OtodokeCode, Txt_ChainCode, Txt_MakerCode, Txt_CalcStyle, Txt_Memo, Txt_DataInputLastDay,
+            StartIndex = Txt_JisyaDenpyouNo, MaxIndex = Txt_DataInputLastDay, TextBoxCount = MaxIndex - StartIndex + 1, CheckBoxCount = 0
+        }
+        /// <summary>売上伝票ヘッダー(Gyousai)</summary>
+        public enum NSD_Uriage_Header_Gyousai_Info_TextIndex
+        {
+            Txt_JisyaDenpyouNo = 0, Txt_AitesakiDenpyouNo, Txt_DenpyouDay, Txt_SeikyuDay, Txt_TorihikisakiCode, Txt_TorihikisakiName, Txt_TokuisakiName, Txt_TorihikisakiKbun, Txt_DenpyouKbn, Txt_BunruiCode, Txt_OtodokesakiCode, Txt_OtodokesakiName, Txt_OtodokesakiAddress, Txt_MeisaiBikou, Txt_Memo, Txt_DataInputLastDay,
+            StartIndex = Txt_JisyaDenpyouNo, MaxIndex = Txt_DataInputLastDay, TextBoxCount = MaxIndex - StartIndex + 1, CheckBoxCount = 0
+        }
+        /// <summary>売上伝票ヘッダー(TypeC)</summary>
+        public enum NSD_Uriage_Header_TypeC_Info_TextIndex
+        {
+            Txt_JisyaDenpyouNo = 0, Txt_AitesakiDenpyouNo, Txt_DenpyouDay, Txt_SeikyuDay, Txt_TorihikisakiCode, Txt_TorihikisakiName, Txt_TokuisakiName, Txt_BunruiCodeA, Txt_BunruiCodeB, Txt_Memo, Txt_DataInputLastDay,
+            StartIndex = Txt_JisyaDenpyouNo, MaxIndex = Txt_DataInputLastDay, TextBoxCount = MaxIndex - StartIndex + 1, CheckBoxCount = 0
+        }
+        /// <summary>売上伝票ヘッダー(TypeE)</summary>
+        public enum NSD_Uriage_Header_TypeE_Info_TextIndex
+        {
+            Txt_JisyaDenpyouNo = 0, Txt_AitesakiDenpyouNo, Txt_DenpyouDay, Txt_SeikyuDay, Txt_TorihikisakiCode, Txt_TorihikisakiName, Txt_TokuisakiName, Txt_OderShopCode, Txt_OderShopName, Txt_OderName, Txt_NouhinKbn, Txt_NouhinArea, Txt_JuryoukakuninCode, Txt_JuryoukakuninName, Txt_Memo, Txt_DataInputLastDay,
+            StartIndex = Txt_JisyaDenpyouNo, MaxIndex = Txt_DataInputLastDay, TextBoxCount = MaxIndex - StartIndex + 1, CheckBoxCount = 0
+        }
+        /// <summary>売上伝票ヘッダー(Sports)</summary>
+        public enum NSD_Uriage_Header_Sports_Info_TextIndex
+        {
+            Txt_JisyaDenpyouNo = 0, Txt_AitesakiDenpyouNo, Txt_DenpyouDay, Txt_SeikyuDay, Txt_TorihikisakiCode, Txt_TorihikisakiName, Txt_DenpyouSubKind, Txt_TokuisakiName, Txt_UnsouHouhou, Txt_UntinKbn, Txt_Title_Field_A, Txt_Contens_Field_A, Txt_Memo, Txt_DataInputLastDay,
+            StartIndex = Txt_JisyaDenpyouNo, MaxIndex = Txt_DataInputLastDay, TextBoxCount = MaxIndex - StartIndex + 1, CheckBoxCount = 0
+        }
+        /// <summary>売上伝票ヘッダー(Turnaround)</summary>
+        public enum NSD_Uriage_Header_Turnaround_Info_TextIndex
+        {
+            Txt_JisyaDenpyouNo = 0, Txt_AitesakiDenpyouNo, Txt_DenpyouDay, Txt_SeikyuDay, Txt_TorihikisakiCode, Txt_TorihikisakiName, Txt_DenpyouSubKind, Txt_DenpyoKbn, Txt_BunruiCode, Txt_ShopCode, Txt_ShopName, Txt_SyaName, Txt_Field_A, Txt_Field_B, Txt_Field_C, Txt_Field_D, Txt_Field_E, Txt_Field_F, Txt_Field_G, Txt_Field_H, Txt_Field_I, Txt_Field_J, Txt_Field_K, Txt_Field_L, Txt_Memo, Txt_DataInputLastDay,
+            StartIndex = Txt_JisyaDenpyouNo, MaxIndex = Txt_DataInputLastDay, TextBoxCount = MaxIndex - StartIndex + 1, CheckBoxCount = 0
+        }
+        /// <summary>売上明細(Hyakaten01)</summary>
+        public enum NSD_Uriage_Meisai_Hyakaten01_Info_TextIndex
+        {
+            Txt_DAtamagaki_LinkNo = 0, Txt_GyouNo, Txt_Goods_LinkNo, Txt_HinName, Txt_Field_A, Txt_Field_D, Txt_Unit, Txt_Suu, Txt_Hikiai, Txt_GenkaTanka, Txt_GenkaKin, Txt_BaikaTanka, Txt_BaikaKin, Txt_Memo, Txt_DataInputLastDay,
+            StartIndex = Txt_DAtamagaki_LinkNo, MaxIndex = Txt_DataInputLastDay, TextBoxCount = MaxIndex - StartIndex + 1, CheckBoxCount = 0
+        }
+        /// <summary>売上明細(Hyakaten02)</summary>
+        public enum NSD_Uriage_Meisai_Hyakaten02_Info_TextIndex
+        {
+            Txt_DAtamagaki_LinkNo = 0, Txt_GyouNo, Txt_Goods_LinkNo, Txt_GoodsCode, Txt_HinName, Txt_Syougou, Txt_Unit, Txt_Suu, Txt_GenkaTanka, Txt_GenkaKin, Txt_BaikaTanka, Txt_BaikaKin, Txt_Bikou, Txt_Memo, Txt_DataInputLastDay,
+            StartIndex = Txt_DAtamagaki_LinkNo, MaxIndex = Txt_DataInputLastDay, TextBoxCount = MaxIndex - StartIndex + 1, CheckBoxCount = 0
+        }
+        /// <summary>売上明細(Kagu)</summary>
+        public enum NSD_Uriage_Meisai_Kagu_Info_TextIndex
+        {
+            Txt_DAtamagaki_LinkNo = 0, Txt_GyouNo, Txt_Goods_LinkNo, Txt_HinName, Txt_Kikaku, Txt_Suu, Txt_Hikiai, Txt_GenkaTanka, Txt_GenkaKin, Txt_BaikaTanka, Txt_BaikaKin, Txt_Bikou, Txt_Memo, Txt_DataInputLastDay,
+            StartIndex = Txt_DAtamagaki_LinkNo, MaxIndex = Txt_DataInputLastDay, TextBoxCount = MaxIndex - StartIndex + 1, CheckBoxCount = 0
+        }
+        /// <summary>売上明細(Kashi)</summary>
+        public enum NSD_Uriage_Meisai_Kashi_Info_TextIndex
+        {
+            Txt_DAtamagaki_LinkNo = 0, Txt_GyouNo, Txt_Goods_LinkNo, Txt_CommonCode, Txt_HinName, Txt_Goods_CaseContents, Txt_Goods_Case_Irisuu1, Txt_Goods_Case_Irisuu2, Txt_Goods_Case_Tanka, Txt_Goods_Case_GenkaTanka, Txt_Goods_BoolContents, Txt_Goods_Bool_Irisuu1, Txt_Goods_Bool_Irisuu2, Txt_Goods_Bool_Tanka, Txt_Goods_Bool_GenkaTanka, Txt_Goods_Bara_Irisuu, Txt_Goods_Bara_Tanka, Txt_Goods_Bara_GenkaTanka, Txt_Suu, Txt_Hikiai, Txt_NoTaxTanka, Txt_BaikaTanka, Txt_BaikaKin, Txt_Bikou, Txt_Memo, Txt_DataInputLastDay,
+            StartIndex = Txt_DAtamagaki_LinkNo, MaxIndex = Txt_DataInputLastDay, TextBoxCount = MaxIndex - StartIndex + 1, CheckBoxCount = 0
+        }
+        /// <summary>売上明細(Gyousai)</summary>
+        public enum NSD_Uriage_Meisai_Gyousai_Info_TextIndex
+        {
+            Txt_DAtamagaki_LinkNo = 0, Txt_GyouNo, Txt_Goods_LinkNo, Txt_HinName, Txt_IriSuu, Txt_Suu, Txt_Hikiai, Txt_Tanka, Txt_Kin, Txt_Bikou, Txt_Memo, Txt_DataInputLastDay,
+            StartIndex = Txt_DAtamagaki_LinkNo, MaxIndex = Txt_DataInputLastDay, TextBoxCount = MaxIndex - StartIndex + 1, CheckBoxCount = 0
+        }
+        /// <summary>売上明細(Sports)</summary>
+        public enum NSD_Uriage_Meisai_Sports_Info_TextIndex
+        {
+            Txt_DAtamagaki_LinkNo = 0, Txt_GyouNo, Txt_Goods_LinkNo, Txt_HinBan, Txt_HinName, Txt_Kikaku, Txt_Size1, Txt_Size2, Txt_Size3, Txt_Size4, Txt_Space, Txt_Unit, Txt_Suu, Txt_Tanka, Txt_Kin, Txt_Bikou, Txt_Memo, Txt_DataInputLastDay,
+            StartIndex = Txt_DAtamagaki_LinkNo, MaxIndex = Txt_DataInputLastDay, TextBoxCount = MaxIndex - StartIndex + 1, CheckBoxCount = 0
+        }
+        /// <summary>売上明細(Turnaround)</summary>
+        public enum NSD_Uriage_Meisai_Turnaround_Info_TextIndex
+        {
+            Txt_DAtamagaki_LinkNo = 0, Txt_GyouNo, Txt_Goods_LinkNo, Txt_GoodsCode, Txt_HinName, Txt_Kikaku, Txt_Color, Txt_Size, Txt_IriSuu, Txt_Unit, Txt_Suu, Txt_GenkaTanka, Txt_GenkaKin, Txt_BaikaTanka, Txt_BaikaKin, Txt_Bikou, Txt_Memo, Txt_DataInputLastDay,
+            StartIndex = Txt_DAtamagaki_LinkNo, MaxIndex = Txt_DataInputLastDay, TextBoxCount = MaxIndex - StartIndex + 1, CheckBoxCount = 0
+        }
+        /// <summary>取引先台帳(共通)</summary>
+        public enum NSD_CustomerCommonInfo_TextIndex
+        {
+            Txt_No = 0, Txt_Name, Txt_RName, Txt_GroupNo, Txt_SeikyuMoneyKbn, Txt_UseKind, Txt_Memo, Txt_DataInputLastDay,
+            StartIndex = Txt_No, MaxIndex = Txt_DataInputLastDay, TextBoxCount = MaxIndex - StartIndex + 1, CheckBoxCount = 0
+        }
+    }
+}

@@ -1,0 +1,34 @@
+using TblWrite;
+using Xunit;
+using R = TblWrite.CYRIBEXSystemTableWrite;
+
+public class RegistryTest
+{
+    private const int Tbl_UriageDenpyou = 37, Tbl_UriageMeisai = 38;
+
+    [Theory]
+    [InlineData(Tbl_UriageMeisai, 6, 19)]   // 売上明細 TypeC
+    [InlineData(Tbl_UriageMeisai, 7, 20)]   // 売上明細 TypeE
+    [InlineData(-1, 6, 0)]                  // フッター(項目なし)
+    public void FieldCountFollowsTheLayoutsTextIndex(int table, int layout, int expected)
+    {
+        var reg = new R();
+        Assert.Equal(expected, reg.GetTableFieldMaxCount(table, layout, R.NSD_MAX_INDEX_STYLE.Style_TextBoxCount, R.NSD_HEADER_FOOTER_MAX_INDEX_STYLE.Style_Normal));
+        Assert.Equal(expected, reg.GetTableFieldMaxCount(table, layout, R.NSD_MAX_INDEX_STYLE.Style_All, R.NSD_HEADER_FOOTER_MAX_INDEX_STYLE.Style_Normal));
+        Assert.Equal(expected, reg.TableCtrlIndex(table, layout).Items.Length);
+    }
+
+    [Fact]
+    public void FieldNameAndInputRuleComeFromTheIndexName()
+    {
+        var reg = new R();
+        R.NSD_PG_TableFieldInfo info = null;
+        Assert.Equal("Str_BaikaTanka", reg.GetTableFieldName(Tbl_UriageMeisai, (int)R.CYRIBEX_Uriage_Meisai_TypeC_Info_TextIndex.Txt_BaikaTanka, ref info, 6));
+        Assert.Equal(1, info.Int_HeaderMeisaiStyle);
+        Assert.Null(reg.GetTableFieldName(Tbl_UriageMeisai, 19, ref info, 6));
+
+        reg.Init_InputInfo(null, -1, -1);
+        Assert.Equal(1, reg[Tbl_UriageMeisai, 6].Items[(int)R.CYRIBEX_Uriage_Meisai_TypeC_Info_TextIndex.Txt_Suu].Txt_InputString);
+        Assert.Equal(2, reg[Tbl_UriageDenpyou, 1].Items[(int)R.NSD_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_DenpyouDay].Txt_InputString);
+    }
+}
