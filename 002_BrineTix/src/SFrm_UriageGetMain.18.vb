@@ -489,7 +489,7 @@ Partial Public Class SFrm_UriageGetMain
                                                     Exit For
                                             End Select
 
-                                            If Object.Equals(sender, NsdD_Head_Kashi1.get_Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.CustomerInfo, Int32CtrlIndex)) Then
+                                            If Object.Equals(sender, NsdD_Head_Kashi1.Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.CustomerInfo, Int32CtrlIndex)) Then
                                                 '得意先ボタンを押した場合
                                                 Call GetControl_CustomerInfo_Kashi_Sub(Cls_NowDenpyouKind, ArryObj, ArryTableNo, Int32CtrlIndex)
                                                 BlnGetButtonsCtrl = True

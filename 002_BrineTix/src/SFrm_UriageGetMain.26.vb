@@ -360,8 +360,8 @@ Partial Public Class SFrm_UriageGetMain
                     For IntLocalFor As Integer = 0 To Cls_InputMeisai_Hyakaten01.Length - 1
                         If Cls_InputMeisai_Hyakaten01(IntLocalFor) Is Nothing = False Then
                             'ボタンの解放
-                            Dispose_ButtonBackgroundImage(Cls_InputMeisai_Hyakaten01(IntLocalFor).Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.CYRIBEXButtonKind.Ctl_StockButton01, NSDD_Ctrl.NSDD_Meisai_Hyakaten01.CYRIBEXCtrlIndex.Ctl_Index))
-                            Dispose_ButtonBackgroundImage(Cls_InputMeisai_Hyakaten01(IntLocalFor).Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.CYRIBEXButtonKind.Ctl_StockButton02, NSDD_Ctrl.NSDD_Meisai_Hyakaten01.CYRIBEXCtrlIndex.Ctl_Index))
+                            Dispose_ButtonBackgroundImage(Cls_InputMeisai_Hyakaten01(IntLocalFor).Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.Ctl_StockButton01, NSDD_Ctrl.NSDD_Meisai_Hyakaten01.NSDCtrlIndex.Ctl_Index))
+                            Dispose_ButtonBackgroundImage(Cls_InputMeisai_Hyakaten01(IntLocalFor).Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.Ctl_StockButton02, NSDD_Ctrl.NSDD_Meisai_Hyakaten01.NSDCtrlIndex.Ctl_Index))
                             'コントロールの破棄
                             Me.Controls.Remove(Cls_InputMeisai_Hyakaten01(IntLocalFor))
                             Cls_InputMeisai_Hyakaten01(IntLocalFor).Dispose()
@@ -397,7 +397,7 @@ Partial Public Class SFrm_UriageGetMain
                             If Cls_DropDownComboButtonImage IsNot Nothing Then
                                 ' A clone per row, because release disposes each row's background
                                 ' image; sharing the template would dispose it for every row.
-                                .Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.CYRIBEXButtonKind.Ctl_StockButton01, NSDD_Ctrl.NSDD_Meisai_Hyakaten01.CYRIBEXCtrlIndex.Ctl_Index).BackgroundImage = CType(Cls_DropDownComboButtonImage.Clone, System.Drawing.Image)
+                                .Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.Ctl_StockButton01, NSDD_Ctrl.NSDD_Meisai_Hyakaten01.NSDCtrlIndex.Ctl_Index).BackgroundImage = CType(Cls_DropDownComboButtonImage.Clone, System.Drawing.Image)
                             End If
 
                             ' The image list is shared, not copied, and is assigned only when it
@@ -405,7 +405,7 @@ Partial Public Class SFrm_UriageGetMain
                             If Mdl_Common.ClsPub_PgImage IsNot Nothing Then
                                 If Mdl_Common.ClsPub_PgImage.IMGList IsNot Nothing Then
                                     If Mdl_Common.ClsPub_PgImage.IMGList.Images.Count > 0 Then
-                                        With .Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.CYRIBEXButtonKind.Ctl_StockButton02, NSDD_Ctrl.NSDD_Meisai_Hyakaten01.CYRIBEXCtrlIndex.Ctl_Index)
+                                        With .Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.Ctl_StockButton02, NSDD_Ctrl.NSDD_Meisai_Hyakaten01.NSDCtrlIndex.Ctl_Index)
                                             .ImageList = Mdl_Common.ClsPub_PgImage.IMGList
                                             .ImageIndex = 0
                                         End With
@@ -434,10 +434,10 @@ Partial Public Class SFrm_UriageGetMain
                             '変更ボタンにヘルプを設定します。
                             '変更ボタン内に検索と解除用のコントロールが含まれています。
                             Dim GoodsSelectButton_SoukoCD As Button = _
-                                .Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.CYRIBEXButtonKind.Ctl_StockButton01, NSDD_Ctrl.NSDD_Meisai_Hyakaten01.CYRIBEXCtrlIndex.Ctl_Index)
+                                .Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.Ctl_StockButton01, NSDD_Ctrl.NSDD_Meisai_Hyakaten01.NSDCtrlIndex.Ctl_Index)
 
                             Dim ChangeGoodsButton_CD As Button = _
-                                .Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.CYRIBEXButtonKind.Ctl_StockButton02, NSDD_Ctrl.NSDD_Meisai_Hyakaten01.CYRIBEXCtrlIndex.Ctl_Index)
+                                .Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.Ctl_StockButton02, NSDD_Ctrl.NSDD_Meisai_Hyakaten01.NSDCtrlIndex.Ctl_Index)
 
                             ' Both stock buttons of the row get their help behavior from
                             ' SetControl_ChangeGoodsHelpButton.
@@ -488,8 +488,8 @@ Partial Public Class SFrm_UriageGetMain
                     For IntLocalFor As Integer = 0 To Cls_InputMeisai_Hyakaten02.Length - 1
                         If Cls_InputMeisai_Hyakaten02(IntLocalFor) Is Nothing = False Then
                             'ボタンの解放
-                            Dispose_ButtonBackgroundImage(Cls_InputMeisai_Hyakaten02(IntLocalFor).Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.CYRIBEXButtonKind.Ctl_StockButton01, NSDD_Ctrl.NSDD_Meisai_Hyakaten02.CYRIBEXCtrlIndex.Ctl_Index))
-                            Dispose_ButtonBackgroundImage(Cls_InputMeisai_Hyakaten02(IntLocalFor).Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.CYRIBEXButtonKind.Ctl_StockButton02, NSDD_Ctrl.NSDD_Meisai_Hyakaten02.CYRIBEXCtrlIndex.Ctl_Index))
+                            Dispose_ButtonBackgroundImage(Cls_InputMeisai_Hyakaten02(IntLocalFor).Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.Ctl_StockButton01, NSDD_Ctrl.NSDD_Meisai_Hyakaten02.NSDCtrlIndex.Ctl_Index))
+                            Dispose_ButtonBackgroundImage(Cls_InputMeisai_Hyakaten02(IntLocalFor).Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.Ctl_StockButton02, NSDD_Ctrl.NSDD_Meisai_Hyakaten02.NSDCtrlIndex.Ctl_Index))
                             'コントロールの破棄
                             Me.Controls.Remove(Cls_InputMeisai_Hyakaten02(IntLocalFor))
                             Cls_InputMeisai_Hyakaten02(IntLocalFor).Dispose()
@@ -521,13 +521,13 @@ Partial Public Class SFrm_UriageGetMain
                             If Cls_DropDownComboButtonImage IsNot Nothing Then
                                 ' A per-row clone, because each row's background image is disposed
                                 ' on release.
-                                .Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.CYRIBEXButtonKind.Ctl_StockButton01, NSDD_Ctrl.NSDD_Meisai_Hyakaten02.CYRIBEXCtrlIndex.Ctl_Index).BackgroundImage = CType(Cls_DropDownComboButtonImage.Clone, System.Drawing.Image)
+                                .Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.Ctl_StockButton01, NSDD_Ctrl.NSDD_Meisai_Hyakaten02.NSDCtrlIndex.Ctl_Index).BackgroundImage = CType(Cls_DropDownComboButtonImage.Clone, System.Drawing.Image)
                             End If
 
                             If Mdl_Common.ClsPub_PgImage IsNot Nothing Then
                                 If Mdl_Common.ClsPub_PgImage.IMGList IsNot Nothing Then
                                     If Mdl_Common.ClsPub_PgImage.IMGList.Images.Count > 0 Then
-                                        With .Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.CYRIBEXButtonKind.Ctl_StockButton02, NSDD_Ctrl.NSDD_Meisai_Hyakaten02.CYRIBEXCtrlIndex.Ctl_Index)
+                                        With .Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.Ctl_StockButton02, NSDD_Ctrl.NSDD_Meisai_Hyakaten02.NSDCtrlIndex.Ctl_Index)
                                             .ImageList = Mdl_Common.ClsPub_PgImage.IMGList
                                             .ImageIndex = 0
                                         End With
@@ -556,10 +556,10 @@ Partial Public Class SFrm_UriageGetMain
                             '変更ボタンにヘルプを設定します。
                             '変更ボタン内に検索と解除用のコントロールが含まれています。
                             Dim GoodsSelectButton_SoukoCD As Button = _
-                                .Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.CYRIBEXButtonKind.Ctl_StockButton01, NSDD_Ctrl.NSDD_Meisai_Hyakaten02.CYRIBEXCtrlIndex.Ctl_Index)
+                                .Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.Ctl_StockButton01, NSDD_Ctrl.NSDD_Meisai_Hyakaten02.NSDCtrlIndex.Ctl_Index)
 
                             Dim ChangeGoodsButton_CD As Button = _
-                                .Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.CYRIBEXButtonKind.Ctl_StockButton02, NSDD_Ctrl.NSDD_Meisai_Hyakaten02.CYRIBEXCtrlIndex.Ctl_Index)
+                                .Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.Ctl_StockButton02, NSDD_Ctrl.NSDD_Meisai_Hyakaten02.NSDCtrlIndex.Ctl_Index)
 
                             SetControl_ChangeGoodsHelpButton(GoodsSelectButton_SoukoCD, ChangeGoodsButton_CD)
 

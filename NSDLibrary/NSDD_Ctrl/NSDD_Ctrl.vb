@@ -75,9 +75,10 @@ Namespace NSDD_Ctrl
         Protected Sub New(ByVal IndexEnum As Type, ByVal BlnVal_Line As Boolean, ByVal ParamArray IntVal_Extra() As Integer)
             BlnCls_Line = BlnVal_Line
             Dim Names As New SortedDictionary(Of Integer, String)
-            For Each StrName As String In [Enum].GetNames(IndexEnum)
-                Dim IntIndex As Integer = CInt([Enum].Parse(IndexEnum, StrName))
-                If IntIndex >= 0 AndAlso Not Names.ContainsKey(IntIndex) Then Names.Add(IntIndex, StrName)
+            ' Declaration order, so a box is captioned by the first name given to its index.
+            For Each Field As Reflection.FieldInfo In IndexEnum.GetFields(Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static)
+                Dim IntIndex As Integer = CInt(Field.GetValue(Nothing))
+                If IntIndex >= 0 AndAlso Not Names.ContainsKey(IntIndex) Then Names.Add(IntIndex, Field.Name)
             Next
             For Each IntIndex As Integer In IntVal_Extra
                 If Not Names.ContainsKey(IntIndex) Then Names.Add(IntIndex, CStr(IntIndex))

@@ -1,6 +1,6 @@
 Namespace NSDD_Ctrl
 
-    ''' <summary>ヘッダー of the Gyousai slip. Values are the slip's field numbers where the form maps fields to boxes.</summary>
+    ''' <summary>ヘッダー of the Gyousai slip. Values are the slip's field numbers, as the form maps fields to boxes.</summary>
     Public Class NSDD_Head_Gyousai
         Inherits NSDD_Ctrl
 
@@ -32,7 +32,7 @@ Namespace NSDD_Ctrl
         End Sub
     End Class
 
-    ''' <summary>明細（1行） of the Gyousai slip. Values are the slip's field numbers where the form maps fields to boxes.</summary>
+    ''' <summary>明細（1行） of the Gyousai slip. Values are the slip's field numbers, as the form maps fields to boxes.</summary>
     Public Class NSDD_Meisai_Gyousai
         Inherits NSDD_Ctrl
 
@@ -65,7 +65,7 @@ Namespace NSDD_Ctrl
         End Sub
     End Class
 
-    ''' <summary>フッター of the Gyousai slip. Values are the slip's field numbers where the form maps fields to boxes.</summary>
+    ''' <summary>フッター of the Gyousai slip. Values are the slip's field numbers, as the form maps fields to boxes.</summary>
     Public Class NSDD_Footer_Gyousai
         Inherits NSDD_Ctrl
 

@@ -1,6 +1,6 @@
 Namespace NSDD_Ctrl
 
-    ''' <summary>ヘッダー of the Hyakaten01 slip. Values are the slip's field numbers where the form maps fields to boxes.</summary>
+    ''' <summary>ヘッダー of the Hyakaten01 slip. Values are the slip's field numbers, as the form maps fields to boxes.</summary>
     Public Class NSDD_Head_Hyakaten01
         Inherits NSDD_Ctrl
 
@@ -25,6 +25,7 @@ Namespace NSDD_Ctrl
             C_22_ChetUriDate = 19
             C_23_ShiharaiPeriod = 20
             C_24_ChetNoData5 = 21
+            ' Fields 11 to 14 as the other version of the form (009) names them.
             txtOtsuHinCount = 11
             txtFreeItem2 = 12
             txtMaruHinCount = 13
@@ -36,7 +37,7 @@ Namespace NSDD_Ctrl
         End Sub
     End Class
 
-    ''' <summary>明細（1行） of the Hyakaten01 slip. Values are the slip's field numbers where the form maps fields to boxes.</summary>
+    ''' <summary>明細（1行） of the Hyakaten01 slip. Values are the slip's field numbers, as the form maps fields to boxes.</summary>
     Public Class NSDD_Meisai_Hyakaten01
         Inherits NSDD_Ctrl
 
@@ -74,7 +75,11 @@ Namespace NSDD_Ctrl
         End Sub
     End Class
 
-    ''' <summary>フッター of the Hyakaten01 slip. Values are the slip's field numbers where the form maps fields to boxes.</summary>
+    ''' <summary>
+    ''' フッター of the Hyakaten01 slip. The form sends fields 22 to 24 to the plain boxes 23 to 25
+    ''' and keeps every index within 0 to 41, so the named boxes follow their name numbers: the
+    ''' billing date 1, then 26 to 41.
+    ''' </summary>
     Public Class NSDD_Footer_Hyakaten01
         Inherits NSDD_Ctrl
 

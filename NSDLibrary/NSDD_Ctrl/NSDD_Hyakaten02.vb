@@ -1,6 +1,6 @@
 Namespace NSDD_Ctrl
 
-    ''' <summary>ヘッダー of the Hyakaten02 slip. Values are the slip's field numbers where the form maps fields to boxes.</summary>
+    ''' <summary>ヘッダー of the Hyakaten02 slip. Values are the slip's field numbers, as the form maps fields to boxes.</summary>
     Public Class NSDD_Head_Hyakaten02
         Inherits NSDD_Ctrl
 
@@ -34,7 +34,7 @@ Namespace NSDD_Ctrl
         End Sub
     End Class
 
-    ''' <summary>明細（1行） of the Hyakaten02 slip. Values are the slip's field numbers where the form maps fields to boxes.</summary>
+    ''' <summary>明細（1行） of the Hyakaten02 slip. Values are the slip's field numbers, as the form maps fields to boxes.</summary>
     Public Class NSDD_Meisai_Hyakaten02
         Inherits NSDD_Ctrl
 
@@ -48,7 +48,7 @@ Namespace NSDD_Ctrl
         End Sub
     End Class
 
-    ''' <summary>フッター of the Hyakaten02 slip. Values are the slip's field numbers where the form maps fields to boxes.</summary>
+    ''' <summary>フッター of the Hyakaten02 slip. Values are the slip's field numbers, as the form maps fields to boxes.</summary>
     Public Class NSDD_Footer_Hyakaten02
         Inherits NSDD_Ctrl
 

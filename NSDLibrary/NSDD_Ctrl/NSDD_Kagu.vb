@@ -1,6 +1,6 @@
 Namespace NSDD_Ctrl
 
-    ''' <summary>ヘッダー of the Kagu slip. Values are the slip's field numbers where the form maps fields to boxes.</summary>
+    ''' <summary>ヘッダー of the Kagu slip. Values are the slip's field numbers, as the form maps fields to boxes.</summary>
     Public Class NSDD_Head_Kagu
         Inherits NSDD_Ctrl
 
@@ -24,7 +24,7 @@ Namespace NSDD_Ctrl
         End Sub
     End Class
 
-    ''' <summary>明細（1行） of the Kagu slip. Values are the slip's field numbers where the form maps fields to boxes.</summary>
+    ''' <summary>明細（1行） of the Kagu slip. Values are the slip's field numbers, as the form maps fields to boxes.</summary>
     Public Class NSDD_Meisai_Kagu
         Inherits NSDD_Ctrl
 
@@ -60,7 +60,7 @@ Namespace NSDD_Ctrl
         End Sub
     End Class
 
-    ''' <summary>フッター of the Kagu slip. Values are the slip's field numbers where the form maps fields to boxes.</summary>
+    ''' <summary>フッター of the Kagu slip. Values are the slip's field numbers, as the form maps fields to boxes.</summary>
     Public Class NSDD_Footer_Kagu
         Inherits NSDD_Ctrl
 

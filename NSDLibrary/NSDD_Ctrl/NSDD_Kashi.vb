@@ -1,6 +1,6 @@
 Namespace NSDD_Ctrl
 
-    ''' <summary>ヘッダー of the Kashi slip. Values are the slip's field numbers where the form maps fields to boxes.</summary>
+    ''' <summary>ヘッダー of the Kashi slip. Values are the slip's field numbers, as the form maps fields to boxes.</summary>
     Public Class NSDD_Head_Kashi
         Inherits NSDD_Ctrl
 
@@ -46,7 +46,7 @@ Namespace NSDD_Ctrl
         End Sub
     End Class
 
-    ''' <summary>明細（1行） of the Kashi slip. Values are the slip's field numbers where the form maps fields to boxes.</summary>
+    ''' <summary>明細（1行） of the Kashi slip. Values are the slip's field numbers, as the form maps fields to boxes.</summary>
     Public Class NSDD_Meisai_Kashi
         Inherits NSDD_Ctrl
 
@@ -62,7 +62,7 @@ Namespace NSDD_Ctrl
         End Sub
     End Class
 
-    ''' <summary>フッター of the Kashi slip. Values are the slip's field numbers where the form maps fields to boxes.</summary>
+    ''' <summary>フッター of the Kashi slip. Values are the slip's field numbers, as the form maps fields to boxes.</summary>
     Public Class NSDD_Footer_Kashi
         Inherits NSDD_Ctrl
 

@@ -1,6 +1,10 @@
 Namespace NSDD_Ctrl
 
-    ''' <summary>ヘッダー of the TypeC slip. Values are the slip's field numbers where the form maps fields to boxes.</summary>
+    ' The form sets these controls up in InitControl_TypeC, which no file holds; they take the
+    ' boxes of the TypeE controls (header 3 to 17, footer 6 and 18 to 32, a line of one box per
+    ' field of the slip line).
+
+    ''' <summary>ヘッダー of the TypeC slip. Values are the slip's field numbers, as the form maps fields to boxes.</summary>
     Public Class NSDD_Head_TypeC
         Inherits NSDD_Ctrl
 
@@ -13,7 +17,7 @@ Namespace NSDD_Ctrl
         End Sub
     End Class
 
-    ''' <summary>明細（1行） of the TypeC slip. Values are the slip's field numbers where the form maps fields to boxes.</summary>
+    ''' <summary>明細（1行） of the TypeC slip. Values are the slip's field numbers, as the form maps fields to boxes.</summary>
     Public Class NSDD_Meisai_TypeC
         Inherits NSDD_Ctrl
 
@@ -26,7 +30,7 @@ Namespace NSDD_Ctrl
         End Sub
     End Class
 
-    ''' <summary>フッター of the TypeC slip. Values are the slip's field numbers where the form maps fields to boxes.</summary>
+    ''' <summary>フッター of the TypeC slip. Values are the slip's field numbers, as the form maps fields to boxes.</summary>
     Public Class NSDD_Footer_TypeC
         Inherits NSDD_Ctrl
 
