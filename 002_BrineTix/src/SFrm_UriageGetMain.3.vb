@@ -1,4 +1,3 @@
-Imports BrineTix.SFrm_UriageGetMain.NSD_PG_DenpyouKind_Cmb_Style
 
 Partial Public Class SFrm_UriageGetMain
     Inherits System.Windows.Forms.Form

@@ -293,9 +293,9 @@ Partial Public Class SFrm_UriageGetMain
 
         Friend Int64_ID As Long = 0
         Friend Obj_Data() As Object = Nothing
-        Public Function Clone() As NSD_PG_DataReadWriteInfo
+        Public Function Clone() As NSD_PG_DaityouDataInfo
             '　（暗黙の実装）
-            Clone = DirectCast(Me.MemberwiseClone(), NSD_PG_DataReadWriteInfo)
+            Clone = DirectCast(Me.MemberwiseClone(), NSD_PG_DaityouDataInfo)
         End Function
 
         Private Function ICloneable_Clone() As Object Implements ICloneable.Clone
@@ -312,9 +312,9 @@ Partial Public Class SFrm_UriageGetMain
         Friend Int64_EndPoint As Long = 0
         Friend Str_Data As String = Nothing
 
-        Public Function Clone() As NSD_PG_DataReadWriteInfo
+        Public Function Clone() As NSD_PG_ReadDataInfo
             '　（暗黙の実装）
-            Clone = DirectCast(Me.MemberwiseClone(), NSD_PG_DataReadWriteInfo)
+            Clone = DirectCast(Me.MemberwiseClone(), NSD_PG_ReadDataInfo)
         End Function
 
         Private Function ICloneable_Clone() As Object Implements ICloneable.Clone

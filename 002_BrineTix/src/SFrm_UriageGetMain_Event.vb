@@ -393,7 +393,7 @@ Partial Public Class SFrm_UriageGetMain
             ' and BlnRef_NotGet keeps the caller's value.
             If Int64Prv_CustomerID <> 0 Then
                 Dim ObjLoc_Edit As Object = Nothing
-                If OneDataRead(NSD_PG_GoodsOrCustomer.CUSTOMERNO, Int64Prv_CustomerID, ObjLoc_Edit) Then
+                If OneDataRead(NSD_PG_GoodsOrCustomer.Style_Customer, Int64Prv_CustomerID, ObjLoc_Edit) Then
                     ClsPrv_CustomerCommonInfo = CType(ObjLoc_Edit(0), NSDTbl_CustomerCommonInfo).Clone()
                 End If
             End If
