@@ -1,6 +1,5 @@
-''' <summary>Spreadsheet column letters (1 = A, 27 = AA).</summary>
+''' <summary>Spreadsheet column letters (1 = A, 27 = AA); the workbook members and Dispose are in the other part.</summary>
 Partial Public Class NSDExcel
-    Implements IDisposable
 
     ''' <summary>The letters of column IntVal_Col (1-based); IntVal_Base is 1 in every caller.</summary>
     Public Function AlphabetNumber(ByVal IntVal_Col As Integer, ByVal IntVal_Base As Integer) As String
@@ -23,7 +22,4 @@ Partial Public Class NSDExcel
         Next
         Return IntRtn
     End Function
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-    End Sub
 End Class
