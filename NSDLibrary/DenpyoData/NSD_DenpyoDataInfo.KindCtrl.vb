@@ -6,8 +6,7 @@ Partial Public Class NSD_DenpyoDataInfo
 
         Public Str_Name As String = Nothing
         Public Int_Kind As NSD_DENPYOU_KIND = NSD_DENPYOU_KIND.D_Unknown
-        ''' <summary>伝票の再計算スタイル（NSDSystemTableWrite.NSD_DENPYOU_SAIKEN_STYLE の値）</summary>
-        Public Int_SaikenStyle As Integer = 0
+        Public Int_SaikenStyle As NSDSystemTableWrite.NSD_DENPYOU_SAIKEN_STYLE = NSDSystemTableWrite.NSD_DENPYOU_SAIKEN_STYLE.STYLE_Uriage
         Public Int_DenpyouExclusiveNo As Integer = 0
         Public Int_HeaderFileNo As Integer = 0
         Public Int_MeisaiFileNo As Integer = 0

@@ -91,6 +91,33 @@ Partial Public Class NSD_DenpyoDataInfo
         Return CType(IntHeader, NSD_URIAGE_DENPYOU_HEADER_KIND)
     End Function
 
+    ''' <summary>伝票（ヘッダーと明細）を再計算スタイル（売上・入金・仕入・支払）の伝票ファイルから読む。
+    ''' Int64Val_RecodeNo はヘッダーのレコードNo。</summary>
+    Public Function ReadDenpyouData(ByVal Int64Val_RecodeNo As Long, ByVal IntVal_SaikenStyle As NSDSystemTableWrite.NSD_DENPYOU_SAIKEN_STYLE,
+                                    ByRef ClsRef_Info As NSDDataFile.NSD_DENPYOU_DATA_STYLE_INFO) As Boolean
+        Dim IntHeader As NSDSystemTable.TableNo = NSDSystemTable.TableNo.Tbl_UriageDenpyou
+        Dim IntMeisai As NSDSystemTable.TableNo = NSDSystemTable.TableNo.Tbl_UriageDenpyouMeisai
+        Select Case IntVal_SaikenStyle
+            Case NSDSystemTableWrite.NSD_DENPYOU_SAIKEN_STYLE.STYLE_Nyukin
+                IntHeader = NSDSystemTable.TableNo.Tbl_NyukinDenpyou
+                IntMeisai = NSDSystemTable.TableNo.Tbl_NyukinDenpyouMeisai
+            Case NSDSystemTableWrite.NSD_DENPYOU_SAIKEN_STYLE.STYLE_Siire
+                IntHeader = NSDSystemTable.TableNo.Tbl_SiireDenpyou
+                IntMeisai = NSDSystemTable.TableNo.Tbl_SiireDenpyouMeisai
+            Case NSDSystemTableWrite.NSD_DENPYOU_SAIKEN_STYLE.STYLE_Siharai
+                IntHeader = NSDSystemTable.TableNo.Tbl_SiharaiDenpyou
+                IntMeisai = NSDSystemTable.TableNo.Tbl_SiharaiDenpyouMeisai
+        End Select
+        ClsRef_Info = New NSDDataFile.NSD_DENPYOU_DATA_STYLE_INFO With {
+            .Int_HeaderFileNo = {Mdl_Common.ClsPub_Table.IntPub_TableFileNo(IntHeader)},
+            .Int_MeisaiFileNo = {Mdl_Common.ClsPub_Table.IntPub_TableFileNo(IntMeisai)},
+            .Int64_HeaderRecodeNo = {Int64Val_RecodeNo},
+            .Int_DataStyle = NSDDataFile.NSD_DENPYOU_DATA_STYLE.STYLE_HEAD_MEISAI,
+            .Int_HeaderMeisaiLinkStyle = NSDDataFile.NSD_DENPYOU_DATA_LINK_STYLE.STYLE_HEAD_DATA_IN_MEISAI_ID,
+            .Int_MeisaiHeaderID_SearchNo = 0}
+        Return Mdl_Common.ClsPub_DataFile.Read_DenpyouFile(ClsRef_Info, 0, NSDDataFile.NSD_DENPYOU_READ_STYLE.STYLE_HEADER_AND_MEISAI)
+    End Function
+
     ''' <summary>取込レイアウトを書く。BlnVal_File が True なら StrVal_Path はファイル（.NDLF）、
     ''' False なら伝票種類ごとの構造情報フォルダ（無ければ作る）。</summary>
     Public Function WriteInfo_DenpyouReadData(ByVal StrVal_Path As String, ByVal ClsVal_Info As NSD_Denpyo_ReadData_Info, ByVal BlnVal_File As Boolean) As Boolean

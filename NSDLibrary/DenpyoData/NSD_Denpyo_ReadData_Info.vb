@@ -17,6 +17,9 @@ Public Class NSD_Denpyo_ReadData_Info
     ''' <summary>最後に読み込んだデータファイル</summary>
     Public StrCls_ReadFile As String = Nothing
     Public Cls_Csv_Info As NSD_Denpyou_CSV_Info.NSD_CSV_FileInfo = Nothing
+    ''' <summary>取引先グループの計算・印字設定（複製しても同じものを指す。読込データ構造設定をキャンセルしても
+    ''' 取消線・算出印字の詳細設定で保存した内容は残る）</summary>
+    Public Cls_GroupItemInfo As NSDSystemTable.NSDCustomerGroup_Info.NSDCustomerGroupItem_Info = Nothing
 
     Public Function Clone() As Object Implements ICloneable.Clone
         Dim ClsRet As NSD_Denpyo_ReadData_Info = DirectCast(MemberwiseClone(), NSD_Denpyo_ReadData_Info)

@@ -22,7 +22,8 @@ Public Class LayoutTest
             .Cls_DenpyouData_SelectedMeisaiItemInfo = {ClsItem, Nothing},
             .Cls_DataChangeInfo = New NSD_DDI_DataChangeInfo With {.Cls_ItemList = {New NSD_DDI_DCI_Item With {.Str_FixValue = "0", .Bln_AutoCalc = True}}}}
         Return New NSD_Denpyo_ReadData_Info With {.Int_ReadFileStyle = NSD_Denpyo_ReadData_Info.NSD_Denpyo_ReadFile_Style.Style_RecodeType,
-            .Cls_Encode = Text.Encoding.UTF8, .IntCls_DenpyouStyle = NSD_DENPYOU_KIND.D_Kagu, .StrCls_DenpyouName = Nothing, .Cls_Csv_Info = ClsCsv}
+            .Cls_Encode = Text.Encoding.UTF8, .IntCls_DenpyouStyle = NSD_DENPYOU_KIND.D_Kagu, .StrCls_DenpyouName = Nothing, .Cls_Csv_Info = ClsCsv,
+            .Cls_GroupItemInfo = New NSDSystemTable.NSDCustomerGroup_Info.NSDCustomerGroupItem_Info With {.Int_GroupNo = 5, .Int_HasuuStyle = NSDSystemTable.NSDCustomerGroup_Info.NSD_CalcPrint_HasuuStyle.Style_Up}}
     End Function
 
     <Fact>
@@ -37,6 +38,8 @@ Public Class LayoutTest
         Assert.Equal(65001, ClsRead.Cls_Encode.CodePage)
         Assert.Equal(NSD_DENPYOU_KIND.D_Kagu, ClsRead.IntCls_DenpyouStyle)
         Assert.Null(ClsRead.StrCls_DenpyouName)
+        Assert.Equal(5, ClsRead.Cls_GroupItemInfo.Int_GroupNo)
+        Assert.Equal(NSDSystemTable.NSDCustomerGroup_Info.NSD_CalcPrint_HasuuStyle.Style_Up, ClsRead.Cls_GroupItemInfo.Int_HasuuStyle)
         With ClsRead.Cls_Csv_Info
             Assert.Equal(vbTab, .Str_Delimiters)
             Assert.Equal(" ", .Str_SetMeisaiSpace01)
@@ -149,6 +152,26 @@ Public Class LayoutTest
         ClsSetting.Str_AutoFileName = IO.Path.Combine(StrFolder, "*.dat")
         ClsSetting.GetAutoFileName(StrFiles)
         Assert.Null(StrFiles)
+    End Sub
+
+    <Fact>
+    Public Sub ReadDenpyouDataReadsAWrittenSlipOfTheSaikenStyle()
+        Dim StrFolder As String = NewFolder()
+        Mdl_Common.ClsPub_Table = New NSDSystemTable
+        Mdl_Common.ClsPub_DataFile = New NSDDataFile(StrFolder)
+        Dim ClsHeader As NSDSystemTable.NSDTbl_Uriage_Header_Kagu_Info = Mdl_Common.ClsPub_Table.GetNewTableData(NSDSystemTable.TableNo.Tbl_UriageDenpyou, 3)
+        Dim ClsSlip As New NSDDataFile.NSD_DENPYOU_DATA_STYLE_INFO With {.Cls_HeaerData = {ClsHeader},
+            .Int_HeaderFileNo = {NSDSystemTable.TableNo.Tbl_UriageDenpyou}, .Int_MeisaiFileNo = {NSDSystemTable.TableNo.Tbl_UriageMeisai},
+            .Str_HeaderMeisaiId_Field = "Str_DenpyouMeisaiID", .Str_MeisaiHeaderId_Field = "Str_DenpyouAtamagakiID",
+            .Cls_MeisaiData = {Mdl_Common.ClsPub_Table.GetNewTableData(NSDSystemTable.TableNo.Tbl_UriageMeisai, 3), Mdl_Common.ClsPub_Table.GetNewTableData(NSDSystemTable.TableNo.Tbl_UriageMeisai, 3)}}
+        Assert.True(Mdl_Common.ClsPub_DataFile.Write_DenpyouFile(ClsSlip, 0))
+
+        Dim ClsData As New NSD_DenpyoDataInfo
+        Dim ClsRead As NSDDataFile.NSD_DENPYOU_DATA_STYLE_INFO = Nothing
+        Assert.True(ClsData.ReadDenpyouData(ClsSlip.Int64_HeaderRecodeNo(0), TblWrite.CYRIBEXSystemTableWrite.NSD_DENPYOU_SAIKEN_STYLE.STYLE_Uriage, ClsRead))
+        Assert.IsType(Of NSDSystemTable.NSDTbl_Uriage_Header_Kagu_Info)(ClsRead.Cls_HeaerData(0))
+        Assert.Equal(2, ClsRead.Cls_MeisaiData.Length)
+        Assert.False(ClsData.ReadDenpyouData(ClsSlip.Int64_HeaderRecodeNo(0), TblWrite.CYRIBEXSystemTableWrite.NSD_DENPYOU_SAIKEN_STYLE.STYLE_Siire, ClsRead))
     End Sub
 
 End Class
