@@ -54,6 +54,12 @@ namespace TblWrite
         /// <summary>項目1つの入力の決まり</summary>
         public class NSDTableItemInputInfo_Entry
         {
+            /// <summary>列挙の名前(Txt_XXX)</summary>
+            public string Str_Name;
+            public NSD_INPUT_CONTROL_KIND Int_ControlKind;
+            public bool Txt_ReadOnly;
+            /// <summary>入力プログラムに表示する</summary>
+            public bool Bln_InputPgVisible = true;
             /// <summary>入力できる文字(0:制限なし 1:数字 2:日付)</summary>
             public int Txt_InputString;
             public ImeMode Txt_IMEMode = ImeMode.NoControl;
@@ -93,6 +99,8 @@ namespace TblWrite
             public string Str_ComboBoxContents;
             public NSD_NecessaryInput_Style Int_NecessaryInput;
             public NSD_INPUT_SPECIALLY_STYLE Int_Specially_InputStyle;
+            /// <summary>入力できる文字(NSDTableItemInputInfo_Entry と同じ)</summary>
+            public int Txt_InputString;
         }
 
         #endregion
@@ -153,6 +161,8 @@ namespace TblWrite
                 Int_ControlKind = fieldNo < GetEnumValue(type, "TextBoxCount") ? NSD_INPUT_CONTROL_KIND.Kind_TextBox : NSD_INPUT_CONTROL_KIND.Kind_CheckBox,
                 Int_HeaderMeisaiStyle = tableNo == Tbl_UriageMeisai ? 1 : 0,
             };
+            if (name.EndsWith("Day")) fieldInfo.Txt_InputString = 2;
+            else if (name.EndsWith("Suu") || name.Contains("Irisuu") || name.Contains("Tanka") || name.EndsWith("Kin")) fieldInfo.Txt_InputString = 1;
             if (name == "Txt_Goods_LinkNo") fieldInfo.Int_LinkTableNo = Tbl_GoodsCommonInfo;
             else if (name == "Txt_TorihikisakiCode") fieldInfo.Int_LinkTableNo = Tbl_CustomerCommonInfo;
             else if (name == "Txt_GroupNo") fieldInfo.Int_LinkTableNo = Tbl_CustomerGroup;
@@ -179,7 +189,7 @@ namespace TblWrite
             return TableCtrlIndex(tableNo, layout);
         }
 
-        /// <summary>項目の入力の決まり: 日付・数量・金額は数字、コードと番号は半角、名前などはかな</summary>
+        /// <summary>項目の入力の決まり: 日付・数量・金額は数字(GetTableFieldName)、コードと番号は半角、名前などはかな</summary>
         private NSDTableItemInputInfo NewInputInfo(int tableNo, int layout)
         {
             int count = GetTableFieldMaxCount(tableNo, layout, NSD_MAX_INDEX_STYLE.Style_All, NSD_HEADER_FOOTER_MAX_INDEX_STYLE.Style_Normal);
@@ -188,9 +198,8 @@ namespace TblWrite
             {
                 NSD_PG_TableFieldInfo field = null;
                 string name = GetTableFieldName(tableNo, i, ref field, layout);
-                var entry = new NSDTableItemInputInfo_Entry { Int_Specially_InputStyle = field.Int_Specially_InputStyle };
-                if (name.EndsWith("Day")) { entry.Txt_InputString = 2; entry.Txt_IMEMode = ImeMode.Disable; }
-                else if (name.EndsWith("Suu") || name.Contains("Irisuu") || name.Contains("Tanka") || name.EndsWith("Kin")) { entry.Txt_InputString = 1; entry.Txt_IMEMode = ImeMode.Disable; }
+                var entry = new NSDTableItemInputInfo_Entry { Str_Name = field.Str_Name, Int_ControlKind = field.Int_ControlKind, Int_Specially_InputStyle = field.Int_Specially_InputStyle, Txt_InputString = field.Txt_InputString };
+                if (entry.Txt_InputString != 0) entry.Txt_IMEMode = ImeMode.Disable;
                 else if (name.EndsWith("Code") || name.EndsWith("No")) entry.Txt_IMEMode = ImeMode.Off;
                 else if (name.Contains("Name") || name.EndsWith("Bikou") || name.EndsWith("Memo") || name.EndsWith("Tekiyo")) entry.Txt_IMEMode = ImeMode.Hiragana;
                 info.Items[i] = entry;
@@ -211,14 +220,19 @@ namespace TblWrite
             }
         }
 
-        /// <summary>テーブルとレイアウトの入力の決まり(Init_InputInfo で作ったもの、無ければ null)</summary>
+        /// <summary>テーブルとレイアウトの入力の決まり(Init_InputInfo で作ったもの、無ければ作る。項目の無いテーブルは Items が空)</summary>
         public NSDTableItemInputInfo this[int tableNo, int layout]
         {
             get
             {
                 NSDTableItemInputInfo info;
-                return ClsCls_InputInfo.TryGetValue(((long)tableNo << 32) | (uint)layout, out info) ? info : null;
+                return ClsCls_InputInfo.TryGetValue(((long)tableNo << 32) | (uint)layout, out info) ? info : NewInputInfo(tableNo, layout);
             }
+        }
+
+        public NSDTableItemInputInfo TbNoIndex(int tableNo, int layout)
+        {
+            return this[tableNo, layout];
         }
 
         /// <summary>項目定義のあるテーブルならテーブル番号、無ければ -1</summary>

@@ -34,20 +34,31 @@ Partial Public Class NSDSystemTable
             Public Int_HasuuStyle As NSD_CalcPrint_HasuuStyle
             Public Int_TotalTeiseiCalcStyle As NSD_CalcPrint_TotalTeiseiStyle
 
-            ''' <summary>このグループの計算と印字の設定</summary>
-            Public ReadOnly Property Cls_CalcPrintInfo() As NSDCalcPrintInfo
+            ''' <summary>このグループの計算と印字の設定(Nothing を入れると既定に戻る)</summary>
+            Public Property Cls_CalcPrintInfo() As NSDCalcPrintInfo
                 Get
                     Return New NSDCalcPrintInfo With {.Int_HasuuStyle = Int_HasuuStyle, .Int_TotalTeiseiCalcStyle = Int_TotalTeiseiCalcStyle}
                 End Get
+                Set(ByVal value As NSDCalcPrintInfo)
+                    If value Is Nothing Then value = New NSDCalcPrintInfo
+                    Int_HasuuStyle = value.Int_HasuuStyle
+                    Int_TotalTeiseiCalcStyle = value.Int_TotalTeiseiCalcStyle
+                End Set
             End Property
         End Class
 
         ''' <summary>グループNo を添字とするグループ(台帳に無いNoは名称なし)</summary>
         Public Cls_Item(255) As NSDCustomerGroupItem_Info
 
+        ''' <summary>グループ無しの取引先に使う、伝票ヘッダーの種類(1～9)毎の設定</summary>
+        Public Cls_NoGroupItem(StrCst_Kinds.Length) As NSDCustomerGroupItem_Info
+
         Public Sub New()
             For IntLoopCnt As Integer = 0 To Cls_Item.Length - 1
                 Cls_Item(IntLoopCnt) = New NSDCustomerGroupItem_Info With {.Int_GroupNo = IntLoopCnt}
+            Next
+            For IntLoopCnt As Integer = 0 To Cls_NoGroupItem.Length - 1
+                Cls_NoGroupItem(IntLoopCnt) = New NSDCustomerGroupItem_Info
             Next
         End Sub
 

@@ -58,16 +58,27 @@ Partial Public Class NSDSystemTable
             End Get
         End Property
 
+        ''' <summary>使う伝票の ObjVal_Style の値(0～IntVal_Max)毎に、使う伝票があるか</summary>
+        Private Function GetUsedFlags(ByVal IntVal_Max As Integer, ByVal ClsVal_Style As Func(Of NSDMyInfo_MyName, Integer)) As Boolean()
+            Dim BlnUsed(IntVal_Max) As Boolean
+            For Each ClsName As NSDMyInfo_MyName In Cls_MyName
+                Dim IntStyle As Integer = ClsVal_Style(ClsName)
+                If ClsName.Bln_Use AndAlso IntStyle > 0 AndAlso IntStyle <= IntVal_Max Then BlnUsed(IntStyle) = True
+            Next
+            Return BlnUsed
+        End Function
+
         ''' <summary>ヘッダーの種類(NSD_URIAGE_DENPYOU_HEADER_KIND の値を添字)毎に、使う伝票があるか</summary>
         Public ReadOnly Property DenpyouUsedHeader() As Boolean()
             Get
-                Dim BlnUsed(StrCst_Kinds.Length) As Boolean
-                For Each ClsName As NSDMyInfo_MyName In Cls_MyName
-                    If ClsName.Bln_Use AndAlso ClsName.UriageDenpyouHeaderStyle > 0 AndAlso ClsName.UriageDenpyouHeaderStyle < BlnUsed.Length Then
-                        BlnUsed(ClsName.UriageDenpyouHeaderStyle) = True
-                    End If
-                Next
-                Return BlnUsed
+                Return GetUsedFlags(StrCst_Kinds.Length, Function(n) n.UriageDenpyouHeaderStyle)
+            End Get
+        End Property
+
+        ''' <summary>専用伝票の大分類(NSD_EXCLUSIVE_DENPYOU_LARGE_KIND_NO の値を添字)毎に、使う伝票があるか</summary>
+        Public ReadOnly Property LargeDenpyouUsed() As Boolean()
+            Get
+                Return GetUsedFlags(StrCst_Kinds.Length - 1, Function(n) n.DenpyouLargeStyle)
             End Get
         End Property
 

@@ -1,27 +1,89 @@
 Partial Public Class NSDSystemTable
 
     Public Class NSDTbl_GoodsCommonInfo
+        Public Int64_LinkDataID() As Long
+        Public Str_GenkaTanka1 As String
+        Public Str_GenkaTanka2 As String
+        Public Str_GenkaTanka3 As String
+        Public Str_Irisuu1 As String
+        Public Str_Irisuu2 As String
+        Public Str_Irisuu3 As String
+        Public Str_Memo As String
+        Public Str_Tanka1 As String
+        Public Str_Tanka2 As String
+        Public Str_Tanka3 As String
+        Public Str_TankaIrisuu2 As String
+        Public Str_TankaIrisuu3 As String
+        Public Str_TaxKind As String
         Public Int_UseKind As Integer
         Public Str_No As String
         Public Str_Name As String
     End Class
     Public Class NSDTbl_GoodsHyakaten1Info
+        Public Str_A As String
+        Public Str_Hikiai As String
+        Public Str_HinName As String
+        Public Str_MeisaiD As String
+        Public Str_Unit As String
     End Class
     Public Class NSDTbl_GoodsHyakaten02Info
+        Public Str_Check As String
+        Public Str_HinName As String
+        Public Str_MeisaiBikou As String
+        Public Str_SCode As String
+        Public Str_Unit As String
     End Class
     Public Class NSDTbl_GoodsKaguInfo
+        Public Str_HinName As String
+        Public Str_Kikaku As String
+        Public Str_MeisaiBikou As String
+        Public Str_Reference As String
     End Class
     Public Class NSDTbl_GoodsKashiInfo
+        Public Str_CommonCode As String
+        Public Str_Content1 As String
+        Public Str_Content2 As String
+        Public Str_HinName As String
+        Public Str_MeisaiBikou As String
+        Public Str_Reference As String
     End Class
     Public Class NSDTbl_GoodsGyousaiInfo
+        Public Str_HinName As String
+        Public Str_MisaiBikou As String
+        Public Str_Reference As String
     End Class
     Public Class NSDTbl_GoodsTypeCInfo
+        Public Str_HinName As String
+        Public Str_MeisaiBikou As String
+        Public Str_Reference As String
     End Class
     Public Class NSDTbl_GoodsTypeEInfo
+        Public Str_Code As String
+        Public Str_HinName As String
+        Public Str_KataBan As String
+        Public Str_MeisaiCheck As String
+        Public Str_MeisaiTekiyou As String
     End Class
     Public Class NSDTbl_GoodsSportsInfo
+        Public Str_HinName As String
+        Public Str_Hinban As String
+        Public Str_Kikaku As String
+        Public Str_Kuran As String
+        Public Str_MeisaiBikou As String
+        Public Str_Size1 As String
+        Public Str_Size2 As String
+        Public Str_Size3 As String
+        Public Str_Size4 As String
+        Public Str_Tani As String
     End Class
     Public Class NSDTbl_GoodsTurnaroundInfo
+        Public Str_Color As String
+        Public Str_HinName As String
+        Public Str_Kikaku As String
+        Public Str_MeisaiBikou As String
+        Public Str_SCode As String
+        Public Str_Size As String
+        Public Str_Tani As String
     End Class
     Public Class NSDTbl_GoodsYamatoInfo
     End Class
@@ -32,6 +94,9 @@ Partial Public Class NSDSystemTable
     Public Class NSDTbl_GoodsYubinInfo
     End Class
     Public Class NSDTbl_CustomerCommonInfo
+        Public Function Clone() As NSDTbl_CustomerCommonInfo
+            Return CType(MemberwiseClone(), NSDTbl_CustomerCommonInfo)
+        End Function
         Public Int_UseKind As Integer
         Public Str_No As String
         Public Str_Name As String
@@ -43,6 +108,8 @@ Partial Public Class NSDSystemTable
     Public Class NSDTbl_CustomerHyakaten1Info
     End Class
     Public Class NSDTbl_CustomerHyakaten02Info
+        Public Str_TaxCalc1 As String
+        Public Str_TaxCalc2 As String
     End Class
     Public Class NSDTbl_CustomerKaguInfo
     End Class
@@ -122,6 +189,14 @@ Partial Public Class NSDSystemTable
         Public Sub New()
             Int_DenpyouKind = 4
         End Sub
+        Public Str_1CodeECode As String
+        Public Str_1CodeName As String
+        Public Str_3CodeECode As String
+        Public Str_3CodeName As String
+        Public Str_ChainCodeECode As String
+        Public Str_ChainCodeName As String
+        Public Str_OtodokeCodeECode As String
+        Public Str_OtodokeCodeName As String
         Public Str_1Code As String
         Public Str_3Code As String
         Public Str_OtodokeCode As String
