@@ -2,6 +2,7 @@
 Partial Public Class NSD_DenpyoDataInfo
 
     Public Class NSD_DenpyouKindCtrlInfo
+        Inherits NSD_OneTableCtrlInfo
         Implements IDisposable
 
         Public Str_Name As String = Nothing
@@ -22,7 +23,13 @@ Partial Public Class NSD_DenpyoDataInfo
         '読み込んだ伝票とファイル
         Public Cls_ReadData As New ArrayList
         Public Cls_ReadDataFileName As New ArrayList
-        'コントロールの一覧
+        'コントロールの一覧（Cls_TextBox・Cls_CheckBox は NSD_OneTableCtrlInfo）
+        Public Cls_TextBoxCustomer As NSDCtrl.NSDTextBox = Nothing
+        Public Cls_TextBoxCustomerName As NSDCtrl.NSDTextBox = Nothing
+        Public Cls_TextBoxDenpyouSubKind As NSDCtrl.NSDTextBox = Nothing
+        Public Cls_CtrlMoveInfo As NSDControlMove.NSD_C_MoveInfo = Nothing
+        Public Cls_MeisaiInfo As NSD_DenpyouMeisaiCtrlInfo = Nothing
+        Public Cls_HeaderClacInfo() As NSD_DenpyouCalcInfo = Nothing
         Public Cls_CtrlList As ArrayList = Nothing
         Public Cls_TextBoxList As ArrayList = Nothing
         Public Cls_GoodsIDTextBoxList As ArrayList = Nothing
@@ -79,6 +86,14 @@ Partial Public Class NSD_DenpyoDataInfo
 
         Public Sub Dispose() Implements IDisposable.Dispose
             Cls_GB = Nothing
+            Cls_TextBox = Nothing
+            Cls_CheckBox = Nothing
+            Cls_TextBoxCustomer = Nothing
+            Cls_TextBoxCustomerName = Nothing
+            Cls_TextBoxDenpyouSubKind = Nothing
+            Cls_CtrlMoveInfo = Nothing
+            Cls_MeisaiInfo = Nothing
+            Cls_HeaderClacInfo = Nothing
             ObjCls_DataClassObject = Nothing
             ObjCls_MeisaiDataClassObject = Nothing
             If Cls_ReadData IsNot Nothing Then Cls_ReadData.Clear()

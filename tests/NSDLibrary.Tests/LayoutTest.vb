@@ -174,4 +174,19 @@ Public Class LayoutTest
         Assert.False(ClsData.ReadDenpyouData(ClsSlip.Int64_HeaderRecodeNo(0), TblWrite.CYRIBEXSystemTableWrite.NSD_DENPYOU_SAIKEN_STYLE.STYLE_Siire, ClsRead))
     End Sub
 
+    <Fact>
+    Public Sub MeisaiRowMatchesTheTextBoxesBetweenItsStartAndEnd()
+        Dim ClsMeisai As New NSD_DenpyouMeisaiCtrlInfo(2)
+        ClsMeisai.SetStartText(0, 10, Nothing)
+        ClsMeisai.SetEndText(0, 14, Nothing)
+        ClsMeisai.SetStartText(1, 15, Nothing)
+        ClsMeisai.SetEndText(1, 19, Nothing)
+        Dim ClsText As New NSDCtrl.NSDTextBox With {.IndexNo = 15}
+        Assert.False(ClsMeisai(0).Equals(ClsText))
+        Assert.True(ClsMeisai(1).Equals(ClsText))
+        ClsText.IndexNo = 20
+        Assert.False(ClsMeisai(1).Equals(ClsText))
+        Assert.Equal(2, ClsMeisai.MaxCount)
+    End Sub
+
 End Class
