@@ -139,6 +139,14 @@ Namespace NSDClass
             CtrlVal.SuspendLayout()
         End Sub
 
+        Public Sub BeginFormUpdate(ByVal FrmVal As Form)
+            BeginCtrlUpdate(FrmVal)
+        End Sub
+
+        Public Sub EndFormUpdate(ByVal FrmVal As Form)
+            EndCtrlUpdate(FrmVal)
+        End Sub
+
         ''' <summary>BeginCtrlUpdate を終え、描き直す</summary>
         Public Sub EndCtrlUpdate(ByVal CtrlVal As Control)
             If CtrlVal Is Nothing Then Exit Sub

@@ -1,0 +1,155 @@
+Imports Xunit
+Imports NSDCtrl
+Imports NSDClass
+
+Public Class CtrlTest
+
+    ''' <summary>Calls a control's protected On* method, as the window would on focus or a key.</summary>
+    Private Shared Sub Raise(ByVal Ctrl As Control, ByVal StrMethod As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(StrMethod, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Ctrl, New Object() {e})
+    End Sub
+
+    Private Shared Function NewBox(ByVal Input As NSDTextBox.INPUT_STRING) As NSDTextBox
+        Return New NSDTextBox With {.SetTextBox = New TextBox, .InputString = Input, .LostFocusDataChange = True}
+    End Function
+
+    <Theory>
+    <InlineData("20240105", "2024/01/05")>
+    <InlineData("2024/2/9", "2024/02/09")>
+    <InlineData("2024/02/30", "")>
+    <InlineData("12345", "")>
+    Public Sub DateIsFormattedOrRefusedOnLostFocus(ByVal StrTyped As String, ByVal StrShown As String)
+        Using Box As NSDTextBox = NewBox(NSDTextBox.INPUT_STRING.DateNo)
+            Dim StrSeen As String = Nothing
+            Dim Sender As Object = Nothing
+            AddHandler Box.Event_TextLostFocus, Sub(s, e)
+                                                    Sender = s
+                                                    StrSeen = Box.SetTextBox.Text
+                                                End Sub
+            Box.SetTextBox.Text = StrTyped
+            Raise(Box.SetTextBox, "OnLostFocus", EventArgs.Empty)
+            Assert.Same(Box, Sender)
+            Assert.Equal(StrShown, StrSeen)
+        End Using
+    End Sub
+
+    <Theory>
+    <InlineData("1234567", "#,0", "1,234,567")>
+    <InlineData("1,234.5", "#,0.00", "1,234.50")>
+    <InlineData("12a", "#,0", "")>
+    Public Sub MoneyIsFormattedOrRefusedOnLostFocus(ByVal StrTyped As String, ByVal StrFormat As String, ByVal StrShown As String)
+        Using Box As NSDTextBox = NewBox(NSDTextBox.INPUT_STRING.ALL)
+            Box.MoneySetKanma = True
+            Box.MoneyChangeFormat = StrFormat
+            Box.SetTextBox.Text = StrTyped
+            Raise(Box.SetTextBox, "OnLostFocus", EventArgs.Empty)
+            Assert.Equal(StrShown, Box.SetTextBox.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NoFormattingWithoutLostFocusDataChange()
+        Using Box As NSDTextBox = NewBox(NSDTextBox.INPUT_STRING.DateNo)
+            Box.LostFocusDataChange = False
+            Box.SetTextBox.Text = "20240105"
+            Raise(Box.SetTextBox, "OnLostFocus", EventArgs.Empty)
+            Assert.Equal("20240105", Box.SetTextBox.Text)
+        End Using
+    End Sub
+
+    <Theory>
+    <InlineData(NSDTextBox.INPUT_STRING.Number, "5"c, False)>
+    <InlineData(NSDTextBox.INPUT_STRING.Number, "a"c, True)>
+    <InlineData(NSDTextBox.INPUT_STRING.DateNo, "/"c, False)>
+    <InlineData(NSDTextBox.INPUT_STRING.DateNo, "-"c, True)>
+    <InlineData(NSDTextBox.INPUT_STRING.ALL, "a"c, False)>
+    Public Sub KeyOutsideTheInputRuleIsRefused(ByVal Input As NSDTextBox.INPUT_STRING, ByVal ChrKey As Char, ByVal BlnRefused As Boolean)
+        Using Box As NSDTextBox = NewBox(Input)
+            Dim e As New KeyPressEventArgs(ChrKey)
+            Raise(Box.SetTextBox, "OnKeyPress", e)
+            Assert.Equal(BlnRefused, e.Handled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FocusColoursTheBoxAndLabelAndRestoresThem()
+        Using Box As NSDTextBox = NewBox(NSDTextBox.INPUT_STRING.ALL), Lbl As New Label With {.ForeColor = Color.Black}
+            Box.SetLabel = Lbl
+            Box.BackColorChange = True
+            Box.LabelColorChange = True
+            Box.GotFocusColor = Color.Yellow
+            Box.LostFocusColor = Color.White
+            Box.GotFocus_LabelColor = Color.Blue
+            Raise(Box.SetTextBox, "OnGotFocus", EventArgs.Empty)
+            Assert.Equal(Color.Yellow, Box.SetTextBox.BackColor)
+            Assert.Equal(Color.Blue, Lbl.ForeColor)
+            Raise(Box.SetTextBox, "OnLostFocus", EventArgs.Empty)
+            Assert.Equal(Color.White, Box.SetTextBox.BackColor)
+            Assert.Equal(Color.Black, Lbl.ForeColor)
+        End Using
+    End Sub
+
+    ''' <summary>A form whose KeyDown does the job of each key (as 002 and 006 do), recording the key.</summary>
+    Private Class KeyForm
+        Inherits Form
+        Public Jobs As New List(Of Keys)
+        Private Sub KeyForm_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+            Jobs.Add(e.KeyCode)
+        End Sub
+    End Class
+
+    Private Shared Function KeyButton(ByVal Panel As Panel, ByVal KeyVal As Keys) As Button
+        Return Panel.Controls.OfType(Of Button)().Single(Function(b) CType(b.Tag, Keys) = KeyVal)
+    End Function
+
+    <Fact>
+    Public Sub KeyPanelRunsTheJobOfTheKeyClicked()
+        Using Frm As New KeyForm, Pnl As New Panel With {.Width = 400}, FKey As New NSD_ControlFKeyInfo
+            FKey.ParentForm = Frm
+            FKey.KeyPanel = Pnl
+            FKey.SeyKeyInfo(Keys.F5, "[ 出力 ]")
+            FKey.SeyKeyInfo(Keys.F12, "[ 終了 ]")
+            FKey.SetKeyPanel()
+            Assert.Equal(35, Pnl.Height)
+            Assert.Contains("[ 出力 ]", KeyButton(Pnl, Keys.F5).Text)
+            KeyButton(Pnl, Keys.F12).PerformClick()
+            KeyButton(Pnl, Keys.F5).PerformClick()
+            Assert.Equal({Keys.F12, Keys.F5}, Frm.Jobs.ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SwitchedOffKeyRunsNothing()
+        Using Frm As New KeyForm, Pnl As New Panel With {.Width = 400}, FKey As New NSD_ControlFKeyInfo
+            FKey.ParentForm = Frm
+            FKey.KeyPanel = Pnl
+            FKey.SeyKeyInfo(Keys.F4, "[ 一覧 ]")
+            FKey.SetKeyPanel()
+            FKey.Key_Bit(Keys.F4) = False
+            KeyButton(Pnl, Keys.F4).PerformClick()
+            FKey.Key_Bit(Keys.F4) = True
+            FKey(Keys.F4) = False
+            KeyButton(Pnl, Keys.F4).PerformClick()
+            Assert.Empty(Frm.Jobs)
+            Assert.False(KeyButton(Pnl, Keys.F4).Enabled)
+            FKey(Keys.F4) = True
+            KeyButton(Pnl, Keys.F4).PerformClick()
+            Assert.Equal({Keys.F4}, Frm.Jobs.ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FocusedBoxSwitchesItsKeysAndTheLastBoxsKeysOff()
+        Using FKey As New NSD_ControlFKeyInfo
+            FKey.SeyKeyInfo(Keys.F4, "[ 一覧 ]")
+            Dim BoxWithKey As New NSDTextBox With {.FKeyInfo = New NSD_ControlFKeyInfo.NSD_ControlFKeyInfo_EnabledInfo With {.Cls_Enabled_True_List = New ArrayList From {Keys.F4}}}
+            FKey.SetKeyEnabled(BoxWithKey, True, False)
+            Assert.False(FKey(Keys.F4))
+            FKey.SetKeyEnabled(BoxWithKey, True, True)
+            Assert.True(FKey(Keys.F4))
+            FKey.SetKeyEnabled(New NSDTextBox, True, True)
+            Assert.False(FKey(Keys.F4))
+        End Using
+    End Sub
+
+End Class
