@@ -45,10 +45,10 @@ Namespace NSDD_Ctrl
         End Enum
 
         Private Const IntCls_RowHeight As Integer = 24
-        Private Const IntCls_LabelWidth As Integer = 110
+        Private Const IntCls_LabelWidth As Integer = 160
         Private Const IntCls_HeadTextWidth As Integer = 90
         Private Const IntCls_LineTextWidth As Integer = 56
-        Private Const IntCls_CellWidth As Integer = 320
+        Private Const IntCls_CellWidth As Integer = 370
         Private Const IntCls_ButtonWidth As Integer = 17
         Private Const IntCls_Columns As Integer = 3
 

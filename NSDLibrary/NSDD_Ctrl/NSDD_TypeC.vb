@@ -1,23 +1,14 @@
 Namespace NSDD_Ctrl
 
-    ' The form sets these controls up in InitControl_TypeC, which no file holds; they take the
-    ' boxes of the TypeE controls (header 3 to 17, footer 6 and 18 to 32, a line of one box per
-    ' field of the slip line).
+    ' The form sets the TypeC slip up in InitControl_TypeC, which no file holds; its header and
+    ' footer take the boxes of the TypeE ones (header 3 to 17, footer 6 and 18 to 32).
 
-    ''' <summary>ヘッダー of the TypeC slip. Values are the slip's field numbers, as the form maps fields to boxes.</summary>
+    ''' <summary>ヘッダー of the TypeC slip.</summary>
     Public Class NSDD_Head_TypeC
-        Inherits NSDD_Ctrl
-
-        Enum NSDCtrlIndex
-            Ctrl_Day = 5
-        End Enum
-
-        Public Sub New()
-            MyBase.New(GetType(NSDCtrlIndex), False, 3, 4, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17)
-        End Sub
+        Inherits NSDD_Head_TypeE
     End Class
 
-    ''' <summary>明細（1行） of the TypeC slip. Values are the slip's field numbers, as the form maps fields to boxes.</summary>
+    ''' <summary>明細（1行） of the TypeC slip: one box per field of its line (0 to 18).</summary>
     Public Class NSDD_Meisai_TypeC
         Inherits NSDD_Ctrl
 
@@ -30,17 +21,9 @@ Namespace NSDD_Ctrl
         End Sub
     End Class
 
-    ''' <summary>フッター of the TypeC slip. Values are the slip's field numbers, as the form maps fields to boxes.</summary>
+    ''' <summary>フッター of the TypeC slip.</summary>
     Public Class NSDD_Footer_TypeC
-        Inherits NSDD_Ctrl
-
-        Enum NSDCtrlIndex
-            Ctrl_Day = 6
-        End Enum
-
-        Public Sub New()
-            MyBase.New(GetType(NSDCtrlIndex), False, 18, 19, 20, 21, 22, 23, 24, 25, 26, 27, 28, 29, 30, 31, 32)
-        End Sub
+        Inherits NSDD_Footer_TypeE
     End Class
 
 End Namespace
