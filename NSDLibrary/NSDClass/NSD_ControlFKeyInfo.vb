@@ -127,7 +127,7 @@ Namespace NSDClass
         End Sub
 
         Private Function ButtonText(ByVal KeyVal As Keys) As String
-            Return KeyVal.ToString & vbCrLf & Cls_KeyList(KeyVal).Str_Caption
+            Return KeyVal.ToString & " " & Cls_KeyList(KeyVal).Str_Caption
         End Function
 
         Private Sub Refresh(ByVal KeyVal As Keys)

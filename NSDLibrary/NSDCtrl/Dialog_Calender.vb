@@ -46,6 +46,7 @@ Namespace NSDCtrl
             ShowInTaskbar = False
             KeyPreview = True
             Cls_Month.Location = New Point(4, 4)
+            Cls_Month.Size = Cls_Month.SingleMonthSize
             Controls.Add(Cls_Month)
             Dim IntTop As Integer = Cls_Month.Bottom + 6
             Btn_OK.Text = "OK"
