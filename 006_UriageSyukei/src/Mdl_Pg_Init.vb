@@ -5,4 +5,19 @@ Module Mdl_Pg_Init
     ''' </summary>
     Friend IntPub_ProgramSerialNo As Integer = 76348539
     Friend IntPub_ProgramSerialNoDummy As Integer = 34684753
+
+    ''' <summary>このプログラムの名前（SetSystemLProgramName、System_Initialize）</summary>
+    Friend Const CstClsStr_SystemName As String = "売上集計表出力"
+
+    ''' <summary>
+    ''' 自動採番文字列：入力されたコードを、台帳が持つ形（半角、前後の空白なし）にしてから検索させる。
+    ''' 番号の頭（StrVal_Head）があれば数字だけのコードの前に付ける。
+    ''' </summary>
+    Friend Sub SetAutoNoCount(ByVal ClsVal_FileInfo As NSDDataFile.NSD_DataFileInfo, ByVal IntVal_TableNo As NSDSystemTable.TableNo, ByVal IntVal_GroupNo As Integer, ByVal StrVal_Head As String, ByVal TxtVal_Code As TextBox)
+        Dim StrWk_Code As String = StrConv(TxtVal_Code.Text, VbStrConv.Narrow).Trim
+        If Not String.IsNullOrEmpty(StrVal_Head) AndAlso IsNumeric(StrWk_Code) Then
+            StrWk_Code = StrVal_Head & StrWk_Code
+        End If
+        TxtVal_Code.Text = StrWk_Code
+    End Sub
 End Module
