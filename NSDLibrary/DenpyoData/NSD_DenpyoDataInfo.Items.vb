@@ -11,14 +11,14 @@ Partial Public Class NSD_DenpyoDataInfo
         ''' <summary>ヘッダー・明細・フッター内のテキストボックス番号</summary>
         Public HeaderStyleCtrlIndex As Integer = 0
         Public IntCls_DispStyle As NSD_D_DDI_ITEM_DISP_STYLE
-        ''' <summary>CSVの列番号、レコードの開始位置</summary>
+        ''' <summary>CSVの列番号、レコードの開始位置（0から）</summary>
         Public IntCls_DataStateNo As Integer = 0
-        Public DataKetaSuu As Integer = 0
-        Public DecimalSuu As Integer = 0
+        Public IntCls_DataKetaSuu As Integer = 0
+        Public IntCls_DecimalSuu As Integer = 0
         Public IntCls_ZeroStyle As NSD_D_DDI_ITEM_ZERO_STYLE = NSD_D_DDI_ITEM_ZERO_STYLE.Style_NoChange
-        Public GetNoStyle As NSD_D_DDI_ITEM_GET_NO_STYLE = NSD_D_DDI_ITEM_GET_NO_STYLE.Style_AllGet
-        Public GetNo As Integer = 0
-        Public GetDataStyle As NSD_D_DDI_ITEM_GET_DATA_STYLE = NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_NoChange
+        Public IntCls_GetNoStyle As NSD_D_DDI_ITEM_GET_NO_STYLE = NSD_D_DDI_ITEM_GET_NO_STYLE.Style_AllGet
+        Public IntCls_GetNo As Integer = 0
+        Public IntCls_GetDataStyle As NSD_D_DDI_ITEM_GET_DATA_STYLE = NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_NoChange
         ''' <summary>伝票区切りのデータ確認を行うか、その値</summary>
         Public BlnCls_DataCheck As Boolean = False
         Public DataCheckData As String = Nothing
@@ -101,6 +101,51 @@ Partial Public Class NSD_DenpyoDataInfo
             End Get
             Set(ByVal value As Integer)
                 IntCls_DataStateNo = value
+            End Set
+        End Property
+
+        Public Property DataKetaSuu() As Integer
+            Get
+                Return IntCls_DataKetaSuu
+            End Get
+            Set(ByVal value As Integer)
+                IntCls_DataKetaSuu = value
+            End Set
+        End Property
+
+        Public Property DecimalSuu() As Integer
+            Get
+                Return IntCls_DecimalSuu
+            End Get
+            Set(ByVal value As Integer)
+                IntCls_DecimalSuu = value
+            End Set
+        End Property
+
+        Public Property GetNoStyle() As NSD_D_DDI_ITEM_GET_NO_STYLE
+            Get
+                Return IntCls_GetNoStyle
+            End Get
+            Set(ByVal value As NSD_D_DDI_ITEM_GET_NO_STYLE)
+                IntCls_GetNoStyle = value
+            End Set
+        End Property
+
+        Public Property GetNo() As Integer
+            Get
+                Return IntCls_GetNo
+            End Get
+            Set(ByVal value As Integer)
+                IntCls_GetNo = value
+            End Set
+        End Property
+
+        Public Property GetDataStyle() As NSD_D_DDI_ITEM_GET_DATA_STYLE
+            Get
+                Return IntCls_GetDataStyle
+            End Get
+            Set(ByVal value As NSD_D_DDI_ITEM_GET_DATA_STYLE)
+                IntCls_GetDataStyle = value
             End Set
         End Property
 
