@@ -111,12 +111,14 @@ namespace TblWrite
         private static readonly string[] StrCst_Kinds = { "Hyakaten01", "Hyakaten02", "Kagu", "Kashi", "Gyousai", "TypeC", "TypeE", "Sports", "Turnaround" };
 
         private readonly Dictionary<long, NSDTableItemInputInfo> ClsCls_InputInfo = new Dictionary<long, NSDTableItemInputInfo>();
+        private readonly Dictionary<int, int> ClsCls_NowLayout = new Dictionary<int, int>();
 
         /// <summary>テーブルとレイアウトの項目の列挙(無ければ null)</summary>
         private static Type GetTextIndexType(int tableNo, int layout)
         {
             string name = null;
             if (tableNo == Tbl_CustomerCommonInfo) name = "NSD_CustomerCommonInfo_TextIndex";
+            else if (tableNo == Tbl_GoodsCommonInfo) name = "NSD_GoodsCommonInfo_TextIndex";
             else if ((tableNo == Tbl_UriageDenpyou || tableNo == Tbl_UriageMeisai) && layout >= 1 && layout <= StrCst_Kinds.Length)
             {
                 string kind = StrCst_Kinds[layout - 1];
@@ -147,16 +149,18 @@ namespace TblWrite
         }
 
         /// <summary>項目番号 fieldNo の定義を fieldInfo に入れ、行データのフィールド名を返す(無ければ null)</summary>
-        public string GetTableFieldName(int tableNo, int fieldNo, ref NSD_PG_TableFieldInfo fieldInfo, int layout)
+        public string GetTableFieldName(int tableNo, int fieldNo, ref NSD_PG_TableFieldInfo fieldInfo, int layout = -1)
         {
             fieldInfo = null;
+            if (layout == -1) ClsCls_NowLayout.TryGetValue(tableNo, out layout);
             Type type = GetTextIndexType(tableNo, layout);
             if (type == null || fieldNo < 0 || fieldNo >= GetTableFieldMaxCount(tableNo, layout, NSD_MAX_INDEX_STYLE.Style_All, NSD_HEADER_FOOTER_MAX_INDEX_STYLE.Style_Normal)) return null;
-            string name = Enum.GetName(type, fieldNo);
+            // StartIndex などは項目と同じ値を持つので、項目(Txt_)の名前を選ぶ
+            string name = Array.Find(Enum.GetNames(type), n => n.StartsWith("Txt_") && GetEnumValue(type, n) == fieldNo);
             fieldInfo = new NSD_PG_TableFieldInfo
             {
                 Str_Name = name,
-                Str_InsideName = "Str_" + name.Substring(name.IndexOf('_') + 1),
+                Str_InsideName = (name.EndsWith("Day") ? "Date_" : "Str_") + name.Substring(name.IndexOf('_') + 1),
                 Int_FieldNo = fieldNo,
                 Int_ControlKind = fieldNo < GetEnumValue(type, "TextBoxCount") ? NSD_INPUT_CONTROL_KIND.Kind_TextBox : NSD_INPUT_CONTROL_KIND.Kind_CheckBox,
                 Int_HeaderMeisaiStyle = tableNo == Tbl_UriageMeisai ? 1 : 0,
@@ -174,9 +178,17 @@ namespace TblWrite
             return fieldInfo.Str_InsideName;
         }
 
-        /// <summary>項目番号毎のコントロールの添字</summary>
+        /// <summary>行データのフィールド名(リンク先の項目を引くとき)</summary>
+        public string GetTableFieldName(int tableNo, int fieldNo, int layout)
+        {
+            NSD_PG_TableFieldInfo fieldInfo = null;
+            return GetTableFieldName(tableNo, fieldNo, ref fieldInfo, layout);
+        }
+
+        /// <summary>項目番号毎のコントロールの添字(このレイアウトがテーブルの今のレイアウトになる)</summary>
         public NSDTableItemIndexInfo TableCtrlIndex(int tableNo, int layout)
         {
+            ClsCls_NowLayout[tableNo] = layout;
             Type type = GetTextIndexType(tableNo, layout);
             int text = type == null ? 0 : GetEnumValue(type, "TextBoxCount");
             int[] items = new int[type == null ? 0 : text + GetEnumValue(type, "CheckBoxCount")];
@@ -197,8 +209,12 @@ namespace TblWrite
             for (int i = 0; i < count; i++)
             {
                 NSD_PG_TableFieldInfo field = null;
-                string name = GetTableFieldName(tableNo, i, ref field, layout);
+                GetTableFieldName(tableNo, i, ref field, layout);
+                string name = field.Str_Name;
                 var entry = new NSDTableItemInputInfo_Entry { Str_Name = field.Str_Name, Int_ControlKind = field.Int_ControlKind, Int_Specially_InputStyle = field.Int_Specially_InputStyle, Txt_InputString = field.Txt_InputString };
+                // リンクのIDと入力更新日時は表示しない、行Noは入力しない
+                entry.Bln_InputPgVisible = !name.EndsWith("LinkNo") && !name.EndsWith("DataInputLastDay");
+                entry.Txt_ReadOnly = !entry.Bln_InputPgVisible || name == "Txt_GyouNo";
                 if (entry.Txt_InputString != 0) entry.Txt_IMEMode = ImeMode.Disable;
                 else if (name.EndsWith("Code") || name.EndsWith("No")) entry.Txt_IMEMode = ImeMode.Off;
                 else if (name.Contains("Name") || name.EndsWith("Bikou") || name.EndsWith("Memo") || name.EndsWith("Tekiyo")) entry.Txt_IMEMode = ImeMode.Hiragana;
@@ -210,7 +226,7 @@ namespace TblWrite
         /// <summary>入力の決まりを作る(tableNo、layout が -1 なら全部)</summary>
         public void Init_InputInfo(object owner, int tableNo, int layout)
         {
-            foreach (int table in new[] { Tbl_CustomerCommonInfo, Tbl_UriageDenpyou, Tbl_UriageMeisai })
+            foreach (int table in new[] { Tbl_CustomerCommonInfo, Tbl_GoodsCommonInfo, Tbl_UriageDenpyou, Tbl_UriageMeisai })
             {
                 if (tableNo != -1 && tableNo != table) continue;
                 for (int l = 0; l <= StrCst_Kinds.Length; l++)
@@ -233,6 +249,23 @@ namespace TblWrite
         public NSDTableItemInputInfo TbNoIndex(int tableNo, int layout)
         {
             return this[tableNo, layout];
+        }
+
+        /// <summary>
+        /// 伝票の項目 fieldNo が入力するテキストボックスか(読取専用でない)。visible には表示するかを返す。
+        /// layout が -1 ならテーブルの今のレイアウト(最後の TableCtrlIndex)。
+        /// </summary>
+        public bool IsDenpyouInputTextBox(int tableNo, int fieldNo, int gyouNo, ref bool visible, int layout)
+        {
+            if (layout == -1) ClsCls_NowLayout.TryGetValue(tableNo, out layout);
+            NSDTableItemInputInfo info = this[tableNo, layout];
+            if (fieldNo < 0 || fieldNo >= info.Items.Length || info.Items[fieldNo].Int_ControlKind != NSD_INPUT_CONTROL_KIND.Kind_TextBox)
+            {
+                visible = false;
+                return false;
+            }
+            visible = info.Items[fieldNo].Bln_InputPgVisible;
+            return !info.Items[fieldNo].Txt_ReadOnly;
         }
 
         /// <summary>項目定義のあるテーブルならテーブル番号、無ければ -1</summary>

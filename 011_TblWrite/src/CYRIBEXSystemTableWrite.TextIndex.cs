@@ -103,10 +103,16 @@ namespace TblWrite
             Txt_DAtamagaki_LinkNo = 0, Txt_GyouNo, Txt_Goods_LinkNo, Txt_GoodsCode, Txt_HinName, Txt_Kikaku, Txt_Color, Txt_Size, Txt_IriSuu, Txt_Unit, Txt_Suu, Txt_GenkaTanka, Txt_GenkaKin, Txt_BaikaTanka, Txt_BaikaKin, Txt_Bikou, Txt_Memo, Txt_DataInputLastDay,
             StartIndex = Txt_DAtamagaki_LinkNo, MaxIndex = Txt_DataInputLastDay, TextBoxCount = MaxIndex - StartIndex + 1, CheckBoxCount = 0
         }
+        /// <summary>商品台帳(共通)</summary>
+        public enum NSD_GoodsCommonInfo_TextIndex
+        {
+            Txt_No = 0, Txt_Name, Txt_RName, Txt_Tanka1, Txt_GenkaTanka1, Txt_Irisuu1, Txt_TaxKind, Txt_Memo, Txt_DataInputLastDay,
+            StartIndex = Txt_No, MaxIndex = Txt_DataInputLastDay, TextBoxCount = MaxIndex - StartIndex + 1, CheckBoxCount = 0
+        }
         /// <summary>取引先台帳(共通)</summary>
         public enum NSD_CustomerCommonInfo_TextIndex
         {
-            Txt_No = 0, Txt_Name, Txt_RName, Txt_GroupNo, Txt_SeikyuMoneyKbn, Txt_UseKind, Txt_Memo, Txt_DataInputLastDay,
+            Txt_No = 0, Txt_Name, Txt_RName, Txt_Memo, Txt_DataInputLastDay,
             StartIndex = Txt_No, MaxIndex = Txt_DataInputLastDay, TextBoxCount = MaxIndex - StartIndex + 1, CheckBoxCount = 0
         }
     }

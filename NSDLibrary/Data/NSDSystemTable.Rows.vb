@@ -1,6 +1,7 @@
 Partial Public Class NSDSystemTable
 
     Public Class NSDTbl_GoodsCommonInfo
+        Public Str_RName As String
         Public Int64_LinkDataID() As Long
         Public Str_GenkaTanka1 As String
         Public Str_GenkaTanka2 As String
@@ -18,8 +19,10 @@ Partial Public Class NSDSystemTable
         Public Int_UseKind As Integer
         Public Str_No As String
         Public Str_Name As String
+        Public Date_DataInputLastDay As Date
     End Class
     Public Class NSDTbl_GoodsHyakaten1Info
+        Public Str_DGetCode As String
         Public Str_A As String
         Public Str_Hikiai As String
         Public Str_HinName As String
@@ -27,6 +30,7 @@ Partial Public Class NSDSystemTable
         Public Str_Unit As String
     End Class
     Public Class NSDTbl_GoodsHyakaten02Info
+        Public Str_DGetCode As String
         Public Str_Check As String
         Public Str_HinName As String
         Public Str_MeisaiBikou As String
@@ -34,12 +38,14 @@ Partial Public Class NSDSystemTable
         Public Str_Unit As String
     End Class
     Public Class NSDTbl_GoodsKaguInfo
+        Public Str_DGetCode As String
         Public Str_HinName As String
         Public Str_Kikaku As String
         Public Str_MeisaiBikou As String
         Public Str_Reference As String
     End Class
     Public Class NSDTbl_GoodsKashiInfo
+        Public Str_DGetCode As String
         Public Str_CommonCode As String
         Public Str_Content1 As String
         Public Str_Content2 As String
@@ -48,16 +54,19 @@ Partial Public Class NSDSystemTable
         Public Str_Reference As String
     End Class
     Public Class NSDTbl_GoodsGyousaiInfo
+        Public Str_DGetCode As String
         Public Str_HinName As String
         Public Str_MisaiBikou As String
         Public Str_Reference As String
     End Class
     Public Class NSDTbl_GoodsTypeCInfo
+        Public Str_DGetCode As String
         Public Str_HinName As String
         Public Str_MeisaiBikou As String
         Public Str_Reference As String
     End Class
     Public Class NSDTbl_GoodsTypeEInfo
+        Public Str_DGetCode As String
         Public Str_Code As String
         Public Str_HinName As String
         Public Str_KataBan As String
@@ -65,6 +74,7 @@ Partial Public Class NSDSystemTable
         Public Str_MeisaiTekiyou As String
     End Class
     Public Class NSDTbl_GoodsSportsInfo
+        Public Str_DGetCode As String
         Public Str_HinName As String
         Public Str_Hinban As String
         Public Str_Kikaku As String
@@ -77,6 +87,7 @@ Partial Public Class NSDSystemTable
         Public Str_Tani As String
     End Class
     Public Class NSDTbl_GoodsTurnaroundInfo
+        Public Str_DGetCode As String
         Public Str_Color As String
         Public Str_HinName As String
         Public Str_Kikaku As String
@@ -104,6 +115,8 @@ Partial Public Class NSDSystemTable
         Public Int_GroupNo As Integer
         Public Int_SeikyuMoneyKbn As Integer
         Public Int64_LinkDataID() As Long
+        Public Str_Memo As String
+        Public Date_DataInputLastDay As Date
     End Class
     Public Class NSDTbl_CustomerHyakaten1Info
     End Class
@@ -130,6 +143,10 @@ Partial Public Class NSDSystemTable
     Public Class NSDTbl_OtodokeInfo
     End Class
     Public Class NSDTbl_UriageCommonHeader
+        Public Date_DataInputLastDay As Date
+        Public Str_Memo As String
+        Public Str_TorihikisakiName As String
+        Public Str_TorihikisakiCode As String
         Public Int_DenpyouKind As Integer
         Public Str_JisyaDenpyouNo As String
         Public Str_AitesakiDenpyouNo As String
@@ -146,6 +163,9 @@ Partial Public Class NSDSystemTable
         Public Int_DenpyouWriteStyle As Integer
     End Class
     Public Class NSDTbl_Uriage_Meisai_Common_Info
+        Public Date_DataInputLastDay As Date
+        Public Str_Memo As String
+        Public Str_DAtamagaki_LinkNo As String
         Public Str_DenpyouAtamagakiID As String
         Public Str_GyouNo As String
         Public Str_Goods_LinkNo As String
@@ -162,27 +182,80 @@ Partial Public Class NSDSystemTable
         Public Sub New()
             Int_DenpyouKind = 1
         End Sub
+        Public Str_DenpyouSubKind As String
+        Public Str_HyakatenCode As String
+        Public Str_HyakatenName As String
+        Public Str_MiseBetu As String
+        Public Str_HinbetuNo As String
+        Public Str_Syubetu1 As String
+        Public Str_Syubetu2 As String
+        Public Str_UribaArea As String
+        Public Str_NouhinArea As String
+        Public Str_MisedasiArea As String
+        Public Str_NaisenTEL As String
+        Public Str_Tantousya As String
+        Public Str_TaxKind As String
+        Public Str_Tekiyo As String
+        Public Str_Meisai_Field_A As String
+        Public Str_Field_B As String
+        Public Str_Field_C As String
     End Class
     Public Class NSDTbl_Uriage_Meisai_Hyakaten01_Info
         Inherits NSDTbl_Uriage_Meisai_Common_Info
+        Public Str_Field_A As String
+        Public Str_Field_D As String
+        Public Str_Unit As String
+        Public Str_Hikiai As String
     End Class
     Public Class NSDTbl_Uriage_Header_Hyakaten02_Info
         Inherits NSDTbl_UriageCommonHeader
         Public Sub New()
             Int_DenpyouKind = 2
         End Sub
+        Public Str_HyakatenCode As String
+        Public Str_HyakatenName As String
+        Public Str_MiseCode As String
+        Public Str_HinNo As String
+        Public Str_IDCode As String
+        Public Str_BR As String
+        Public Str_SiireKeitai As String
+        Public Str_UribaArea As String
+        Public Str_NouhinArea As String
+        Public Str_MisedashiArea As String
+        Public Str_NaisenTEL As String
+        Public Str_Tantousya As String
+        Public Str_TaxKind As String
+        Public Str_Nefuda As String
+        Public Str_NefudaHouhou As String
+        Public Str_Field_A As String
+        Public Str_Field_B As String
+        Public Str_Field_C As String
+        Public Str_Field_D As String
     End Class
     Public Class NSDTbl_Uriage_Meisai_Hyakaten02_Info
         Inherits NSDTbl_Uriage_Meisai_Common_Info
+        Public Str_GoodsCode As String
+        Public Str_Syougou As String
+        Public Str_Unit As String
+        Public Str_Bikou As String
     End Class
     Public Class NSDTbl_Uriage_Header_Kagu_Info
         Inherits NSDTbl_UriageCommonHeader
         Public Sub New()
             Int_DenpyouKind = 3
         End Sub
+        Public Str_TorihikiKbun As String
+        Public Str_EigyousyoCode As String
+        Public Str_EigyousyoName As String
+        Public Str_OderName As String
+        Public Str_CustomerName1 As String
+        Public Str_MeisaiBikou As String
     End Class
     Public Class NSDTbl_Uriage_Meisai_Kagu_Info
         Inherits NSDTbl_Uriage_Meisai_Common_Info
+        Public Str_Kikaku As String
+        Public Str_Hikiai As String
+        Public Str_Bikou As String
     End Class
     Public Class NSDTbl_Uriage_Header_Kashi_Info
         Inherits NSDTbl_UriageCommonHeader
@@ -201,53 +274,161 @@ Partial Public Class NSDSystemTable
         Public Str_3Code As String
         Public Str_OtodokeCode As String
         Public Str_ChainCode As String
+        Public Str_TokuisakiName As String
+        Public Str_MakerCode As String
+        Public Str_CalcStyle As String
     End Class
     Public Class NSDTbl_Uriage_Meisai_Kashi_Info
         Inherits NSDTbl_Uriage_Meisai_Common_Info
+        Public Str_CommonCode As String
+        Public Str_Goods_CaseContents As String
+        Public Str_Goods_Case_Irisuu1 As String
+        Public Str_Goods_Case_Irisuu2 As String
+        Public Str_Goods_Case_Tanka As String
+        Public Str_Goods_Case_GenkaTanka As String
+        Public Str_Goods_BoolContents As String
+        Public Str_Goods_Bool_Irisuu1 As String
+        Public Str_Goods_Bool_Irisuu2 As String
+        Public Str_Goods_Bool_Tanka As String
+        Public Str_Goods_Bool_GenkaTanka As String
+        Public Str_Goods_Bara_Irisuu As String
+        Public Str_Goods_Bara_Tanka As String
+        Public Str_Goods_Bara_GenkaTanka As String
+        Public Str_Hikiai As String
+        Public Str_NoTaxTanka As String
+        Public Str_Bikou As String
     End Class
     Public Class NSDTbl_Uriage_Header_Gyousai_Info
         Inherits NSDTbl_UriageCommonHeader
         Public Sub New()
             Int_DenpyouKind = 5
         End Sub
+        Public Str_TokuisakiName As String
+        Public Str_TorihikisakiKbun As String
+        Public Str_DenpyouKbn As String
+        Public Str_BunruiCode As String
+        Public Str_OtodokesakiCode As String
+        Public Str_OtodokesakiName As String
+        Public Str_OtodokesakiAddress As String
+        Public Str_MeisaiBikou As String
     End Class
     Public Class NSDTbl_Uriage_Meisai_Gyousai_Info
         Inherits NSDTbl_Uriage_Meisai_Common_Info
+        Public Str_IriSuu As String
+        Public Str_Hikiai As String
+        Public Str_Tanka As String
+        Public Str_Kin As String
+        Public Str_Bikou As String
     End Class
     Public Class NSDTbl_Uriage_Header_TypeC_Info
         Inherits NSDTbl_UriageCommonHeader
         Public Sub New()
             Int_DenpyouKind = 6
         End Sub
+        Public Str_TokuisakiName As String
+        Public Str_BunruiCodeA As String
+        Public Str_BunruiCodeB As String
     End Class
     Public Class NSDTbl_Uriage_Meisai_TypeC_Info
         Inherits NSDTbl_Uriage_Meisai_Common_Info
+        Public Str_Hikiai As String
+        Public Str_Bikou As String
+        Public Str_TaxGenkaKin1 As String
+        Public Str_TaxGenkaKin2 As String
+        Public Str_TaxGenkaKin3 As String
+        Public Str_TaxBaikaKin1 As String
+        Public Str_TaxBaikaKin2 As String
+        Public Str_TaxBaikaKin3 As String
     End Class
     Public Class NSDTbl_Uriage_Header_TypeE_Info
         Inherits NSDTbl_UriageCommonHeader
         Public Sub New()
             Int_DenpyouKind = 7
         End Sub
+        Public Str_TokuisakiName As String
+        Public Str_OderShopCode As String
+        Public Str_OderShopName As String
+        Public Str_OderName As String
+        Public Str_NouhinKbn As String
+        Public Str_NouhinArea As String
+        Public Str_JuryoukakuninCode As String
+        Public Str_JuryoukakuninName As String
     End Class
     Public Class NSDTbl_Uriage_Meisai_TypeE_Info
         Inherits NSDTbl_Uriage_Meisai_Common_Info
+        Public Str_GoodsCode As String
+        Public Str_GoodsName As String
+        Public Str_KataBan As String
+        Public Str_OderNo As String
+        Public Str_Tanka As String
+        Public Str_Kin As String
+        Public Str_MeisaiCheck As String
+        Public Str_Tekiyo As String
+        Public Str_TaxGenkaKin1 As String
+        Public Str_TaxGenkaKin2 As String
+        Public Str_TaxGenkaKin3 As String
+        Public Str_TaxBaikaKin1 As String
+        Public Str_TaxBaikaKin2 As String
+        Public Str_TaxBaikaKin3 As String
     End Class
     Public Class NSDTbl_Uriage_Header_Sports_Info
         Inherits NSDTbl_UriageCommonHeader
         Public Sub New()
             Int_DenpyouKind = 8
         End Sub
+        Public Str_DenpyouSubKind As String
+        Public Str_TokuisakiName As String
+        Public Str_UnsouHouhou As String
+        Public Str_UntinKbn As String
+        Public Str_Title_Field_A As String
+        Public Str_Contens_Field_A As String
     End Class
     Public Class NSDTbl_Uriage_Meisai_Sports_Info
         Inherits NSDTbl_Uriage_Meisai_Common_Info
+        Public Str_HinBan As String
+        Public Str_Kikaku As String
+        Public Str_Size1 As String
+        Public Str_Size2 As String
+        Public Str_Size3 As String
+        Public Str_Size4 As String
+        Public Str_Space As String
+        Public Str_Unit As String
+        Public Str_Tanka As String
+        Public Str_Kin As String
+        Public Str_Bikou As String
     End Class
     Public Class NSDTbl_Uriage_Header_Turnaround_Info
         Inherits NSDTbl_UriageCommonHeader
         Public Sub New()
             Int_DenpyouKind = 9
         End Sub
+        Public Str_DenpyouSubKind As String
+        Public Str_DenpyoKbn As String
+        Public Str_BunruiCode As String
+        Public Str_ShopCode As String
+        Public Str_ShopName As String
+        Public Str_SyaName As String
+        Public Str_Field_A As String
+        Public Str_Field_B As String
+        Public Str_Field_C As String
+        Public Str_Field_D As String
+        Public Str_Field_E As String
+        Public Str_Field_F As String
+        Public Str_Field_G As String
+        Public Str_Field_H As String
+        Public Str_Field_I As String
+        Public Str_Field_J As String
+        Public Str_Field_K As String
+        Public Str_Field_L As String
     End Class
     Public Class NSDTbl_Uriage_Meisai_Turnaround_Info
         Inherits NSDTbl_Uriage_Meisai_Common_Info
+        Public Str_GoodsCode As String
+        Public Str_Kikaku As String
+        Public Str_Color As String
+        Public Str_Size As String
+        Public Str_IriSuu As String
+        Public Str_Unit As String
+        Public Str_Bikou As String
     End Class
 End Class
