@@ -60,12 +60,12 @@ Public Class Dialog_AddItemProperty
     ''' <summary>
     ''' CSV is the default, so a caller that never sets FileStyle gets the column-number layout.
     ''' </summary>
-    Private IntCls_FileStyle As CYRIBEX_D_DDI_ITEM_DATA_FILE_STYLE = CYRIBEX_D_DDI_ITEM_DATA_FILE_STYLE.Style_CSV
-    Public Property FileStyle() As CYRIBEX_D_DDI_ITEM_DATA_FILE_STYLE
+    Private IntCls_FileStyle As NSD_D_DDI_ITEM_DATA_FILE_STYLE = NSD_D_DDI_ITEM_DATA_FILE_STYLE.Style_CSV
+    Public Property FileStyle() As NSD_D_DDI_ITEM_DATA_FILE_STYLE
         Get
             Return IntCls_FileStyle
         End Get
-        Set(value As CYRIBEX_D_DDI_ITEM_DATA_FILE_STYLE)
+        Set(value As NSD_D_DDI_ITEM_DATA_FILE_STYLE)
             IntCls_FileStyle = value
         End Set
     End Property
@@ -91,12 +91,12 @@ Public Class Dialog_AddItemProperty
     End Property
 
 
-    Private IntCls_EditStyle As CYRIBEX_EDIT_STYLE = CYRIBEX_EDIT_STYLE.Style_Edit
-    Public Property EditStyle() As CYRIBEX_EDIT_STYLE
+    Private IntCls_EditStyle As NSD_EDIT_STYLE = NSD_EDIT_STYLE.Style_Edit
+    Public Property EditStyle() As NSD_EDIT_STYLE
         Get
             Return IntCls_EditStyle
         End Get
-        Set(value As CYRIBEX_EDIT_STYLE)
+        Set(value As NSD_EDIT_STYLE)
             IntCls_EditStyle = value
 
         End Set
@@ -127,23 +127,23 @@ Public Class Dialog_AddItemProperty
             ' Read this as (BlnVal_Set = False) = True, which is simply Not BlnVal_Set. False
             ' copies the controls into Cls_ItemInfo, and True fills the controls from it.
             If BlnVal_Set = False = True Then
-                Using Work As New CYRIBEX_CommonItemData
+                Using Work As New NSD_CommonItemData
                     ' Each combo item's enum value is read back and cast to the matching enum
                     ' type. The displayed index is not stored.
-                    Cls_ItemInfo.AddDataStyle = CType(Work.GetDataValue(Cmb_BeforeDataStyle), CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE)
+                    Cls_ItemInfo.AddDataStyle = CType(Work.GetDataValue(Cmb_BeforeDataStyle), NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE)
                     Cls_ItemInfo.AddDataStyleCount = NUD_BeforeDataCount.Value
                     Cls_ItemInfo.AddDataString = Txt_SelectString.Text
 
                     Select Case IntCls_FileStyle
-                        Case CYRIBEX_D_DDI_ITEM_DATA_FILE_STYLE.Style_CSV
+                        Case NSD_D_DDI_ITEM_DATA_FILE_STYLE.Style_CSV
 
                             ' The client's column display style decides whether Txt_DataState1
                             ' holds a number or column letters. It must match the style used when
                             ' the field was filled.
                             Select Case ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Int_GetPrint_Csv_ColDispStyle
-                                Case CYRIBEX_D_DDI_ITEM_DATA_CSV_COL_DISP_STYLE.Style_Number
+                                Case NSD_D_DDI_ITEM_DATA_CSV_COL_DISP_STYLE.Style_Number
                                     Cls_ItemInfo.DataStateNo = ConvertInt32(Txt_DataState1.Text)
-                                Case CYRIBEX_D_DDI_ITEM_DATA_CSV_COL_DISP_STYLE.Style_Alfabet
+                                Case NSD_D_DDI_ITEM_DATA_CSV_COL_DISP_STYLE.Style_Alfabet
                                     Using excel As New CYRIBEXExcel
                                         Cls_ItemInfo.DataStateNo = excel.ConvertAlphabetToNumber(Txt_DataState1.Text)
                                     End Using
@@ -159,7 +159,7 @@ Public Class Dialog_AddItemProperty
                             ' so both are forced to 0 rather than keeping stale values.
                             Cls_ItemInfo.DataKetaSuu = 0
                             Cls_ItemInfo.DecimalSuu = 0
-                        Case CYRIBEX_D_DDI_ITEM_DATA_FILE_STYLE.Style_Recode
+                        Case NSD_D_DDI_ITEM_DATA_FILE_STYLE.Style_Recode
                             Cls_ItemInfo.DataStateNo = ConvertInt32(Txt_DataState1.Text)
                             If Cls_ItemInfo.DataStateNo > 0 Then
                                 Cls_ItemInfo.DataStateNo -= 1
@@ -170,11 +170,11 @@ Public Class Dialog_AddItemProperty
                             Cls_ItemInfo.DecimalSuu = CInt(NUD_Decimal.Value)
                     End Select
 
-                    Cls_ItemInfo.ZeroStyle = CType(Work.GetDataValue(Cmb_ZeroStyle), CYRIBEX_D_DDI_ITEM_ZERO_STYLE)
+                    Cls_ItemInfo.ZeroStyle = CType(Work.GetDataValue(Cmb_ZeroStyle), NSD_D_DDI_ITEM_ZERO_STYLE)
                     ' GetNo is saved even when the "get all" style leaves NUD_GetNo disabled.
-                    Cls_ItemInfo.GetNoStyle = CType(Work.GetDataValue(Cmb_GetNoStyle), CYRIBEX_D_DDI_ITEM_GET_NO_STYLE)
+                    Cls_ItemInfo.GetNoStyle = CType(Work.GetDataValue(Cmb_GetNoStyle), NSD_D_DDI_ITEM_GET_NO_STYLE)
                     Cls_ItemInfo.GetNo = CInt(NUD_GetNo.Value)
-                    Cls_ItemInfo.GetDataStyle = CType(Work.GetDataValue(Cmb_GetDataStyle), CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE)
+                    Cls_ItemInfo.GetDataStyle = CType(Work.GetDataValue(Cmb_GetDataStyle), NSD_D_DDI_ITEM_GET_DATA_STYLE)
 
                 End Using
             ElseIf BlnVal_Set = True = True Then
@@ -186,87 +186,87 @@ Public Class Dialog_AddItemProperty
                     Int_Loop = 0
 
                     Dim Int_Add As Integer
-                    Dim Int_GetNo As CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE
+                    Dim Int_GetNo As NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE
                     Dim Str_Add As String
                     Do
                         Str_Add = Nothing
                         Select Case Int_Loop
                             Case 0
                                 Str_Add = "追加文字なし"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_No
+                                Int_GetNo = NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_No
                             Case 1
                                 Str_Add = "スペース(' ')"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Space
+                                Int_GetNo = NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Space
                             Case 2
                                 Str_Add = "マイナス(-)"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Minus
+                                Int_GetNo = NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Minus
                             Case 3
                                 Str_Add = "プラス(+)"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Plus
+                                Int_GetNo = NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Plus
                             Case 4
                                 Str_Add = "アスタリスク(*)"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Asterisk
+                                Int_GetNo = NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Asterisk
                             Case 5
                                 Str_Add = "スラッシュ(/)"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Slash
+                                Int_GetNo = NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Slash
                             Case 6
                                 Str_Add = "中点(･)"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_CenterDot
+                                Int_GetNo = NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_CenterDot
                             Case 7
                                 Str_Add = "アンダーバー(_)"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_UnderBar
+                                Int_GetNo = NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_UnderBar
                             Case 8
                                 Str_Add = "イコール(=)"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Equal
+                                Int_GetNo = NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Equal
                             Case 9
                                 Str_Add = "コロン(:)"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Koron
+                                Int_GetNo = NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Koron
                             Case 10
                                 Str_Add = "セミコロン(;)"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_SemiKoron
+                                Int_GetNo = NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_SemiKoron
                             Case 11
                                 Str_Add = "ピリオド(.)"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Dot
+                                Int_GetNo = NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Dot
                             Case 12
                                 Str_Add = "カンマ(,)"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Kanma
+                                Int_GetNo = NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Kanma
                             Case 13
                                 Str_Add = "アンド(&)"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_And
+                                Int_GetNo = NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_And
                             Case 14
                                 Str_Add = "ドルマーク($)"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Dollar
+                                Int_GetNo = NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Dollar
                             Case 15
                                 Str_Add = "円マーク(\)"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_En
+                                Int_GetNo = NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_En
                             Case 16
                                 Str_Add = "パーセント(%)"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Pasent
+                                Int_GetNo = NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Pasent
                             Case 17
                                 Str_Add = "アットマーク(@)"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Atto
+                                Int_GetNo = NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Atto
                             Case 18
                                 Str_Add = "はてな(?)"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Question
+                                Int_GetNo = NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Question
                             Case 19
                                 Str_Add = "シングルコーテーション(')"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_SingleQuotation
+                                Int_GetNo = NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_SingleQuotation
                             Case 20
                                 Str_Add = "ダブルコーテーション("")"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_DubleQuotation
+                                Int_GetNo = NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_DubleQuotation
                             Case 21
                                 Str_Add = "改行"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_CrLf
+                                Int_GetNo = NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_CrLf
                             Case 22
                                 Str_Add = "指定文字列"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_SelectString
+                                Int_GetNo = NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_SelectString
                             Case Else
                                 Exit Do
                         End Select
                         ' Each item carries its enum value, and GetDataValue reads that value back
                         ' on save. Saved data therefore follows the enum, not the list position,
                         ' but the SelectedIndex checks in the change handlers do follow position.
-                        Int_Add = .Items.Add(New CYRIBEX_CommonItemDataInfo(Str_Add, Int_GetNo))
+                        Int_Add = .Items.Add(New NSD_CommonItemDataInfo(Str_Add, Int_GetNo))
 
                         ' If no item matches the stored value, Int_Set stays 0 and the first entry
                         ' ("no added character") is selected.
@@ -292,21 +292,21 @@ Public Class Dialog_AddItemProperty
 
                 Dim Blnif As Boolean = True
                 Select Case IntCls_FileStyle
-                    Case CYRIBEX_D_DDI_ITEM_DATA_FILE_STYLE.Style_CSV
+                    Case NSD_D_DDI_ITEM_DATA_FILE_STYLE.Style_CSV
                         ' For CSV, Blnif stays False so the length and decimal controls below are
                         ' hidden and disabled. For fixed-length records they are shown.
                         Blnif = False
                         Lbl_DataState1.Text = "列番号(&N)："
 
                         Select Case ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Int_GetPrint_Csv_ColDispStyle
-                            Case CYRIBEX_D_DDI_ITEM_DATA_CSV_COL_DISP_STYLE.Style_Number
+                            Case NSD_D_DDI_ITEM_DATA_CSV_COL_DISP_STYLE.Style_Number
                                 With Txt_DataState1
                                     .TextAlign = HorizontalAlignment.Right
                                     ' This adds back the 1 taken off on save, so a stored 2 shows
                                     ' as 3.
                                     .Text = CStr(Cls_ItemInfo.DataStateNo + 1)
                                 End With
-                            Case CYRIBEX_D_DDI_ITEM_DATA_CSV_COL_DISP_STYLE.Style_Alfabet
+                            Case NSD_D_DDI_ITEM_DATA_CSV_COL_DISP_STYLE.Style_Alfabet
                                 Using excel As New CYRIBEXExcel
                                     With Txt_DataState1
                                         .TextAlign = HorizontalAlignment.Left
@@ -314,7 +314,7 @@ Public Class Dialog_AddItemProperty
                                     End With
                                 End Using
                         End Select
-                    Case CYRIBEX_D_DDI_ITEM_DATA_FILE_STYLE.Style_Recode
+                    Case NSD_D_DDI_ITEM_DATA_FILE_STYLE.Style_Recode
                         Blnif = True
                         Lbl_DataState1.Text = "開始位置(&N)："
                         ' The start position is shown one-based here as well. Saving subtracts 1
@@ -352,7 +352,7 @@ Public Class Dialog_AddItemProperty
                     Int_Loop = 0
 
                     Dim Int_Add As Integer
-                    Dim Int_GetNo As CYRIBEX_D_DDI_ITEM_ZERO_STYLE
+                    Dim Int_GetNo As NSD_D_DDI_ITEM_ZERO_STYLE
                     Dim Str_Add As String
                     Do
                         Str_Add = Nothing
@@ -360,29 +360,29 @@ Public Class Dialog_AddItemProperty
                             Case 0
 
                                 Str_Add = "ゼロサプレスなし"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ZERO_STYLE.Style_NoChange
+                                Int_GetNo = NSD_D_DDI_ITEM_ZERO_STYLE.Style_NoChange
                             Case 1
 
                                 Str_Add = "ゼロサプレスあり"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ZERO_STYLE.Style_ZeroSuppress
+                                Int_GetNo = NSD_D_DDI_ITEM_ZERO_STYLE.Style_ZeroSuppress
                             Case 2
 
                                 Str_Add = "ゼロサプレスあり(全てゼロはデータなし)"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ZERO_STYLE.Style_ZeroSuppress2
+                                Int_GetNo = NSD_D_DDI_ITEM_ZERO_STYLE.Style_ZeroSuppress2
                             Case 3
 
                                 Str_Add = "ゼロサプレスあり(スペースで変換)"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ZERO_STYLE.Style_ZeroSuppressSpace
+                                Int_GetNo = NSD_D_DDI_ITEM_ZERO_STYLE.Style_ZeroSuppressSpace
                             Case 4
 
                                 Str_Add = "ゼロサプレスなし(全てゼロはデータなし)"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_ZERO_STYLE.Style_AllZeroDataNothing
+                                Int_GetNo = NSD_D_DDI_ITEM_ZERO_STYLE.Style_AllZeroDataNothing
 
 
                             Case Else
                                 Exit Do
                         End Select
-                        Int_Add = .Items.Add(New CYRIBEX_CommonItemDataInfo(Str_Add, Int_GetNo))
+                        Int_Add = .Items.Add(New NSD_CommonItemDataInfo(Str_Add, Int_GetNo))
 
                         If Cls_ItemInfo.ZeroStyle = Int_GetNo Then
                             Int_Set = Int_Add
@@ -399,39 +399,39 @@ Public Class Dialog_AddItemProperty
                     Int_Loop = 0
 
                     Dim Int_Add As Integer
-                    Dim Int_GetNo As CYRIBEX_D_DDI_ITEM_GET_NO_STYLE
+                    Dim Int_GetNo As NSD_D_DDI_ITEM_GET_NO_STYLE
                     Dim Str_Add As String
                     Do
                         Str_Add = Nothing
                         Select Case Int_Loop
                             Case 0
                                 Str_Add = "内容を全て取得"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_GET_NO_STYLE.Style_AllGet
+                                Int_GetNo = NSD_D_DDI_ITEM_GET_NO_STYLE.Style_AllGet
 
                             Case 1
                                 Str_Add = "先頭から指定桁取得"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_GET_NO_STYLE.Style_BeforeSelectNo
+                                Int_GetNo = NSD_D_DDI_ITEM_GET_NO_STYLE.Style_BeforeSelectNo
 
                             Case 2
                                 Str_Add = "後方から指定桁取得"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_GET_NO_STYLE.Style_AfterSelectNo
+                                Int_GetNo = NSD_D_DDI_ITEM_GET_NO_STYLE.Style_AfterSelectNo
 
                             Case 3
                                 Str_Add = "先頭から指定桁を除いた値を取得"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_GET_NO_STYLE.Style_BeforeSelectCutNo
+                                Int_GetNo = NSD_D_DDI_ITEM_GET_NO_STYLE.Style_BeforeSelectCutNo
 
                             Case 4
                                 Str_Add = "後方から指定桁を除いた値を取得"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_GET_NO_STYLE.Style_AfterSelectCutNo
+                                Int_GetNo = NSD_D_DDI_ITEM_GET_NO_STYLE.Style_AfterSelectCutNo
 
                             Case 5
                                 Str_Add = "先頭から指定桁で改行追加"
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_GET_NO_STYLE.Style_BeforeSelectAddCrlf
+                                Int_GetNo = NSD_D_DDI_ITEM_GET_NO_STYLE.Style_BeforeSelectAddCrlf
 
                             Case Else
                                 Exit Do
                         End Select
-                        Int_Add = .Items.Add(New CYRIBEX_CommonItemDataInfo(Str_Add, Int_GetNo))
+                        Int_Add = .Items.Add(New NSD_CommonItemDataInfo(Str_Add, Int_GetNo))
 
                         If Cls_ItemInfo.GetNoStyle = Int_GetNo Then
                             Int_Set = Int_Add
@@ -452,7 +452,7 @@ Public Class Dialog_AddItemProperty
                     Int_Loop = 0
 
                     Dim Int_Add As Integer
-                    Dim Int_GetNo As CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE
+                    Dim Int_GetNo As NSD_D_DDI_ITEM_GET_DATA_STYLE
                     Dim Str_Add As String
                     Do
                         Str_Add = Nothing
@@ -460,65 +460,65 @@ Public Class Dialog_AddItemProperty
                             Case 0
                                 Str_Add = "無変換取得"
 
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_NoChange
+                                Int_GetNo = NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_NoChange
                             Case 1
                                 Str_Add = "年月日変換①(YYYY/MM/DD)"
 
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_YMD1
+                                Int_GetNo = NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_YMD1
                             Case 2
                                 Str_Add = "年月日変換②(YY/MM/DD)"
 
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_YMD2
+                                Int_GetNo = NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_YMD2
 
                             Case 3
                                 Str_Add = "月日変換(MM/DD)"
 
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_MD
+                                Int_GetNo = NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_MD
 
                             Case 4
                                 Str_Add = "時刻変換①(HH:NN:SS)"
 
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_TIME1
+                                Int_GetNo = NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_TIME1
                             Case 5
                                 Str_Add = "時刻変換②(HH:NN)"
 
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_TIME2
+                                Int_GetNo = NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_TIME2
                             Case 6
                                 Str_Add = "時刻変換③(HH)"
 
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_TIME3
+                                Int_GetNo = NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_TIME3
                             Case 7
                                 Str_Add = "固定値を前に追加"
 
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_AddBeforeFix1
+                                Int_GetNo = NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_AddBeforeFix1
                             Case 8
                                 Str_Add = "固定値を後に追加"
 
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_AddAfterFix1
+                                Int_GetNo = NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_AddAfterFix1
                             Case 9
                                 Str_Add = "固定値+スペース(1個)を前に追加"
 
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_AddBeforeFix2
+                                Int_GetNo = NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_AddBeforeFix2
                             Case 10
                                 Str_Add = "スペース(1個)+固定値を後に追加"
 
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_AddAfterFix2
+                                Int_GetNo = NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_AddAfterFix2
                             Case 11
                                 Str_Add = "前方スペースを削除"
 
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_CutBeforeSpace
+                                Int_GetNo = NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_CutBeforeSpace
                             Case 12
                                 Str_Add = "後方スペースを削除"
 
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_CutAfterSpace
+                                Int_GetNo = NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_CutAfterSpace
                             Case 13
                                 Str_Add = "前後スペースを削除"
 
-                                Int_GetNo = CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_CutSpace
+                                Int_GetNo = NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_CutSpace
                             Case Else
                                 Exit Do
                         End Select
-                        Int_Add = .Items.Add(New CYRIBEX_CommonItemDataInfo(Str_Add, Int_GetNo))
+                        Int_Add = .Items.Add(New NSD_CommonItemDataInfo(Str_Add, Int_GetNo))
 
                         If Cls_ItemInfo.GetDataStyle = Int_GetNo Then
                             Int_Set = Int_Add

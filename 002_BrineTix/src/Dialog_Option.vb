@@ -104,9 +104,9 @@ Public Class Dialog_Option
                         ' Every state other than the number button being checked, including
                         ' neither button checked, saves Style_Alfabet.
                         If RB_CSV_COLUM_DISP_1.Checked Then
-                            ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Int_GetPrint_Csv_ColDispStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DATA_CSV_COL_DISP_STYLE.Style_Number
+                            ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Int_GetPrint_Csv_ColDispStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_CSV_COL_DISP_STYLE.Style_Number
                         Else
-                            ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Int_GetPrint_Csv_ColDispStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DATA_CSV_COL_DISP_STYLE.Style_Alfabet
+                            ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Int_GetPrint_Csv_ColDispStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_CSV_COL_DISP_STYLE.Style_Alfabet
                         End If
                         'プログラムini情報書込み
                         WriteProgramIni(ClsPub_PgInfo, StrPub_ProgramIniFileName, StrPub_SystemIniFileName, True)
@@ -114,9 +114,9 @@ Public Class Dialog_Option
                         ' A stored value that matches neither style leaves both buttons unchecked,
                         ' and pressing OK would then save Style_Alfabet.
                         Select Case ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Int_GetPrint_Csv_ColDispStyle
-                            Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DATA_CSV_COL_DISP_STYLE.Style_Number
+                            Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_CSV_COL_DISP_STYLE.Style_Number
                                 RB_CSV_COLUM_DISP_1.Checked = True
-                            Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DATA_CSV_COL_DISP_STYLE.Style_Alfabet
+                            Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_CSV_COL_DISP_STYLE.Style_Alfabet
                                 RB_CSV_COLUM_DISP_2.Checked = True
                         End Select
             End If

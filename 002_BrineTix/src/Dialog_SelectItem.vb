@@ -1,9 +1,9 @@
 Imports CYRIBEX_DenpyoDataInfo
 
 Public Class Dialog_SelectItem
-    Private IntCls_FileStyle As CYRIBEX_D_DDI_ITEM_DATA_FILE_STYLE = CYRIBEX_D_DDI_ITEM_DATA_FILE_STYLE.Style_CSV
-    Private Cls_DenpyouData_ItemInfo As CYRIBEX_DDI_DCI_Item() = Nothing
-    Private Cls_DenpyouData_SelectedItemInfo As CYRIBEX_DDI_DCI_Item() = Nothing
+    Private IntCls_FileStyle As NSD_D_DDI_ITEM_DATA_FILE_STYLE = NSD_D_DDI_ITEM_DATA_FILE_STYLE.Style_CSV
+    Private Cls_DenpyouData_ItemInfo As NSD_DDI_DCI_Item() = Nothing
+    Private Cls_DenpyouData_SelectedItemInfo As NSD_DDI_DCI_Item() = Nothing
     Private StrCls_DummyName As String = Nothing
     Private BlnCls_DummyOk As Boolean = True
     Private StrCls_DataCheckName As String = Nothing
@@ -21,11 +21,11 @@ Public Class Dialog_SelectItem
     ''' <summary>
     ''' データファイル形式フラグ(プロパティ)
     ''' </summary>
-    Public Property FileStyle() As CYRIBEX_D_DDI_ITEM_DATA_FILE_STYLE
+    Public Property FileStyle() As NSD_D_DDI_ITEM_DATA_FILE_STYLE
         Get
             FileStyle = IntCls_FileStyle
         End Get
-        Set(value As CYRIBEX_D_DDI_ITEM_DATA_FILE_STYLE)
+        Set(value As NSD_D_DDI_ITEM_DATA_FILE_STYLE)
             IntCls_FileStyle = value
         End Set
     End Property
@@ -33,11 +33,11 @@ Public Class Dialog_SelectItem
     ''' <summary>
     ''' 伝票データ情報(項目情報)(プロパティ)
     ''' </summary>
-    Public Property DenpyouDataItemInfo() As CYRIBEX_DDI_DCI_Item()
+    Public Property DenpyouDataItemInfo() As NSD_DDI_DCI_Item()
         Get
             DenpyouDataItemInfo = Cls_DenpyouData_ItemInfo
         End Get
-        Set(value As CYRIBEX_DDI_DCI_Item())
+        Set(value As NSD_DDI_DCI_Item())
             Cls_DenpyouData_ItemInfo = value
         End Set
     End Property
@@ -45,11 +45,11 @@ Public Class Dialog_SelectItem
     ''' <summary>
     ''' 伝票データ情報(選択された項目情報の配列)(プロパティ)
     ''' </summary>
-    Public Property SelectDenpyouDataItemInfo() As CYRIBEX_DDI_DCI_Item()
+    Public Property SelectDenpyouDataItemInfo() As NSD_DDI_DCI_Item()
         Get
             SelectDenpyouDataItemInfo = Cls_DenpyouData_SelectedItemInfo
         End Get
-        Set(value As CYRIBEX_DDI_DCI_Item())
+        Set(value As NSD_DDI_DCI_Item())
             Cls_DenpyouData_SelectedItemInfo = value
         End Set
     End Property
@@ -181,9 +181,9 @@ Public Class Dialog_SelectItem
 
                 ' When added, the placeholder is always the first row.
                 If BlnCls_DummyOk Then
-                    Dim Dmy As New CYRIBEX_DDI_DCI_Item
+                    Dim Dmy As New NSD_DDI_DCI_Item
                     With Dmy
-                        .ItemDataStyle = CYRIBEX_D_DDI_ITEM_DATA_STYLE.Style_Dummy
+                        .ItemDataStyle = NSD_D_DDI_ITEM_DATA_STYLE.Style_Dummy
                         .Name = StrCls_DummyName
                     End With
                     .Items.Add(Dmy)
@@ -204,9 +204,9 @@ Public Class Dialog_SelectItem
                     End If
 
                     If BlnAddOk Then
-                        Dim DataCheck As New CYRIBEX_DDI_DCI_Item
+                        Dim DataCheck As New NSD_DDI_DCI_Item
                         With DataCheck
-                            .ItemDataStyle = CYRIBEX_D_DDI_ITEM_DATA_STYLE.Style_DataCheck
+                            .ItemDataStyle = NSD_D_DDI_ITEM_DATA_STYLE.Style_DataCheck
                             .Name = StrCls_DataCheckName
                         End With
                         .Items.Add(DataCheck)
@@ -221,7 +221,7 @@ Public Class Dialog_SelectItem
                         Select Case Cls_DenpyouData_ItemInfo(intCntF).DispStyle
                             ' Fully hidden items are left out only when CheckDispStyle is set.
                             ' Otherwise every item is listed.
-                            Case CYRIBEX_D_DDI_ITEM_DISP_STYLE.Style_NotDispPerfect
+                            Case NSD_D_DDI_ITEM_DISP_STYLE.Style_NotDispPerfect
                                 Continue For
                         End Select
                     End If
@@ -323,9 +323,9 @@ Public Class Dialog_SelectItem
                             ' editor's default.
                             .FileStyle = IntCls_FileStyle
                             Select Case .FileStyle
-                                Case CYRIBEX_D_DDI_ITEM_DATA_FILE_STYLE.Style_CSV
+                                Case NSD_D_DDI_ITEM_DATA_FILE_STYLE.Style_CSV
                                     .OtherItem = True
-                                Case CYRIBEX_D_DDI_ITEM_DATA_FILE_STYLE.Style_Recode
+                                Case NSD_D_DDI_ITEM_DATA_FILE_STYLE.Style_Recode
                             End Select
                             ' The editor gets the full item list as well as the item being edited.
                             .DenpyouDataItemInfo = DenpyouDataItemInfo
@@ -376,14 +376,14 @@ Public Class Dialog_SelectItem
             ' Unselected rows get their section's color. If HeaderStyle matches none of the three
             ' cases, HItemBC keeps its default value.
             If ((e.State And DrawItemState.Selected) = 0) Then
-                Dim Item As CYRIBEX_DDI_DCI_Item = Me.LB_Item.Items(e.Index)
+                Dim Item As NSD_DDI_DCI_Item = Me.LB_Item.Items(e.Index)
                 Dim HItemBC As Color
                 Select Case Item.HeaderStyle
-                    Case CYRIBEX_D_DDI_ITEM_HEADER_STYLE.Style_Header
+                    Case NSD_D_DDI_ITEM_HEADER_STYLE.Style_Header
                         HItemBC = ClsPub_BackColor_Header
-                    Case CYRIBEX_D_DDI_ITEM_HEADER_STYLE.Style_Meisai
+                    Case NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai
                         HItemBC = ClsPub_BackColor_Meisai
-                    Case CYRIBEX_D_DDI_ITEM_HEADER_STYLE.Style_Footer
+                    Case NSD_D_DDI_ITEM_HEADER_STYLE.Style_Footer
                         HItemBC = ClsPub_BackColor_Footer
                 End Select
 

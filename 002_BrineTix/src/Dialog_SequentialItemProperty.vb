@@ -7,11 +7,11 @@ Option Strict On
 ''' </summary>
 Public Class Dialog_SequentialItemProperty
 #Region "メンバー"
-    Private IntCls_FileStyle As CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DATA_FILE_STYLE = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DATA_FILE_STYLE.Style_CSV
-    Private Cls_DenpyouData_ItemInfo() As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item = Nothing '伝票の項目チェックに使用する
+    Private IntCls_FileStyle As NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_FILE_STYLE = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_FILE_STYLE.Style_CSV
+    Private Cls_DenpyouData_ItemInfo() As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = Nothing '伝票の項目チェックに使用する
     Private Cls_ItemList As ArrayList = Nothing '順序番号ソートに使用するArrayList
-    Private Cls_SelectedItemInfo As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item = Nothing '画面表示情報
-    Private Cls_SelectedItemInfoTmp As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item = Nothing '画面表示情報（設定ファイル用）
+    Private Cls_SelectedItemInfo As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = Nothing '画面表示情報
+    Private Cls_SelectedItemInfoTmp As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = Nothing '画面表示情報（設定ファイル用）
     Private BlnCls_SetColNo As Boolean = False 'カラム番号使用時はTrue
     Private IntCls_SetColNo As Integer = -1 'カラム番号
     ''' <summary>
@@ -68,29 +68,29 @@ Public Class Dialog_SequentialItemProperty
 #End Region
 
 #Region "プロパティ"
-    Public Property FileStyle() As CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DATA_FILE_STYLE
+    Public Property FileStyle() As NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_FILE_STYLE
         Get
             Return IntCls_FileStyle
         End Get
-        Set(ByVal value As CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DATA_FILE_STYLE)
+        Set(ByVal value As NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_FILE_STYLE)
             IntCls_FileStyle = value
         End Set
     End Property
 
-    Public Property DenpyouDataItemInfo() As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item()
+    Public Property DenpyouDataItemInfo() As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item()
         Get
             Return Cls_DenpyouData_ItemInfo
         End Get
-        Set(ByVal value As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item())
+        Set(ByVal value As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item())
             Cls_DenpyouData_ItemInfo = value
         End Set
     End Property
 
-    Public Property DataItemInfo() As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item
+    Public Property DataItemInfo() As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item
         Get
             Return Cls_SelectedItemInfo
         End Get
-        Set(ByVal value As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item)
+        Set(ByVal value As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item)
 
             Cls_SelectedItemInfo = value
 
@@ -136,7 +136,7 @@ Public Class Dialog_SequentialItemProperty
             ' Throws if DataItemInfo was not set, and the Catch below then skips the rest of Load,
             ' leaving every control empty. This copy supplies the title, the layout choice and the
             ' digit count. The other combo selections and the export use Cls_SelectedItemInfo.
-            Cls_SelectedItemInfoTmp = DirectCast(Cls_SelectedItemInfo.Clone, CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item)
+            Cls_SelectedItemInfoTmp = DirectCast(Cls_SelectedItemInfo.Clone, NSD_DenpyoDataInfo.NSD_DDI_DCI_Item)
 
             Me.Text = "[" & Cls_SelectedItemInfoTmp.Name & "]のプロパティ"
 
@@ -157,7 +157,7 @@ Public Class Dialog_SequentialItemProperty
             Next
 
             'ソート
-            Using Cls_Sort As New CYRIBEXSort.CYRIBEXArrayListDataSort
+            Using Cls_Sort As New NSDSort.NSDArrayListDataSort
                 With Cls_Sort
                     .List = Cls_ItemList
                     ' The list ends up in the order of the zero-padded ID keys.
@@ -206,15 +206,15 @@ Public Class Dialog_SequentialItemProperty
                 '---------------------------------------------------------------------------
                 'Export
                 '---------------------------------------------------------------------------
-                Using Cls_cmnItem As New CYRIBEXClass.CYRIBEX_CommonItemData
+                Using Cls_cmnItem As New NSDClass.NSD_CommonItemData
                     ' With DropDownList combos, the selection is always one of the entries the
                     ' import added.
-                    Cls_SelectedItemInfo.GetNoStyle = CType(Cls_cmnItem.GetDataValue(Cmb_GetNoStyle), CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_NO_STYLE)
+                    Cls_SelectedItemInfo.GetNoStyle = CType(Cls_cmnItem.GetDataValue(Cmb_GetNoStyle), NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_NO_STYLE)
                     ' The designer limits this control to 0..1000 and the blank-line count to
                     ' 0..5, so Convert.ToInt32 cannot overflow.
                     Cls_SelectedItemInfo.GetNo = Convert.ToInt32(Me.NUD_GetNo.Value)
-                    Cls_SelectedItemInfo.ZeroStyle = CType(Cls_cmnItem.GetDataValue(Cmb_ZeroStyle), CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ZERO_STYLE)
-                    Cls_SelectedItemInfo.GetDataStyle = CType(Cls_cmnItem.GetDataValue(Cmb_GetDataStyle), CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE)
+                    Cls_SelectedItemInfo.ZeroStyle = CType(Cls_cmnItem.GetDataValue(Cmb_ZeroStyle), NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ZERO_STYLE)
+                    Cls_SelectedItemInfo.GetDataStyle = CType(Cls_cmnItem.GetDataValue(Cmb_GetDataStyle), NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_DATA_STYLE)
                     Cls_SelectedItemInfo.IntCls_AddBeforeCrLf = Convert.ToInt32(Me.NUD_AddCrLf.Value)
                 End Using
 
@@ -254,26 +254,26 @@ Public Class Dialog_SequentialItemProperty
                     j = 0
                     Do
                         Dim StrName As String = Nothing
-                        Dim EumGetNoStyle As CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_NO_STYLE
+                        Dim EumGetNoStyle As NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_NO_STYLE
                         Select Case IntLoop
                             Case 0
                                 StrName = "内容を全て取得"
-                                EumGetNoStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_NO_STYLE.Style_AllGet
+                                EumGetNoStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_NO_STYLE.Style_AllGet
                             Case 1
                                 StrName = "先頭から指定桁取得"
-                                EumGetNoStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_NO_STYLE.Style_BeforeSelectNo
+                                EumGetNoStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_NO_STYLE.Style_BeforeSelectNo
                             Case 2
                                 StrName = "後方から指定桁取得"
-                                EumGetNoStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_NO_STYLE.Style_AfterSelectNo
+                                EumGetNoStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_NO_STYLE.Style_AfterSelectNo
                             Case 3
                                 StrName = "先頭から指定桁を除いた値を取得"
-                                EumGetNoStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_NO_STYLE.Style_BeforeSelectCutNo
+                                EumGetNoStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_NO_STYLE.Style_BeforeSelectCutNo
                             Case 4
                                 StrName = "後方から指定桁を除いた値を取得"
-                                EumGetNoStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_NO_STYLE.Style_AfterSelectCutNo
+                                EumGetNoStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_NO_STYLE.Style_AfterSelectCutNo
                             Case 5
                                 StrName = "先頭から指定桁で改行追加"
-                                EumGetNoStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_NO_STYLE.Style_BeforeSelectAddCrlf
+                                EumGetNoStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_NO_STYLE.Style_BeforeSelectAddCrlf
                             Case Else
                                 ' The loop ends at the first index with no Case. A new entry needs
                                 ' its own Case before Case Else and no gaps in the numbering.
@@ -281,7 +281,7 @@ Public Class Dialog_SequentialItemProperty
                         End Select
                         ' Items.Add returns the new index, so j records the position of the stored
                         ' style.
-                        Dim k As Integer = .Items.Add(New CYRIBEXClass.CYRIBEX_CommonItemDataInfo(StrName, EumGetNoStyle))
+                        Dim k As Integer = .Items.Add(New NSDClass.NSD_CommonItemDataInfo(StrName, EumGetNoStyle))
                         If Cls_SelectedItemInfo.GetNoStyle = EumGetNoStyle Then
                             j = k
                         End If
@@ -304,24 +304,24 @@ Public Class Dialog_SequentialItemProperty
                     j = 0
                     Do
                         Dim StrName As String = Nothing
-                        Dim EumZeroStyle As CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ZERO_STYLE
+                        Dim EumZeroStyle As NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ZERO_STYLE
                         Select Case IntLoop
                             Case 0
                                 StrName = "ゼロサプレスなし"
-                                EumZeroStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ZERO_STYLE.Style_NoChange
+                                EumZeroStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ZERO_STYLE.Style_NoChange
                             Case 1
                                 StrName = "ゼロサプレスあり"
-                                EumZeroStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ZERO_STYLE.Style_ZeroSuppress
+                                EumZeroStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ZERO_STYLE.Style_ZeroSuppress
                             Case 2
                                 StrName = "ゼロサプレスあり(全てゼロはデータなし)"
-                                EumZeroStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ZERO_STYLE.Style_ZeroSuppress2
+                                EumZeroStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ZERO_STYLE.Style_ZeroSuppress2
                             Case 3
                                 StrName = "ゼロサプレスあり(スペースで変換)"
-                                EumZeroStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ZERO_STYLE.Style_ZeroSuppressSpace
+                                EumZeroStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ZERO_STYLE.Style_ZeroSuppressSpace
                             Case Else
                                 Exit Do
                         End Select
-                        Dim k As Integer = .Items.Add(New CYRIBEXClass.CYRIBEX_CommonItemDataInfo(StrName, EumZeroStyle))
+                        Dim k As Integer = .Items.Add(New NSDClass.NSD_CommonItemDataInfo(StrName, EumZeroStyle))
                         If Cls_SelectedItemInfo.IntCls_ZeroStyle = EumZeroStyle Then
                             j = k
                         End If
@@ -339,57 +339,57 @@ Public Class Dialog_SequentialItemProperty
                     j = 0
                     Do
                         Dim StrName As String = Nothing
-                        Dim EumDataStyle As CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE
+                        Dim EumDataStyle As NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_DATA_STYLE
                         Select Case IntLoop
                             Case 0
                                 StrName = "無変換取得"
-                                EumDataStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_NoChange
+                                EumDataStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_NoChange
                             Case 1
                                 StrName = "年月日変換①(YYYY/MM/DD)"
-                                EumDataStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_YMD1
+                                EumDataStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_YMD1
                             Case 2
                                 StrName = "年月日変換②(YY/MM/DD)"
-                                EumDataStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_YMD2
+                                EumDataStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_YMD2
                             Case 3
                                 StrName = "月日変換(MM/DD)"
-                                EumDataStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_MD
+                                EumDataStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_MD
                             Case 4
                                 StrName = "時刻変換①(HH:NN:SS)"
-                                EumDataStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_TIME1
+                                EumDataStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_TIME1
                             Case 5
                                 StrName = "時刻変換②(HH:NN)"
-                                EumDataStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_TIME2
+                                EumDataStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_TIME2
                             Case 6
                                 StrName = "時刻変換③(HH)"
-                                EumDataStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_TIME3
+                                EumDataStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_TIME3
                             Case 7
                                 StrName = "固定値を前に追加"
-                                EumDataStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_AddBeforeFix1
+                                EumDataStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_AddBeforeFix1
                             Case 8
                                 StrName = "固定値を後に追加"
-                                EumDataStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_AddAfterFix1
+                                EumDataStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_AddAfterFix1
                             Case 9
                                 StrName = "固定値+スペース(1個)を前に追加"
-                                EumDataStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_AddBeforeFix2
+                                EumDataStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_AddBeforeFix2
                             Case 10
                                 StrName = "スペース(1個)+固定値を後に追加"
-                                EumDataStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_AddAfterFix2
+                                EumDataStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_AddAfterFix2
                             Case 11
                                 StrName = "前方スペースを削除"
-                                EumDataStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_CutBeforeSpace
+                                EumDataStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_CutBeforeSpace
                             Case 12
                                 StrName = "後方スペースを削除"
-                                EumDataStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_CutAfterSpace
+                                EumDataStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_CutAfterSpace
                             Case 13
                                 StrName = "前後スペースを削除"
-                                EumDataStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_CutSpace
+                                EumDataStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_CutSpace
                             Case 14
                                 StrName = "住所分割を行う"
-                                EumDataStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_CutAddress
+                                EumDataStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_CutAddress
                             Case Else
                                 Exit Do
                         End Select
-                        Dim k As Integer = .Items.Add(New CYRIBEXClass.CYRIBEX_CommonItemDataInfo(StrName, EumDataStyle))
+                        Dim k As Integer = .Items.Add(New NSDClass.NSD_CommonItemDataInfo(StrName, EumDataStyle))
                         If Cls_SelectedItemInfo.GetDataStyle = EumDataStyle Then
                             j = k
                         End If

@@ -10,10 +10,10 @@ Public Class Dialog_SettingReadDataConditions
     Dim StrCls_ItemName As String = Nothing
 
     '項目情報
-    Dim Cls_DenpyouData_ItemInfo() As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item = Nothing
+    Dim Cls_DenpyouData_ItemInfo() As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = Nothing
 
     '条件
-    Dim Cls_Item_Conditions As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item_Conditions = Nothing
+    Dim Cls_Item_Conditions As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item_Conditions = Nothing
 
     ''' <summary>
     ''' Only accepts when every selection is made. The condition value and the change value are
@@ -24,20 +24,20 @@ Public Class Dialog_SettingReadDataConditions
 
             If String.IsNullOrEmpty(Txt_Condition.Text.Trim()) AndAlso
                 String.IsNullOrEmpty(Txt_ChangeValue.Text.Trim()) Then
-                Call CYRIBEXMsgBox("条件値、変更値が入力されていません。",
+                Call NSDMsgBox("条件値、変更値が入力されていません。",
                                 MessageBoxButtons.OK, Nothing, MessageBoxIcon.None, MessageBoxDefaultButton.Button1, Me)
                 Exit Sub
             End If
 
             If Cmb_Calc.SelectedIndex = -1 Then
-                Call CYRIBEXMsgBox(
+                Call NSDMsgBox(
                     "条件式が選択されていません。",
                     MessageBoxButtons.OK, Nothing, MessageBoxIcon.None, MessageBoxDefaultButton.Button1, Me)
                 Exit Sub
             End If
 
             If Cmb_ChangeItem.SelectedIndex = -1 Then
-                Call CYRIBEXMsgBox(
+                Call NSDMsgBox(
                     "変更先が選択されていません。",
                     MessageBoxButtons.OK, Nothing, MessageBoxIcon.None, MessageBoxDefaultButton.Button1, Me)
                 Exit Sub
@@ -48,7 +48,7 @@ Public Class Dialog_SettingReadDataConditions
             ' object changes here. Cancel never reaches this point, so it leaves that object
             ' untouched.
             If Cls_Item_Conditions Is Nothing Then
-                Cls_Item_Conditions = New CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item_Conditions
+                Cls_Item_Conditions = New NSD_DenpyoDataInfo.NSD_DDI_DCI_Item_Conditions
             End If
 
             With Cls_Item_Conditions
@@ -60,9 +60,9 @@ Public Class Dialog_SettingReadDataConditions
                 ' is not equal.
                 Select Case Cmb_Calc.SelectedIndex
                     Case 0
-                        .Int_FormulaNo = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_FORMULA_NO.NO_Equal
+                        .Int_FormulaNo = NSD_DenpyoDataInfo.NSD_D_DDI_FORMULA_NO.NO_Equal
                     Case 1
-                        .Int_FormulaNo = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_FORMULA_NO.NO_NotEqual
+                        .Int_FormulaNo = NSD_DenpyoDataInfo.NSD_D_DDI_FORMULA_NO.NO_NotEqual
                 End Select
 
 
@@ -76,10 +76,10 @@ Public Class Dialog_SettingReadDataConditions
 
                 .Str_ChangeValue = Txt_ChangeValue.Text
 
-                Dim Com_Combo As New CYRIBEXClass.CYRIBEX_CommonItemData
+                Dim Com_Combo As New NSDClass.NSD_CommonItemData
                 Using (Com_Combo)
                     .IntCls_SettingStyle = CType(Com_Combo.GetDataValue(Cmb_DataSetting),
-                                                 CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DATA_SETTING_STYLE)
+                                                 NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_SETTING_STYLE)
                 End Using
 
             End With
@@ -111,21 +111,21 @@ Public Class Dialog_SettingReadDataConditions
     End Property
 
     'プロパティー 項目情報
-    Public Property DenpyouDataItemInfo() As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item()
+    Public Property DenpyouDataItemInfo() As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item()
         Get
             DenpyouDataItemInfo = Cls_DenpyouData_ItemInfo
         End Get
-        Set(ByVal value As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item())
+        Set(ByVal value As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item())
             Cls_DenpyouData_ItemInfo = value
         End Set
     End Property
 
     'プロパティ 　Item_Condisions
-    Public Property ItemConditions() As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item_Conditions
+    Public Property ItemConditions() As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item_Conditions
         Get
             ItemConditions = Cls_Item_Conditions
         End Get
-        Set(ByVal value As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item_Conditions)
+        Set(ByVal value As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item_Conditions)
             Cls_Item_Conditions = value
         End Set
     End Property
@@ -163,7 +163,7 @@ Public Class Dialog_SettingReadDataConditions
                         Select Case Cls_DenpyouData_ItemInfo(Int_Net).DispStyle()
                             ' Fully hidden items are left out of the list, but their array
                             ' positions still count toward Index.
-                            Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DISP_STYLE.Style_NotDispPerfect
+                            Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DISP_STYLE.Style_NotDispPerfect
                                 Continue For
                             Case Else
                                 .Items.Add(New CYRIBEX_PG_CMB_CHANGE_INFO(Cls_DenpyouData_ItemInfo(Int_Net).Name(), Int_Net, Cls_DenpyouData_ItemInfo(Int_Net)))
@@ -191,38 +191,38 @@ Public Class Dialog_SettingReadDataConditions
                 For Int_Net = 0 To 4
 
                     Dim Str_DataSetting As String = Nothing
-                    Dim DDI_DataSettingStyle As CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DATA_SETTING_STYLE
+                    Dim DDI_DataSettingStyle As NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_SETTING_STYLE
 
                     Select Case Int_Net
 
                         Case 0
                             Str_DataSetting = "そのままのデータをセット"
-                            DDI_DataSettingStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DATA_SETTING_STYLE.Style_SetData
+                            DDI_DataSettingStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_SETTING_STYLE.Style_SetData
                         Case 1
                             Str_DataSetting = "既に有る内容の前にデータをセット"
-                            DDI_DataSettingStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DATA_SETTING_STYLE.Style_SetData_Before
+                            DDI_DataSettingStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_SETTING_STYLE.Style_SetData_Before
 
                         Case 2
                             Str_DataSetting = "既に有る内容の前にデータ+改行をセット"
-                            DDI_DataSettingStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DATA_SETTING_STYLE.Style_SetData_Before_AddCrLf
+                            DDI_DataSettingStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_SETTING_STYLE.Style_SetData_Before_AddCrLf
 
                         Case 3
                             Str_DataSetting = "既に有る内容の後にデータをセット"
-                            DDI_DataSettingStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DATA_SETTING_STYLE.Style_SetData_After
+                            DDI_DataSettingStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_SETTING_STYLE.Style_SetData_After
 
                         Case 4
                             Str_DataSetting = "既に有る内容の後に改行+データをセット"
-                            DDI_DataSettingStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DATA_SETTING_STYLE.Style_SetData_After_AddCrLf
+                            DDI_DataSettingStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_SETTING_STYLE.Style_SetData_After_AddCrLf
 
                         Case Else
                             Exit For
                     End Select
 
-                    Int_Net2 = .Items.Add(New CYRIBEXClass.CYRIBEX_CommonItemDataInfo(Str_DataSetting, DDI_DataSettingStyle))
+                    Int_Net2 = .Items.Add(New NSDClass.NSD_CommonItemDataInfo(Str_DataSetting, DDI_DataSettingStyle))
                     If Me.Cls_Item_Conditions IsNot Nothing Then
                         With Me.Cls_Item_Conditions
                             ' If several entries shared a style, the last match would win.
-                            If .IntCls_SettingStyle = CType(DDI_DataSettingStyle, CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DATA_SETTING_STYLE) Then
+                            If .IntCls_SettingStyle = CType(DDI_DataSettingStyle, NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_SETTING_STYLE) Then
                                 Int_Net3 = Int_Net2
                             End If
                         End With
@@ -248,9 +248,9 @@ Public Class Dialog_SettingReadDataConditions
                     ' A formula number other than these two leaves no selection, so OK asks for
                     ' one.
                     Select Case .Int_FormulaNo
-                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_FORMULA_NO.NO_Equal
+                        Case NSD_DenpyoDataInfo.NSD_D_DDI_FORMULA_NO.NO_Equal
                             Cmb_Calc.SelectedIndex = 0
-                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_FORMULA_NO.NO_NotEqual
+                        Case NSD_DenpyoDataInfo.NSD_D_DDI_FORMULA_NO.NO_NotEqual
                             Cmb_Calc.SelectedIndex = 1
                     End Select
 
@@ -320,9 +320,9 @@ Public Class Dialog_SettingReadDataConditions
 
                 ' Data holds the item added in Load. Its Name is drawn, and its HeaderStyle picks
                 ' the row color.
-                Dim Work_CYRIBEX_DDI_DCI_Item As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item =
+                Dim Work_CYRIBEX_DDI_DCI_Item As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item =
                     CType(CType(sender, ComboBox).Items(e.Index).Data(),
-                          CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item)
+                          NSD_DenpyoDataInfo.NSD_DDI_DCI_Item)
 
                 ' A selected row uses system highlight colors regardless of header, detail or
                 ' footer style.
@@ -348,13 +348,13 @@ Public Class Dialog_SettingReadDataConditions
                     With Work_CYRIBEX_DDI_DCI_Item
                         Select Case .HeaderStyle
 
-                            Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_HEADER_STYLE.Style_Header
+                            Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_HEADER_STYLE.Style_Header
                                 ClsWork_BackColor = ClsPub_BackColor_Header
 
-                            Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_HEADER_STYLE.Style_Meisai
+                            Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai
                                 ClsWork_BackColor = ClsPub_BackColor_Meisai
 
-                            Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_HEADER_STYLE.Style_Footer
+                            Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_HEADER_STYLE.Style_Footer
                                 ClsWork_BackColor = ClsPub_BackColor_Footer
 
                         End Select

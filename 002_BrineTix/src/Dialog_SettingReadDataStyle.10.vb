@@ -181,7 +181,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                 cCsv.Path = FilePath
                 cCsv.CsvFileOpen("")
                 'エディター選択中の取込単位(ヘッダー/ヘッダーフッター合同,ヘッダー,明細,フッター)毎に内容は異なる
-                Dim GetStUpType As NSD_PG_EditGridInfo = Nothing
+                Dim GetStUpType As CYRIBEX_PG_EditGridInfo = Nothing
                 Call GetEditGridInfo(GetStUpType)
 
                 ' One title row is written per grid in the edit info.

@@ -33,7 +33,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                     .FileName = StrCls_DenpyoReadDataLayoutFileName
                     If .ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                         Dim TmpCls_Denpyo_ReadData_Info As NSD_Denpyo_ReadData_Info = Nothing '伝票読込定義情報
-                        Dim TmpCls_DenpyoDataInfo As New getprint.NSD_DenpyoDataInfo
+                        Dim TmpCls_DenpyoDataInfo As New NSD_DenpyoDataInfo
                         TmpCls_DenpyoDataInfo.ReadInfo_DenpyouReadData(.FileName, TmpCls_Denpyo_ReadData_Info, False, True)
                         TmpCls_DenpyoDataInfo = Nothing
                         ' VB compares left to right, so this reads as (A = B) = False and is true
@@ -44,7 +44,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                                 & "データレイアウトファイル情報の取込に失敗しました。", MessageBoxButtons.OK, Nothing, MessageBoxIcon.None, MessageBoxDefaultButton.Button1, Me)
                             Exit Sub
                         End If
-                        Dim EditGridInfo As NSD_PG_EditGridInfo = Nothing '表示項目
+                        Dim EditGridInfo As CYRIBEX_PG_EditGridInfo = Nothing '表示項目
                         ' Only CSV layout info is applied. When the file holds none, the click
                         ' ends with no change and no message.
                         If TmpCls_Denpyo_ReadData_Info.Cls_Csv_Info Is Nothing = False Then
@@ -411,37 +411,37 @@ Partial Public Class Dialog_SettingReadDataStyle
             Using Dia As New getprint.Dialog_SelectItem
                 With Dia
                     ' Both row dialogs are always given the record file style.
-                    .FileStyle = getprint.NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_FILE_STYLE.Style_Recode
+                    .FileStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_FILE_STYLE.Style_Recode
                     .DummyOk = False
                     .DataCheckName = "データ確認"
                     .CheckDispStyle = True
                     .HeaderStyleColor = True
-                    Dim CheckRead_Type As getprint.NSD_DenpyoDataInfo.NSDReadData_Type = GetSelectReadDataType()
+                    Dim CheckRead_Type As NSD_DenpyoDataInfo.NSDReadData_Type = GetSelectReadDataType()
                     Dim SelectDGV As DataGridView = GetSelectDGV(CheckRead_Type)
                     ' The add dialog receives a clone of the item info, whereas the property
                     ' dialog is given it directly.
-                    .DenpyouDataItemInfo = GetDenpyouDataItemInfo(NSD_GetDenpyouData_Style.Style_Clone, CheckRead_Type)
+                    .DenpyouDataItemInfo = GetDenpyouDataItemInfo(CYRIBEX_GetDenpyouData_Style.Style_Clone, CheckRead_Type)
                     Select Case CheckRead_Type
-                        Case getprint.NSD_DenpyoDataInfo.NSDReadData_Type.Type_HeaderMeisaiEqual
+                        Case NSD_DenpyoDataInfo.NSDReadData_Type.Type_HeaderMeisaiEqual
                             If Cls_DenpyouData_SelectedItemInfo Is Nothing = False Then
                                 ' Array.Clone is a shallow copy, so the dialog gets its own array
                                 ' but the same item objects; the stored array itself is replaced
                                 ' only after OK.
                                 .SelectDenpyouDataItemInfo = DirectCast(Cls_DenpyouData_SelectedItemInfo.Clone(), NSD_DenpyoDataInfo.NSD_DDI_DCI_Item())
                             End If
-                        Case getprint.NSD_DenpyoDataInfo.NSDReadData_Type.Type_HeaderFooter   '"ヘッダー+フッター"
+                        Case NSD_DenpyoDataInfo.NSDReadData_Type.Type_HeaderFooter   '"ヘッダー+フッター"
                             If Cls_DenpyouData_SelectedHeaderFooterItemInfo Is Nothing = False Then
                                 .SelectDenpyouDataItemInfo = DirectCast(Cls_DenpyouData_SelectedHeaderFooterItemInfo.Clone(), NSD_DenpyoDataInfo.NSD_DDI_DCI_Item())
                             End If
-                        Case getprint.NSD_DenpyoDataInfo.NSDReadData_Type.Type_Header       '"ヘッダー"
+                        Case NSD_DenpyoDataInfo.NSDReadData_Type.Type_Header       '"ヘッダー"
                             If Cls_DenpyouData_SelectedHeaderItemInfo Is Nothing = False Then
                                 .SelectDenpyouDataItemInfo = DirectCast(Cls_DenpyouData_SelectedHeaderItemInfo.Clone(), NSD_DenpyoDataInfo.NSD_DDI_DCI_Item())
                             End If
-                        Case getprint.NSD_DenpyoDataInfo.NSDReadData_Type.Type_Meisai       '"明細"
+                        Case NSD_DenpyoDataInfo.NSDReadData_Type.Type_Meisai       '"明細"
                             If Cls_DenpyouData_SelectedMeisaiItemInfo Is Nothing = False Then
                                 .SelectDenpyouDataItemInfo = DirectCast(Cls_DenpyouData_SelectedMeisaiItemInfo.Clone(), NSD_DenpyoDataInfo.NSD_DDI_DCI_Item())
                             End If
-                        Case getprint.NSD_DenpyoDataInfo.NSDReadData_Type.Type_Fotter       '"フッター"
+                        Case NSD_DenpyoDataInfo.NSDReadData_Type.Type_Fotter       '"フッター"
                             If Cls_DenpyouData_SelectedFooterItemInfo Is Nothing = False Then
                                 .SelectDenpyouDataItemInfo = DirectCast(Cls_DenpyouData_SelectedFooterItemInfo.Clone(), NSD_DenpyoDataInfo.NSD_DDI_DCI_Item())
                             End If
@@ -456,24 +456,24 @@ Partial Public Class Dialog_SettingReadDataStyle
                         FirstIndex = .SelectDenpyouDataItemInfo.Length
                     End If
                     If .ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-                        Dim SelectedDataItem() As getprint.NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = _
+                        Dim SelectedDataItem() As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = _
                                     DirectCast(.SelectDenpyouDataItemInfo.Clone(), NSD_DenpyoDataInfo.NSD_DDI_DCI_Item())
                         Select Case CheckRead_Type
-                            Case getprint.NSD_DenpyoDataInfo.NSDReadData_Type.Type_HeaderMeisaiEqual  '"ヘッダー+明細"
+                            Case NSD_DenpyoDataInfo.NSDReadData_Type.Type_HeaderMeisaiEqual  '"ヘッダー+明細"
                                 ' The old array is disposed before the new selection takes its
                                 ' place.
                                 DenpyouData_SelectedItemInfo_Disposed()
                                 Cls_DenpyouData_SelectedItemInfo = SelectedDataItem
-                            Case getprint.NSD_DenpyoDataInfo.NSDReadData_Type.Type_HeaderFooter   '"ヘッダー+フッター"
+                            Case NSD_DenpyoDataInfo.NSDReadData_Type.Type_HeaderFooter   '"ヘッダー+フッター"
                                 DenpyouData_SelectedHeaderFooterItemInfo_Disposed()
                                 Cls_DenpyouData_SelectedHeaderFooterItemInfo = SelectedDataItem
-                            Case getprint.NSD_DenpyoDataInfo.NSDReadData_Type.Type_Header       '"ヘッダー"
+                            Case NSD_DenpyoDataInfo.NSDReadData_Type.Type_Header       '"ヘッダー"
                                 DenpyouData_SelectedHeaderItemInfo_Disposed()
                                 Cls_DenpyouData_SelectedHeaderItemInfo = SelectedDataItem
-                            Case getprint.NSD_DenpyoDataInfo.NSDReadData_Type.Type_Meisai       '"明細"
+                            Case NSD_DenpyoDataInfo.NSDReadData_Type.Type_Meisai       '"明細"
                                 DenpyouData_SelectedMeisaiItemInfo_Disposed()
                                 Cls_DenpyouData_SelectedMeisaiItemInfo = SelectedDataItem
-                            Case getprint.NSD_DenpyoDataInfo.NSDReadData_Type.Type_Fotter       '"フッター"
+                            Case NSD_DenpyoDataInfo.NSDReadData_Type.Type_Fotter       '"フッター"
                                 DenpyouData_SelectedFooterItemInfo_Disposed()
                                 Cls_DenpyouData_SelectedFooterItemInfo = SelectedDataItem
                         End Select
@@ -510,20 +510,20 @@ Partial Public Class Dialog_SettingReadDataStyle
 
     Private Sub Btn_Row_Property_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_Row_Property.Click
         Try
-            Dim CheckRead_Type As getprint.NSD_DenpyoDataInfo.NSDReadData_Type = GetSelectReadDataType()
+            Dim CheckRead_Type As NSD_DenpyoDataInfo.NSDReadData_Type = GetSelectReadDataType()
             Dim SelectDGV As DataGridView = GetSelectDGV(CheckRead_Type)
             With SelectDGV
                 If .SelectedRows Is Nothing = False AndAlso .SelectedRows.Count > 0 Then
                     Using Dia As New getprint.Dialog_ItemProperty
                         With Dia
-                            .FileStyle = getprint.NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_FILE_STYLE.Style_Recode
+                            .FileStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_FILE_STYLE.Style_Recode
                             ' Only the first selected row is edited.
-                            .DenpyouDataItemInfo = GetDenpyouDataItemInfo(NSD_GetDenpyouData_Style.Style_Direct, CheckRead_Type)
-                            .DataItemInfo = DirectCast(SelectDGV.SelectedRows(0).Tag, getprint.NSD_DenpyoDataInfo.NSD_DDI_DCI_Item)
+                            .DenpyouDataItemInfo = GetDenpyouDataItemInfo(CYRIBEX_GetDenpyouData_Style.Style_Direct, CheckRead_Type)
+                            .DataItemInfo = DirectCast(SelectDGV.SelectedRows(0).Tag, NSD_DenpyoDataInfo.NSD_DDI_DCI_Item)
                             If .ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                                 ' Other rows' data checks are cleared before the edited item is
                                 ' written to its row.
-                                Clear_OtherDataCheck(getprint.NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_FILE_STYLE.Style_Recode, SelectDGV, .DataItemInfo)
+                                Clear_OtherDataCheck(NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_FILE_STYLE.Style_Recode, SelectDGV, .DataItemInfo)
                                 ChangeOneRow(SelectDGV.SelectedRows(0), .DataItemInfo)
                             End If
                         End With

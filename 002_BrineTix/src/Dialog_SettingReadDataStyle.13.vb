@@ -87,7 +87,7 @@ Partial Public Class Dialog_SettingReadDataStyle
             Dim BlnSet_Disp As Boolean
             Dim DGV As DataGridView
             Dim IntWk As Integer
-            Dim NDDCI_ITEM As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item
+            Dim NDDCI_ITEM As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item
 
             ' Dummy columns change only when RB_FileStyle1 is checked. Only combo index 1 leaves
             ' early; index 0, and any other index such as -1, go on to the column loop.
@@ -102,7 +102,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                     Exit Sub
             End Select
 
-            DGV = GetSelectDGV(CType(-1, CYRIBEX_DenpyoDataInfo.CYRIBEXReadData_Type))
+            DGV = GetSelectDGV(CType(-1, NSD_DenpyoDataInfo.NSDReadData_Type))
             BlnSet_Disp = Chk_DummyDisp.Checked
             ' Each column is judged by its Tag alone, so the result does not depend on column
             ' order or header text.
@@ -110,14 +110,14 @@ Partial Public Class Dialog_SettingReadDataStyle
                 For IntWk = 0 To .Columns.Count - 1
 
                     ' Columns with no Tag are left as they are.
-                    NDDCI_ITEM = CType(.Columns(IntWk).Tag, CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item)
+                    NDDCI_ITEM = CType(.Columns(IntWk).Tag, NSD_DenpyoDataInfo.NSD_DDI_DCI_Item)
                     If NDDCI_ITEM Is Nothing Then
                         '空白（処理なし）
                     Else
                         ' Only Style_Dummy columns follow the check box. Every other column keeps
                         ' its current visibility whether the box is checked or not.
                         Select Case NDDCI_ITEM.ItemDataStyle
-                            Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DATA_STYLE.Style_Dummy
+                            Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_STYLE.Style_Dummy
                                 .Columns(IntWk).Visible = BlnSet_Disp
                         End Select
                     End If

@@ -59,7 +59,7 @@ Partial Public Class Dialog_SettingReadDataStyle
 
                                 ' The bound is the upper index, so the array holds
                                 ' intLoopCnt_RowCol + 1 items, one per kept column.
-                                Dim New_ItemInfoArray(intLoopCnt_RowCol) As CYRIBEX_DDI_DCI_Item
+                                Dim New_ItemInfoArray(intLoopCnt_RowCol) As NSD_DDI_DCI_Item
                                 Dim Blnf_Ran As Boolean = False
 
                                 For intLoopCnt_CellCol = 0 To intLoopCnt_RowCol
@@ -89,10 +89,10 @@ Partial Public Class Dialog_SettingReadDataStyle
                                     ' Empty or unknown names still get a dummy item, so element n
                                     ' always stays aligned with column n.
                                     If Blnf_Ran = False Then
-                                        New_ItemInfoArray(intLoopCnt_CellCol) = New CYRIBEX_DDI_DCI_Item
+                                        New_ItemInfoArray(intLoopCnt_CellCol) = New NSD_DDI_DCI_Item
                                         With New_ItemInfoArray(intLoopCnt_CellCol)
                                             .Name = "ダミー"
-                                            .ItemDataStyle = CYRIBEX_D_DDI_ITEM_DATA_STYLE.Style_Dummy
+                                            .ItemDataStyle = NSD_D_DDI_ITEM_DATA_STYLE.Style_Dummy
                                         End With
                                     End If
                                 Next
@@ -108,7 +108,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                                     Continue For
                                 End If
 
-                                Dim New_ItemInfoArray() As CYRIBEX_DDI_DCI_Item = Nothing
+                                Dim New_ItemInfoArray() As NSD_DDI_DCI_Item = Nothing
                                 Dim intLoopCnt_NewArrayItem As Integer = 0
 
                                 With .Columns
@@ -122,8 +122,8 @@ Partial Public Class Dialog_SettingReadDataStyle
                                         ' element 2.
                                         intLoopCnt_NewArrayItem = .Item(intLoopCnt_CellCol).DisplayIndex
 
-                                        New_ItemInfoArray(intLoopCnt_NewArrayItem) = New CYRIBEX_DDI_DCI_Item
-                                        New_ItemInfoArray(intLoopCnt_NewArrayItem) = CType(.Item(intLoopCnt_CellCol).Tag, CYRIBEX_DDI_DCI_Item)
+                                        New_ItemInfoArray(intLoopCnt_NewArrayItem) = New NSD_DDI_DCI_Item
+                                        New_ItemInfoArray(intLoopCnt_NewArrayItem) = CType(.Item(intLoopCnt_CellCol).Tag, NSD_DDI_DCI_Item)
                                     Next
                                 End With
 
@@ -166,7 +166,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                 End If
 
                 For int_Count As Integer = 0 To 4
-                    Dim DDI_DCI_Items() As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item = Nothing
+                    Dim DDI_DCI_Items() As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = Nothing
                     Select Case int_Count
                         Case 0
                             DDI_DCI_Items = Cls_DenpyouData_ItemInfo
@@ -192,7 +192,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                 Dim blnf_First As Boolean = False
                 ' A list entry that is Nothing leaves its grid untouched.
                 For i As Integer = 0 To Cls_EGInfo.Int_SetIndex.Length - 1
-                    Dim DDI_DCI_Items() As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item = Cls_DenpyouDataList.Item(Cls_EGInfo.Int_SetIndex(i))
+                    Dim DDI_DCI_Items() As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = Cls_DenpyouDataList.Item(Cls_EGInfo.Int_SetIndex(i))
 
                     If DDI_DCI_Items Is Nothing = True Then
                     Else
@@ -231,7 +231,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                                 Select Case DDI_DCI_Items(int_ColLoopCnt).Name
                                     Case "ダミー"
                                         .Columns(int_ColLoopCnt).Name = .Columns(int_ColLoopCnt).HeaderText & Int64Cls_DummyCount.ToString
-                                        DDI_DCI_Items(int_ColLoopCnt).ItemDataStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DATA_STYLE.Style_Dummy
+                                        DDI_DCI_Items(int_ColLoopCnt).ItemDataStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_STYLE.Style_Dummy
                                         Int64Cls_DummyCount += 1
 
                                     ' This column keeps its default Name; only its header text is
@@ -239,10 +239,10 @@ Partial Public Class Dialog_SettingReadDataStyle
                                     Case "データ確認"
                                         '抽出時にデータ確認した内容か空白の時、データ確認ステータス。その時の情報構造はデータ情報
 
-                                        DDI_DCI_Items(int_ColLoopCnt).ItemDataStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DATA_STYLE.Style_DataCheck
+                                        DDI_DCI_Items(int_ColLoopCnt).ItemDataStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_STYLE.Style_DataCheck
                                     Case Else
                                         .Columns(int_ColLoopCnt).Name = .Columns(int_ColLoopCnt).HeaderText
-                                        DDI_DCI_Items(int_ColLoopCnt).ItemDataStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DATA_STYLE.Style_Data
+                                        DDI_DCI_Items(int_ColLoopCnt).ItemDataStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_STYLE.Style_Data
                                 End Select
                                 ' The Tag is what the index-0 read-back collects, in display
                                 ' order.
@@ -307,16 +307,16 @@ Partial Public Class Dialog_SettingReadDataStyle
 
                 'ファイルからまとめて読込の時は以下不要
 
-                Dim Cls_CYRIBEX_CII As CYRIBEXClass.CYRIBEX_CommonItemDataInfo
+                Dim Cls_CYRIBEX_CII As NSDClass.NSD_CommonItemDataInfo
 
                 ' SelectedItem must not be Nothing here. The True path always sets SelectedIndex,
                 ' so the combo has a selection once it has been filled.
-                Cls_CYRIBEX_CII = CType(Cmb_Recode_Size.SelectedItem, CYRIBEXClass.CYRIBEX_CommonItemDataInfo)
+                Cls_CYRIBEX_CII = CType(Cmb_Recode_Size.SelectedItem, NSDClass.NSD_CommonItemDataInfo)
                 Cls_Denpyo_ReadData_Info.Cls_Csv_Info.Int_RecodeSize = Cls_CYRIBEX_CII.Data
 
                 Cls_Denpyo_ReadData_Info.Cls_Csv_Info.Int_TitleRowCount = NUD_Recode_SkipCount.Value
 
-                Cls_CYRIBEX_CII = CType(Cmb_Recode_CRLF.SelectedItem, CYRIBEXClass.CYRIBEX_CommonItemDataInfo)
+                Cls_CYRIBEX_CII = CType(Cmb_Recode_CRLF.SelectedItem, NSDClass.NSD_CommonItemDataInfo)
                 Cls_Denpyo_ReadData_Info.Cls_Csv_Info.Int_CrlfCode = Cls_CYRIBEX_CII.Data
 
             ElseIf BlnVal_Set = ls Then
@@ -333,39 +333,39 @@ Partial Public Class Dialog_SettingReadDataStyle
                     ' a Case before Case Else, which ends the loop.
                     Do
                         Dim str_Name As String = Nothing
-                        Dim Val_RecodeSize As CYRIBEX_Denpyou_CSV_Info.CYRIBEX_D_CSV_FILE_DATA_RECODE_SIZE_STYLE
+                        Dim Val_RecodeSize As NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_RECODE_SIZE_STYLE
 
                         Select Case int_Count
                             Case 0
                                 str_Name = "128バイト"
-                                Val_RecodeSize = CYRIBEX_Denpyou_CSV_Info.CYRIBEX_D_CSV_FILE_DATA_RECODE_SIZE_STYLE.STYLE_128
+                                Val_RecodeSize = NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_RECODE_SIZE_STYLE.STYLE_128
 
                             Case 1
                                 str_Name = "256バイト"
-                                Val_RecodeSize = CYRIBEX_Denpyou_CSV_Info.CYRIBEX_D_CSV_FILE_DATA_RECODE_SIZE_STYLE.STYLE_256
+                                Val_RecodeSize = NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_RECODE_SIZE_STYLE.STYLE_256
 
                             Case 2
                                 str_Name = "64バイト"
-                                Val_RecodeSize = CYRIBEX_Denpyou_CSV_Info.CYRIBEX_D_CSV_FILE_DATA_RECODE_SIZE_STYLE.STYLE_64
+                                Val_RecodeSize = NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_RECODE_SIZE_STYLE.STYLE_64
 
                             Case 3
                                 str_Name = "ヘッダーのみ256バイト、他128バイト"
-                                Val_RecodeSize = CYRIBEX_Denpyou_CSV_Info.CYRIBEX_D_CSV_FILE_DATA_RECODE_SIZE_STYLE.STYLE_Header256_Other128
+                                Val_RecodeSize = NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_RECODE_SIZE_STYLE.STYLE_Header256_Other128
 
                             Case 4
                                 str_Name = "ヘッダーのみ128バイト、他64バイト"
-                                Val_RecodeSize = CYRIBEX_Denpyou_CSV_Info.CYRIBEX_D_CSV_FILE_DATA_RECODE_SIZE_STYLE.STYLE_Header128_Other64
+                                Val_RecodeSize = NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_RECODE_SIZE_STYLE.STYLE_Header128_Other64
 
                             Case 5
                                 str_Name = "改行(CrLf)区切り"
-                                Val_RecodeSize = CYRIBEX_Denpyou_CSV_Info.CYRIBEX_D_CSV_FILE_DATA_RECODE_SIZE_STYLE.STYLE_CRLF
+                                Val_RecodeSize = NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_RECODE_SIZE_STYLE.STYLE_CRLF
 
                             Case Else
 
                                 Exit Do
                         End Select
 
-                        int_RecodeSize = .Items.Add(New CYRIBEXClass.CYRIBEX_CommonItemDataInfo(str_Name, Val_RecodeSize))
+                        int_RecodeSize = .Items.Add(New NSDClass.NSD_CommonItemDataInfo(str_Name, Val_RecodeSize))
 
                         ' When the stored size matches no entry, int_SelectIndex stays 0 and the
                         ' first entry (128バイト) is shown.
@@ -391,27 +391,27 @@ Partial Public Class Dialog_SettingReadDataStyle
                     int_SelectIndex = 0
                     Do
                         Dim str_Name As String = Nothing
-                        Dim Val_Crlf As CYRIBEX_Denpyou_CSV_Info.CYRIBEX_D_CSV_FILE_DATA_CRLF_CODE_STYLE
+                        Dim Val_Crlf As NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_CRLF_CODE_STYLE
 
                         Select Case int_Count
                             Case 0
                                 str_Name = "改行コードなし"
-                                Val_Crlf = CYRIBEX_Denpyou_CSV_Info.CYRIBEX_D_CSV_FILE_DATA_CRLF_CODE_STYLE.STYLE_Nothing
+                                Val_Crlf = NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_CRLF_CODE_STYLE.STYLE_Nothing
 
                             Case 1
                                 str_Name = "CrLfコードあり"
-                                Val_Crlf = CYRIBEX_Denpyou_CSV_Info.CYRIBEX_D_CSV_FILE_DATA_CRLF_CODE_STYLE.STYLE_Crlf
+                                Val_Crlf = NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_CRLF_CODE_STYLE.STYLE_Crlf
 
                             Case 2
                                 str_Name = "CrまたはLfコードあり"
-                                Val_Crlf = CYRIBEX_Denpyou_CSV_Info.CYRIBEX_D_CSV_FILE_DATA_CRLF_CODE_STYLE.STYLE_CrORLf
+                                Val_Crlf = NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_CRLF_CODE_STYLE.STYLE_CrORLf
 
                             Case Else
 
                                 Exit Do
                         End Select
 
-                        int_CrlfSize = .Items.Add(New CYRIBEXClass.CYRIBEX_CommonItemDataInfo(str_Name, Val_Crlf))
+                        int_CrlfSize = .Items.Add(New NSDClass.NSD_CommonItemDataInfo(str_Name, Val_Crlf))
 
                         ' An unmatched code leaves the first entry (改行コードなし) selected.
                         If Cls_Denpyo_ReadData_Info.Cls_Csv_Info.Int_CrlfCode = Val_Crlf Then
@@ -570,7 +570,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                 For intLoopCnt_EG = 0 To Cls_EGInfo.Int_SetIndex.Length - 1
                     ' A grid with rows replaces the list's array. An empty grid keeps the list's
                     ' array, which may be Nothing.
-                    Dim DDI_DCI_Items() As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item = Nothing
+                    Dim DDI_DCI_Items() As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = Nothing
 
                     If Cls_DenpyouDataList.Item(Cls_EGInfo.Int_SetIndex(intLoopCnt_EG)) Is Nothing = False Then
                         DDI_DCI_Items = Cls_DenpyouDataList.Item(Cls_EGInfo.Int_SetIndex(intLoopCnt_EG))
@@ -583,7 +583,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                             ReDim DDI_DCI_Items(.Rows.Count - 1)
 
                             For i = 0 To DDI_DCI_Items.Length - 1
-                                DDI_DCI_Items(i) = New CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item
+                                DDI_DCI_Items(i) = New NSD_DenpyoDataInfo.NSD_DDI_DCI_Item
                                 ' Row Tags are set when rows are added below, so row order becomes
                                 ' item order.
                                 DDI_DCI_Items(i) = .Rows(i).Tag
@@ -620,7 +620,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                 If RB_FileStyle2.Checked Then
                     Dim blnf_First As Boolean = False
                     For i As Integer = 0 To Cls_EGInfo.Int_SetIndex.Length - 1
-                        Dim DDI_DCI_Items() As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item = Cls_DenpyouDataList.Item(Cls_EGInfo.Int_SetIndex(i))
+                        Dim DDI_DCI_Items() As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = Cls_DenpyouDataList.Item(Cls_EGInfo.Int_SetIndex(i))
 
                         If DDI_DCI_Items Is Nothing = True Then
                         Else
@@ -658,7 +658,7 @@ Partial Public Class Dialog_SettingReadDataStyle
     ''' <param name="ClsVal_ItemInfo">列情報</param>
     ''' <remarks></remarks>
     Private Sub SetOneRow(ByRef Ref_Row As DataGridViewRow, _
-                              ByVal ClsVal_ItemInfo As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item)
+                              ByVal ClsVal_ItemInfo As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item)
 
         ' Adds five text cells to an empty row, so it must not be called on a row that already has
         ' cells. Column 0 is read-only. Column 1 shows the start position 1-based, e.g.
@@ -709,7 +709,7 @@ Partial Public Class Dialog_SettingReadDataStyle
     ''' <param name="ClsVal_ItemInfo">列情報</param>
     ''' <remarks></remarks>
     Private Sub ChangeOneRow(ByRef Ref_Row As DataGridViewRow, _
-                              ByVal ClsVal_ItemInfo As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item)
+                              ByVal ClsVal_ItemInfo As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item)
 
         ' Same values and styles as SetOneRow, but written into existing cells, so the row must
         ' already hold five cells. The two methods must change together.

@@ -7,12 +7,12 @@ Partial Public Class Dialog_SettingReadDataStyle
 
     Inherits System.Windows.Forms.Form
 
-    Private Sub GetEditGridInfo(ByRef Ref_GridInfo As NSD_PG_EditGridInfo)
+    Private Sub GetEditGridInfo(ByRef Ref_GridInfo As CYRIBEX_PG_EditGridInfo)
         Dim BlnLoc_GetCSV As Boolean = True
 
         Try
             ' Ref_GridInfo is ByRef, so a new instance created here replaces the caller's Nothing.
-            If Ref_GridInfo Is Nothing Then Ref_GridInfo = New NSD_PG_EditGridInfo
+            If Ref_GridInfo Is Nothing Then Ref_GridInfo = New CYRIBEX_PG_EditGridInfo
 
             ' If any step throws, the Catch below swallows it and the caller gets a partly filled
             ' Ref_GridInfo without being told.

@@ -20,7 +20,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                 '区切り文字
                 Dim StrVal_Delimiters As String
                 ' The style passed here is always comma, whatever the setting.
-                StrVal_Delimiters = GetSelectDelimiters(CYRIBEX_D_CSV_DELIMITERS_STYLE.STYLE_COMMA)
+                StrVal_Delimiters = GetSelectDelimiters(NSD_D_CSV_DELIMITERS_STYLE.STYLE_COMMA)
 
                 Dim BlnRet As Boolean
                 '読み込み初期処理
@@ -32,7 +32,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                 '１行読み込み
                 DisposableObj_CYRIBEXCsv.DataRead_OnwLine(StrArry)
                 If StrArry Is Nothing Then
-                    CYRIBEXMsgBox("データが読み込めません。", MessageBoxButtons.OK, Nothing, MessageBoxIcon.None, MessageBoxDefaultButton.Button1, Me)
+                    NSDMsgBox("データが読み込めません。", MessageBoxButtons.OK, Nothing, MessageBoxIcon.None, MessageBoxDefaultButton.Button1, Me)
                     ' Leaving the Using block through GoTo still disposes the reader. GotoEnd
                     ' still updates the button and the number row, but it skips
                     ' NUD_TitleRowCount_ValueChanged_Sub.
@@ -75,7 +75,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                             Next
 
                             Dim dcb As New DataGridViewComboBoxCell
-                            Dim 空白NSD_DenpyoDataInfo As New CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item
+                            Dim 空白NSD_DenpyoDataInfo As New NSD_DenpyoDataInfo.NSD_DDI_DCI_Item
                             dcb.Items.Add(空白NSD_DenpyoDataInfo)
 
                             ' The field is replaced for every grid, so after the loop it refers to
@@ -84,18 +84,18 @@ Partial Public Class Dialog_SettingReadDataStyle
                                 Cls_DataCheckItem = Nothing
                             End If
 
-                            Cls_DataCheckItem = New CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item
+                            Cls_DataCheckItem = New NSD_DenpyoDataInfo.NSD_DDI_DCI_Item
                             Cls_DataCheckItem.Name = "データ確認"
-                            Cls_DataCheckItem.ItemDataStyle = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DATA_STYLE.Style_DataCheck
+                            Cls_DataCheckItem.ItemDataStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_STYLE.Style_DataCheck
                             dcb.Items.Add(Cls_DataCheckItem)
 
                             For IntVal_LoopCnt2 As Integer = 0 To ClsItem.Cls_DItemList(IntVal_LoopCnt1).Length - 1
 
-                                Dim DispStyle As CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DISP_STYLE
-                                DispStyle = CType(ClsItem.Cls_DItemList(IntVal_LoopCnt1)(IntVal_LoopCnt2), CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item).DispStyle
+                                Dim DispStyle As NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DISP_STYLE
+                                DispStyle = CType(ClsItem.Cls_DItemList(IntVal_LoopCnt1)(IntVal_LoopCnt2), NSD_DenpyoDataInfo.NSD_DDI_DCI_Item).DispStyle
 
                                 Select Case DispStyle
-                                    Case Is = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DISP_STYLE.Style_NotDispPerfect
+                                    Case Is = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DISP_STYLE.Style_NotDispPerfect
                                         Continue For
                                 End Select
 
@@ -245,7 +245,7 @@ GotoEnd:
 
             ' Panel i belongs to enum value i. Only the panel at the selected index is shown and
             ' enabled.
-            For IntVal_LoopCnt1 As CYRIBEX_D_CSV_FILE_STD_STYLE = 0 To Cls_P_Std.Length - 1
+            For IntVal_LoopCnt1 As NSD_D_CSV_FILE_STD_STYLE = 0 To Cls_P_Std.Length - 1
 
                 If Cmb_StdFile.SelectedIndex = IntVal_LoopCnt1 Then
                     BlnVal_Mode = True
@@ -258,18 +258,18 @@ GotoEnd:
 
                 Select Case IntVal_LoopCnt1
 
-                    Case Is = CYRIBEX_D_CSV_FILE_STD_STYLE.Style_Existing_CsvFile
+                    Case Is = NSD_D_CSV_FILE_STD_STYLE.Style_Existing_CsvFile
 
                         ' Existing CSV info is kept. A new one is created only when none exists.
                         If Cls_Denpyo_ReadData_Info.Cls_Csv_Info Is Nothing = False Then
                             Continue For
                         End If
 
-                        Cls_Denpyo_ReadData_Info.Cls_Csv_Info = New CYRIBEX_CSV_FileInfo
+                        Cls_Denpyo_ReadData_Info.Cls_Csv_Info = New NSD_CSV_FileInfo
 
-                    Case Is = CYRIBEX_D_CSV_FILE_STD_STYLE.Style_Setting_Columns
+                    Case Is = NSD_D_CSV_FILE_STD_STYLE.Style_Setting_Columns
 
-                        Dim commandDataGridView1 As DataGridView = GetSelectDGV(CType(-1, CYRIBEX_DenpyoDataInfo.CYRIBEXReadData_Type))
+                        Dim commandDataGridView1 As DataGridView = GetSelectDGV(CType(-1, NSD_DenpyoDataInfo.NSDReadData_Type))
                         With commandDataGridView1
                             .SelectionMode = DataGridViewSelectionMode.CellSelect
                             '標準が手動のみ
@@ -390,7 +390,7 @@ GotoEnd:
 
             ' The grid used is the one GetSelectDGV returns, not the one that raised the event.
             ' Its Tag must hold the grid info that Read_CSVFile set.
-            Dim DGV As DataGridView = GetSelectDGV(CType(-1, CYRIBEX_DenpyoDataInfo.CYRIBEXReadData_Type))
+            Dim DGV As DataGridView = GetSelectDGV(CType(-1, NSD_DenpyoDataInfo.NSDReadData_Type))
             Dim ClsNSDPG As CYRIBEX_PG_GridInfo
             ClsNSDPG = DGV.Tag
 
@@ -425,7 +425,7 @@ GotoEnd:
             '背景描画
             e.DrawBackground()
 
-            Dim strCYRIBEXDenpyoDataInfo As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item = commandDataGridViewComboBoxEditingControl.Items(e.Index)                             ' リストボックスに表示する項目の取得
+            Dim strCYRIBEXDenpyoDataInfo As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = commandDataGridViewComboBoxEditingControl.Items(e.Index)                             ' リストボックスに表示する項目の取得
             Dim itemColor As Color
 
             ' Selected entries use the system highlight colours in place of the section colour.
@@ -435,13 +435,13 @@ GotoEnd:
             Else
                 Select Case strCYRIBEXDenpyoDataInfo.HeaderStyle
 
-                    Case Is = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_HEADER_STYLE.Style_Header
+                    Case Is = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_HEADER_STYLE.Style_Header
                         itemColor = ClsPub_BackColor_Header
 
-                    Case Is = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_HEADER_STYLE.Style_Meisai
+                    Case Is = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai
                         itemColor = ClsPub_BackColor_Meisai
 
-                    Case Is = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_HEADER_STYLE.Style_Footer
+                    Case Is = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_HEADER_STYLE.Style_Footer
                         itemColor = ClsPub_BackColor_Footer
 
                 End Select
@@ -487,9 +487,9 @@ GotoEnd:
         ' they are.
         Select Case Cmb_StdFile.SelectedIndex
 
-            Case Is = CYRIBEX_D_CSV_FILE_STD_STYLE.Style_Setting_Columns
+            Case Is = NSD_D_CSV_FILE_STD_STYLE.Style_Setting_Columns
 
-            Case Is = CYRIBEX_D_CSV_FILE_STD_STYLE.Style_Existing_CsvFile
+            Case Is = NSD_D_CSV_FILE_STD_STYLE.Style_Existing_CsvFile
                 'CSVファイル
                 Exit Sub
 
@@ -506,7 +506,7 @@ GotoEnd:
             Dim Bln_MoveRight As Boolean
             Dim commandDataGridViewColumn As DataGridViewColumn
 
-            commandDataGridView = GetSelectDGV(CType(-1, CYRIBEX_DenpyoDataInfo.CYRIBEXReadData_Type))
+            commandDataGridView = GetSelectDGV(CType(-1, NSD_DenpyoDataInfo.NSDReadData_Type))
             With commandDataGridView
                 If .SelectedColumns Is Nothing OrElse .SelectedColumns.Count = 0 Then
                     '列選択を解除した場合
@@ -541,9 +541,9 @@ GotoEnd:
 
                         ' A single selected column is expected to carry its item in Tag. Dummy
                         ' columns have no properties to edit.
-                        Dim ClsItem As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item = .SelectedColumns.Item(0).Tag
+                        Dim ClsItem As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = .SelectedColumns.Item(0).Tag
                         Select Case ClsItem.ItemDataStyle
-                            Case Is = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DATA_STYLE.Style_Dummy
+                            Case Is = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_STYLE.Style_Dummy
                                 Btn_Property.Enabled = False
                             Case Else
                                 Btn_Property.Enabled = True
@@ -573,7 +573,7 @@ GotoEnd:
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Private Function GetSampleDataValue(ByVal ClsItem As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item, ByVal IntVal_Loop1 As Integer, ByVal IntVal_Loop2 As Integer, ByVal IntVal_Loop3 As Integer) As String
+    Private Function GetSampleDataValue(ByVal ClsItem As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item, ByVal IntVal_Loop1 As Integer, ByVal IntVal_Loop2 As Integer, ByVal IntVal_Loop3 As Integer) As String
 
         Dim StrVal_SampleData As String = Nothing
 
@@ -581,10 +581,10 @@ GotoEnd:
 
             Select Case ClsItem.ItemDataStyle
 
-                Case Is = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DATA_STYLE.Style_Dummy
+                Case Is = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_STYLE.Style_Dummy
                     StrVal_SampleData = Nothing
 
-                Case Is = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DATA_STYLE.Style_DataCheck
+                Case Is = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_STYLE.Style_DataCheck
                     StrVal_SampleData = ClsItem.DataCheckData
 
                 Case Else
@@ -741,10 +741,10 @@ GotoEnd:
 
                                 Select Case ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Int_GetPrint_Csv_ColDispStyle
 
-                                    Case Is = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DATA_CSV_COL_DISP_STYLE.Style_Number
+                                    Case Is = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_CSV_COL_DISP_STYLE.Style_Number
                                         .Cells(IntVal_Loop11).Value = IntVal_Seq + 1
 
-                                    Case Is = CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_DATA_CSV_COL_DISP_STYLE.Style_Alfabet
+                                    Case Is = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_CSV_COL_DISP_STYLE.Style_Alfabet
                                         Using DisposableObj_32 As New CYRIBEXExcel
                                             .Cells(IntVal_Loop11).Value = DisposableObj_32.AlphabetNumber(IntVal_Seq + 1, 1)
                                         End Using
@@ -791,7 +791,7 @@ GotoEnd:
 
                         With DisposableObj_DialogSettingReadDataConditionsList
                             .ItemName = DGV_2.Rows(e.RowIndex).HeaderCell.Value
-                            .DenpyouDataItemInfo = CType(Cls_DenpyouData_ItemInfo.Clone, CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item())
+                            .DenpyouDataItemInfo = CType(Cls_DenpyouData_ItemInfo.Clone, NSD_DenpyoDataInfo.NSD_DDI_DCI_Item())
                             ' The dialog edits a copy. Only OK copies the result back, so Cancel
                             ' leaves the item's conditions untouched.
                             CloneConditionsList(Cls_DDI_ChangeInfo.Cls_ItemList(e.RowIndex).Cls_Conditions, .ItemConditionList)

@@ -190,7 +190,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                     Dim DGVLoc_CSV As DataGridView = GetSelectDGV(InEnmLoc_ReadDataType)
 
                     '納品書情報設定
-                    .DenpyouDataItemInfo = GetDenpyouDataItemInfo(NSD_GetDenpyouData_Style.Style_Clone, InEnmLoc_ReadDataType)
+                    .DenpyouDataItemInfo = GetDenpyouDataItemInfo(CYRIBEX_GetDenpyouData_Style.Style_Clone, InEnmLoc_ReadDataType)
                     'すでにGRIDに追加してある項目の取得
                     Select Case InEnmLoc_ReadDataType
                         Case NSD_DenpyoDataInfo.NSDReadData_Type.Type_HeaderMeisaiEqual
@@ -477,7 +477,7 @@ Partial Public Class Dialog_SettingReadDataStyle
     ''' returns a new array holding the same items. If the chosen field is Nothing, Style_Clone
     ''' throws inside and Nothing is returned.
     ''' </summary>
-    Private Function GetDenpyouDataItemInfo(ByVal IntVal_GetStyle As NSD_GetDenpyouData_Style, _
+    Private Function GetDenpyouDataItemInfo(ByVal IntVal_GetStyle As CYRIBEX_GetDenpyouData_Style, _
                                             Optional ByVal IntVal_ReadDataType As NSD_DenpyoDataInfo.NSDReadData_Type = CType(-1, NSD_DenpyoDataInfo.NSDReadData_Type)) As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item()
         Dim ClsLoc_DenpyoDataItemInfo() As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = Nothing
 
@@ -493,41 +493,41 @@ Partial Public Class Dialog_SettingReadDataStyle
             Select Case InEnmLoc_ReadDataType
                 Case NSD_DenpyoDataInfo.NSDReadData_Type.Type_HeaderMeisaiEqual
                     Select Case IntVal_GetStyle
-                        Case NSD_GetDenpyouData_Style.Style_Direct
+                        Case CYRIBEX_GetDenpyouData_Style.Style_Direct
                             ClsLoc_DenpyoDataItemInfo = Cls_DenpyouData_ItemInfo
-                        Case NSD_GetDenpyouData_Style.Style_Clone
+                        Case CYRIBEX_GetDenpyouData_Style.Style_Clone
                             ClsLoc_DenpyoDataItemInfo = CType(Cls_DenpyouData_ItemInfo.Clone, NSD_DenpyoDataInfo.NSD_DDI_DCI_Item())
                     End Select
 
                 Case NSD_DenpyoDataInfo.NSDReadData_Type.Type_HeaderFooter
                     Select Case IntVal_GetStyle
-                        Case NSD_GetDenpyouData_Style.Style_Direct
+                        Case CYRIBEX_GetDenpyouData_Style.Style_Direct
                             ClsLoc_DenpyoDataItemInfo = Cls_DenpyouData_HeaderFooterItemInfo
-                        Case NSD_GetDenpyouData_Style.Style_Clone
+                        Case CYRIBEX_GetDenpyouData_Style.Style_Clone
                             ClsLoc_DenpyoDataItemInfo = CType(Cls_DenpyouData_HeaderFooterItemInfo.Clone, NSD_DenpyoDataInfo.NSD_DDI_DCI_Item())
                     End Select
 
                 Case NSD_DenpyoDataInfo.NSDReadData_Type.Type_Header
                     Select Case IntVal_GetStyle
-                        Case NSD_GetDenpyouData_Style.Style_Direct
+                        Case CYRIBEX_GetDenpyouData_Style.Style_Direct
                             ClsLoc_DenpyoDataItemInfo = Cls_DenpyouData_HeaderItemInfo
-                        Case NSD_GetDenpyouData_Style.Style_Clone
+                        Case CYRIBEX_GetDenpyouData_Style.Style_Clone
                             ClsLoc_DenpyoDataItemInfo = CType(Cls_DenpyouData_HeaderItemInfo.Clone, NSD_DenpyoDataInfo.NSD_DDI_DCI_Item())
                     End Select
 
                 Case NSD_DenpyoDataInfo.NSDReadData_Type.Type_Meisai
                     Select Case IntVal_GetStyle
-                        Case NSD_GetDenpyouData_Style.Style_Direct
+                        Case CYRIBEX_GetDenpyouData_Style.Style_Direct
                             ClsLoc_DenpyoDataItemInfo = Cls_DenpyouData_MeisaiItemInfo
-                        Case NSD_GetDenpyouData_Style.Style_Clone
+                        Case CYRIBEX_GetDenpyouData_Style.Style_Clone
                             ClsLoc_DenpyoDataItemInfo = CType(Cls_DenpyouData_MeisaiItemInfo.Clone, NSD_DenpyoDataInfo.NSD_DDI_DCI_Item())
                     End Select
 
                 Case NSD_DenpyoDataInfo.NSDReadData_Type.Type_Fotter
                     Select Case IntVal_GetStyle
-                        Case NSD_GetDenpyouData_Style.Style_Direct
+                        Case CYRIBEX_GetDenpyouData_Style.Style_Direct
                             ClsLoc_DenpyoDataItemInfo = Cls_DenpyouData_FooterItemInfo
-                        Case NSD_GetDenpyouData_Style.Style_Clone
+                        Case CYRIBEX_GetDenpyouData_Style.Style_Clone
                             ClsLoc_DenpyoDataItemInfo = CType(Cls_DenpyouData_FooterItemInfo.Clone, NSD_DenpyoDataInfo.NSD_DDI_DCI_Item())
                     End Select
                 Case Else

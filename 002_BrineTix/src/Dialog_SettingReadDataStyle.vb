@@ -17,7 +17,7 @@ Partial Public Class Dialog_SettingReadDataStyle
     '-変数定義---------------------------------------------------------------------------------------------------------*
 
     ''' <summary>伝票ヘッダーKind保持用</summary>
-    Private IntCls_HeaderKind As CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_HEADER_KIND = CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_HEADER_KIND.D_Unknown
+    Private IntCls_HeaderKind As NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Unknown
 
     ''' <summary>CSV種類による表示するパネルの格納配列</summary>
     Private Cls_P_Std() As Panel = Nothing
@@ -36,7 +36,7 @@ Partial Public Class Dialog_SettingReadDataStyle
     Private Cls_Denpyo_ReadData_InitInfo As CYRIBEX_Denpyo_ReadData_Info = Nothing
 
     ''' <summary>伝票データクラスの更新内容</summary>
-    Private Cls_DDI_ChangeInfo As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DataChangeInfo = Nothing
+    Private Cls_DDI_ChangeInfo As NSD_DenpyoDataInfo.NSD_DDI_DataChangeInfo = Nothing
 
 
     ''' <summary>読込みデータを定義するファイル名</summary>
@@ -44,34 +44,34 @@ Partial Public Class Dialog_SettingReadDataStyle
 
     '■項目定義情報
     ''' <summary>項目定義情報</summary>
-    Private Cls_DenpyouData_ItemInfo() As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item = Nothing
+    Private Cls_DenpyouData_ItemInfo() As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = Nothing
     ''' <summary>項目(ヘッダー＆フッター項目)定義情報</summary>
-    Private Cls_DenpyouData_HeaderFooterItemInfo() As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item = Nothing
+    Private Cls_DenpyouData_HeaderFooterItemInfo() As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = Nothing
     ''' <summary>項目(ヘッダー項目)定義情報</summary>
-    Private Cls_DenpyouData_HeaderItemInfo() As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item = Nothing
+    Private Cls_DenpyouData_HeaderItemInfo() As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = Nothing
     ''' <summary>項目(明細項目)定義情報</summary>
-    Private Cls_DenpyouData_MeisaiItemInfo() As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item = Nothing
+    Private Cls_DenpyouData_MeisaiItemInfo() As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = Nothing
     ''' <summary>項目(フッター項目)定義情報</summary>
-    Private Cls_DenpyouData_FooterItemInfo() As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item = Nothing
+    Private Cls_DenpyouData_FooterItemInfo() As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = Nothing
 
     '■選択項目定義情報
     ''' <summary>選択項目定義情報</summary>
-    Private Cls_DenpyouData_SelectedItemInfo() As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item = Nothing
+    Private Cls_DenpyouData_SelectedItemInfo() As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = Nothing
     ''' <summary>選択項目(ヘッダー＆フッター項目)定義情報</summary>
-    Private Cls_DenpyouData_SelectedHeaderFooterItemInfo() As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item = Nothing
+    Private Cls_DenpyouData_SelectedHeaderFooterItemInfo() As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = Nothing
     ''' <summary>選択項目(ヘッダー項目)定義情報</summary>
-    Private Cls_DenpyouData_SelectedHeaderItemInfo() As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item = Nothing
+    Private Cls_DenpyouData_SelectedHeaderItemInfo() As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = Nothing
     ''' <summary>選択項目(明細項目)定義情報</summary>
-    Private Cls_DenpyouData_SelectedMeisaiItemInfo() As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item = Nothing
+    Private Cls_DenpyouData_SelectedMeisaiItemInfo() As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = Nothing
     ''' <summary>選択項目(フッター項目)定義情報</summary>
-    Private Cls_DenpyouData_SelectedFooterItemInfo() As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item = Nothing
+    Private Cls_DenpyouData_SelectedFooterItemInfo() As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = Nothing
 
     ''' <summary>ヘッダー用データ設定規定情報</summary>
-    Private Cls_HeaderDataCheckItem As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item = Nothing
+    Private Cls_HeaderDataCheckItem As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = Nothing
     ''' <summary>明細用データ設定規定情報</summary>
-    Private Cls_MeisaiDataCheckItem As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item = Nothing
+    Private Cls_MeisaiDataCheckItem As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = Nothing
     ''' <summary>フッター用データ設定規定情報</summary>
-    Private Cls_FooterDataCheckItem As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item = Nothing
+    Private Cls_FooterDataCheckItem As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = Nothing
 
     ''' <summary>タイトル行表示位置(ヘッダー＆明細同一)</summary>
     Private IntCls_DispTitleRow_HeaderMeisaiEqual As Integer = 0
@@ -87,7 +87,7 @@ Partial Public Class Dialog_SettingReadDataStyle
     Private BlnCls_DispTitleRowFlag As Boolean = False
 
     ''' <summary>直前に選択された読込みデータの形式情報</summary>
-    Private IntCls_BeforeReadDataType As CYRIBEX_DenpyoDataInfo.CYRIBEXReadData_Type = CType(-1, CYRIBEX_DenpyoDataInfo.CYRIBEXReadData_Type)
+    Private IntCls_BeforeReadDataType As NSD_DenpyoDataInfo.NSDReadData_Type = CType(-1, NSD_DenpyoDataInfo.NSDReadData_Type)
 
     ''' <summary>読み込んだ伝票CSVの情報一覧</summary>
     Private Cls_DenpyouDataList As System.Collections.ArrayList = Nothing
@@ -124,7 +124,7 @@ Partial Public Class Dialog_SettingReadDataStyle
     '-CLS定義---------------------------------------------------------------------------------------------------------*
 
     ''' <summary>項目設定データクラスの作業領域</summary>
-    Private Cls_DataCheckItem As New CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item
+    Private Cls_DataCheckItem As New NSD_DenpyoDataInfo.NSD_DDI_DCI_Item
 
     ''' <summary>項目内容定義参照領域</summary>
     Private Cls_AutoCalc_ItemData As System.Data.DataTable = Nothing
@@ -151,7 +151,7 @@ Partial Public Class Dialog_SettingReadDataStyle
     ''' target it, so any event wiring for it must use AddHandler. It stays Nothing until it is
     ''' assigned in code.
     ''' </summary>
-    Private Txt_GroupBox As CYRIBEXTextBox = Nothing
+    Private Txt_GroupBox As NSDTextBox = Nothing
     '顧客グループ一覧
     ''' <summary>ダイアログコントロールへのインスタンス(顧客グループ選択一覧用)</summary>
     Private Cls_CustomerGroupList As Dialog_GroupInfo = Nothing

@@ -33,7 +33,7 @@ Partial Public Class SFrm_UriageGetMain
         Try
 
             ' Expected to come back from PrintPage_Start; it is not created here.
-            Dim Cls_DenpyouKindCtrlInfo As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo
+            Dim Cls_DenpyouKindCtrlInfo As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo
             Dim FLG_PageEnd As Boolean
             Dim FLG_DataEnd As Boolean
             ' Read once per page from IsPrintPreview and passed to SetReadDataToPrintData.
@@ -62,10 +62,10 @@ Partial Public Class SFrm_UriageGetMain
 
             'コントロールからバッファへ値を格納する
             '------------------------------------------------------------------
-            Call SetControlToBuff_DenpyouHeaderMesai(CYRIBEXClass.CYRIBEX_PG_SetCtrlBuffStyle.CYRIBEX_PG_Buff_CtrlToBuff, _
+            Call SetControlToBuff_DenpyouHeaderMesai(NSDClass.NSD_PG_SetCtrlBuffStyle.CtrlToBuffer, _
                                                      Mdl_SystemMain.ClsPub_UriageDenpyou_Header_Kagu_Data, _
                                                      Mdl_SystemMain.ClsPub_UriageDenpyou_Meisai_Kagu_Data, _
-                                                     Cls_DenpyouKindCtrlInfo, CYRIBEX_PG_DenpyouKind_Cmb_Style.D_Kagu)
+                                                     Cls_DenpyouKindCtrlInfo, NSD_PG_DenpyouKind_Cmb_Style.D_Kagu)
             '------------------------------------------------------------------
 
             'グループ情報の設定
@@ -113,7 +113,7 @@ Partial Public Class SFrm_UriageGetMain
         ' buffers and the Kashi slip object.
         Try
 
-            Dim Cls_DenpyouKindCtrlInfo As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo
+            Dim Cls_DenpyouKindCtrlInfo As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo
             Dim FLG_PageEnd As Boolean
             Dim FLG_DataEnd As Boolean
             Dim FLG_PreviewNow As Boolean
@@ -134,10 +134,10 @@ Partial Public Class SFrm_UriageGetMain
             Call SetReadDataNo_ToPrintPage()
             'コントロールからバッファへ値を格納する
             '------------------------------------------------------------------
-            Call SetControlToBuff_DenpyouHeaderMesai(CYRIBEXClass.CYRIBEX_PG_SetCtrlBuffStyle.CYRIBEX_PG_Buff_CtrlToBuff, _
+            Call SetControlToBuff_DenpyouHeaderMesai(NSDClass.NSD_PG_SetCtrlBuffStyle.CtrlToBuffer, _
                                                      Mdl_SystemMain.ClsPub_UriageDenpyou_Header_Kashi_Data, _
                                                      Mdl_SystemMain.ClsPub_UriageDenpyou_Meisai_Kashi_Data, _
-                                                     Cls_DenpyouKindCtrlInfo, CYRIBEX_PG_DenpyouKind_Cmb_Style.D_Kashi)
+                                                     Cls_DenpyouKindCtrlInfo, NSD_PG_DenpyouKind_Cmb_Style.D_Kashi)
             '------------------------------------------------------------------
 
             'グループ情報の設定
@@ -184,7 +184,7 @@ Partial Public Class SFrm_UriageGetMain
         ' Gyousai buffers and slip object.
         Try
 
-            Dim Cls_DenpyouKindCtrlInfo As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo
+            Dim Cls_DenpyouKindCtrlInfo As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo
             Dim FLG_PageEnd As Boolean
             Dim FLG_DataEnd As Boolean
             Dim FLG_PreviewNow As Boolean
@@ -203,10 +203,10 @@ Partial Public Class SFrm_UriageGetMain
             Call SetReadDataNo_ToPrintPage()
             'コントロールからバッファへ値を格納する
             '------------------------------------------------------------------
-            Call SetControlToBuff_DenpyouHeaderMesai(CYRIBEXClass.CYRIBEX_PG_SetCtrlBuffStyle.CYRIBEX_PG_Buff_CtrlToBuff, _
+            Call SetControlToBuff_DenpyouHeaderMesai(NSDClass.NSD_PG_SetCtrlBuffStyle.CtrlToBuffer, _
                                                      Mdl_SystemMain.ClsPub_UriageDenpyou_Header_Gyousai_Data, _
                                                      Mdl_SystemMain.ClsPub_UriageDenpyou_Meisai_Gyousai_Data, _
-                                                     Cls_DenpyouKindCtrlInfo, CYRIBEX_PG_DenpyouKind_Cmb_Style.D_Gyousai)
+                                                     Cls_DenpyouKindCtrlInfo, NSD_PG_DenpyouKind_Cmb_Style.D_Gyousai)
             '------------------------------------------------------------------
 
             'グループ情報の設定
@@ -253,7 +253,7 @@ Partial Public Class SFrm_UriageGetMain
         ' buffers and slip object.
         Try
 
-            Dim Cls_DenpyouKindCtrlInfo As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo
+            Dim Cls_DenpyouKindCtrlInfo As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo
             Dim FLG_PageEnd As Boolean
             Dim FLG_DataEnd As Boolean
             Dim FLG_PreviewNow As Boolean
@@ -272,10 +272,10 @@ Partial Public Class SFrm_UriageGetMain
             Call SetReadDataNo_ToPrintPage()
             'コントロールからバッファへ値を格納する
             '------------------------------------------------------------------
-            Call SetControlToBuff_DenpyouHeaderMesai(CYRIBEXClass.CYRIBEX_PG_SetCtrlBuffStyle.CYRIBEX_PG_Buff_CtrlToBuff, _
+            Call SetControlToBuff_DenpyouHeaderMesai(NSDClass.NSD_PG_SetCtrlBuffStyle.CtrlToBuffer, _
                                                      Mdl_SystemMain.ClsPub_UriageDenpyou_Header_TypeC_Data, _
                                                      Mdl_SystemMain.ClsPub_UriageDenpyou_Meisai_TypeC_Data, _
-                                                     Cls_DenpyouKindCtrlInfo, CYRIBEX_PG_DenpyouKind_Cmb_Style.D_TypeC)
+                                                     Cls_DenpyouKindCtrlInfo, NSD_PG_DenpyouKind_Cmb_Style.D_TypeC)
             '------------------------------------------------------------------
 
             'グループ情報の設定
@@ -322,7 +322,7 @@ Partial Public Class SFrm_UriageGetMain
         ' buffers and slip object.
         Try
 
-            Dim Cls_DenpyouKindCtrlInfo As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo
+            Dim Cls_DenpyouKindCtrlInfo As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo
             Dim FLG_PageEnd As Boolean
             Dim FLG_DataEnd As Boolean
             Dim FLG_PreviewNow As Boolean
@@ -341,10 +341,10 @@ Partial Public Class SFrm_UriageGetMain
             Call SetReadDataNo_ToPrintPage()
             'コントロールからバッファへ値を格納する
             '------------------------------------------------------------------
-            Call SetControlToBuff_DenpyouHeaderMesai(CYRIBEXClass.CYRIBEX_PG_SetCtrlBuffStyle.CYRIBEX_PG_Buff_CtrlToBuff, _
+            Call SetControlToBuff_DenpyouHeaderMesai(NSDClass.NSD_PG_SetCtrlBuffStyle.CtrlToBuffer, _
                                                      Mdl_SystemMain.ClsPub_UriageDenpyou_Header_TypeE_Data, _
                                                      Mdl_SystemMain.ClsPub_UriageDenpyou_Meisai_TypeE_Data, _
-                                                     Cls_DenpyouKindCtrlInfo, CYRIBEX_PG_DenpyouKind_Cmb_Style.D_TypeE)
+                                                     Cls_DenpyouKindCtrlInfo, NSD_PG_DenpyouKind_Cmb_Style.D_TypeE)
             '------------------------------------------------------------------
 
             'グループ情報の設定
@@ -391,7 +391,7 @@ Partial Public Class SFrm_UriageGetMain
         ' Sports buffers and slip object.
         Try
 
-            Dim Cls_DenpyouKindCtrlInfo As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo
+            Dim Cls_DenpyouKindCtrlInfo As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo
             Dim FLG_PageEnd As Boolean
             Dim FLG_DataEnd As Boolean
             Dim FLG_PreviewNow As Boolean
@@ -410,10 +410,10 @@ Partial Public Class SFrm_UriageGetMain
             Call SetReadDataNo_ToPrintPage()
             'コントロールからバッファへ値を格納する
             '------------------------------------------------------------------
-            Call SetControlToBuff_DenpyouHeaderMesai(CYRIBEXClass.CYRIBEX_PG_SetCtrlBuffStyle.CYRIBEX_PG_Buff_CtrlToBuff, _
+            Call SetControlToBuff_DenpyouHeaderMesai(NSDClass.NSD_PG_SetCtrlBuffStyle.CtrlToBuffer, _
                                                      Mdl_SystemMain.ClsPub_UriageDenpyou_Header_Sports_Data, _
                                                      Mdl_SystemMain.ClsPub_UriageDenpyou_Meisai_Sports_Data, _
-                                                     Cls_DenpyouKindCtrlInfo, CYRIBEX_PG_DenpyouKind_Cmb_Style.D_Sports)
+                                                     Cls_DenpyouKindCtrlInfo, NSD_PG_DenpyouKind_Cmb_Style.D_Sports)
             '------------------------------------------------------------------
 
             'グループ情報の設定
@@ -460,7 +460,7 @@ Partial Public Class SFrm_UriageGetMain
         ' replaces FLG_PageEnd from the printer setting before PrintPage_End.
         Try
 
-            Dim Cls_DenpyouKindCtrlInfo As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo
+            Dim Cls_DenpyouKindCtrlInfo As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo
             Dim FLG_PageEnd As Boolean
             Dim FLG_DataEnd As Boolean
             ' Taken from the printer setting that the run's pattern number selects.
@@ -482,10 +482,10 @@ Partial Public Class SFrm_UriageGetMain
             Call SetReadDataNo_ToPrintPage()
             'コントロールからバッファへ値を格納する
             '------------------------------------------------------------------
-            Call SetControlToBuff_DenpyouHeaderMesai(CYRIBEXClass.CYRIBEX_PG_SetCtrlBuffStyle.CYRIBEX_PG_Buff_CtrlToBuff, _
+            Call SetControlToBuff_DenpyouHeaderMesai(NSDClass.NSD_PG_SetCtrlBuffStyle.CtrlToBuffer, _
                                                      Mdl_SystemMain.ClsPub_UriageDenpyou_Header_Turnaround_Data, _
                                                      Mdl_SystemMain.ClsPub_UriageDenpyou_Meisai_Turnaround_Data, _
-                                                     Cls_DenpyouKindCtrlInfo, CYRIBEX_PG_DenpyouKind_Cmb_Style.D_Turnaround)
+                                                     Cls_DenpyouKindCtrlInfo, NSD_PG_DenpyouKind_Cmb_Style.D_Turnaround)
             '------------------------------------------------------------------
 
             'グループ情報の設定
@@ -546,13 +546,13 @@ Partial Public Class SFrm_UriageGetMain
         ' mode, the control keeps its previous value.
         Try
 
-            Dim CYRIBEX_Printing_Mode As CYRIBEXPrinterInfo.RunInfoEntry.CYRIBEX_PrintRun_Mode
+            Dim CYRIBEX_Printing_Mode As NSDPrinterInfo.RunInfoEntry.NSD_PrintRun_Mode
 
             ' The mode is looked up for the current job number on each page, so it follows the job
             ' set by SetDenpyouExclusiveNo.
             CYRIBEX_Printing_Mode = ClsPub_DenpyouPrint.GetPrintRunMode(Me.IntCls_DenpyouExclusiveNo)
             Select Case CYRIBEX_Printing_Mode
-                Case CYRIBEXPrinterInfo.RunInfoEntry.CYRIBEX_PrintRun_Mode.Run_PrinterPrint
+                Case NSDPrinterInfo.RunInfoEntry.NSD_PrintRun_Mode.Run_PrinterPrint
                     '実印刷時
 
                     Me.NUD_ReadData.Value = ClsPub_DenpyouPrint.PrintPageNo
@@ -579,11 +579,11 @@ Partial Public Class SFrm_UriageGetMain
     ''' <param name="ClsRef_Header">ヘッダーへのバッファ</param>
     ''' <param name="ClsRef_Meisai">明細部構造体へのバッファ</param>
     ''' <remarks></remarks>
-    Private Sub SetControlToBuff_Hyakaten01(ByRef ClsRef_Header As CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Header_Hyakaten01_Info, _
-                                            ByRef ClsRef_Meisai() As CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Meisai_Hyakaten01_Info)
+    Private Sub SetControlToBuff_Hyakaten01(ByRef ClsRef_Header As NSDSystemTable.NSDTbl_Uriage_Header_Hyakaten01_Info, _
+                                            ByRef ClsRef_Meisai() As NSDSystemTable.NSDTbl_Uriage_Meisai_Hyakaten01_Info)
 
 
-        Dim Cls_DenpyouKindCtrlInfo As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo
+        Dim Cls_DenpyouKindCtrlInfo As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo
         ' Holds the position of this slip kind in Cmb_DenpyouKind.Items, not a loop count.
         Dim IntLoopCount As Integer
         Dim Int_MeisaiLoopCount As Integer
@@ -597,19 +597,19 @@ Partial Public Class SFrm_UriageGetMain
 
             '対象伝票種別のフレームワークコントロール設定情報取得
             '------------------------------------------------------------------
-            IntLoopCount = GetDenpyouItemNo(CYRIBEX_PG_DenpyouKind_Cmb_Style.D_Hyakaten01)
+            IntLoopCount = GetDenpyouItemNo(NSD_PG_DenpyouKind_Cmb_Style.D_Hyakaten01)
 
             'バッファ情報の取得
             Cls_DenpyouKindCtrlInfo = Cmb_DenpyouKind.Items(IntLoopCount)
 
             'SQLテーブル構造体の取得（伝票１枚の最大明細数を取得する）
             '------------------------------------------------------------------
-            Int_MeisaiLoopCount = Mdl_Common.ClsPub_SystemTableWrite.GetMaxMeisaiCount(CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_HEADER_KIND.D_Hyakaten01, 0)
+            Int_MeisaiLoopCount = Mdl_Common.ClsPub_SystemTableWrite.GetMaxMeisaiCount(NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Hyakaten01, 0)
 
 
             'メモリ領域のチェック
             '------------------------------------------------------------------
-            ClsRef_Header = New CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Header_Hyakaten01_Info
+            ClsRef_Header = New NSDSystemTable.NSDTbl_Uriage_Header_Hyakaten01_Info
             ' The upper bound is the count minus one, so the zero-based array holds exactly the
             ' configured number of rows; a count of 8 gives indices 0 to 7. A count of 0 gives an
             ' empty array and the loop below does nothing. Without Preserve, any rows the caller
@@ -623,16 +623,16 @@ Partial Public Class SFrm_UriageGetMain
                 ' ReDim leaves every slot Nothing, so this creates one row object per index before
                 ' the control values are copied into them.
                 If ClsRef_Meisai(i) Is Nothing Then
-                    ClsRef_Meisai(i) = New CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Meisai_Hyakaten01_Info
+                    ClsRef_Meisai(i) = New NSDSystemTable.NSDTbl_Uriage_Meisai_Hyakaten01_Info
                 End If
             Next
             '------------------------------------------------------------------
 
             'コントロールからバッファへ値を格納する
             '------------------------------------------------------------------
-            Call SetControlToBuff_DenpyouHeaderMesai(CYRIBEXClass.CYRIBEX_PG_SetCtrlBuffStyle.CYRIBEX_PG_Buff_CtrlToBuff, _
+            Call SetControlToBuff_DenpyouHeaderMesai(NSDClass.NSD_PG_SetCtrlBuffStyle.CtrlToBuffer, _
                                                      ClsRef_Header, ClsRef_Meisai, _
-                                                     Cls_DenpyouKindCtrlInfo, CYRIBEX_PG_DenpyouKind_Cmb_Style.D_Hyakaten01)
+                                                     Cls_DenpyouKindCtrlInfo, NSD_PG_DenpyouKind_Cmb_Style.D_Hyakaten01)
             '------------------------------------------------------------------
 
 
@@ -650,11 +650,11 @@ Partial Public Class SFrm_UriageGetMain
     ''' <param name="ClsRef_Header">ヘッダーへのバッファ</param>
     ''' <param name="ClsRef_Meisai">明細部構造体へのバッファ</param>
     ''' <remarks></remarks>
-    Private Sub SetControlToBuff_Hyakaten02(ByRef ClsRef_Header As CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Header_Hyakaten02_Info, _
-                                            ByRef ClsRef_Meisai() As CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Meisai_Hyakaten02_Info)
+    Private Sub SetControlToBuff_Hyakaten02(ByRef ClsRef_Header As NSDSystemTable.NSDTbl_Uriage_Header_Hyakaten02_Info, _
+                                            ByRef ClsRef_Meisai() As NSDSystemTable.NSDTbl_Uriage_Meisai_Hyakaten02_Info)
 
 
-        Dim Cls_DenpyouKindCtrlInfo As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo
+        Dim Cls_DenpyouKindCtrlInfo As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo
         Dim IntLoopCount As Integer
         Dim Int_MeisaiLoopCount As Integer
 
@@ -666,19 +666,19 @@ Partial Public Class SFrm_UriageGetMain
 
             '対象伝票種別のフレームワークコントロール設定情報取得
             '------------------------------------------------------------------
-            IntLoopCount = GetDenpyouItemNo(CYRIBEX_PG_DenpyouKind_Cmb_Style.D_Hyakaten02)
+            IntLoopCount = GetDenpyouItemNo(NSD_PG_DenpyouKind_Cmb_Style.D_Hyakaten02)
 
             'バッファ情報の取得
             Cls_DenpyouKindCtrlInfo = Cmb_DenpyouKind.Items(IntLoopCount)
 
             'SQLテーブル構造体の取得（伝票１枚の最大明細数を取得する）
             '------------------------------------------------------------------
-            Int_MeisaiLoopCount = Mdl_Common.ClsPub_SystemTableWrite.GetMaxMeisaiCount(CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_HEADER_KIND.D_Hyakaten02, 0)
+            Int_MeisaiLoopCount = Mdl_Common.ClsPub_SystemTableWrite.GetMaxMeisaiCount(NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Hyakaten02, 0)
 
 
             'メモリ領域のチェック
             '------------------------------------------------------------------
-            ClsRef_Header = New CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Header_Hyakaten02_Info
+            ClsRef_Header = New NSDSystemTable.NSDTbl_Uriage_Header_Hyakaten02_Info
             ' Same sizing as Hyakaten01, using entry 2 of the per-kind row counts.
             ReDim ClsRef_Meisai(IntCls_MaxMeisaiGyouCount(2) - 1)
             '------------------------------------------------------------------
@@ -689,16 +689,16 @@ Partial Public Class SFrm_UriageGetMain
                 ' Every slot is Nothing after ReDim, so each row object is created here before the
                 ' controls are copied in.
                 If ClsRef_Meisai(i) Is Nothing Then
-                    ClsRef_Meisai(i) = New CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Meisai_Hyakaten02_Info
+                    ClsRef_Meisai(i) = New NSDSystemTable.NSDTbl_Uriage_Meisai_Hyakaten02_Info
                 End If
             Next
             '------------------------------------------------------------------
 
             'コントロールからバッファへ値を格納する
             '------------------------------------------------------------------
-            Call SetControlToBuff_DenpyouHeaderMesai(CYRIBEXClass.CYRIBEX_PG_SetCtrlBuffStyle.CYRIBEX_PG_Buff_CtrlToBuff, _
+            Call SetControlToBuff_DenpyouHeaderMesai(NSDClass.NSD_PG_SetCtrlBuffStyle.CtrlToBuffer, _
                                                      ClsRef_Header, ClsRef_Meisai, _
-                                                     Cls_DenpyouKindCtrlInfo, CYRIBEX_PG_DenpyouKind_Cmb_Style.D_Hyakaten02)
+                                                     Cls_DenpyouKindCtrlInfo, NSD_PG_DenpyouKind_Cmb_Style.D_Hyakaten02)
             '------------------------------------------------------------------
 
         Catch ex As Exception
@@ -715,11 +715,11 @@ Partial Public Class SFrm_UriageGetMain
     ''' <param name="ClsRef_Header">ヘッダーへのバッファ</param>
     ''' <param name="ClsRef_Meisai">明細部構造体へのバッファ</param>
     ''' <remarks></remarks>
-    Private Sub SetControlToBuff_Kagu(ByRef ClsRef_Header As CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Header_Kagu_Info, _
-                                      ByRef ClsRef_Meisai() As CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Meisai_Kagu_Info)
+    Private Sub SetControlToBuff_Kagu(ByRef ClsRef_Header As NSDSystemTable.NSDTbl_Uriage_Header_Kagu_Info, _
+                                      ByRef ClsRef_Meisai() As NSDSystemTable.NSDTbl_Uriage_Meisai_Kagu_Info)
 
 
-        Dim Cls_DenpyouKindCtrlInfo As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo
+        Dim Cls_DenpyouKindCtrlInfo As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo
         Dim IntLoopCount As Integer
         Dim Int_MeisaiLoopCount As Integer
 
@@ -732,19 +732,19 @@ Partial Public Class SFrm_UriageGetMain
 
             '対象伝票種別のフレームワークコントロール設定情報取得
             '------------------------------------------------------------------
-            IntLoopCount = GetDenpyouItemNo(CYRIBEX_PG_DenpyouKind_Cmb_Style.D_Kagu)
+            IntLoopCount = GetDenpyouItemNo(NSD_PG_DenpyouKind_Cmb_Style.D_Kagu)
 
             'バッファ情報の取得
             Cls_DenpyouKindCtrlInfo = Cmb_DenpyouKind.Items(IntLoopCount)
 
             'SQLテーブル構造体の取得（伝票１枚の最大明細数を取得する）
             '------------------------------------------------------------------
-            Int_MeisaiLoopCount = Mdl_Common.ClsPub_SystemTableWrite.GetMaxMeisaiCount(CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_HEADER_KIND.D_Kagu, 0)
+            Int_MeisaiLoopCount = Mdl_Common.ClsPub_SystemTableWrite.GetMaxMeisaiCount(NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Kagu, 0)
 
 
             'メモリ領域のチェック
             '------------------------------------------------------------------
-            ClsRef_Header = New CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Header_Kagu_Info
+            ClsRef_Header = New NSDSystemTable.NSDTbl_Uriage_Header_Kagu_Info
             ' Same sizing using entry 3 of the per-kind row counts.
             ReDim ClsRef_Meisai(IntCls_MaxMeisaiGyouCount(3) - 1)
             '------------------------------------------------------------------
@@ -754,16 +754,16 @@ Partial Public Class SFrm_UriageGetMain
             For i = LBound(ClsRef_Meisai) To UBound(ClsRef_Meisai)
                 ' Every slot is Nothing after ReDim, so each Kagu row object is created here.
                 If ClsRef_Meisai(i) Is Nothing Then
-                    ClsRef_Meisai(i) = New CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Meisai_Kagu_Info
+                    ClsRef_Meisai(i) = New NSDSystemTable.NSDTbl_Uriage_Meisai_Kagu_Info
                 End If
             Next
             '------------------------------------------------------------------
 
             'コントロールからバッファへ値を格納する
             '------------------------------------------------------------------
-            Call SetControlToBuff_DenpyouHeaderMesai(CYRIBEXClass.CYRIBEX_PG_SetCtrlBuffStyle.CYRIBEX_PG_Buff_CtrlToBuff, _
+            Call SetControlToBuff_DenpyouHeaderMesai(NSDClass.NSD_PG_SetCtrlBuffStyle.CtrlToBuffer, _
                                                      ClsRef_Header, ClsRef_Meisai, _
-                                                     Cls_DenpyouKindCtrlInfo, CYRIBEX_PG_DenpyouKind_Cmb_Style.D_Kagu)
+                                                     Cls_DenpyouKindCtrlInfo, NSD_PG_DenpyouKind_Cmb_Style.D_Kagu)
             '------------------------------------------------------------------
 
         Catch ex As Exception
@@ -780,11 +780,11 @@ Partial Public Class SFrm_UriageGetMain
     ''' <param name="ClsRef_Header">ヘッダーへのバッファ</param>
     ''' <param name="ClsRef_Meisai">明細部構造体へのバッファ</param>
     ''' <remarks></remarks>
-    Private Sub SetControlToBuff_Kashi(ByRef ClsRef_Header As CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Header_Kashi_Info, _
-                                       ByRef ClsRef_Meisai() As CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Meisai_Kashi_Info)
+    Private Sub SetControlToBuff_Kashi(ByRef ClsRef_Header As NSDSystemTable.NSDTbl_Uriage_Header_Kashi_Info, _
+                                       ByRef ClsRef_Meisai() As NSDSystemTable.NSDTbl_Uriage_Meisai_Kashi_Info)
 
 
-        Dim Cls_DenpyouKindCtrlInfo As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo
+        Dim Cls_DenpyouKindCtrlInfo As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo
         Dim IntLoopCount As Integer
         Dim Int_MeisaiLoopCount As Integer
 
@@ -795,19 +795,19 @@ Partial Public Class SFrm_UriageGetMain
 
             '対象伝票種別のフレームワークコントロール設定情報取得
             '------------------------------------------------------------------
-            IntLoopCount = GetDenpyouItemNo(CYRIBEX_PG_DenpyouKind_Cmb_Style.D_Kashi)
+            IntLoopCount = GetDenpyouItemNo(NSD_PG_DenpyouKind_Cmb_Style.D_Kashi)
 
             'バッファ情報の取得
             Cls_DenpyouKindCtrlInfo = Cmb_DenpyouKind.Items(IntLoopCount)
 
             'SQLテーブル構造体の取得（伝票１枚の最大明細数を取得する）
             '------------------------------------------------------------------
-            Int_MeisaiLoopCount = Mdl_Common.ClsPub_SystemTableWrite.GetMaxMeisaiCount(CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_HEADER_KIND.D_Kashi, 0)
+            Int_MeisaiLoopCount = Mdl_Common.ClsPub_SystemTableWrite.GetMaxMeisaiCount(NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Kashi, 0)
 
 
             'メモリ領域のチェック
             '------------------------------------------------------------------
-            ClsRef_Header = New CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Header_Kashi_Info
+            ClsRef_Header = New NSDSystemTable.NSDTbl_Uriage_Header_Kashi_Info
             ' Same sizing using entry 4 of the per-kind row counts.
             ReDim ClsRef_Meisai(IntCls_MaxMeisaiGyouCount(4) - 1)
             '------------------------------------------------------------------
@@ -817,16 +817,16 @@ Partial Public Class SFrm_UriageGetMain
             For i = LBound(ClsRef_Meisai) To UBound(ClsRef_Meisai)
                 ' Every slot is Nothing after ReDim, so each Kashi row object is created here.
                 If ClsRef_Meisai(i) Is Nothing Then
-                    ClsRef_Meisai(i) = New CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Meisai_Kashi_Info
+                    ClsRef_Meisai(i) = New NSDSystemTable.NSDTbl_Uriage_Meisai_Kashi_Info
                 End If
             Next
             '------------------------------------------------------------------
 
             'コントロールからバッファへ値を格納する
             '------------------------------------------------------------------
-            Call SetControlToBuff_DenpyouHeaderMesai(CYRIBEXClass.CYRIBEX_PG_SetCtrlBuffStyle.CYRIBEX_PG_Buff_CtrlToBuff, _
+            Call SetControlToBuff_DenpyouHeaderMesai(NSDClass.NSD_PG_SetCtrlBuffStyle.CtrlToBuffer, _
                                                      ClsRef_Header, ClsRef_Meisai, _
-                                                     Cls_DenpyouKindCtrlInfo, CYRIBEX_PG_DenpyouKind_Cmb_Style.D_Kashi)
+                                                     Cls_DenpyouKindCtrlInfo, NSD_PG_DenpyouKind_Cmb_Style.D_Kashi)
             '------------------------------------------------------------------
 
         Catch ex As Exception

@@ -39,21 +39,21 @@ Partial Public Class SFrm_UriageGetMain
     ''' <param name="ClsRef_Header">伝票ヘッダーの参照変数</param>
     ''' <param name="ClsRef_Meisai">伝票の明細の参照変数</param>
     ''' <remarks></remarks>
-    Private Sub SetControlToBuff_Gyousai(ByRef ClsRef_Header As CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Header_Gyousai_Info, ByRef ClsRef_Meisai() As CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Meisai_Gyousai_Info)
+    Private Sub SetControlToBuff_Gyousai(ByRef ClsRef_Header As NSDSystemTable.NSDTbl_Uriage_Header_Gyousai_Info, ByRef ClsRef_Meisai() As NSDSystemTable.NSDTbl_Uriage_Meisai_Gyousai_Info)
         ' Gyousai layout, data number 5. It builds a fresh header and line array, then copies the
         ' on-screen values into them.
-        Dim ClsVal_DKind As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo
+        Dim ClsVal_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo
         Dim IntVal_CmbItemNo As Integer
         Dim IntVal_Maxcount As Integer
         Dim IntVal_lp As Integer
         Try
 
-            IntVal_CmbItemNo = GetDenpyouItemNo(CYRIBEX_PG_DenpyouKind_Cmb_Style.D_Gyousai)
-            ClsVal_DKind = DirectCast(Cmb_DenpyouKind.Items(IntVal_CmbItemNo), CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo)
-            IntVal_Maxcount = ClsPub_SystemTableWrite.GetMaxMeisaiCount(CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_HEADER_KIND.D_Gyousai, 0)
+            IntVal_CmbItemNo = GetDenpyouItemNo(NSD_PG_DenpyouKind_Cmb_Style.D_Gyousai)
+            ClsVal_DKind = DirectCast(Cmb_DenpyouKind.Items(IntVal_CmbItemNo), NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo)
+            IntVal_Maxcount = ClsPub_SystemTableWrite.GetMaxMeisaiCount(NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Gyousai, 0)
             ' The header is ByRef, so the caller's variable is replaced with an empty record and
             ' its previous contents are discarded.
-            ClsRef_Header = New CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Header_Gyousai_Info
+            ClsRef_Header = New NSDSystemTable.NSDTbl_Uriage_Header_Gyousai_Info
             ' The index into IntCls_MaxMeisaiGyouCount must be the same data number passed as the
             ' last argument below (5 here). If that entry holds 10, the array gets slots 0 to 9.
             ' If it holds 0, ReDim to -1 gives an empty array and the fill loop does nothing.
@@ -62,11 +62,11 @@ Partial Public Class SFrm_UriageGetMain
             ' here. The field-by-field copy can then write into every row without meeting a null.
             For IntVal_lp = 0 To ClsRef_Meisai.Length - 1
                 If ClsRef_Meisai(IntVal_lp) Is Nothing Then
-                    ClsRef_Meisai(IntVal_lp) = New CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Meisai_Gyousai_Info
+                    ClsRef_Meisai(IntVal_lp) = New NSDSystemTable.NSDTbl_Uriage_Meisai_Gyousai_Info
                 End If
             Next
 
-            SetControlToBuff_DenpyouHeaderMesai(CYRIBEX_PG_SetCtrlBuffStyle.CtrlToBuffer, ClsRef_Header, ClsRef_Meisai, ClsVal_DKind, 5)
+            SetControlToBuff_DenpyouHeaderMesai(NSD_PG_SetCtrlBuffStyle.CtrlToBuffer, ClsRef_Header, ClsRef_Meisai, ClsVal_DKind, 5)
 
         Catch ex As Exception
 
@@ -79,26 +79,26 @@ Partial Public Class SFrm_UriageGetMain
     ''' <param name="ClsRef_Header">伝票ヘッダーの参照変数</param>
     ''' <param name="ClsRef_Meisai">伝票の明細の参照変数</param>
     ''' <remarks></remarks>
-    Private Sub SetControlToBuff_TypeC(ByRef ClsRef_Header As CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Header_TypeC_Info, ByRef ClsRef_Meisai() As CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Meisai_TypeC_Info)
+    Private Sub SetControlToBuff_TypeC(ByRef ClsRef_Header As NSDSystemTable.NSDTbl_Uriage_Header_TypeC_Info, ByRef ClsRef_Meisai() As NSDSystemTable.NSDTbl_Uriage_Meisai_TypeC_Info)
         ' TypeC layout, data number 6. It follows the same steps as the Gyousai version.
-        Dim ClsVal_DKind As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo
+        Dim ClsVal_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo
         Dim IntVal_CmbItemNo As Integer
         Dim IntVal_Maxcount As Integer
         Dim IntVal_lp As Integer
         Try
 
-            IntVal_CmbItemNo = GetDenpyouItemNo(CYRIBEX_PG_DenpyouKind_Cmb_Style.D_TypeC)
-            ClsVal_DKind = DirectCast(Cmb_DenpyouKind.Items(IntVal_CmbItemNo), CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo)
-            IntVal_Maxcount = ClsPub_SystemTableWrite.GetMaxMeisaiCount(CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_HEADER_KIND.D_Type_C, 0)
-            ClsRef_Header = New CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Header_TypeC_Info
+            IntVal_CmbItemNo = GetDenpyouItemNo(NSD_PG_DenpyouKind_Cmb_Style.D_TypeC)
+            ClsVal_DKind = DirectCast(Cmb_DenpyouKind.Items(IntVal_CmbItemNo), NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo)
+            IntVal_Maxcount = ClsPub_SystemTableWrite.GetMaxMeisaiCount(NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Type_C, 0)
+            ClsRef_Header = New NSDSystemTable.NSDTbl_Uriage_Header_TypeC_Info
             ReDim ClsRef_Meisai(IntCls_MaxMeisaiGyouCount(6) - 1)
             For IntVal_lp = 0 To ClsRef_Meisai.Length - 1
                 If ClsRef_Meisai(IntVal_lp) Is Nothing Then
-                    ClsRef_Meisai(IntVal_lp) = New CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Meisai_TypeC_Info
+                    ClsRef_Meisai(IntVal_lp) = New NSDSystemTable.NSDTbl_Uriage_Meisai_TypeC_Info
                 End If
             Next
 
-            SetControlToBuff_DenpyouHeaderMesai(CYRIBEX_PG_SetCtrlBuffStyle.CtrlToBuffer, ClsRef_Header, ClsRef_Meisai, ClsVal_DKind, 6)
+            SetControlToBuff_DenpyouHeaderMesai(NSD_PG_SetCtrlBuffStyle.CtrlToBuffer, ClsRef_Header, ClsRef_Meisai, ClsVal_DKind, 6)
 
         Catch ex As Exception
 
@@ -111,26 +111,26 @@ Partial Public Class SFrm_UriageGetMain
     ''' <param name="ClsRef_Header">伝票ヘッダーの参照変数</param>
     ''' <param name="ClsRef_Meisai">伝票の明細の参照変数</param>
     ''' <remarks></remarks>
-    Private Sub SetControlToBuff_TypeE(ByRef ClsRef_Header As CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Header_TypeE_Info, ByRef ClsRef_Meisai() As CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Meisai_TypeE_Info)
+    Private Sub SetControlToBuff_TypeE(ByRef ClsRef_Header As NSDSystemTable.NSDTbl_Uriage_Header_TypeE_Info, ByRef ClsRef_Meisai() As NSDSystemTable.NSDTbl_Uriage_Meisai_TypeE_Info)
         ' TypeE layout, data number 7. It follows the same steps as the Gyousai version.
-        Dim ClsVal_DKind As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo
+        Dim ClsVal_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo
         Dim IntVal_CmbItemNo As Integer
         Dim IntVal_Maxcount As Integer
         Dim IntVal_lp As Integer
         Try
 
-            IntVal_CmbItemNo = GetDenpyouItemNo(CYRIBEX_PG_DenpyouKind_Cmb_Style.D_TypeE)
-            ClsVal_DKind = DirectCast(Cmb_DenpyouKind.Items(IntVal_CmbItemNo), CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo)
-            IntVal_Maxcount = ClsPub_SystemTableWrite.GetMaxMeisaiCount(CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_HEADER_KIND.D_Type_E, 0)
-            ClsRef_Header = New CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Header_TypeE_Info
+            IntVal_CmbItemNo = GetDenpyouItemNo(NSD_PG_DenpyouKind_Cmb_Style.D_TypeE)
+            ClsVal_DKind = DirectCast(Cmb_DenpyouKind.Items(IntVal_CmbItemNo), NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo)
+            IntVal_Maxcount = ClsPub_SystemTableWrite.GetMaxMeisaiCount(NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Type_E, 0)
+            ClsRef_Header = New NSDSystemTable.NSDTbl_Uriage_Header_TypeE_Info
             ReDim ClsRef_Meisai(IntCls_MaxMeisaiGyouCount(7) - 1)
             For IntVal_lp = 0 To ClsRef_Meisai.Length - 1
                 If ClsRef_Meisai(IntVal_lp) Is Nothing Then
-                    ClsRef_Meisai(IntVal_lp) = New CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Meisai_TypeE_Info
+                    ClsRef_Meisai(IntVal_lp) = New NSDSystemTable.NSDTbl_Uriage_Meisai_TypeE_Info
                 End If
             Next
 
-            SetControlToBuff_DenpyouHeaderMesai(CYRIBEX_PG_SetCtrlBuffStyle.CtrlToBuffer, ClsRef_Header, ClsRef_Meisai, ClsVal_DKind, 7)
+            SetControlToBuff_DenpyouHeaderMesai(NSD_PG_SetCtrlBuffStyle.CtrlToBuffer, ClsRef_Header, ClsRef_Meisai, ClsVal_DKind, 7)
 
         Catch ex As Exception
 
@@ -143,26 +143,26 @@ Partial Public Class SFrm_UriageGetMain
     ''' <param name="ClsRef_Header">伝票ヘッダーの参照変数</param>
     ''' <param name="ClsRef_Meisai">伝票の明細の参照変数</param>
     ''' <remarks></remarks>
-    Private Sub SetControlToBuff_Sports(ByRef ClsRef_Header As CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Header_Sports_Info, ByRef ClsRef_Meisai() As CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Meisai_Sports_Info)
+    Private Sub SetControlToBuff_Sports(ByRef ClsRef_Header As NSDSystemTable.NSDTbl_Uriage_Header_Sports_Info, ByRef ClsRef_Meisai() As NSDSystemTable.NSDTbl_Uriage_Meisai_Sports_Info)
         ' Sports layout, data number 8. It follows the same steps as the Gyousai version.
-        Dim ClsVal_DKind As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo
+        Dim ClsVal_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo
         Dim IntVal_CmbItemNo As Integer
         Dim IntVal_Maxcount As Integer
         Dim IntVal_lp As Integer
         Try
 
-            IntVal_CmbItemNo = GetDenpyouItemNo(CYRIBEX_PG_DenpyouKind_Cmb_Style.D_Sports)
-            ClsVal_DKind = DirectCast(Cmb_DenpyouKind.Items(IntVal_CmbItemNo), CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo)
-            IntVal_Maxcount = ClsPub_SystemTableWrite.GetMaxMeisaiCount(CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_HEADER_KIND.D_Sports, 0)
-            ClsRef_Header = New CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Header_Sports_Info
+            IntVal_CmbItemNo = GetDenpyouItemNo(NSD_PG_DenpyouKind_Cmb_Style.D_Sports)
+            ClsVal_DKind = DirectCast(Cmb_DenpyouKind.Items(IntVal_CmbItemNo), NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo)
+            IntVal_Maxcount = ClsPub_SystemTableWrite.GetMaxMeisaiCount(NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Sports, 0)
+            ClsRef_Header = New NSDSystemTable.NSDTbl_Uriage_Header_Sports_Info
             ReDim ClsRef_Meisai(IntCls_MaxMeisaiGyouCount(8) - 1)
             For IntVal_lp = 0 To ClsRef_Meisai.Length - 1
                 If ClsRef_Meisai(IntVal_lp) Is Nothing Then
-                    ClsRef_Meisai(IntVal_lp) = New CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Meisai_Sports_Info
+                    ClsRef_Meisai(IntVal_lp) = New NSDSystemTable.NSDTbl_Uriage_Meisai_Sports_Info
                 End If
             Next
 
-            SetControlToBuff_DenpyouHeaderMesai(CYRIBEX_PG_SetCtrlBuffStyle.CtrlToBuffer, ClsRef_Header, ClsRef_Meisai, ClsVal_DKind, 8)
+            SetControlToBuff_DenpyouHeaderMesai(NSD_PG_SetCtrlBuffStyle.CtrlToBuffer, ClsRef_Header, ClsRef_Meisai, ClsVal_DKind, 8)
 
         Catch ex As Exception
 
@@ -175,26 +175,26 @@ Partial Public Class SFrm_UriageGetMain
     ''' <param name="ClsRef_Header">伝票ヘッダーの参照変数</param>
     ''' <param name="ClsRef_Meisai">伝票の明細の参照変数</param>
     ''' <remarks></remarks>
-    Private Sub SetControlToBuff_Turnaround(ByRef ClsRef_Header As CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Header_Turnaround_Info, ByRef ClsRef_Meisai() As CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Meisai_Turnaround_Info)
+    Private Sub SetControlToBuff_Turnaround(ByRef ClsRef_Header As NSDSystemTable.NSDTbl_Uriage_Header_Turnaround_Info, ByRef ClsRef_Meisai() As NSDSystemTable.NSDTbl_Uriage_Meisai_Turnaround_Info)
         ' Turnaround layout, data number 9. It follows the same steps as the Gyousai version.
-        Dim ClsVal_DKind As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo
+        Dim ClsVal_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo
         Dim IntVal_CmbItemNo As Integer
         Dim IntVal_Maxcount As Integer
         Dim IntVal_lp As Integer
         Try
 
-            IntVal_CmbItemNo = GetDenpyouItemNo(CYRIBEX_PG_DenpyouKind_Cmb_Style.D_Turnaround)
-            ClsVal_DKind = DirectCast(Cmb_DenpyouKind.Items(IntVal_CmbItemNo), CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo)
-            IntVal_Maxcount = ClsPub_SystemTableWrite.GetMaxMeisaiCount(CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_HEADER_KIND.D_Turnaround, 0)
-            ClsRef_Header = New CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Header_Turnaround_Info
+            IntVal_CmbItemNo = GetDenpyouItemNo(NSD_PG_DenpyouKind_Cmb_Style.D_Turnaround)
+            ClsVal_DKind = DirectCast(Cmb_DenpyouKind.Items(IntVal_CmbItemNo), NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo)
+            IntVal_Maxcount = ClsPub_SystemTableWrite.GetMaxMeisaiCount(NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Turnaround, 0)
+            ClsRef_Header = New NSDSystemTable.NSDTbl_Uriage_Header_Turnaround_Info
             ReDim ClsRef_Meisai(IntCls_MaxMeisaiGyouCount(9) - 1)
             For IntVal_lp = 0 To ClsRef_Meisai.Length - 1
                 If ClsRef_Meisai(IntVal_lp) Is Nothing Then
-                    ClsRef_Meisai(IntVal_lp) = New CYRIBEXSystemTable.CYRIBEXTbl_Uriage_Meisai_Turnaround_Info
+                    ClsRef_Meisai(IntVal_lp) = New NSDSystemTable.NSDTbl_Uriage_Meisai_Turnaround_Info
                 End If
             Next
 
-            SetControlToBuff_DenpyouHeaderMesai(CYRIBEX_PG_SetCtrlBuffStyle.CtrlToBuffer, ClsRef_Header, ClsRef_Meisai, ClsVal_DKind, 9)
+            SetControlToBuff_DenpyouHeaderMesai(NSD_PG_SetCtrlBuffStyle.CtrlToBuffer, ClsRef_Header, ClsRef_Meisai, ClsVal_DKind, 9)
 
         Catch ex As Exception
 
@@ -209,8 +209,8 @@ Partial Public Class SFrm_UriageGetMain
     ''' <param name="ClsVal_DKind">伝票コントロール情報</param>
     ''' <param name="IntVal_DataNo">データ行No</param>
     ''' <remarks></remarks>
-    Private Sub SetControlToBuff_Denpyou(ByVal IntVal_Style As CYRIBEX_PG_SetCtrlBuffStyle, ByRef ClsRef_Obj As Object, _
-                                                                  ByVal ClsVal_DKind As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo, _
+    Private Sub SetControlToBuff_Denpyou(ByVal IntVal_Style As NSD_PG_SetCtrlBuffStyle, ByRef ClsRef_Obj As Object, _
+                                                                  ByVal ClsVal_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo, _
                                                                   ByVal IntVal_DataNo As Integer)
 
         ' The current culture is captured before the switch so that the Finally block can put it
@@ -223,17 +223,17 @@ Partial Public Class SFrm_UriageGetMain
             ' Date text typed by the user is also parsed with invariant rules.
             System.Threading.Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture
 
-            Dim ClsVal_CYRIBEX_CalcInfo As New CYRIBEXClass.CYRIBEX_CalcInfo
+            Dim ClsVal_CYRIBEX_CalcInfo As New NSDClass.NSD_CalcInfo
 
             Dim TableNo As CYRIBEXSystemTable.TableNo
             Dim IntVal_TableFieldMaxCount As Integer = 0
             Dim IntVal_TableFieldIndex As Integer = 0
-            Dim ClsVal_TableItemIndexInfo As CYRIBEXSystemTableWrite.CYRIBEXTableItemIndexInfo
+            Dim ClsVal_TableItemIndexInfo As CYRIBEXSystemTableWrite.NSDTableItemIndexInfo
             Dim ClsVal_CYRIBEXStrcInfo As New CYRIBEXStrcInfo
             Dim IntVal_ControlNo As Integer
 
             TableNo = CYRIBEXSystemTable.TableNo.Tbl_UriageDenpyou
-            IntVal_TableFieldMaxCount = ClsPub_SystemTableWrite.GetTableFieldMaxCount(TableNo, IntVal_DataNo, CYRIBEXSystemTableWrite.CYRIBEX_MAX_INDEX_STYLE.Style_All, CYRIBEXSystemTableWrite.CYRIBEX_HEADER_FOOTER_MAX_INDEX_STYLE.Style_Normal)
+            IntVal_TableFieldMaxCount = ClsPub_SystemTableWrite.GetTableFieldMaxCount(TableNo, IntVal_DataNo, CYRIBEXSystemTableWrite.NSD_MAX_INDEX_STYLE.Style_All, CYRIBEXSystemTableWrite.NSD_HEADER_FOOTER_MAX_INDEX_STYLE.Style_Normal)
             ' This maps each table field number to the index of its text box or check box in
             ' ClsVal_DKind.
             ClsVal_TableItemIndexInfo = ClsPub_SystemTableWrite.get_TableCtrlIndex(TableNo, IntVal_DataNo) '2011,11,11 追加
@@ -242,7 +242,7 @@ Partial Public Class SFrm_UriageGetMain
 
             Select Case IntVal_Style
 
-                Case CYRIBEX_PG_SetCtrlBuffStyle.BufferToCtrl
+                Case NSD_PG_SetCtrlBuffStyle.BufferToCtrl
 
                     Dim ClsVal_CYRIBEXDate As New CYRIBEXDate
 
@@ -251,7 +251,7 @@ Partial Public Class SFrm_UriageGetMain
                     ' least that many entries plus one.
                     For IntVal_ControlNo = 0 To IntVal_TableFieldMaxCount
 
-                        Dim ClsVal_CYRIBEX_PG_TableFieldInfo As CYRIBEXSystemTableWrite.CYRIBEX_PG_TableFieldInfo = Nothing
+                        Dim ClsVal_CYRIBEX_PG_TableFieldInfo As CYRIBEXSystemTableWrite.NSD_PG_TableFieldInfo = Nothing
 
                         Dim Str_FieldName As String = ClsPub_SystemTableWrite.GetTableFieldName(TableNo, IntVal_ControlNo, ClsVal_CYRIBEX_PG_TableFieldInfo, IntVal_DataNo)
                         Dim IntVal_CtrlIndex As Integer
@@ -266,12 +266,12 @@ Partial Public Class SFrm_UriageGetMain
 
                             Select Case ClsVal_CYRIBEX_PG_TableFieldInfo.Int_ControlKind
 
-                                Case CYRIBEX_INPUT_CONTROL_KIND.Kind_TextBox '--------------------------------------------------------
+                                Case NSD_INPUT_CONTROL_KIND.Kind_TextBox '--------------------------------------------------------
 
                                     ' The input style is a set of flags. A nonzero And result
                                     ' means the flag is set, so the combo-box test wins over the
                                     ' ID test when both are present.
-                                    If (ClsVal_CYRIBEX_PG_TableFieldInfo.Int_Specially_InputStyle And CYRIBEX_INPUT_SPECIALLY_STYLE.Style_SetComboBoxValue) Then
+                                    If (ClsVal_CYRIBEX_PG_TableFieldInfo.Int_Specially_InputStyle And NSD_INPUT_SPECIALLY_STYLE.Style_SetComboBoxValue) Then
 
                                         Dim CmbVal_ItemList As ComboBox = ClsVal_DKind.Cls_TextBox(IntVal_CtrlIndex).SetComboBox
                                         Dim IntVal_ItemNo As Integer
@@ -279,13 +279,13 @@ Partial Public Class SFrm_UriageGetMain
                                             ' The field value is compared late-bound with
                                             ' Int_UseKind. If nothing matches, the combo keeps its
                                             ' current selection.
-                                            If DirectCast(CmbVal_ItemList.Items(IntVal_ItemNo), CYRIBEX_PG_CtrlInfo.CYRIBEX_PG_HelpList_UseKindInfo).Int_UseKind = ClsRef_Obj.GetType().GetField(Str_FieldName).GetValue(ClsRef_Obj) Then
+                                            If DirectCast(CmbVal_ItemList.Items(IntVal_ItemNo), NSD_PG_CtrlInfo.NSD_PG_HelpList_UseKindInfo).Int_UseKind = ClsRef_Obj.GetType().GetField(Str_FieldName).GetValue(ClsRef_Obj) Then
                                                 CmbVal_ItemList.SelectedIndex = IntVal_ItemNo
                                                 Exit For
                                             End If
                                         Next
                                         CmbVal_ItemList = Nothing
-                                    ElseIf (ClsVal_CYRIBEX_PG_TableFieldInfo.Int_Specially_InputStyle And CYRIBEX_INPUT_SPECIALLY_STYLE.Style_SetIDValue) Then
+                                    ElseIf (ClsVal_CYRIBEX_PG_TableFieldInfo.Int_Specially_InputStyle And NSD_INPUT_SPECIALLY_STYLE.Style_SetIDValue) Then
 
                                         Dim Obj_Act As Object = Nothing
                                         Dim Lng_Value As Long = 0
@@ -302,18 +302,18 @@ Partial Public Class SFrm_UriageGetMain
                                         Else
                                             'テーブルから読む
                                             Dim IntVal_Version As Integer = 0
-                                            Dim IntVal_FileNo As CYRIBEXDataFile.CYRIBEX_FILE_NO
+                                            Dim IntVal_FileNo As NSDDataFile.NSD_FILE_NO
                                             ' Int_LinkTableNo is resolved through UseTableName to
                                             ' a data file number. The record whose key is
                                             ' Lng_Value is then read into Obj_Act.
-                                            IntVal_FileNo = DirectCast(ClsPub_DataFile.UseTableName(ClsVal_CYRIBEX_PG_TableFieldInfo.Int_LinkTableNo), CYRIBEXDataFile.CYRIBEX_DataFileInfoName).FileNo
+                                            IntVal_FileNo = DirectCast(ClsPub_DataFile.UseTableName(ClsVal_CYRIBEX_PG_TableFieldInfo.Int_LinkTableNo), NSDDataFile.NSD_DataFileInfoName).FileNo
                                             If ClsPub_DataFile.Read_DataFile(Obj_Act, IntVal_Version, IntVal_FileNo, Lng_Value, Nothing) Then
                                                 ClsVal_DKind.Cls_TextBox(IntVal_CtrlIndex).SetTextBox.Tag = Lng_Value
                                                 Dim Str_FieldNo As String = ClsPub_SystemTableWrite.GetTableFieldName(ClsVal_CYRIBEX_PG_TableFieldInfo.Int_LinkTableNo, ClsVal_CYRIBEX_PG_TableFieldInfo.Str_LinkFieldNo, -1)
                                                 ClsVal_DKind.Cls_TextBox(IntVal_CtrlIndex).SetTextBox.Text() = Obj_Act.GetType().GetField(Str_FieldNo).GetValue(Obj_Act)
                                             End If
                                         End If
-                                    ElseIf (ClsVal_CYRIBEX_PG_TableFieldInfo.Txt_InputString = CYRIBEXTextBox.INPUT_STRING.DateNo) Then
+                                    ElseIf (ClsVal_CYRIBEX_PG_TableFieldInfo.Txt_InputString = NSDTextBox.INPUT_STRING.DateNo) Then
                                         Dim DateTime_Obj As Object = ClsRef_Obj.GetType().GetField(Str_FieldName).GetValue(ClsRef_Obj)
                                         ' A date field may be stored as String or as Date. An
                                         ' empty string, or a Date equal to the default value,
@@ -343,19 +343,19 @@ Partial Public Class SFrm_UriageGetMain
                                         With ClsVal_DKind.Cls_TextBox(IntVal_CtrlIndex)
                                             If (.SetOtherFormObject IsNot Nothing) AndAlso (.GeneralStyleNo IsNot Nothing) Then
 
-                                                Dim ClsVal_SetOtherFormObject As CYRIBEX_PG_CtrlInfo.CYRIBEX_PG_OtherFormRunInfo = DirectCast(.SetOtherFormObject, CYRIBEX_PG_CtrlInfo.CYRIBEX_PG_OtherFormRunInfo)
+                                                Dim ClsVal_SetOtherFormObject As NSD_PG_CtrlInfo.NSD_PG_OtherFormRunInfo = DirectCast(.SetOtherFormObject, NSD_PG_CtrlInfo.NSD_PG_OtherFormRunInfo)
                                                 If (ClsVal_SetOtherFormObject.Cls_Button IsNot Nothing) Then
                                                     ' The linked button is enabled only while
                                                     ' Int64_DataRecodeNo is 0, and it is disabled once a
                                                     ' record number is set.
-                                                    ClsVal_SetOtherFormObject.Cls_Button.Enabled = CBool(DirectCast(.GeneralStyleNo, SFrm_UriageGetMain.CYRIBEX_PG_TextBoxGeneralStyleNo).Int64_DataRecodeNo = 0)
+                                                    ClsVal_SetOtherFormObject.Cls_Button.Enabled = CBool(DirectCast(.GeneralStyleNo, SFrm_UriageGetMain.NSD_PG_TextBoxGeneralStyleNo).Int64_DataRecodeNo = 0)
                                                 End If
 
                                             End If
                                         End With
                                     End If
 
-                                Case CYRIBEX_INPUT_CONTROL_KIND.Kind_CheckBox '--------------------------------------------------------
+                                Case NSD_INPUT_CONTROL_KIND.Kind_CheckBox '--------------------------------------------------------
                                     Dim CbxVal_FiledInfo As System.Reflection.FieldInfo = ClsRef_Obj.GetType().GetField(Str_FieldName)
                                     Dim ObjVal_ChangeValueType As Object
                                     ObjVal_ChangeValueType = CbxVal_FiledInfo.GetValue(ClsRef_Obj)
@@ -367,10 +367,10 @@ Partial Public Class SFrm_UriageGetMain
                     Next
                     ClsVal_CYRIBEXDate = Nothing
 
-                Case CYRIBEX_PG_SetCtrlBuffStyle.CtrlToBuffer
+                Case NSD_PG_SetCtrlBuffStyle.CtrlToBuffer
 
                     For IntVal_ControlNo = 0 To IntVal_TableFieldMaxCount
-                        Dim ClsVal_CYRIBEX_PG_TableFieldInfo As CYRIBEXSystemTableWrite.CYRIBEX_PG_TableFieldInfo = Nothing
+                        Dim ClsVal_CYRIBEX_PG_TableFieldInfo As CYRIBEXSystemTableWrite.NSD_PG_TableFieldInfo = Nothing
 
                         Dim Str_FieldName As String = ClsPub_SystemTableWrite.GetTableFieldName(TableNo, IntVal_ControlNo, ClsVal_CYRIBEX_PG_TableFieldInfo, IntVal_DataNo)
 
@@ -380,15 +380,15 @@ Partial Public Class SFrm_UriageGetMain
 
 
                             Select Case ClsVal_CYRIBEX_PG_TableFieldInfo.Int_ControlKind
-                                Case CYRIBEX_INPUT_CONTROL_KIND.Kind_TextBox '--------------------------------------------------------
+                                Case NSD_INPUT_CONTROL_KIND.Kind_TextBox '--------------------------------------------------------
 
                                     ' 追加?UpDate
-                                    If (ClsVal_CYRIBEX_PG_TableFieldInfo.Int_Specially_InputStyle And CYRIBEX_INPUT_SPECIALLY_STYLE.Style_SetComboBoxValue) Then
+                                    If (ClsVal_CYRIBEX_PG_TableFieldInfo.Int_Specially_InputStyle And NSD_INPUT_SPECIALLY_STYLE.Style_SetComboBoxValue) Then
                                         ' A combo item must be selected. If SelectedItem is
                                         ' Nothing, the member access throws and the remaining
                                         ' fields are not copied.
                                         ClsRef_Obj.GetType().GetField(Str_FieldName).SetValue(ClsRef_Obj, _
-                                                                            DirectCast(ClsVal_DKind.Cls_TextBox(IntVal_TableFieldIndex).SetComboBox.SelectedItem, CYRIBEX_PG_CtrlInfo.CYRIBEX_PG_HelpList_UseKindInfo).Int_UseKind)
+                                                                            DirectCast(ClsVal_DKind.Cls_TextBox(IntVal_TableFieldIndex).SetComboBox.SelectedItem, NSD_PG_CtrlInfo.NSD_PG_HelpList_UseKindInfo).Int_UseKind)
 
                                         ' Combo-box fields take only Int_UseKind and never the
                                         ' text, so the text path below is skipped.
@@ -397,7 +397,7 @@ Partial Public Class SFrm_UriageGetMain
                                     Dim Obj_Value As Object = ClsVal_DKind.Cls_TextBox(IntVal_TableFieldIndex).SetTextBox.Text
                                     ' Date text that parses is stored as "yyyy/MM/dd" under the
                                     ' invariant culture. Text that does not parse becomes Nothing.
-                                    If ClsVal_CYRIBEX_PG_TableFieldInfo.Txt_InputString = CYRIBEXTextBox.INPUT_STRING.DateNo Then
+                                    If ClsVal_CYRIBEX_PG_TableFieldInfo.Txt_InputString = NSDTextBox.INPUT_STRING.DateNo Then
                                         If Obj_Value IsNot Nothing Then
                                             If IsDate(Obj_Value) Then
                                                 Obj_Value = Format(CDate(Obj_Value), "yyyy/MM/dd")
@@ -410,7 +410,7 @@ Partial Public Class SFrm_UriageGetMain
                                     ' equal to Style_SetIDValue takes the Tag below. Any other
                                     ' style value keeps the text.
                                     Select Case ClsVal_CYRIBEX_PG_TableFieldInfo.Int_Specially_InputStyle
-                                        Case CYRIBEX_INPUT_SPECIALLY_STYLE.Style_SetComboBoxValue
+                                        Case NSD_INPUT_SPECIALLY_STYLE.Style_SetComboBoxValue
                                             Dim Str_ComboBoxContents As String = ClsVal_CYRIBEX_PG_TableFieldInfo.Str_ComboBoxContents
                                             If Obj_Value Is Nothing Then
                                                 Obj_Value = 0
@@ -418,7 +418,7 @@ Partial Public Class SFrm_UriageGetMain
                                                 ' ﾃｷｽﾄﾎﾞｯｸｽに数値が表示されているとき
                                                 Obj_Value = Convert.ToInt32(Obj_Value)
                                             End If
-                                        Case CYRIBEX_INPUT_SPECIALLY_STYLE.Style_SetIDValue
+                                        Case NSD_INPUT_SPECIALLY_STYLE.Style_SetIDValue
                                             ' 他のテーブルから値を読み込みテーブルに値を挿入するタイプのコントロール
                                             Obj_Value = ClsVal_DKind.Cls_TextBox(IntVal_TableFieldIndex).SetTextBox.Tag    ' 他のテーブルの参照キー値を読み込む
                                     End Select
@@ -431,7 +431,7 @@ Partial Public Class SFrm_UriageGetMain
                                     Obj_Value = ChangeValueType(CbxVal_FiledInfo, Obj_Value, False)
                                     CbxVal_FiledInfo.SetValue(ClsRef_Obj, Obj_Value)
 
-                                Case CYRIBEX_INPUT_CONTROL_KIND.Kind_CheckBox '--------------------------------------------------------
+                                Case NSD_INPUT_CONTROL_KIND.Kind_CheckBox '--------------------------------------------------------
                                     Dim Obj_Value As Object = Nothing
                                     Obj_Value = ClsVal_DKind.Cls_CheckBox(IntVal_TableFieldIndex).SetCheckBox.Checked
                                     Dim CbxVal_FiledInfo As System.Reflection.FieldInfo = ClsRef_Obj.GetType().GetField(Str_FieldName)

@@ -24,22 +24,22 @@ Partial Public Class SFrm_UriageGetMain
         Try
             Using MyDialogSettingFileList As New Dialog_SettingFileList
                 With MyDialogSettingFileList
-                    Dim BackupItemList As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouSettingFileListInfo = Nothing
+                    Dim BackupItemList As NSD_DenpyoDataInfo.NSD_DenpyouSettingFileListInfo = Nothing
                     ' A backup is taken only when a list with items exists. With no list, the
                     ' dialog is opened without SettingFileList being set.
                     If Mdl_SystemMain.ClsPub_DenpyouSettingFileList IsNot Nothing AndAlso Mdl_SystemMain.ClsPub_DenpyouSettingFileList.Cls_ItemList IsNot Nothing Then
-                        BackupItemList = New CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouSettingFileListInfo
+                        BackupItemList = New NSD_DenpyoDataInfo.NSD_DenpyouSettingFileListInfo
                         ReDim BackupItemList.Cls_ItemList(Mdl_SystemMain.ClsPub_DenpyouSettingFileList.Cls_ItemList.Length - 1)
                         For intLoop As Integer = 0 To BackupItemList.Cls_ItemList.Length - 1
-                            BackupItemList.Cls_ItemList(intLoop) = New CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouSettingFileInfo
+                            BackupItemList.Cls_ItemList(intLoop) = New NSD_DenpyoDataInfo.NSD_DenpyouSettingFileInfo
                             ' Each item is cloned on its own so the backup holds separate objects,
                             ' not the ones the dialog may change.
-                            BackupItemList.Cls_ItemList(intLoop) = DirectCast(Mdl_SystemMain.ClsPub_DenpyouSettingFileList.Cls_ItemList(intLoop).Clone(), CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouSettingFileInfo)
+                            BackupItemList.Cls_ItemList(intLoop) = DirectCast(Mdl_SystemMain.ClsPub_DenpyouSettingFileList.Cls_ItemList(intLoop).Clone(), NSD_DenpyoDataInfo.NSD_DenpyouSettingFileInfo)
                         Next
                         BackupItemList.IntCls_StartItemNo = Mdl_SystemMain.ClsPub_DenpyouSettingFileList.IntCls_StartItemNo
                         ' The dialog works on a clone of the list. The shared list is replaced
                         ' only on OK.
-                        .SettingFileList = DirectCast(Mdl_SystemMain.ClsPub_DenpyouSettingFileList.Clone(), CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouSettingFileListInfo)
+                        .SettingFileList = DirectCast(Mdl_SystemMain.ClsPub_DenpyouSettingFileList.Clone(), NSD_DenpyoDataInfo.NSD_DenpyouSettingFileListInfo)
 
                     End If
                     If .ShowDialog(Me) = _
@@ -55,7 +55,7 @@ Partial Public Class SFrm_UriageGetMain
                                 Mdl_SystemMain.ClsPub_DenpyouSettingFileList = Nothing
                             Else
                                 Mdl_SystemMain.ClsPub_DenpyouSettingFileList = _
-                                    DirectCast(.SettingFileList.Clone, CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouSettingFileListInfo)
+                                    DirectCast(.SettingFileList.Clone, NSD_DenpyoDataInfo.NSD_DenpyouSettingFileListInfo)
                             End If
                             ' The file is written before the combo is refreshed. If the write
                             ' throws, the shared list has already changed but the combo is not
@@ -76,7 +76,7 @@ Partial Public Class SFrm_UriageGetMain
                         ' copied back by index.
                         If BackupItemList IsNot Nothing Then
                             For intLoop As Integer = 0 To BackupItemList.Cls_ItemList.Length - 1
-                                Mdl_SystemMain.ClsPub_DenpyouSettingFileList.Cls_ItemList(intLoop) = DirectCast(BackupItemList.Cls_ItemList(intLoop).Clone(), CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouSettingFileInfo)
+                                Mdl_SystemMain.ClsPub_DenpyouSettingFileList.Cls_ItemList(intLoop) = DirectCast(BackupItemList.Cls_ItemList(intLoop).Clone(), NSD_DenpyoDataInfo.NSD_DenpyouSettingFileInfo)
                             Next
                             Mdl_SystemMain.ClsPub_DenpyouSettingFileList.IntCls_StartItemNo = BackupItemList.IntCls_StartItemNo
                         End If
@@ -231,7 +231,7 @@ Partial Public Class SFrm_UriageGetMain
     '
     '備考      :
     '----------------------------------------------------------------------------------
-    Private Sub SetReadDataLayoutInfo(ByVal ClsVal_DKind As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo)
+    Private Sub SetReadDataLayoutInfo(ByVal ClsVal_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo)
 
         Dim IntLocalLoopCount_A As Integer
         Dim IntLocalLoopCount_B As Integer
@@ -239,8 +239,8 @@ Partial Public Class SFrm_UriageGetMain
         Dim IntLocalLoopCount_D As Integer
         Dim IntLocalLoopCount_E As Integer
         Dim IntLocalRowCount As Integer
-        Dim ClsLocal_BaseItem As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item
-        Dim ClsLocal_SetItem As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item
+        Dim ClsLocal_BaseItem As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item
+        Dim ClsLocal_SetItem As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item
 
         Try
 
@@ -294,7 +294,7 @@ Partial Public Class SFrm_UriageGetMain
 
                                 For IntLocalLoopCount_E = 0 To .Cls_Conditions.Length - 1
 
-                                    ClsLocal_SetItem.Cls_Conditions(IntLocalLoopCount_E) = New CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item_Conditions
+                                    ClsLocal_SetItem.Cls_Conditions(IntLocalLoopCount_E) = New NSD_DenpyoDataInfo.NSD_DDI_DCI_Item_Conditions
                                     With ClsLocal_SetItem.Cls_Conditions(IntLocalLoopCount_E)
                                         .Str_Value = CloneStringValue(ClsLocal_BaseItem.Cls_Conditions(IntLocalLoopCount_E).Str_Value)
                                         .Int_FormulaNo = ClsLocal_BaseItem.Cls_Conditions(IntLocalLoopCount_E).Int_FormulaNo
@@ -302,7 +302,7 @@ Partial Public Class SFrm_UriageGetMain
                                         .Str_ChangeValue = CloneStringValue(ClsLocal_BaseItem.Cls_Conditions(IntLocalLoopCount_E).Str_ChangeValue)
                                     End With
 
-                                    Dim ClsLocal_DDI_Item As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item
+                                    Dim ClsLocal_DDI_Item As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item
                                     ' The target is looked up with the number still copied from
                                     ' the template. Its header style decides whether to shift, so
                                     ' this lookup must come before the shift.
@@ -315,7 +315,7 @@ Partial Public Class SFrm_UriageGetMain
                                         ' For example, with 5 items per row, a row 2 condition
                                         ' pointing at item 11 becomes 21. References to any other
                                         ' item keep pointing at that single item.
-                                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_HEADER_STYLE.Style_Meisai
+                                        Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai
 
                                             '行数を考慮し設定
                                             ClsLocal_SetItem.Cls_Conditions(IntLocalLoopCount_E).Int_Change_No = _
@@ -342,7 +342,7 @@ Partial Public Class SFrm_UriageGetMain
                         '連携表示設定を行う
 
                         With DirectCast(ClsVal_DKind.Cls_TextBox(IntLocalLoopCount_B).SetObject, _
-                                        SFrm_UriageGetMain.CYRIBEX_PG_Text_DenpyoInfo)
+                                        SFrm_UriageGetMain.NSD_PG_Text_DenpyoInfo)
                             '見出し参照設定を行う
                             .Cls_Item = ClsVal_DKind.Cls_Read_FileInfo.Cls_Csv_Info.Cls_DataChangeInfo.Cls_ItemList(.Int_ItemIndex)
                         End With
@@ -359,7 +359,7 @@ Partial Public Class SFrm_UriageGetMain
                         '連携表示設定を行う
 
                         With DirectCast(ClsVal_DKind.Cls_CheckBox(IntLocalLoopCount_B).SetObject, _
-                                        SFrm_UriageGetMain.CYRIBEX_PG_Text_DenpyoInfo)
+                                        SFrm_UriageGetMain.NSD_PG_Text_DenpyoInfo)
                             '見出し参照設定を行う
                             .Cls_Item = ClsVal_DKind.Cls_Read_FileInfo.Cls_Csv_Info.Cls_DataChangeInfo.Cls_ItemList(.Int_ItemIndex)
                         End With
@@ -375,27 +375,27 @@ Partial Public Class SFrm_UriageGetMain
             ' Each listed slip kind has its own slot, 1 to 9, in Cls_NoGroupItem. Kinds not listed
             ' use slot 0.
             Select Case ClsVal_DKind.Int_Kind
-                Case CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_KIND.D_Hyakaten_01
+                Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Hyakaten_01
                     IntLocalLoopCount_A = 1
-                Case CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_KIND.D_Hyakaten_02
+                Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Hyakaten_02
                     IntLocalLoopCount_A = 2
-                Case CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_KIND.D_Kagu
+                Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Kagu
                     IntLocalLoopCount_A = 3
-                Case CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_KIND.D_Kashi
+                Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Kashi
                     IntLocalLoopCount_A = 4
-                Case CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_KIND.D_Gyousai
+                Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Gyousai
                     IntLocalLoopCount_A = 5
-                Case CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_KIND.D_Type_C
+                Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Type_C
                     IntLocalLoopCount_A = 6
-                Case CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_KIND.D_Type_E
+                Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Type_E
                     IntLocalLoopCount_A = 7
-                Case CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_KIND.D_Sports
+                Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Sports
                     IntLocalLoopCount_A = 8
-                Case CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_KIND.D_Turnaround
+                Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Turnaround
                     IntLocalLoopCount_A = 9
             End Select
 
-            Dim CalcPrintInfo As CYRIBEXCalcPrintInfo = Nothing
+            Dim CalcPrintInfo As NSDCalcPrintInfo = Nothing
             If ClsVal_DKind.Cls_Read_FileInfo.Cls_GroupItemInfo.Cls_CalcPrintInfo IsNot Nothing Then
                 ' The group table gets its own copy from Clone rather than the instance held by
                 ' the read settings.
@@ -423,7 +423,7 @@ Partial Public Class SFrm_UriageGetMain
     '
     '備考      :
     '----------------------------------------------------------------------------------
-    Private Sub SetDenpyouKind(ByRef ClsRef_DKind As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo, ByVal IntVal_SetNo As Integer)
+    Private Sub SetDenpyouKind(ByRef ClsRef_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo, ByVal IntVal_SetNo As Integer)
 
         Try
 
@@ -486,7 +486,7 @@ Partial Public Class SFrm_UriageGetMain
                     Using MyDialogSelectDKind As New Dialog_SelectDenpyouKind
                         With MyDialogSelectDKind
                             .DKind = Cls_NowDenpyouKind
-                            .FormStyle = Dialog_SelectDenpyouKind.CYRIBEX_PG_SelectPrnFormStyle.Style_PrnCoord
+                            .FormStyle = Dialog_SelectDenpyouKind.NSD_PG_SelectPrnFormStyle.Style_PrnCoord
                             .SourceForm = Me
                             .PatternNo = Cmb_PrintPattern.SelectedIndex
                             '伝票排他番号が変更された時のイベントを設定する
@@ -511,7 +511,7 @@ Partial Public Class SFrm_UriageGetMain
                     With MyDialogPrnCoord
                         ' The exclusive number indexes both Cls_PrintInfo and
                         ' Cls_RunInfo.Cls_RunInfo, so it must be in range for both.
-                        Dim LocalPrintInfo As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo.CYRIBEX_PrintInfo = Cls_NowDenpyouKind.Cls_PrintInfo(IntCls_DenpyouExclusiveNo)
+                        Dim LocalPrintInfo As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo.NSD_PrintInfo = Cls_NowDenpyouKind.Cls_PrintInfo(IntCls_DenpyouExclusiveNo)
 
                         .DenpyouKind = Cls_NowDenpyouKind.Int_Kind
 
@@ -521,20 +521,20 @@ Partial Public Class SFrm_UriageGetMain
                         .RunInfo = Cls_NowDenpyouKind.Cls_RunInfo
                         ' The dialog edits clones. Cancel leaves the stored layout and printer
                         ' settings as they were.
-                        .PrintLayOutInfoList = DirectCast(LocalPrintInfo.Cls_PPI_List.Clone, CYRIBEXPrinterPrintInfo.CYRIBEX_P_LayoutInfo())
-                        .InitPrintLayOutInfo = DirectCast(LocalPrintInfo.Cls_PPI_InitData.Clone, CYRIBEXPrinterPrintInfo.CYRIBEX_P_LayoutInfo)
-                        .PrintSettingInfoList = DirectCast(LocalPrintInfo.Cls_Printer_SettingInfoList.Clone, CYRIBEXPrinterInfo.SettingInfo())
+                        .PrintLayOutInfoList = DirectCast(LocalPrintInfo.Cls_PPI_List.Clone, NSDPrinterPrintInfo.NSD_P_LayoutInfo())
+                        .InitPrintLayOutInfo = DirectCast(LocalPrintInfo.Cls_PPI_InitData.Clone, NSDPrinterPrintInfo.NSD_P_LayoutInfo)
+                        .PrintSettingInfoList = DirectCast(LocalPrintInfo.Cls_Printer_SettingInfoList.Clone, NSDPrinterInfo.SettingInfo())
                         .Event_P_PrintPreviewShow = LocalPrintInfo.Int_Instance_Event_PrintPreviewShow
                         .InformationFolder = LocalPrintInfo.Str_PrinterInformationFolder
                         If .ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
 
                             ' The results are cloned back so the stored lists do not share arrays
                             ' with the dialog, which is disposed after this block.
-                            LocalPrintInfo.Cls_PPI_List = DirectCast(.PrintLayOutInfoList.Clone, CYRIBEXPrinterPrintInfo.CYRIBEX_P_LayoutInfo())
-                            LocalPrintInfo.Cls_Printer_SettingInfoList = DirectCast(.PrintSettingInfoList.Clone, CYRIBEXPrinterInfo.SettingInfo())
+                            LocalPrintInfo.Cls_PPI_List = DirectCast(.PrintLayOutInfoList.Clone, NSDPrinterPrintInfo.NSD_P_LayoutInfo())
+                            LocalPrintInfo.Cls_Printer_SettingInfoList = DirectCast(.PrintSettingInfoList.Clone, NSDPrinterInfo.SettingInfo())
 
                             '印刷用の情報は変わった分書き込み最適化処理を行っても更新する
-                            Dim MyPrinterInfo As New CYRIBEXPrinterInfo
+                            Dim MyPrinterInfo As New NSDPrinterInfo
                             ' Layout and printer settings are written separately. If the first
                             ' write throws, the second is skipped, while the in-memory lists are
                             ' already updated.
@@ -585,7 +585,7 @@ Partial Public Class SFrm_UriageGetMain
     '
     '備考      :
     '----------------------------------------------------------------------------------
-    Private Sub TSMI_SerPrinter_Click_Sub(ByRef ClsRef_DKind As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo)
+    Private Sub TSMI_SerPrinter_Click_Sub(ByRef ClsRef_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo)
 
 
         Dim MyDataInfo As CYRIBEX_DenpyoDataInfo = Nothing
@@ -617,7 +617,7 @@ Partial Public Class SFrm_UriageGetMain
                         With MyDialogSelectDKind
                             .DKind = Cls_NowDenpyouKind
 
-                            .FormStyle = Dialog_SelectDenpyouKind.CYRIBEX_PG_SelectPrnFormStyle.Style_SetPrinter
+                            .FormStyle = Dialog_SelectDenpyouKind.NSD_PG_SelectPrnFormStyle.Style_SetPrinter
                             .PatternNo = Cmb_PrintPattern.SelectedIndex
                             .SourceForm = Me
                             '伝票排他番号が変更された時のイベントを設定する
@@ -638,7 +638,7 @@ Partial Public Class SFrm_UriageGetMain
 
                 Using MyDialogSetPrinter As New Dialog_SetPrinter
                     With MyDialogSetPrinter
-                        Dim LocalPrintInfo As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo.CYRIBEX_PrintInfo = ClsRef_DKind.Cls_PrintInfo(IntCls_DenpyouExclusiveNo)
+                        Dim LocalPrintInfo As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo.NSD_PrintInfo = ClsRef_DKind.Cls_PrintInfo(IntCls_DenpyouExclusiveNo)
 
                         .DenpyouKind = Cls_NowDenpyouKind.Int_Kind
 
@@ -646,17 +646,17 @@ Partial Public Class SFrm_UriageGetMain
                         .PatternNo = Cmb_PrintPattern.SelectedIndex
                         .DenpyouName = ClsRef_DKind.Cls_RunInfo.Cls_RunInfo(IntCls_DenpyouExclusiveNo).Str_DenpyouPaperName
                         .RunInfo = ClsRef_DKind.Cls_RunInfo
-                        .PrintSettingInfoList = DirectCast(LocalPrintInfo.Cls_Printer_SettingInfoList.Clone, CYRIBEXPrinterInfo.SettingInfo())
-                        .PrintLayoutInfoList = DirectCast(LocalPrintInfo.Cls_PPI_List.Clone, CYRIBEXPrinterPrintInfo.CYRIBEX_P_LayoutInfo())
-                        .InitPrintLayOutInfo = DirectCast(LocalPrintInfo.Cls_PPI_InitData.Clone, CYRIBEXPrinterPrintInfo.CYRIBEX_P_LayoutInfo)
+                        .PrintSettingInfoList = DirectCast(LocalPrintInfo.Cls_Printer_SettingInfoList.Clone, NSDPrinterInfo.SettingInfo())
+                        .PrintLayoutInfoList = DirectCast(LocalPrintInfo.Cls_PPI_List.Clone, NSDPrinterPrintInfo.NSD_P_LayoutInfo())
+                        .InitPrintLayOutInfo = DirectCast(LocalPrintInfo.Cls_PPI_InitData.Clone, NSDPrinterPrintInfo.NSD_P_LayoutInfo)
 
                         .Event_P_PrintPreviewShow = LocalPrintInfo.Int_Instance_Event_PrintPreviewShow
                         If .ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
 
-                            LocalPrintInfo.Cls_PPI_List = DirectCast(.PrintLayoutInfoList.Clone, CYRIBEXPrinterPrintInfo.CYRIBEX_P_LayoutInfo())
-                            LocalPrintInfo.Cls_Printer_SettingInfoList = DirectCast(.PrintSettingInfoList.Clone, CYRIBEXPrinterInfo.SettingInfo())
+                            LocalPrintInfo.Cls_PPI_List = DirectCast(.PrintLayoutInfoList.Clone, NSDPrinterPrintInfo.NSD_P_LayoutInfo())
+                            LocalPrintInfo.Cls_Printer_SettingInfoList = DirectCast(.PrintSettingInfoList.Clone, NSDPrinterInfo.SettingInfo())
 
-                            Dim MyPrinterInfo As New CYRIBEXPrinterInfo
+                            Dim MyPrinterInfo As New NSDPrinterInfo
                             ' Both lists are saved to the printer information folder after OK.
                             ' Nothing is written on cancel.
                             MyPrinterInfo.WriteInfo_PrinterLayOut(LocalPrintInfo.Str_PrinterInformationFolder, -1, LocalPrintInfo.Cls_PPI_List)

@@ -206,12 +206,12 @@ Partial Public Class SFrm_UriageGetMain
     '--------------------------------------------------------------------------------
     Private Sub SetTabInitInfo(ByRef CtrlRef_Tab As TabControl)
         Try
-            Dim CtrlTag As CYRIBEX_PG_TagItemSize
+            Dim CtrlTag As NSD_PG_TagItemSize
 
             If CtrlRef_Tab.Tag Is Nothing Then
-                CtrlRef_Tab.Tag = New CYRIBEX_PG_TagItemSize
+                CtrlRef_Tab.Tag = New NSD_PG_TagItemSize
             End If
-            CtrlTag = CType(CtrlRef_Tab.Tag, CYRIBEX_PG_TagItemSize)
+            CtrlTag = CType(CtrlRef_Tab.Tag, NSD_PG_TagItemSize)
 
             With CtrlTag
                 ' One Bounds and one SetBound entry per tab page; Preserve keeps existing entries.

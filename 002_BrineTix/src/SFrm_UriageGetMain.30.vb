@@ -22,7 +22,7 @@ Partial Public Class SFrm_UriageGetMain
     '   戻り値：なし
     '   機能説明：指定の明細フィールドに指定の文字列を設定する
     '*-------------------------------------------------------------------------------
-    Private Sub SetControl_TextValue(ByRef ClsRef_DKind As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo,
+    Private Sub SetControl_TextValue(ByRef ClsRef_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo,
                                      ByVal IntVal_SetIndex As Integer, ByVal StrVal_SetData As String)
 
         ' Writes one value into the text box at IntVal_SetIndex of the given slip kind. Any
@@ -34,12 +34,12 @@ Partial Public Class SFrm_UriageGetMain
             '
             '   （構造体方式⇒クラス変換　2010/11/15）
             '----------------------------------------------------------------------
-            Dim Cls_FieldInfo As CYRIBEXSystemTableWrite.CYRIBEX_PG_TableFieldInfo = Nothing
+            Dim Cls_FieldInfo As CYRIBEXSystemTableWrite.NSD_PG_TableFieldInfo = Nothing
 
             '----------------------------------------------------------------------
             '   納品伝票情報：テキストボックス
             '----------------------------------------------------------------------
-            Dim Cls_TextBox As CYRIBEXCtrl.CYRIBEXTextBox = Nothing
+            Dim Cls_TextBox As CYRIBEXCtrl.NSDTextBox = Nothing
 
             '----------------------------------------------------------------------
             '   変換バッファ
@@ -48,24 +48,24 @@ Partial Public Class SFrm_UriageGetMain
 
             Dim Obj_Data As Object = Nothing
             Dim Int_Cnt As Integer = 0
-            Dim ENu_File_No As CYRIBEXDataFile.CYRIBEX_FILE_NO = Nothing
+            Dim ENu_File_No As NSDDataFile.NSD_FILE_NO = Nothing
 
             Dim Str_Value As String = Nothing
 
-            Dim Cls_Link_Info As CYRIBEX_PG_CtrlInfo.CYRIBEX_PG_Text_LinkInfo = Nothing
-            Dim Cls_Link_Label_Info2 As CYRIBEX_PG_CtrlInfo.CYRIBEX_PG_LINK_LABEL_INFO = Nothing
+            Dim Cls_Link_Info As NSD_PG_CtrlInfo.NSD_PG_Text_LinkInfo = Nothing
+            Dim Cls_Link_Label_Info2 As NSD_PG_CtrlInfo.NSD_PG_LINK_LABEL_INFO = Nothing
             Dim Int_Cnt2 As Integer = 0
             '----------------------------------------------------------------------
 
             Cls_TextBox = ClsRef_DKind.Cls_TextBox(IntVal_SetIndex)
             ' SetObject must be a CYRIBEX_PG_Text_DenpyoInfo. With any other type DirectCast
             ' throws and the box is left unchanged.
-            Cls_FieldInfo = DirectCast(Cls_TextBox.SetObject, SFrm_UriageGetMain.CYRIBEX_PG_Text_DenpyoInfo).Cls_FieldInfo
+            Cls_FieldInfo = DirectCast(Cls_TextBox.SetObject, SFrm_UriageGetMain.NSD_PG_Text_DenpyoInfo).Cls_FieldInfo
 
             ' Only Style_SetIDValue fields treat the value as a record ID to look up. Every other
             ' style shows the text as given.
             Select Case Cls_FieldInfo.Int_Specially_InputStyle
-                Case CYRIBEXSystemTableWrite.CYRIBEX_INPUT_SPECIALLY_STYLE.Style_SetIDValue
+                Case CYRIBEXSystemTableWrite.NSD_INPUT_SPECIALLY_STYLE.Style_SetIDValue
 
                     'リンクテーブルの内容取得
 
@@ -97,7 +97,7 @@ Partial Public Class SFrm_UriageGetMain
 
                         ' Int_LinkTableNo picks the entry in UseTableName, and that entry's FileNo
                         ' is the file read below.
-                        ENu_File_No = (DirectCast(Mdl_Common.ClsPub_DataFile.UseTableName.Item(Cls_FieldInfo.Int_LinkTableNo), CYRIBEXDataFile.CYRIBEX_DataFileInfoName).FileNo)
+                        ENu_File_No = (DirectCast(Mdl_Common.ClsPub_DataFile.UseTableName.Item(Cls_FieldInfo.Int_LinkTableNo), NSDDataFile.NSD_DataFileInfoName).FileNo)
 
                         ' The lines below rely on Read_DataFile leaving the found record in
                         ' Obj_Data. If the read fails, the box keeps its previous text and Tag.
@@ -120,14 +120,14 @@ Partial Public Class SFrm_UriageGetMain
                             If Cls_TextBox.SetLinkInfoObject Is Nothing = False Then
                                 ' Any other type of link object is ignored, so no label is
                                 ' touched.
-                                If TypeOf (Cls_TextBox.SetLinkInfoObject) Is CYRIBEX_PG_CtrlInfo.CYRIBEX_PG_Text_LinkInfo Then
+                                If TypeOf (Cls_TextBox.SetLinkInfoObject) Is NSD_PG_CtrlInfo.NSD_PG_Text_LinkInfo Then
                                     Cls_Link_Info = Cls_TextBox.SetLinkInfoObject
 
                                     If Cls_Link_Info.Cls_LinkLabelList Is Nothing = False Then
                                         ' An empty label list runs no passes.
                                         For Int_Cnt2 = 0 To Cls_Link_Info.Cls_LinkLabelList.Count - 1
                                             If Cls_Link_Info.Cls_LinkLabelList(Int_Cnt2) Is Nothing = False Then
-                                                Cls_Link_Label_Info2 = DirectCast(Cls_Link_Info.Cls_LinkLabelList(Int_Cnt2), CYRIBEX_PG_CtrlInfo.CYRIBEX_PG_LINK_LABEL_INFO)
+                                                Cls_Link_Label_Info2 = DirectCast(Cls_Link_Info.Cls_LinkLabelList(Int_Cnt2), NSD_PG_CtrlInfo.NSD_PG_LINK_LABEL_INFO)
 
                                                 ' Only labels tied to the same link table as this
                                                 ' field are filled from this record. Labels for
@@ -187,19 +187,19 @@ Partial Public Class SFrm_UriageGetMain
         ' with this ID. The boxes are always looked up through the Gyousai header layout, whatever
         ' kind Cls_NowDenpyouKind holds.
         Try
-            Dim Cls_FileInfo As CYRIBEXDataFile.CYRIBEX_DataFileInfo = Nothing
+            Dim Cls_FileInfo As NSDDataFile.NSD_DataFileInfo = Nothing
             Dim Obj_Data As Object = Nothing
             Dim Int_Cnt As Integer = 0
             Dim Int_ID As Long = 0
-            Dim Cls_TableInfo As CYRIBEXSystemTableWrite.CYRIBEXTableItemIndexInfo = Nothing
+            Dim Cls_TableInfo As CYRIBEXSystemTableWrite.NSDTableItemIndexInfo = Nothing
             Dim Int_SetIndex As Integer = 0
             Dim Str_SetVal As String = Nothing
-            Dim Enm_ItemName As CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Gyousai_Info_TextIndex = Nothing
+            Dim Enm_ItemName As CYRIBEXSystemTableWrite.NSD_Uriage_Header_Gyousai_Info_TextIndex = Nothing
 
             Obj_Data = Nothing
             ' FileNo for the read comes from the file info of Tbl_Otodokeinfo, not from a link
             ' table setting.
-            Cls_FileInfo = Mdl_Common.ClsPub_DataFile.GetFileInfo(CYRIBEXDataFile.CYRIBEX_FILE_NO.Tbl_Otodokeinfo)
+            Cls_FileInfo = Mdl_Common.ClsPub_DataFile.GetFileInfo(NSDDataFile.NSD_FILE_NO.Tbl_Otodokeinfo)
             Int_Cnt = 0
             Int_ID = IntVal_ID
             ' If no record is read, no box is changed.
@@ -207,18 +207,18 @@ Partial Public Class SFrm_UriageGetMain
                 '----------------------------------------------------------------------
                 '   マスタデータエリア
                 '----------------------------------------------------------------------
-                Cls_TableInfo = Mdl_Common.ClsPub_SystemTableWrite.get_TableCtrlIndex(CYRIBEXSystemTable.TableNo.Tbl_UriageDenpyou, CInt(CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Denpyou_Head_Index.Type_GyousaiInfo))
+                Cls_TableInfo = Mdl_Common.ClsPub_SystemTableWrite.get_TableCtrlIndex(CYRIBEXSystemTable.TableNo.Tbl_UriageDenpyou, CInt(CYRIBEXSystemTableWrite.NSD_Uriage_Denpyou_Head_Index.Type_GyousaiInfo))
 
-                Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Gyousai_Info_TextIndex.Txt_JisyaDenpyouNo
+                Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Gyousai_Info_TextIndex.Txt_JisyaDenpyouNo
 
                 Int_SetIndex = 0
                 Str_SetVal = Nothing
 
                 ' A record of any other type makes DirectCast throw, and then no box is set.
-                Dim Cls_Data As CYRIBEXSystemTable.CYRIBEXTbl_OtodokeInfo = DirectCast(Obj_Data, CYRIBEXSystemTable.CYRIBEXTbl_OtodokeInfo)
+                Dim Cls_Data As NSDSystemTable.NSDTbl_OtodokeInfo = DirectCast(Obj_Data, NSDSystemTable.NSDTbl_OtodokeInfo)
 
                 '納品先
-                Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Gyousai_Info_TextIndex.Txt_OtodokesakiCode
+                Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Gyousai_Info_TextIndex.Txt_OtodokesakiCode
                 ' The code box gets the ID as text, so ID 125 becomes "125". If that box is a
                 ' Style_SetIDValue field, SetControl_TextValue reads the linked record again from
                 ' that text.
@@ -228,12 +228,12 @@ Partial Public Class SFrm_UriageGetMain
                 ' after setting each box.
                 SetControl_TextValue(Cls_NowDenpyouKind, Int_SetIndex, Str_SetVal)
 
-                Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Gyousai_Info_TextIndex.Txt_OtodokesakiName
+                Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Gyousai_Info_TextIndex.Txt_OtodokesakiName
                 Str_SetVal = Cls_Data.Str_Name
                 Int_SetIndex = Cls_TableInfo.Items(CInt(Enm_ItemName))
                 SetControl_TextValue(Cls_NowDenpyouKind, Int_SetIndex, Str_SetVal)
 
-                Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Gyousai_Info_TextIndex.Txt_OtodokesakiAddress
+                Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Gyousai_Info_TextIndex.Txt_OtodokesakiAddress
                 Str_SetVal = Cls_Data.Str_Address
                 Int_SetIndex = Cls_TableInfo.Items(CInt(Enm_ItemName))
                 SetControl_TextValue(Cls_NowDenpyouKind, Int_SetIndex, Str_SetVal)
@@ -260,7 +260,7 @@ Partial Public Class SFrm_UriageGetMain
     '   戻り値：なし
     '   機能説明：指定されたコントロールに送信顧客情報を設定する
     '*-------------------------------------------------------------------------------
-    Private Sub SetControl_CustomerInfo_Gyousai(ByRef ClsRef_DKind As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo, ByVal ClsVal_CustomerInfo As CYRIBEXSystemTable.CYRIBEXTbl_CustomerGyousaiInfo)
+    Private Sub SetControl_CustomerInfo_Gyousai(ByRef ClsRef_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo, ByVal ClsVal_CustomerInfo As NSDSystemTable.NSDTbl_CustomerGyousaiInfo)
 
         ' Copies the Gyousai customer record into ten header boxes, in the order of the Case
         ' numbers.
@@ -268,23 +268,23 @@ Partial Public Class SFrm_UriageGetMain
             '----------------------------------------------------------------------------
             '   その他のテーブル情報
             '----------------------------------------------------------------------------
-            Dim Cls_TableInfo As CYRIBEXSystemTableWrite.CYRIBEXTableItemIndexInfo = Nothing
+            Dim Cls_TableInfo As CYRIBEXSystemTableWrite.NSDTableItemIndexInfo = Nothing
 
             Dim Int_Cnt As Integer = 0
             Dim IntTmp_SetIndex As Integer = 0
-            Dim Enm_ItemName As CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Gyousai_Info_TextIndex = Nothing
-            Dim Cls_Data As CYRIBEXSystemTable.CYRIBEXTbl_CustomerGyousaiInfo = Nothing
+            Dim Enm_ItemName As CYRIBEXSystemTableWrite.NSD_Uriage_Header_Gyousai_Info_TextIndex = Nothing
+            Dim Cls_Data As NSDSystemTable.NSDTbl_CustomerGyousaiInfo = Nothing
 
-            Cls_TableInfo = Mdl_Common.ClsPub_SystemTableWrite.get_TableCtrlIndex(CYRIBEXSystemTable.TableNo.Tbl_UriageDenpyou, CInt(CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Denpyou_Head_Index.Type_GyousaiInfo))
+            Cls_TableInfo = Mdl_Common.ClsPub_SystemTableWrite.get_TableCtrlIndex(CYRIBEXSystemTable.TableNo.Tbl_UriageDenpyou, CInt(CYRIBEXSystemTableWrite.NSD_Uriage_Denpyou_Head_Index.Type_GyousaiInfo))
 
             Int_Cnt = 0
             IntTmp_SetIndex = 0
-            Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Gyousai_Info_TextIndex.Txt_JisyaDenpyouNo
+            Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Gyousai_Info_TextIndex.Txt_JisyaDenpyouNo
             Cls_Data = ClsVal_CustomerInfo
             ' A Nothing record is replaced by a new empty instance, so every box is still written,
             ' using that instance's field values.
             If Cls_Data Is Nothing = True Then
-                Cls_Data = New CYRIBEXSystemTable.CYRIBEXTbl_CustomerGyousaiInfo
+                Cls_Data = New NSDSystemTable.NSDTbl_CustomerGyousaiInfo
             End If
 
             ' Each pass maps Int_Cnt to one layout item and its value. The first Int_Cnt with no
@@ -297,45 +297,45 @@ Partial Public Class SFrm_UriageGetMain
 
                     Case 0
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Gyousai_Info_TextIndex.Txt_TokuisakiName
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Gyousai_Info_TextIndex.Txt_TokuisakiName
                         Str_SetVal = Cls_Data.Str_Name
                     '----------------------------------------------------------------------
                     Case 1
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Gyousai_Info_TextIndex.Txt_OtodokesakiCode
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Gyousai_Info_TextIndex.Txt_OtodokesakiCode
                         Str_SetVal = Cls_Data.Str_OtodokeCode
                     '----------------------------------------------------------------------
                     Case 2
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Gyousai_Info_TextIndex.Txt_OtodokesakiName
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Gyousai_Info_TextIndex.Txt_OtodokesakiName
                         Str_SetVal = Cls_Data.Str_OtodokeName
                     Case 3
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Gyousai_Info_TextIndex.Txt_OtodokesakiAddress
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Gyousai_Info_TextIndex.Txt_OtodokesakiAddress
                         Str_SetVal = Cls_Data.Str_OtodokeAddress
                     Case 4
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Gyousai_Info_TextIndex.Txt_TorihikisakiName
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Gyousai_Info_TextIndex.Txt_TorihikisakiName
                         Str_SetVal = Cls_Data.Str_TName
                     Case 5
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Gyousai_Info_TextIndex.Txt_TorihikisakiKbun
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Gyousai_Info_TextIndex.Txt_TorihikisakiKbun
                         Str_SetVal = Cls_Data.Str_TKbn
 
                     Case 6
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Gyousai_Info_TextIndex.Txt_BunruiCode
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Gyousai_Info_TextIndex.Txt_BunruiCode
                         Str_SetVal = Cls_Data.Str_BunruiCode
                     Case 7
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Gyousai_Info_TextIndex.Txt_DenpyouKbn
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Gyousai_Info_TextIndex.Txt_DenpyouKbn
                         Str_SetVal = Cls_Data.Str_DenpyouKbn
                     Case 8
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Gyousai_Info_TextIndex.Txt_TorihikisakiCode
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Gyousai_Info_TextIndex.Txt_TorihikisakiCode
                         Str_SetVal = Cls_Data.Str_TCode
                     Case 9
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Gyousai_Info_TextIndex.Txt_MeisaiBikou
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Gyousai_Info_TextIndex.Txt_MeisaiBikou
                         Str_SetVal = Cls_Data.Str_MeisaiBikou
 
                     ' Reached when Int_Cnt is 10, after items 0 to 9.
@@ -371,24 +371,24 @@ Partial Public Class SFrm_UriageGetMain
     '   戻り値：なし
     '   機能説明：指定されたコントロールに送信顧客情報を設定する
     '*-------------------------------------------------------------------------------
-    Private Sub SetControl_CustomerInfo_Type_C(ByRef ClsRef_DKind As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo, ByVal ClsVal_CustomerInfo As CYRIBEXSystemTable.CYRIBEXTbl_CustomerTypeCInfo)
+    Private Sub SetControl_CustomerInfo_Type_C(ByRef ClsRef_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo, ByVal ClsVal_CustomerInfo As NSDSystemTable.NSDTbl_CustomerTypeCInfo)
 
         ' Copies the type C customer record into four header boxes, in Case order.
         Try
             '----------------------------------------------------------------------------
             '   その他のテーブル情報
             '----------------------------------------------------------------------------
-            Dim Cls_TableInfo As CYRIBEXSystemTableWrite.CYRIBEXTableItemIndexInfo = Nothing
+            Dim Cls_TableInfo As CYRIBEXSystemTableWrite.NSDTableItemIndexInfo = Nothing
 
             Dim Int_Cnt As Integer = 0
             Dim IntTmp_SetIndex As Integer = 0
-            Dim Enm_ItemName As CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_TypeC_Info_TextIndex = Nothing
-            Dim Cls_Data As CYRIBEXSystemTable.CYRIBEXTbl_CustomerTypeCInfo = Nothing
+            Dim Enm_ItemName As CYRIBEXSystemTableWrite.NSD_Uriage_Header_TypeC_Info_TextIndex = Nothing
+            Dim Cls_Data As NSDSystemTable.NSDTbl_CustomerTypeCInfo = Nothing
 
             '----------------------------------------------------------------------------
             '   テーブル制御情報の取得
             '----------------------------------------------------------------------------
-            Cls_TableInfo = Mdl_Common.ClsPub_SystemTableWrite.get_TableCtrlIndex(CYRIBEXSystemTable.TableNo.Tbl_UriageDenpyou, CInt(CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Denpyou_Head_Index.Type_C_Info))
+            Cls_TableInfo = Mdl_Common.ClsPub_SystemTableWrite.get_TableCtrlIndex(CYRIBEXSystemTable.TableNo.Tbl_UriageDenpyou, CInt(CYRIBEXSystemTableWrite.NSD_Uriage_Denpyou_Head_Index.Type_C_Info))
 
             '----------------------------------------------------------------------------
             '   コントロールインデックス制御
@@ -396,12 +396,12 @@ Partial Public Class SFrm_UriageGetMain
             Int_Cnt = 0
             IntTmp_SetIndex = 0
 
-            Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_TypeC_Info_TextIndex.Txt_JisyaDenpyouNo
+            Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_TypeC_Info_TextIndex.Txt_JisyaDenpyouNo
             Cls_Data = ClsVal_CustomerInfo
             ' A Nothing record is replaced by a new empty instance, so all four boxes are still
             ' written.
             If Cls_Data Is Nothing = True Then
-                Cls_Data = New CYRIBEXSystemTable.CYRIBEXTbl_CustomerTypeCInfo
+                Cls_Data = New NSDSystemTable.NSDTbl_CustomerTypeCInfo
             End If
 
             ' The loop ends at the first Int_Cnt with no Case. Case numbers must stay consecutive
@@ -413,19 +413,19 @@ Partial Public Class SFrm_UriageGetMain
 
                     Case 0
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_TypeC_Info_TextIndex.Txt_TokuisakiName
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_TypeC_Info_TextIndex.Txt_TokuisakiName
                         Str_SetVal = Cls_Data.Str_Name
                     Case 1
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_TypeC_Info_TextIndex.Txt_TorihikisakiName
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_TypeC_Info_TextIndex.Txt_TorihikisakiName
                         Str_SetVal = Cls_Data.Str_TName
                     Case 2
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_TypeC_Info_TextIndex.Txt_BunruiCodeA
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_TypeC_Info_TextIndex.Txt_BunruiCodeA
                         Str_SetVal = Cls_Data.Str_BunruiCodeA
                     Case 3
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_TypeC_Info_TextIndex.Txt_BunruiCodeB
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_TypeC_Info_TextIndex.Txt_BunruiCodeB
                         Str_SetVal = Cls_Data.Str_BunruiCodeB
                     Case Else
 
@@ -459,24 +459,24 @@ Partial Public Class SFrm_UriageGetMain
     '   戻り値：なし
     '   機能説明：指定されたコントロールに送信顧客情報を設定する
     '*-------------------------------------------------------------------------------
-    Private Sub SetControl_CustomerInfo_Type_E(ByRef ClsRef_DKind As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo, ByVal ClsVal_CustomerInfo As CYRIBEXSystemTable.CYRIBEXTbl_CustomerTypeEInfo)
+    Private Sub SetControl_CustomerInfo_Type_E(ByRef ClsRef_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo, ByVal ClsVal_CustomerInfo As NSDSystemTable.NSDTbl_CustomerTypeEInfo)
 
         ' Copies the type E customer record into ten header boxes, in Case order.
         Try
             '----------------------------------------------------------------------------
             '   その他のテーブル情報
             '----------------------------------------------------------------------------
-            Dim Cls_TableInfo As CYRIBEXSystemTableWrite.CYRIBEXTableItemIndexInfo = Nothing
+            Dim Cls_TableInfo As CYRIBEXSystemTableWrite.NSDTableItemIndexInfo = Nothing
 
             Dim Int_Cnt As Integer = 0
             Dim IntTmp_SetIndex As Integer = 0
-            Dim Enm_ItemName As CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_TypeE_Info_TextIndex = Nothing
-            Dim Cls_Data As CYRIBEXSystemTable.CYRIBEXTbl_CustomerTypeEInfo = Nothing
+            Dim Enm_ItemName As CYRIBEXSystemTableWrite.NSD_Uriage_Header_TypeE_Info_TextIndex = Nothing
+            Dim Cls_Data As NSDSystemTable.NSDTbl_CustomerTypeEInfo = Nothing
 
             '----------------------------------------------------------------------------
             '   テーブル制御情報の取得
             '----------------------------------------------------------------------------
-            Cls_TableInfo = Mdl_Common.ClsPub_SystemTableWrite.get_TableCtrlIndex(CYRIBEXSystemTable.TableNo.Tbl_UriageDenpyou, CInt(CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Denpyou_Head_Index.Type_E_Info))
+            Cls_TableInfo = Mdl_Common.ClsPub_SystemTableWrite.get_TableCtrlIndex(CYRIBEXSystemTable.TableNo.Tbl_UriageDenpyou, CInt(CYRIBEXSystemTableWrite.NSD_Uriage_Denpyou_Head_Index.Type_E_Info))
 
             '----------------------------------------------------------------------------
             '   コントロールインデックス制御
@@ -484,12 +484,12 @@ Partial Public Class SFrm_UriageGetMain
             Int_Cnt = 0
             IntTmp_SetIndex = 0
 
-            Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_TypeE_Info_TextIndex.Txt_JisyaDenpyouNo
+            Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_TypeE_Info_TextIndex.Txt_JisyaDenpyouNo
             Cls_Data = ClsVal_CustomerInfo
             ' A Nothing record is replaced by a new empty instance, so all ten boxes are still
             ' written.
             If Cls_Data Is Nothing = True Then
-                Cls_Data = New CYRIBEXSystemTable.CYRIBEXTbl_CustomerTypeEInfo
+                Cls_Data = New NSDSystemTable.NSDTbl_CustomerTypeEInfo
             End If
 
             ' The loop ends at the first Int_Cnt with no Case, here 10.
@@ -500,47 +500,47 @@ Partial Public Class SFrm_UriageGetMain
 
                     Case 0
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_TypeE_Info_TextIndex.Txt_TokuisakiName
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_TypeE_Info_TextIndex.Txt_TokuisakiName
                         Str_SetVal = Cls_Data.Str_Name
                     Case 1
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_TypeE_Info_TextIndex.Txt_NouhinArea
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_TypeE_Info_TextIndex.Txt_NouhinArea
                         Str_SetVal = Cls_Data.Str_NouhinArea
 
                     Case 2
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_TypeE_Info_TextIndex.Txt_TorihikisakiCode
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_TypeE_Info_TextIndex.Txt_TorihikisakiCode
                         Str_SetVal = Cls_Data.Str_TCode
 
                     Case 3
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_TypeE_Info_TextIndex.Txt_TorihikisakiName
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_TypeE_Info_TextIndex.Txt_TorihikisakiName
                         Str_SetVal = Cls_Data.Str_TName
                     Case 4
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_TypeE_Info_TextIndex.Txt_OderName
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_TypeE_Info_TextIndex.Txt_OderName
                         Str_SetVal = Cls_Data.Str_Hatyuusya
 
                     Case 5
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_TypeE_Info_TextIndex.Txt_NouhinKbn
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_TypeE_Info_TextIndex.Txt_NouhinKbn
                         Str_SetVal = Cls_Data.Str_NouhinKbn
                     Case 6
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_TypeE_Info_TextIndex.Txt_OderShopCode
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_TypeE_Info_TextIndex.Txt_OderShopCode
                         Str_SetVal = Cls_Data.Str_HatyutenCode
 
                     Case 7
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_TypeE_Info_TextIndex.Txt_OderShopName
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_TypeE_Info_TextIndex.Txt_OderShopName
                         Str_SetVal = Cls_Data.Str_HatyutenName
 
                     Case 8
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_TypeE_Info_TextIndex.Txt_JuryoukakuninCode
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_TypeE_Info_TextIndex.Txt_JuryoukakuninCode
                         Str_SetVal = Cls_Data.Str_JyuryouCheckCode
                     Case 9
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_TypeE_Info_TextIndex.Txt_JuryoukakuninName
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_TypeE_Info_TextIndex.Txt_JuryoukakuninName
                         Str_SetVal = Cls_Data.Str_JyuryouCheckName
                     Case Else
 
@@ -575,24 +575,24 @@ Partial Public Class SFrm_UriageGetMain
     '   戻り値：なし
     '   機能説明：指定されたコントロールに送信顧客情報を設定する
     '*-------------------------------------------------------------------------------
-    Private Sub SetControl_CustomerInfo_Sports(ByRef ClsRef_DKind As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo, ByVal ClsVal_CustomerInfo As CYRIBEXSystemTable.CYRIBEXTbl_CustomerSportsInfo)
+    Private Sub SetControl_CustomerInfo_Sports(ByRef ClsRef_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo, ByVal ClsVal_CustomerInfo As NSDSystemTable.NSDTbl_CustomerSportsInfo)
 
         ' Copies the sports customer record into eight header boxes, in Case order.
         Try
             '----------------------------------------------------------------------------
             '   その他のテーブル情報
             '----------------------------------------------------------------------------
-            Dim Cls_TableInfo As CYRIBEXSystemTableWrite.CYRIBEXTableItemIndexInfo = Nothing
+            Dim Cls_TableInfo As CYRIBEXSystemTableWrite.NSDTableItemIndexInfo = Nothing
 
             Dim Int_Cnt As Integer = 0
             Dim IntTmp_SetIndex As Integer = 0
-            Dim Enm_ItemName As CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Sports_Info_TextIndex = Nothing
-            Dim Cls_Data As CYRIBEXSystemTable.CYRIBEXTbl_CustomerSportsInfo = Nothing
+            Dim Enm_ItemName As CYRIBEXSystemTableWrite.NSD_Uriage_Header_Sports_Info_TextIndex = Nothing
+            Dim Cls_Data As NSDSystemTable.NSDTbl_CustomerSportsInfo = Nothing
 
             '----------------------------------------------------------------------------
             '   テーブル制御情報の取得
             '----------------------------------------------------------------------------
-            Cls_TableInfo = Mdl_Common.ClsPub_SystemTableWrite.get_TableCtrlIndex(CYRIBEXSystemTable.TableNo.Tbl_UriageDenpyou, CInt(CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Denpyou_Head_Index.Type_Sports_Info))
+            Cls_TableInfo = Mdl_Common.ClsPub_SystemTableWrite.get_TableCtrlIndex(CYRIBEXSystemTable.TableNo.Tbl_UriageDenpyou, CInt(CYRIBEXSystemTableWrite.NSD_Uriage_Denpyou_Head_Index.Type_Sports_Info))
 
             '----------------------------------------------------------------------------
             '   コントロールインデックス制御
@@ -600,12 +600,12 @@ Partial Public Class SFrm_UriageGetMain
             Int_Cnt = 0
             IntTmp_SetIndex = 0
 
-            Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Sports_Info_TextIndex.Txt_JisyaDenpyouNo
+            Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Sports_Info_TextIndex.Txt_JisyaDenpyouNo
             Cls_Data = ClsVal_CustomerInfo
             ' A Nothing record is replaced by a new empty instance, so all eight boxes are still
             ' written.
             If Cls_Data Is Nothing = True Then
-                Cls_Data = New CYRIBEXSystemTable.CYRIBEXTbl_CustomerSportsInfo
+                Cls_Data = New NSDSystemTable.NSDTbl_CustomerSportsInfo
             End If
 
             Do
@@ -615,38 +615,38 @@ Partial Public Class SFrm_UriageGetMain
 
                     Case 0
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Sports_Info_TextIndex.Txt_DenpyouSubKind
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Sports_Info_TextIndex.Txt_DenpyouSubKind
                         ' The integer style is shown as its decimal text, so 3 becomes "3". If
                         ' this box is a Style_SetIDValue field, "0" takes the empty-link branch.
                         Str_SetVal = CStr(Cls_Data.Int_Denpyou_Style)
                     Case 1
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Sports_Info_TextIndex.Txt_TokuisakiName
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Sports_Info_TextIndex.Txt_TokuisakiName
                         Str_SetVal = Cls_Data.Str_Name
 
 
                     Case 2
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Sports_Info_TextIndex.Txt_Title_Field_A
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Sports_Info_TextIndex.Txt_Title_Field_A
                         Str_SetVal = Cls_Data.Str_A_Title
                     Case 3
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Sports_Info_TextIndex.Txt_Contens_Field_A
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Sports_Info_TextIndex.Txt_Contens_Field_A
                         Str_SetVal = Cls_Data.Str_A_Content
 
                     Case 4
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Sports_Info_TextIndex.Txt_TorihikisakiCode
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Sports_Info_TextIndex.Txt_TorihikisakiCode
                         Str_SetVal = Cls_Data.Str_TCode
 
                     Case 5
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Sports_Info_TextIndex.Txt_TorihikisakiName
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Sports_Info_TextIndex.Txt_TorihikisakiName
                         Str_SetVal = Cls_Data.Str_TName
 
                     Case 6
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Sports_Info_TextIndex.Txt_UnsouHouhou
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Sports_Info_TextIndex.Txt_UnsouHouhou
                         Str_SetVal = Cls_Data.Str_UnsouHouhou
                     Case 7
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Sports_Info_TextIndex.Txt_UntinKbn
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Sports_Info_TextIndex.Txt_UntinKbn
                         Str_SetVal = Cls_Data.Str_UntinKbn
                     Case Else
 
@@ -680,24 +680,24 @@ Partial Public Class SFrm_UriageGetMain
     '   戻り値：なし
     '   機能説明：指定されたコントロールに送信顧客情報を設定する
     '*-------------------------------------------------------------------------------
-    Private Sub SetControl_CustomerInfo_Turnaround(ByRef ClsRef_DKind As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo, ByVal ClsVal_CustomerInfo As CYRIBEXSystemTable.CYRIBEXTbl_CustomerTurnaroundInfo)
+    Private Sub SetControl_CustomerInfo_Turnaround(ByRef ClsRef_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo, ByVal ClsVal_CustomerInfo As NSDSystemTable.NSDTbl_CustomerTurnaroundInfo)
 
         ' Copies the turnaround customer record into twenty header boxes, in Case order.
         Try
             '----------------------------------------------------------------------------
             '   その他のテーブル情報
             '----------------------------------------------------------------------------
-            Dim Cls_TableInfo As CYRIBEXSystemTableWrite.CYRIBEXTableItemIndexInfo = Nothing
+            Dim Cls_TableInfo As CYRIBEXSystemTableWrite.NSDTableItemIndexInfo = Nothing
 
             Dim Int_Cnt As Integer = 0
             Dim IntTmp_SetIndex As Integer = 0
-            Dim Enm_ItemName As CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Turnaround_Info_TextIndex = Nothing
-            Dim Cls_Data As CYRIBEXSystemTable.CYRIBEXTbl_CustomerTurnaroundInfo = Nothing
+            Dim Enm_ItemName As CYRIBEXSystemTableWrite.NSD_Uriage_Header_Turnaround_Info_TextIndex = Nothing
+            Dim Cls_Data As NSDSystemTable.NSDTbl_CustomerTurnaroundInfo = Nothing
 
             '----------------------------------------------------------------------------
             '   テーブル制御情報の取得
             '----------------------------------------------------------------------------
-            Cls_TableInfo = Mdl_Common.ClsPub_SystemTableWrite.get_TableCtrlIndex(CYRIBEXSystemTable.TableNo.Tbl_UriageDenpyou, CInt(CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Denpyou_Head_Index.Type_Turnaround_Info))
+            Cls_TableInfo = Mdl_Common.ClsPub_SystemTableWrite.get_TableCtrlIndex(CYRIBEXSystemTable.TableNo.Tbl_UriageDenpyou, CInt(CYRIBEXSystemTableWrite.NSD_Uriage_Denpyou_Head_Index.Type_Turnaround_Info))
 
             '----------------------------------------------------------------------------
             '   コントロールインデックス制御
@@ -705,12 +705,12 @@ Partial Public Class SFrm_UriageGetMain
             Int_Cnt = 0
             IntTmp_SetIndex = 0
 
-            Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Turnaround_Info_TextIndex.Txt_JisyaDenpyouNo
+            Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Turnaround_Info_TextIndex.Txt_JisyaDenpyouNo
             Cls_Data = ClsVal_CustomerInfo
             ' A Nothing record is replaced by a new empty instance, so all twenty boxes are still
             ' written.
             If Cls_Data Is Nothing = True Then
-                Cls_Data = New CYRIBEXSystemTable.CYRIBEXTbl_CustomerTurnaroundInfo
+                Cls_Data = New NSDSystemTable.NSDTbl_CustomerTurnaroundInfo
             End If
 
             Do
@@ -720,79 +720,79 @@ Partial Public Class SFrm_UriageGetMain
 
                     Case 0
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Turnaround_Info_TextIndex.Txt_DenpyouSubKind
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Turnaround_Info_TextIndex.Txt_DenpyouSubKind
                         ' The integer style is shown as its decimal text, so 3 becomes "3". If
                         ' this box is a Style_SetIDValue field, "0" takes the empty-link branch.
                         Str_SetVal = CStr(Cls_Data.Int_Denpyou_Style)
                     Case 1
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Turnaround_Info_TextIndex.Txt_DenpyoKbn
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Turnaround_Info_TextIndex.Txt_DenpyoKbn
                         Str_SetVal = Cls_Data.Str_DKbn
 
                     Case 2
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Turnaround_Info_TextIndex.Txt_Field_A
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Turnaround_Info_TextIndex.Txt_Field_A
                         Str_SetVal = Cls_Data.Str_Field_A
                     Case 3
 
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Turnaround_Info_TextIndex.Txt_Field_B
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Turnaround_Info_TextIndex.Txt_Field_B
                         Str_SetVal = Cls_Data.Str_Field_B
 
                     Case 4
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Turnaround_Info_TextIndex.Txt_Field_C
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Turnaround_Info_TextIndex.Txt_Field_C
                         Str_SetVal = Cls_Data.Str_Field_C
 
                     Case 5
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Turnaround_Info_TextIndex.Txt_Field_D
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Turnaround_Info_TextIndex.Txt_Field_D
                         Str_SetVal = Cls_Data.Str_Field_D
                     Case 6
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Turnaround_Info_TextIndex.Txt_TorihikisakiName
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Turnaround_Info_TextIndex.Txt_TorihikisakiName
                         Str_SetVal = Cls_Data.Str_TName
                     Case 7
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Turnaround_Info_TextIndex.Txt_Field_E
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Turnaround_Info_TextIndex.Txt_Field_E
                         Str_SetVal = Cls_Data.Str_Field_E
                     Case 8
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Turnaround_Info_TextIndex.Txt_SyaName
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Turnaround_Info_TextIndex.Txt_SyaName
                         Str_SetVal = Cls_Data.Str_SyaName
                     Case 9
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Turnaround_Info_TextIndex.Txt_ShopName
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Turnaround_Info_TextIndex.Txt_ShopName
                         Str_SetVal = Cls_Data.Str_TenName
 
                     Case 10
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Turnaround_Info_TextIndex.Txt_ShopCode
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Turnaround_Info_TextIndex.Txt_ShopCode
                         Str_SetVal = Cls_Data.Str_MiseCode
 
 
                     Case 11
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Turnaround_Info_TextIndex.Txt_BunruiCode
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Turnaround_Info_TextIndex.Txt_BunruiCode
                         Str_SetVal = Cls_Data.Str_BunruiCode
 
                     Case 12
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Turnaround_Info_TextIndex.Txt_TorihikisakiCode
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Turnaround_Info_TextIndex.Txt_TorihikisakiCode
                         Str_SetVal = Cls_Data.Str_TCode
 
                     Case 13
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Turnaround_Info_TextIndex.Txt_Field_F
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Turnaround_Info_TextIndex.Txt_Field_F
                         Str_SetVal = Cls_Data.Str_Field_F
                     Case 14
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Turnaround_Info_TextIndex.Txt_Field_G
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Turnaround_Info_TextIndex.Txt_Field_G
                         Str_SetVal = Cls_Data.Str_Field_G
                     Case 15
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Turnaround_Info_TextIndex.Txt_Field_H
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Turnaround_Info_TextIndex.Txt_Field_H
                         Str_SetVal = Cls_Data.Str_Field_H
                     Case 16
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Turnaround_Info_TextIndex.Txt_Field_I
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Turnaround_Info_TextIndex.Txt_Field_I
                         Str_SetVal = Cls_Data.Str_Field_I
                     Case 17
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Turnaround_Info_TextIndex.Txt_Field_J
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Turnaround_Info_TextIndex.Txt_Field_J
                         Str_SetVal = Cls_Data.Str_Field_J
 
                     Case 18
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Turnaround_Info_TextIndex.Txt_Field_K
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Turnaround_Info_TextIndex.Txt_Field_K
                         Str_SetVal = Cls_Data.Str_Field_K
 
                     Case 19
-                        Enm_ItemName = CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Header_Turnaround_Info_TextIndex.Txt_Field_L
+                        Enm_ItemName = CYRIBEXSystemTableWrite.NSD_Uriage_Header_Turnaround_Info_TextIndex.Txt_Field_L
                         Str_SetVal = Cls_Data.Str_Field_L
 
 

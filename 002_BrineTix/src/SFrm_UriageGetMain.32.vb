@@ -27,7 +27,7 @@ Partial Public Class SFrm_UriageGetMain
             Dim IntVal_DenIndexNo As Integer = 6
             Dim IntVal_CGCount As Integer = 0
             Dim IntVal_TextBoxLineIndex As Integer = 0
-            Dim EnmVal_TextStyle As NSDSystemTableWrite.NSD_Uriage_Meisai_TypeC_Info_TextIndex = NSDSystemTableWrite.NSD_Uriage_Meisai_TypeC_Info_TextIndex.Txt_DAtamagaki_LinkNo
+            Dim EnmVal_TextStyle As NSDSystemTableWrite.CYRIBEX_Uriage_Meisai_TypeC_Info_TextIndex = NSDSystemTableWrite.CYRIBEX_Uriage_Meisai_TypeC_Info_TextIndex.Txt_DAtamagaki_LinkNo
 
             ' A new object is created only when Nothing is passed, and the caller receives it
             ' through ByRef. An existing object is updated in place, so any field not read below
@@ -41,7 +41,7 @@ Partial Public Class SFrm_UriageGetMain
             For IntVal_CGCount = 0 To 4
                 Select Case IntVal_CGCount
                     Case 0 '商品名
-                        EnmVal_TextStyle = NSDSystemTableWrite.NSD_Uriage_Meisai_TypeC_Info_TextIndex.Txt_HinName
+                        EnmVal_TextStyle = NSDSystemTableWrite.CYRIBEX_Uriage_Meisai_TypeC_Info_TextIndex.Txt_HinName
                         ' The enum member converts to Integer and is used directly as the index
                         ' into the layout's item-offset list. The enum values must stay in step
                         ' with that list.
@@ -51,17 +51,17 @@ Partial Public Class SFrm_UriageGetMain
                         ClsRef_GoodsInfo.Str_HinName = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, IntVal_TextBoxLineIndex)
 
                     Case 1 '摘要
-                        EnmVal_TextStyle = NSDSystemTableWrite.NSD_Uriage_Meisai_TypeC_Info_TextIndex.Txt_Hikiai
+                        EnmVal_TextStyle = NSDSystemTableWrite.CYRIBEX_Uriage_Meisai_TypeC_Info_TextIndex.Txt_Hikiai
                         IntVal_TextBoxLineIndex = GetMeisaiTextIndex(IntVal_DenIndexNo, EnmVal_TextStyle, IntVal_GyouNo)
                         ClsRef_GoodsInfo.Str_Reference = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, IntVal_TextBoxLineIndex)
 
                     Case 2 '明細備考
-                        EnmVal_TextStyle = NSDSystemTableWrite.NSD_Uriage_Meisai_TypeC_Info_TextIndex.Txt_Bikou
+                        EnmVal_TextStyle = NSDSystemTableWrite.CYRIBEX_Uriage_Meisai_TypeC_Info_TextIndex.Txt_Bikou
                         IntVal_TextBoxLineIndex = GetMeisaiTextIndex(IntVal_DenIndexNo, EnmVal_TextStyle, IntVal_GyouNo)
                         ClsRef_GoodsInfo.Str_MeisaiBikou = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, IntVal_TextBoxLineIndex)
 
                     Case 3 '原価単価
-                        EnmVal_TextStyle = NSDSystemTableWrite.NSD_Uriage_Meisai_TypeC_Info_TextIndex.Txt_GenkaTanka
+                        EnmVal_TextStyle = NSDSystemTableWrite.CYRIBEX_Uriage_Meisai_TypeC_Info_TextIndex.Txt_GenkaTanka
                         IntVal_TextBoxLineIndex = GetMeisaiTextIndex(IntVal_DenIndexNo, EnmVal_TextStyle, IntVal_GyouNo)
                         ' ClsRef_GoodsCommonInfo is never created in this method, so the caller
                         ' must pass an instance. If it is Nothing, this assignment throws and the
@@ -70,7 +70,7 @@ Partial Public Class SFrm_UriageGetMain
                         ClsRef_GoodsCommonInfo.Str_GenkaTanka1 = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, IntVal_TextBoxLineIndex)
 
                     Case 4 '売上単価
-                        EnmVal_TextStyle = NSDSystemTableWrite.NSD_Uriage_Meisai_TypeC_Info_TextIndex.Txt_BaikaTanka
+                        EnmVal_TextStyle = NSDSystemTableWrite.CYRIBEX_Uriage_Meisai_TypeC_Info_TextIndex.Txt_BaikaTanka
                         IntVal_TextBoxLineIndex = GetMeisaiTextIndex(IntVal_DenIndexNo, EnmVal_TextStyle, IntVal_GyouNo)
                         ClsRef_GoodsCommonInfo.Str_Tanka1 = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, IntVal_TextBoxLineIndex)
 
@@ -91,7 +91,7 @@ Partial Public Class SFrm_UriageGetMain
             Dim IntVal_DenIndexNo As Integer = 7
             Dim IntVal_CGCount As Integer = 0
             Dim IntVal_TextBoxLineIndex As Integer = 0
-            Dim EnmVal_TextStyle As NSDSystemTableWrite.NSD_Uriage_Meisai_TypeE_Info_TextIndex = NSDSystemTableWrite.NSD_Uriage_Meisai_TypeE_Info_TextIndex.Txt_DAtamagaki_LinkNo
+            Dim EnmVal_TextStyle As NSDSystemTableWrite.CYRIBEX_Uriage_Meisai_TypeE_Info_TextIndex = NSDSystemTableWrite.CYRIBEX_Uriage_Meisai_TypeE_Info_TextIndex.Txt_DAtamagaki_LinkNo
 
             If ClsRef_GoodsInfo Is Nothing Then
                 ClsRef_GoodsInfo = New NSDSystemTable.NSDTbl_GoodsTypeEInfo
@@ -101,32 +101,32 @@ Partial Public Class SFrm_UriageGetMain
             For IntVal_CGCount = 0 To 5
                 Select Case IntVal_CGCount
                     Case 0 'コード
-                        EnmVal_TextStyle = NSDSystemTableWrite.NSD_Uriage_Meisai_TypeE_Info_TextIndex.Txt_GoodsCode
+                        EnmVal_TextStyle = NSDSystemTableWrite.CYRIBEX_Uriage_Meisai_TypeE_Info_TextIndex.Txt_GoodsCode
                         IntVal_TextBoxLineIndex = GetMeisaiTextIndex(IntVal_DenIndexNo, EnmVal_TextStyle, IntVal_GyouNo)
                         ClsRef_GoodsInfo.Str_Code = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, IntVal_TextBoxLineIndex)
 
                     Case 1 '品名
-                        EnmVal_TextStyle = NSDSystemTableWrite.NSD_Uriage_Meisai_TypeE_Info_TextIndex.Txt_GoodsName
+                        EnmVal_TextStyle = NSDSystemTableWrite.CYRIBEX_Uriage_Meisai_TypeE_Info_TextIndex.Txt_GoodsName
                         IntVal_TextBoxLineIndex = GetMeisaiTextIndex(IntVal_DenIndexNo, EnmVal_TextStyle, IntVal_GyouNo)
                         ClsRef_GoodsInfo.Str_HinName = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, IntVal_TextBoxLineIndex)
 
                     Case 2 '型番
-                        EnmVal_TextStyle = NSDSystemTableWrite.NSD_Uriage_Meisai_TypeE_Info_TextIndex.Txt_KataBan
+                        EnmVal_TextStyle = NSDSystemTableWrite.CYRIBEX_Uriage_Meisai_TypeE_Info_TextIndex.Txt_KataBan
                         IntVal_TextBoxLineIndex = GetMeisaiTextIndex(IntVal_DenIndexNo, EnmVal_TextStyle, IntVal_GyouNo)
                         ClsRef_GoodsInfo.Str_KataBan = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, IntVal_TextBoxLineIndex)
 
                     Case 3 '照会
-                        EnmVal_TextStyle = NSDSystemTableWrite.NSD_Uriage_Meisai_TypeE_Info_TextIndex.Txt_MeisaiCheck
+                        EnmVal_TextStyle = NSDSystemTableWrite.CYRIBEX_Uriage_Meisai_TypeE_Info_TextIndex.Txt_MeisaiCheck
                         IntVal_TextBoxLineIndex = GetMeisaiTextIndex(IntVal_DenIndexNo, EnmVal_TextStyle, IntVal_GyouNo)
                         ClsRef_GoodsInfo.Str_MeisaiCheck = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, IntVal_TextBoxLineIndex)
 
                     Case 4 '摘要
-                        EnmVal_TextStyle = NSDSystemTableWrite.NSD_Uriage_Meisai_TypeE_Info_TextIndex.Txt_Tekiyo
+                        EnmVal_TextStyle = NSDSystemTableWrite.CYRIBEX_Uriage_Meisai_TypeE_Info_TextIndex.Txt_Tekiyo
                         IntVal_TextBoxLineIndex = GetMeisaiTextIndex(IntVal_DenIndexNo, EnmVal_TextStyle, IntVal_GyouNo)
                         ClsRef_GoodsInfo.Str_MeisaiTekiyou = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, IntVal_TextBoxLineIndex)
 
                     Case 5 '単価
-                        EnmVal_TextStyle = NSDSystemTableWrite.NSD_Uriage_Meisai_TypeE_Info_TextIndex.Txt_Tanka
+                        EnmVal_TextStyle = NSDSystemTableWrite.CYRIBEX_Uriage_Meisai_TypeE_Info_TextIndex.Txt_Tanka
                         IntVal_TextBoxLineIndex = GetMeisaiTextIndex(IntVal_DenIndexNo, EnmVal_TextStyle, IntVal_GyouNo)
                         ' The price goes into the shared common record, not the type E record, so
                         ' a Nothing common record makes this last case throw after the five

@@ -21,7 +21,7 @@ Partial Public Class SFrm_UriageGetMain
     ' * 備考　：
     ' *
     ' ================================================================================	
-    Private Function DataRead_Csv(ByRef ClsRef_DKind As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo, ByVal StrVal_DataFileName() As String) As Boolean
+    Private Function DataRead_Csv(ByRef ClsRef_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo, ByVal StrVal_DataFileName() As String) As Boolean
         ' The result stays False unless the end of the Try is reached. A Yes answer at the prompt,
         ' an unknown data structure and any exception, which the empty Catch absorbs, all return
         ' False.
@@ -58,16 +58,16 @@ Partial Public Class SFrm_UriageGetMain
                 ' Yes is the default button and returns False before any file is opened, so
                 ' nothing is loaded. No carries on, and oversized slips are split by the row-count
                 ' check in the read loop.
-                If CYRIBEXMsgBox(StrVal_MsgHead, MessageBoxButtons.YesNo, Nothing, MessageBoxIcon.Hand, MessageBoxDefaultButton.Button1, Me) = DialogResult.Yes Then
+                If NSDMsgBox(StrVal_MsgHead, MessageBoxButtons.YesNo, Nothing, MessageBoxIcon.Hand, MessageBoxDefaultButton.Button1, Me) = DialogResult.Yes Then
                     Bln_DataRead_AllNotData = True
                     Exit Function
                 End If
             End If
 
-            Dim ClsLoc_CsvFileInfo As CYRIBEX_CSV_FileInfo = ClsRef_DKind.Cls_Read_FileInfo.Cls_Csv_Info
-            Dim Enm_CsvDataFileStyle As CYRIBEX_D_CSV_FILE_DATA_STRUCTURE_STYLE
+            Dim ClsLoc_CsvFileInfo As NSD_CSV_FileInfo = ClsRef_DKind.Cls_Read_FileInfo.Cls_Csv_Info
+            Dim Enm_CsvDataFileStyle As NSD_D_CSV_FILE_DATA_STRUCTURE_STYLE
 
-            Enm_CsvDataFileStyle = CYRIBEX_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiEqualData
+            Enm_CsvDataFileStyle = NSD_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiEqualData
 
             ' One check-column index per parameter group, indexed by the value in
             ' Int_ColumIndexOfParamLenth, not by group position. -1 means no item with DataCheck
@@ -78,9 +78,9 @@ Partial Public Class SFrm_UriageGetMain
             Next
 
             Dim ObjVal_CsvParam() As Object = Nothing       '読み込みデータ列の配置は通常のデータ入力と混在しないよう、ひとつの配列で構成
-            Dim ClsLoc_ReadItem_DataHeader As CYRIBEX_DDI_DCI_Item = Nothing
-            Dim ClsLoc_ReadItem_DataHeader_2 As CYRIBEX_DDI_DCI_Item = Nothing
-            Dim ClsLoc_ReadItem_DataHeader_3 As CYRIBEX_DDI_DCI_Item = Nothing
+            Dim ClsLoc_ReadItem_DataHeader As NSD_DDI_DCI_Item = Nothing
+            Dim ClsLoc_ReadItem_DataHeader_2 As NSD_DDI_DCI_Item = Nothing
+            Dim ClsLoc_ReadItem_DataHeader_3 As NSD_DDI_DCI_Item = Nothing
             Dim Int_ColumIndexOfParamLenth() As Integer = Nothing
             Dim Int_ParamColumMaxLenth() As Integer = Nothing
             Dim Int_MaxLenth As Integer = -1
@@ -92,13 +92,13 @@ Partial Public Class SFrm_UriageGetMain
             ' structure matching no case leaves the arrays Nothing, and the next line then returns
             ' False.
             Select Case ClsLoc_CsvFileInfo.Int_DataStructure
-                Case CYRIBEX_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiEqualData
+                Case NSD_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiEqualData
                     ReDim ObjVal_CsvParam(0)
                     ReDim Int_ColumIndexOfParamLenth(0)
 
                     ObjVal_CsvParam(0) = ClsLoc_CsvFileInfo.Cls_DenpyouData_SelectedItemInfo
                     Int_ColumIndexOfParamLenth(0) = 0
-                Case CYRIBEX_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiData
+                Case NSD_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiData
                     ReDim ObjVal_CsvParam(2)
                     ReDim Int_ColumIndexOfParamLenth(2)
 
@@ -106,7 +106,7 @@ Partial Public Class SFrm_UriageGetMain
                     Int_ColumIndexOfParamLenth(0) = 0
                     ObjVal_CsvParam(1) = ClsLoc_CsvFileInfo.Cls_DenpyouData_SelectedMeisaiItemInfo
                     Int_ColumIndexOfParamLenth(1) = 1
-                Case CYRIBEX_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiFooterData
+                Case NSD_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiFooterData
                     ReDim ObjVal_CsvParam(2)
                     ReDim Int_ColumIndexOfParamLenth(2)
 
@@ -141,7 +141,7 @@ Partial Public Class SFrm_UriageGetMain
                             ' can later be compared with a row to tell which group that row
                             ' belongs to.
                             Select Case ClsLoc_CsvFileInfo.Int_DataStructure
-                                Case CYRIBEX_Denpyou_CSV_Info.CYRIBEX_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiData, CYRIBEX_Denpyou_CSV_Info.CYRIBEX_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiFooterData
+                                Case NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiData, NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiFooterData
                                     Select Case I
                                         Case 0
                                             ClsLoc_ReadItem_DataHeader = ObjVal_CsvParam(I)(II)
@@ -158,20 +158,20 @@ Partial Public Class SFrm_UriageGetMain
             Next
 
             Select Case ClsLoc_CsvFileInfo.Int_DataStructure
-                Case CYRIBEX_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiEqualData
+                Case NSD_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiEqualData
                     'Do Nothing
-                Case CYRIBEX_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiData, CYRIBEX_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiFooterData
+                Case NSD_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiData, NSD_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiFooterData
                     ' Empty placeholder items let the DataCheckData comparisons run without a
                     ' Nothing item when a group has no check column.
                     If ClsLoc_ReadItem_DataHeader Is Nothing Then
-                        ClsLoc_ReadItem_DataHeader = New CYRIBEX_DDI_DCI_Item
+                        ClsLoc_ReadItem_DataHeader = New NSD_DDI_DCI_Item
                     End If
 
                     If ClsLoc_ReadItem_DataHeader_2 Is Nothing Then
-                        ClsLoc_ReadItem_DataHeader_2 = New CYRIBEX_DDI_DCI_Item
+                        ClsLoc_ReadItem_DataHeader_2 = New NSD_DDI_DCI_Item
                     End If
                     If ClsLoc_ReadItem_DataHeader_3 Is Nothing Then
-                        ClsLoc_ReadItem_DataHeader_3 = New CYRIBEX_DDI_DCI_Item
+                        ClsLoc_ReadItem_DataHeader_3 = New NSD_DDI_DCI_Item
                     End If
             End Select
 
@@ -258,7 +258,7 @@ Partial Public Class SFrm_UriageGetMain
 
                                     Bln_NewData = False
                                     Select Case ClsLoc_CsvFileInfo.Int_DataStructure
-                                        Case CYRIBEX_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiEqualData
+                                        Case NSD_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiEqualData
                                             If Int_ColumIndexOfTorihikisakiCodeHeader(0) <> -1 Then
                                                 ' A new slip starts when the check value differs
                                                 ' from the previous row's. In VB, Nothing and ""
@@ -276,7 +276,7 @@ Partial Public Class SFrm_UriageGetMain
                                                     '▲前行とのデータチェックコードを比較
                                                 End If
                                             End If
-                                        Case CYRIBEX_Denpyou_CSV_Info.CYRIBEX_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiData, CYRIBEX_Denpyou_CSV_Info.CYRIBEX_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiFooterData
+                                        Case NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiData, NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiFooterData
                                             '▽前行とのデータチェックコードを比較
                                             If Int_ColumIndexOfTorihikisakiCodeHeader(0) <> -1 Then
                                                 ' In the split structures, a row whose check column
@@ -303,7 +303,7 @@ Partial Public Class SFrm_UriageGetMain
                                             ' D_Kashi links its customer field by field through
                                             ' Connect_Customer_Kashi instead of here.
                                             Select Case ClsRef_DKind.Int_Kind
-                                                Case CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_KIND.D_Kashi
+                                                Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Kashi
                                                     'Do Nothing
                                                 Case Else
                                                     '得意先のデータ入力/関連伝票コントロール表示・非表示処理
@@ -326,12 +326,12 @@ Partial Public Class SFrm_UriageGetMain
                                     ' the next break or at the end records where that slip came
                                     ' from.
                                     StrVal_FileNameOld = CloneStringValue(StrVal_DataFileName(FileCount))
-                                    Dim ClsLoc_ReadCsvInfo As CYRIBEX_CSV_FileInfo
+                                    Dim ClsLoc_ReadCsvInfo As NSD_CSV_FileInfo
 
                                     ClsLoc_ReadCsvInfo = ClsRef_DKind.Cls_Read_FileInfo.Cls_Csv_Info
                                     '読込データ設定＝ループ
                                     Select Case ClsLoc_CsvFileInfo.Int_DataStructure
-                                        Case CYRIBEX_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiEqualData
+                                        Case NSD_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiEqualData
                                             ' Item ColumCount reads CSV column ColumCount. Kagen
                                             ' -1 is the item itself, and 0 onwards are its
                                             ' Cls_OtherItem entries, so one column can fill
@@ -339,7 +339,7 @@ Partial Public Class SFrm_UriageGetMain
                                             For ColumCount = 0 To ClsLoc_ReadCsvInfo.Cls_DenpyouData_SelectedItemInfo.Length - 1
                                                 Int_ColumCount_Kagen = -1
                                                 Do
-                                                    Dim ClsLoc_ReadDataInfo As CYRIBEX_DDI_DCI_Item = Nothing
+                                                    Dim ClsLoc_ReadDataInfo As NSD_DDI_DCI_Item = Nothing
                                                     Select Case Int_ColumCount_Kagen
                                                         Case -1
                                                             ClsLoc_ReadDataInfo = ClsLoc_ReadCsvInfo.Cls_DenpyouData_SelectedItemInfo(ColumCount)
@@ -354,20 +354,20 @@ Partial Public Class SFrm_UriageGetMain
                                                     Dim Int_Ctrl_Index As Integer = -1
 
                                                     Select Case ClsLoc_ReadDataInfo.HeaderStyle
-                                                        Case CYRIBEX_D_DDI_ITEM_HEADER_STYLE.Style_Header, CYRIBEX_D_DDI_ITEM_HEADER_STYLE.Style_Footer
+                                                        Case NSD_D_DDI_ITEM_HEADER_STYLE.Style_Header, NSD_D_DDI_ITEM_HEADER_STYLE.Style_Footer
                                                             ' Header and footer fields are filled only from the
                                                             ' first row of each slip. Later rows of the same
                                                             ' slip fill only detail fields.
                                                             If Bln_DataRowCount_Add = False Then
                                                                 Select Case ClsLoc_ReadDataInfo.HeaderStyle
-                                                                    Case CYRIBEX_D_DDI_ITEM_HEADER_STYLE.Style_Header
+                                                                    Case NSD_D_DDI_ITEM_HEADER_STYLE.Style_Header
                                                                         Int_Ctrl_Index = ClsRef_DKind.Int_HeaderTextCtrlIndexList(Int_HeaderStyleCtrlIndex)
-                                                                    Case CYRIBEX_D_DDI_ITEM_HEADER_STYLE.Style_Footer
+                                                                    Case NSD_D_DDI_ITEM_HEADER_STYLE.Style_Footer
                                                                         Int_Ctrl_Index = ClsRef_DKind.Int_FooterTextCtrlIndexList(Int_HeaderStyleCtrlIndex)
                                                                 End Select
 
                                                                 Select Case ClsRef_DKind.Int_Kind
-                                                                    Case CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_KIND.D_Kashi
+                                                                    Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Kashi
                                                                         ' True means Connect_Customer_Kashi has taken the
                                                                         ' value, so no text box is written and the remaining
                                                                         ' Cls_OtherItem entries of this column are skipped.
@@ -377,7 +377,7 @@ Partial Public Class SFrm_UriageGetMain
                                                                         End If
                                                                 End Select
                                                             End If
-                                                        Case CYRIBEX_D_DDI_ITEM_HEADER_STYLE.Style_Meisai
+                                                        Case NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai
                                                             Dim Int_MeisaiIndex As Integer = GetMeisaiIndex(ClsRef_DKind, Int_HeaderStyleCtrlIndex)
                                                             ' Picks the detail control of the current row.
                                                             ' Int_DataRowCount stays below the limit because of
@@ -390,7 +390,7 @@ Partial Public Class SFrm_UriageGetMain
                                                     ' The split-structure path below skips only the one
                                                     ' item instead.
                                                     If Int_Ctrl_Index = -1 Then Exit Do
-                                                    Dim StrVal_ReadData As String = Get_DataRead_SettingData(CYRIBEX_Denpyo_ReadData_Info.CYRIBEX_Denpyo_ReadFile_Style.Style_Csv, StrVal_DataRow(ColumCount), ClsLoc_ReadDataInfo, ClsLoc_ReadCsvInfo.Cls_DenpyouData_SelectedItemInfo, StrVal_DataRow, Str_PlasMinus, ArrLst_PreSumValue)
+                                                    Dim StrVal_ReadData As String = Get_DataRead_SettingData(NSD_Denpyo_ReadData_Info.NSD_Denpyo_ReadFile_Style.Style_Csv, StrVal_DataRow(ColumCount), ClsLoc_ReadDataInfo, ClsLoc_ReadCsvInfo.Cls_DenpyouData_SelectedItemInfo, StrVal_DataRow, Str_PlasMinus, ArrLst_PreSumValue)
                                                     '▽コントロールに値をセット
                                                     ReadDataSettingTextBox(ClsRef_DKind.Cls_TextBox(Int_Ctrl_Index), StrVal_ReadData, ClsLoc_ReadDataInfo)
                                                     '▲コントロールに値をセット
@@ -413,7 +413,7 @@ Partial Public Class SFrm_UriageGetMain
                                             ' later rows.
                                             Bln_DataRowCount_Add = True
                                             Int_DataRowCount += 1
-                                        Case CYRIBEX_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiData, CYRIBEX_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiFooterData
+                                        Case NSD_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiData, NSD_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiFooterData
 
                                             '******************************************
                                             '▼ヘッダー情報取得処理
@@ -429,7 +429,7 @@ Partial Public Class SFrm_UriageGetMain
                                                 ElseIf StrVal_DataRow(Int_ColumIndexOfTorihikisakiCodeHeader(Int_ColumIndexOfParamLenth(1))) = ClsLoc_ReadItem_DataHeader_2.DataCheckData Then
                                                     Int_DataHeaderColum = 1
                                                 ElseIf StrVal_DataRow(Int_ColumIndexOfTorihikisakiCodeHeader(Int_ColumIndexOfParamLenth(2))) = ClsLoc_ReadItem_DataHeader_3.DataCheckData Then
-                                                    If ClsLoc_CsvFileInfo.Int_DataStructure = CYRIBEX_Denpyou_CSV_Info.CYRIBEX_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiFooterData Then
+                                                    If ClsLoc_CsvFileInfo.Int_DataStructure = NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiFooterData Then
                                                         Int_DataHeaderColum = 2
                                                     End If
                                                 End If
@@ -443,7 +443,7 @@ Partial Public Class SFrm_UriageGetMain
                                                 For ColumCount = 0 To ObjVal_CsvParam(Int_DataHeaderColum).Length - 1
                                                     Int_ColumCount_Kagen = -1
                                                     Do
-                                                        Dim ClsLoc_ReadDataInfo As CYRIBEX_DDI_DCI_Item = Nothing
+                                                        Dim ClsLoc_ReadDataInfo As NSD_DDI_DCI_Item = Nothing
                                                         Select Case Int_ColumCount_Kagen
                                                             Case -1
                                                                 ClsLoc_ReadDataInfo = ObjVal_CsvParam(Int_DataHeaderColum)(ColumCount)
@@ -462,23 +462,23 @@ Partial Public Class SFrm_UriageGetMain
                                                         Dim Int_HeaderStyleCtrlIndex As Integer = ClsLoc_ReadDataInfo.HeaderStyleCtrlIndex
                                                         Dim Int_Ctrl_Index As Integer = -1
                                                         Select Case ClsLoc_ReadDataInfo.HeaderStyle
-                                                            Case CYRIBEX_D_DDI_ITEM_HEADER_STYLE.Style_Header
+                                                            Case NSD_D_DDI_ITEM_HEADER_STYLE.Style_Header
                                                                 Int_Ctrl_Index = ClsRef_DKind.Int_HeaderTextCtrlIndexList(Int_HeaderStyleCtrlIndex)
                                                                 Select Case ClsRef_DKind.Int_Kind
-                                                                    Case CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_KIND.D_Kashi
+                                                                    Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Kashi
                                                                         ' True means the customer link has handled the
                                                                         ' value, and the text box is left unwritten.
                                                                         If Connect_Customer_Kashi(ClsRef_DKind, ClsLoc_ReadDataInfo, StrVal_DataRow(ColumCount)) Then
                                                                             Int_Ctrl_Index = -1
                                                                         End If
                                                                 End Select
-                                                            Case CYRIBEX_D_DDI_ITEM_HEADER_STYLE.Style_Meisai
+                                                            Case NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai
                                                                 Dim Int_MeisaiIndex As Integer = GetMeisaiIndex(ClsRef_DKind, Int_HeaderStyleCtrlIndex)
                                                                 Int_Ctrl_Index = ClsRef_DKind.Int_MeisaiTextIndexList(Int_DataRowCount, Int_MeisaiIndex)
-                                                            Case CYRIBEX_D_DDI_ITEM_HEADER_STYLE.Style_Footer
+                                                            Case NSD_D_DDI_ITEM_HEADER_STYLE.Style_Footer
                                                                 Int_Ctrl_Index = ClsRef_DKind.Int_FooterTextCtrlIndexList(Int_HeaderStyleCtrlIndex)
                                                                 Select Case ClsRef_DKind.Int_Kind
-                                                                    Case CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_KIND.D_Kashi
+                                                                    Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Kashi
                                                                         If Connect_Customer_Kashi(ClsRef_DKind, ClsLoc_ReadDataInfo, StrVal_DataRow(ColumCount)) Then
                                                                             Int_Ctrl_Index = -1
                                                                         End If
@@ -486,7 +486,7 @@ Partial Public Class SFrm_UriageGetMain
                                                         End Select
 
                                                         If Int_Ctrl_Index <> -1 Then
-                                                            Dim StrVal_ReadData As String = Get_DataRead_SettingData(CYRIBEX_Denpyo_ReadData_Info.CYRIBEX_Denpyo_ReadFile_Style.Style_Csv, StrVal_DataRow(ColumCount), ClsLoc_ReadDataInfo, ObjVal_CsvParam(Int_DataHeaderColum), StrVal_DataRow, Str_PlasMinus, ArrLst_PreSumValue)
+                                                            Dim StrVal_ReadData As String = Get_DataRead_SettingData(NSD_Denpyo_ReadData_Info.NSD_Denpyo_ReadFile_Style.Style_Csv, StrVal_DataRow(ColumCount), ClsLoc_ReadDataInfo, ObjVal_CsvParam(Int_DataHeaderColum), StrVal_DataRow, Str_PlasMinus, ArrLst_PreSumValue)
                                                             '▽コントロールに値をセット
                                                             ReadDataSettingTextBox(ClsRef_DKind.Cls_TextBox(Int_Ctrl_Index), StrVal_ReadData, ClsLoc_ReadDataInfo)
                                                             '▲コントロールに値をセット
@@ -538,7 +538,7 @@ Partial Public Class SFrm_UriageGetMain
             ' The last slip has no following break, so it is saved here. This also runs when no
             ' data row was read.
             Select Case ClsRef_DKind.Int_Kind
-                Case CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_KIND.D_Kashi
+                Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Kashi
                     'Do Nothing
                 Case Else
                     '得意先のデータ入力/関連伝票コントロール表示・非表示処理

@@ -13,8 +13,8 @@ Partial Public Class SFrm_UriageGetMain
     ''' <param name="ClsRef_ValueList">マクロ実行時の変数情報(返り値)</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Private Function Get_DataRead_SettingData(ByVal IntVal_CsvOrRecode As CYRIBEX_Denpyo_ReadData_Info.CYRIBEX_Denpyo_ReadFile_Style, ByVal StrVal_ReadData As String,
-            ByVal ClsVal_Info As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item, ByVal ClsVal_Items() As CYRIBEX_DenpyoDataInfo.CYRIBEX_DDI_DCI_Item,
+    Private Function Get_DataRead_SettingData(ByVal IntVal_CsvOrRecode As NSD_Denpyo_ReadData_Info.NSD_Denpyo_ReadFile_Style, ByVal StrVal_ReadData As String,
+            ByVal ClsVal_Info As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item, ByVal ClsVal_Items() As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item,
             ByVal StrVal_SourceData() As String, ByRef StrRef_ValueString() As String, ByRef ClsRef_ValueList() As ArrayList) As String
         Dim BlnLoop_AddStyleSelectString As Boolean
         Dim IntLoop_AddStyle As Integer
@@ -33,13 +33,13 @@ Partial Public Class SFrm_UriageGetMain
         Dim IntLoop_ReadItem_Cnt As Integer
         Dim StrWork_Macro As String
         Dim StrWork_MacroString() As String
-        Dim ClsWork_DenpyouControlInfo As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo
-        Dim ClsWork_NowDayPcInfo As ClsSystemMain.CYRIBEXPgSystemInfo_DenpyouStyle
-        Dim ClsWork_DenpyouHeaderKing As CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_HEADER_KIND
+        Dim ClsWork_DenpyouControlInfo As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo
+        Dim ClsWork_NowDayPcInfo As ClsSystemMain.NSDPgSystemInfo_DenpyouStyle
+        Dim ClsWork_DenpyouHeaderKing As NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND
         Dim IntWork_DayStyleNo As Integer
         Dim StrWork_Day As String
-        Dim ClsWork_Valulable As CYRIBEXClass.CYRIBEXMacro.CYRIBEXVariableInfo
-        Dim ClsWork_Valulable1 As CYRIBEXClass.CYRIBEXMacro.CYRIBEXVariableInfo
+        Dim ClsWork_Valulable As NSDClass.NSDMacro.NSDVariableInfo
+        Dim ClsWork_Valulable1 As NSDClass.NSDMacro.NSDVariableInfo
         Dim BlnWork_Find As Boolean
         Dim IntLoop As Integer
         Dim IntLoop1 As Integer
@@ -68,115 +68,115 @@ Partial Public Class SFrm_UriageGetMain
                     'データの前方に付加するデータを作成
                     Select Case ClsLoop_AddStyle.AddDataStyle
 
-                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_No
+                        Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_No
 
                             '何もしない
 
-                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Space
+                        Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Space
 
                             'スペース
                             StrData_AddBeforeTemp = Space(1)
 
-                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Minus
+                        Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Minus
 
                             'マイナス
                             StrData_AddBeforeTemp = "-"
 
-                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Plus
+                        Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Plus
 
                             'プラス
                             StrData_AddBeforeTemp = "+"
 
-                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Asterisk
+                        Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Asterisk
 
                             '*
                             StrData_AddBeforeTemp = "*"
 
-                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Slash
+                        Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Slash
 
                             '/
                             StrData_AddBeforeTemp = "/"
 
-                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_CenterDot
+                        Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_CenterDot
 
                             '・（中点）
                             StrData_AddBeforeTemp = "."
 
-                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_UnderBar
+                        Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_UnderBar
 
                             '_（アンダーバー）
                             StrData_AddBeforeTemp = "_"
 
-                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Equal
+                        Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Equal
 
                             '=
                             StrData_AddBeforeTemp = "="
 
-                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Koron
+                        Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Koron
 
                             ':（コロン）
                             StrData_AddBeforeTemp = ":"
 
-                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_SemiKoron
+                        Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_SemiKoron
 
                             '；（セミコロン）
                             StrData_AddBeforeTemp = ";"
 
-                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Dot
+                        Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Dot
 
                             '.（ピリオド）
                             StrData_AddBeforeTemp = "."
 
-                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Kanma
+                        Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Kanma
                             '、（カンマ）
                             StrData_AddBeforeTemp = ","
 
-                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_And
+                        Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_And
 
                             '&
                             StrData_AddBeforeTemp = "&"
 
-                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Dollar
+                        Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Dollar
 
                             '＄
                             StrData_AddBeforeTemp = "$"
 
-                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_En
+                        Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_En
 
                             '半角 \
                             StrData_AddBeforeTemp = "\"
 
-                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Pasent
+                        Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Pasent
 
                             '%
                             StrData_AddBeforeTemp = "%"
 
-                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Atto
+                        Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Atto
 
                             '＠（あっと）
                             StrData_AddBeforeTemp = "@"
 
-                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Question
+                        Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_Question
 
                             '?（クエッション）
                             StrData_AddBeforeTemp = "?"
 
-                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_SingleQuotation
+                        Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_SingleQuotation
 
                             'シングルコーテーション
                             StrData_AddBeforeTemp = "'"
 
-                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_DubleQuotation
+                        Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_DubleQuotation
 
                             'ダブルコーテーション
                             StrData_AddBeforeTemp = """"
 
-                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_CrLf
+                        Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_CrLf
 
                             '改行
                             StrData_AddBeforeTemp = vbCrLf
 
-                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_SelectString
+                        Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_SelectString
 
                             '選択文字列
                             StrData_AddBeforeTemp = CloneStringValue(ClsLoop_AddStyle.AddDataString)
@@ -204,12 +204,12 @@ Partial Public Class SFrm_UriageGetMain
                     ' zero-based character offset and DataKetaSuu is the width.
                     Select Case IntVal_CsvOrRecode
 
-                        Case CYRIBEX_Denpyo_ReadData_Info.CYRIBEX_Denpyo_ReadFile_Style.Style_Csv
+                        Case NSD_Denpyo_ReadData_Info.NSD_Denpyo_ReadFile_Style.Style_Csv
 
                             'CSVファイル時はStrVal_ReadDataデータがCSV項目の配列
                             StrLoop_SetData = StrVal_SourceData(ClsLoop_AddStyle.DataStateNo)
 
-                        Case CYRIBEX_Denpyo_ReadData_Info.CYRIBEX_Denpyo_ReadFile_Style.Style_RecodeType
+                        Case NSD_Denpyo_ReadData_Info.NSD_Denpyo_ReadFile_Style.Style_RecodeType
 
                             'レコードタイプの場合は、StrVal_ReadDataの１行データから
                             If StrVal_SourceData(0) IsNot Nothing AndAlso StrVal_SourceData(0).Length >= ClsLoop_AddStyle.DataStateNo + ClsLoop_AddStyle.DataKetaSuu Then
@@ -241,8 +241,8 @@ Partial Public Class SFrm_UriageGetMain
                     'データを取得するスタイルにより、何も取得しない場合は"付加データ"もクリアする
                     Select Case ClsLoop_AddStyle.GetDataStyle
 
-                        Case CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_CutBeforeSpace, _
-                             CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_GET_DATA_STYLE.Style_CutSpace
+                        Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_CutBeforeSpace, _
+                             NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_GET_DATA_STYLE.Style_CutSpace
 
                             ' A prefix made only of whitespace, such as spaces or a line break
                             ' (Trim removes both), is dropped when the trimmed data is empty. This
@@ -272,13 +272,13 @@ Partial Public Class SFrm_UriageGetMain
                     StrSign = Nothing
                     Select Case IntVal_CsvOrRecode
 
-                        Case CYRIBEX_Denpyo_ReadData_Info.CYRIBEX_Denpyo_ReadFile_Style.Style_Csv
+                        Case NSD_Denpyo_ReadData_Info.NSD_Denpyo_ReadFile_Style.Style_Csv
 
                             'CSVファイル時はStrVal_ReadDataデータがCSV項目の配列
                             '金額を取得
                             StrSign = CloneStringValue(StrVal_SourceData(ClsVal_Info.IntCls_SetNumberSign_StartNo))
 
-                        Case CYRIBEX_Denpyo_ReadData_Info.CYRIBEX_Denpyo_ReadFile_Style.Style_RecodeType
+                        Case NSD_Denpyo_ReadData_Info.NSD_Denpyo_ReadFile_Style.Style_RecodeType
 
                             'レコードタイプの場合は、StrVal_ReadDataの１行データから
                             If StrVal_SourceData(0) IsNot Nothing AndAlso StrVal_SourceData(0).Length >= ClsVal_Info.IntCls_SetNumberSign_StartNo + ClsVal_Info.IntCls_SetNumberSign_KetaSuu Then
@@ -292,11 +292,11 @@ Partial Public Class SFrm_UriageGetMain
                     ' width, the value is left untouched, including zero suppression.
                     If Not String.IsNullOrEmpty(StrSign) Then
 
-                        Using NClsWork_StringInfo As New CYRIBEXClass.CYRIBEX_StringInfo()
+                        Using NClsWork_StringInfo As New NSDClass.NSD_StringInfo()
                             ' Both lists are comma separated. The extra comma and the empty-entry
                             ' check let a list end with or without a trailing comma.
-                            StrWork_Split_Plus = NClsWork_StringInfo.CYRIBEXSplit(ClsVal_Info.StrCls_SetNumberSign_Plus & ",", ",")
-                            StrWork_Split_Minus = NClsWork_StringInfo.CYRIBEXSplit(ClsVal_Info.StrCls_SetNumberSign_Minus & ",", ",")
+                            StrWork_Split_Plus = NClsWork_StringInfo.NSDSplit(ClsVal_Info.StrCls_SetNumberSign_Plus & ",", ",")
+                            StrWork_Split_Minus = NClsWork_StringInfo.NSDSplit(ClsVal_Info.StrCls_SetNumberSign_Minus & ",", ",")
 
                             'プラス、マイナス符号で判定
                             'プラス判定
@@ -328,7 +328,7 @@ Partial Public Class SFrm_UriageGetMain
 Label_SignCheckEnd:
                         ' Zero suppression runs whenever a sign code was read, for plus as well as
                         ' minus.
-                        Get_DataRead_SettingData = Get_DataRead_SettingOneData_ZeroStyle(Get_DataRead_SettingData, CYRIBEX_DenpyoDataInfo.CYRIBEX_D_DDI_ITEM_ZERO_STYLE.Style_ZeroSuppress)
+                        Get_DataRead_SettingData = Get_DataRead_SettingOneData_ZeroStyle(Get_DataRead_SettingData, NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ZERO_STYLE.Style_ZeroSuppress)
 
                         If Not BlnSign AndAlso Not String.IsNullOrEmpty(Get_DataRead_SettingData) Then
                             ' A value that is already negative is not flipped. "1200" with a minus
@@ -350,7 +350,7 @@ Label_SignCheckEnd:
                 '表記情報
                 StrWork_Macro = CloneStringValue(ClsVal_Info.StrCls_Macro)
 
-                Using NClsWork_CYRIBEXMacro As New CYRIBEXClass.CYRIBEXMacro()
+                Using NClsWork_CYRIBEXMacro As New NSDClass.NSDMacro()
                     NClsWork_CYRIBEXMacro.ClearVariableList()
 
                     ' The $DAY entry below is written into the caller's ArrayList at index 1, so
@@ -361,35 +361,35 @@ Label_SignCheckEnd:
 
                     ' A missing selection or a different item type throws, and the field keeps its
                     ' value from before the macro step.
-                    ClsWork_DenpyouControlInfo = DirectCast(Cmb_DenpyouKind.SelectedItem, CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo)
+                    ClsWork_DenpyouControlInfo = DirectCast(Cmb_DenpyouKind.SelectedItem, NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo)
                     With ClsWork_DenpyouControlInfo
 
                         ' Slip kinds not listed below stay D_Unknown, and that value is still used
                         ' as the index into Cls_DayPcDateInfo.
-                        ClsWork_DenpyouHeaderKing = CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_HEADER_KIND.D_Unknown
+                        ClsWork_DenpyouHeaderKing = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Unknown
 
                         Select Case .Int_Kind
-                            Case CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_KIND.D_Hyakaten_01
-                                ClsWork_DenpyouHeaderKing = CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_HEADER_KIND.D_Hyakaten01
-                            Case CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_KIND.D_Hyakaten_02
-                                ClsWork_DenpyouHeaderKing = CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_HEADER_KIND.D_Hyakaten02
-                            Case CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_KIND.D_Kagu
-                                ClsWork_DenpyouHeaderKing = CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_HEADER_KIND.D_Kagu
-                            Case CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_KIND.D_Kashi
-                                ClsWork_DenpyouHeaderKing = CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_HEADER_KIND.D_Kashi
-                            Case CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_KIND.D_Gyousai
-                                ClsWork_DenpyouHeaderKing = CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_HEADER_KIND.D_Gyousai
-                            Case CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_KIND.D_Type_C
-                                ClsWork_DenpyouHeaderKing = CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_HEADER_KIND.D_Type_C
-                            Case CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_KIND.D_Type_E
-                                ClsWork_DenpyouHeaderKing = CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_HEADER_KIND.D_Type_E
-                            Case CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_KIND.D_Sports
-                                ClsWork_DenpyouHeaderKing = CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_HEADER_KIND.D_Sports
-                            Case CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_KIND.D_Turnaround
-                                ClsWork_DenpyouHeaderKing = CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_HEADER_KIND.D_Turnaround
+                            Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Hyakaten_01
+                                ClsWork_DenpyouHeaderKing = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Hyakaten01
+                            Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Hyakaten_02
+                                ClsWork_DenpyouHeaderKing = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Hyakaten02
+                            Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Kagu
+                                ClsWork_DenpyouHeaderKing = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Kagu
+                            Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Kashi
+                                ClsWork_DenpyouHeaderKing = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Kashi
+                            Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Gyousai
+                                ClsWork_DenpyouHeaderKing = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Gyousai
+                            Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Type_C
+                                ClsWork_DenpyouHeaderKing = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Type_C
+                            Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Type_E
+                                ClsWork_DenpyouHeaderKing = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Type_E
+                            Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Sports
+                                ClsWork_DenpyouHeaderKing = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Sports
+                            Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Turnaround
+                                ClsWork_DenpyouHeaderKing = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Turnaround
                         End Select
 
-                        ClsWork_NowDayPcInfo = New ClsSystemMain.CYRIBEXPgSystemInfo_DenpyouStyle
+                        ClsWork_NowDayPcInfo = New ClsSystemMain.NSDPgSystemInfo_DenpyouStyle
 
                         ' The slip date comes from the text box whose index is configured for this
                         ' header kind. Its text is passed to the macro unchanged.
@@ -400,7 +400,7 @@ Label_SignCheckEnd:
                         ' Find-or-add keeps a single $DAY entry. A later call overwrites its value
                         ' instead of adding a duplicate.
                         For IntLoop = 0 To ClsRef_ValueList(1).Count - 1
-                            ClsWork_Valulable = DirectCast(ClsRef_ValueList(1)(IntLoop), CYRIBEXClass.CYRIBEXMacro.CYRIBEXVariableInfo)
+                            ClsWork_Valulable = DirectCast(ClsRef_ValueList(1)(IntLoop), NSDClass.NSDMacro.NSDVariableInfo)
                             If ClsWork_Valulable.StrCls_Name = "$DAY" Then
                                 ClsWork_Valulable.ObjCls_Value = StrWork_Day
                                 BlnWork_Find = True
@@ -408,7 +408,7 @@ Label_SignCheckEnd:
                             End If
                         Next
                         If Not BlnWork_Find Then
-                            ClsWork_Valulable1 = New CYRIBEXClass.CYRIBEXMacro.CYRIBEXVariableInfo()
+                            ClsWork_Valulable1 = New NSDClass.NSDMacro.NSDVariableInfo()
                             ClsWork_Valulable1.StrCls_Name = "$DAY"
                             ClsWork_Valulable1.ObjCls_Value = StrWork_Day
                             ClsRef_ValueList(1).Add(ClsWork_Valulable1)

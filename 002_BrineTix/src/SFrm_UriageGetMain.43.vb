@@ -17,7 +17,7 @@ Partial Public Class SFrm_UriageGetMain
     ''' <param name="IntVal_HeaderStartPoint">追加する伝票データがあるシークポイント(開始)</param>
     ''' <param name="IntVal_HeaderEndPoint">追加する伝票データがあるシークポンイト(終了)</param>
     ''' <param name="BlnVal_GetData">有効データならTRUE</param>
-    Private Sub AddDenpyoList(ByRef ClsRef_DKind As CYRIBEX_DenpyoDataInfo.CYRIBEX_DenpyouKindCtrlInfo, _
+    Private Sub AddDenpyoList(ByRef ClsRef_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo, _
                               ByVal StrVal_FileName As String, _
                               ByVal IntVal_HeaderStartPoint As Long, _
                               ByVal IntVal_HeaderEndPoint As Long, _
@@ -55,25 +55,25 @@ Partial Public Class SFrm_UriageGetMain
                     '再検索タイプ取得
                     Select Case ClsRef_DKind.Int_Kind
 
-                        Case CYRIBEX_DENPYOU_KIND.D_NyukinDenpyou
+                        Case NSD_DENPYOU_KIND.D_NyukinDenpyou
                             IntVal_HeaderTableNo = TableNo.Tbl_NyukinDenpyou
                             IntVal_MeisaiTableNo = TableNo.Tbl_NyukinMeisai
 
                         Case Else
                             Select Case ClsRef_DKind.Int_SaikenStyle
-                                Case CYRIBEXSystemTableWrite.CYRIBEX_DENPYOU_SAIKEN_STYLE.STYLE_Uriage
+                                Case CYRIBEXSystemTableWrite.NSD_DENPYOU_SAIKEN_STYLE.STYLE_Uriage
                                     IntVal_HeaderTableNo = TableNo.Tbl_UriageDenpyou
                                     IntVal_MeisaiTableNo = TableNo.Tbl_UriageMeisai
 
-                                Case CYRIBEXSystemTableWrite.CYRIBEX_DENPYOU_SAIKEN_STYLE.STYLE_Nyukin
+                                Case CYRIBEXSystemTableWrite.NSD_DENPYOU_SAIKEN_STYLE.STYLE_Nyukin
                                     IntVal_HeaderTableNo = TableNo.Tbl_NyukinDenpyou
                                     IntVal_MeisaiTableNo = TableNo.Tbl_NyukinMeisai
 
-                                Case CYRIBEXSystemTableWrite.CYRIBEX_DENPYOU_SAIKEN_STYLE.STYLE_Siire
+                                Case CYRIBEXSystemTableWrite.NSD_DENPYOU_SAIKEN_STYLE.STYLE_Siire
                                     IntVal_HeaderTableNo = TableNo.Tbl_SiireDenpyou
                                     IntVal_MeisaiTableNo = TableNo.Tbl_SiireMeisai
 
-                                Case CYRIBEXSystemTableWrite.CYRIBEX_DENPYOU_SAIKEN_STYLE.STYLE_Siharai
+                                Case CYRIBEXSystemTableWrite.NSD_DENPYOU_SAIKEN_STYLE.STYLE_Siharai
                                     IntVal_HeaderTableNo = TableNo.Tbl_SiharaiDenpyou
                                     IntVal_MeisaiTableNo = TableNo.Tbl_SiharaiMeisai
 
@@ -115,21 +115,21 @@ Partial Public Class SFrm_UriageGetMain
 
                         IntVal_Meisai_Max = Mdl_Common.ClsPub_SystemTableWrite.GetTableFieldMaxCount( _
                             IntVal_HeaderTableNo, IntVal_DenpyouKind, _
-                            CYRIBEXSystemTableWrite.CYRIBEX_MAX_INDEX_STYLE.Style_All, _
-                            CYRIBEXSystemTableWrite.CYRIBEX_HEADER_FOOTER_MAX_INDEX_STYLE.Style_Normal)
+                            CYRIBEXSystemTableWrite.NSD_MAX_INDEX_STYLE.Style_All, _
+                            CYRIBEXSystemTableWrite.NSD_HEADER_FOOTER_MAX_INDEX_STYLE.Style_Normal)
 
                         ' Header text box count, used as the offset where the detail boxes begin.
                         IntVal_Meisai_Max_H = Mdl_Common.ClsPub_SystemTableWrite.GetTableFieldMaxCount( _
                             IntVal_HeaderTableNo, IntVal_DenpyouKind, _
-                            CYRIBEXSystemTableWrite.CYRIBEX_MAX_INDEX_STYLE.Style_TextBoxCount, _
-                            CYRIBEXSystemTableWrite.CYRIBEX_HEADER_FOOTER_MAX_INDEX_STYLE.Style_Normal)
+                            CYRIBEXSystemTableWrite.NSD_MAX_INDEX_STYLE.Style_TextBoxCount, _
+                            CYRIBEXSystemTableWrite.NSD_HEADER_FOOTER_MAX_INDEX_STYLE.Style_Normal)
 
                         ' Text boxes per detail row, taken from the detail table, not the header
                         ' table.
                         IntVal_Meisai_Max_M = Mdl_Common.ClsPub_SystemTableWrite.GetTableFieldMaxCount( _
                             IntVal_MeisaiTableNo, IntVal_DenpyouKind, _
-                            CYRIBEXSystemTableWrite.CYRIBEX_MAX_INDEX_STYLE.Style_TextBoxCount, _
-                            CYRIBEXSystemTableWrite.CYRIBEX_HEADER_FOOTER_MAX_INDEX_STYLE.Style_Normal)
+                            CYRIBEXSystemTableWrite.NSD_MAX_INDEX_STYLE.Style_TextBoxCount, _
+                            CYRIBEXSystemTableWrite.NSD_HEADER_FOOTER_MAX_INDEX_STYLE.Style_Normal)
 
                         '明細の使用行数を取得
                         IntCls_MaxMeisaiCount = .Int_MaxMeisaiCount
@@ -198,23 +198,23 @@ Partial Public Class SFrm_UriageGetMain
                             If ClsRef_DKind.IntCls_SeikyuCheckDayIndex <> -1 Then
                                 'インデックスＩＤのセット
                                 Select Case ClsRef_DKind.Int_Kind
-                                    Case CYRIBEX_DENPYOU_KIND.D_Hyakaten_01
+                                    Case NSD_DENPYOU_KIND.D_Hyakaten_01
                                         IntPrv_CustomerIndexNo = 1
-                                    Case CYRIBEX_DENPYOU_KIND.D_Hyakaten_02
+                                    Case NSD_DENPYOU_KIND.D_Hyakaten_02
                                         IntPrv_CustomerIndexNo = 1
-                                    Case CYRIBEX_DENPYOU_KIND.D_Kagu
+                                    Case NSD_DENPYOU_KIND.D_Kagu
                                         IntPrv_CustomerIndexNo = 1
-                                    Case CYRIBEX_DENPYOU_KIND.D_Kashi
+                                    Case NSD_DENPYOU_KIND.D_Kashi
                                         IntPrv_CustomerIndexNo = 1
-                                    Case CYRIBEX_DENPYOU_KIND.D_Gyousai
+                                    Case NSD_DENPYOU_KIND.D_Gyousai
                                         IntPrv_CustomerIndexNo = 1
-                                    Case CYRIBEX_DENPYOU_KIND.D_Type_C
+                                    Case NSD_DENPYOU_KIND.D_Type_C
                                         IntPrv_CustomerIndexNo = 1
-                                    Case CYRIBEX_DENPYOU_KIND.D_Type_E
+                                    Case NSD_DENPYOU_KIND.D_Type_E
                                         IntPrv_CustomerIndexNo = 1
-                                    Case CYRIBEX_DENPYOU_KIND.D_Sports
+                                    Case NSD_DENPYOU_KIND.D_Sports
                                         IntPrv_CustomerIndexNo = 1
-                                    Case CYRIBEX_DENPYOU_KIND.D_Turnaround
+                                    Case NSD_DENPYOU_KIND.D_Turnaround
                                         IntPrv_CustomerIndexNo = 1
 
                                 End Select
@@ -231,11 +231,11 @@ Partial Public Class SFrm_UriageGetMain
                         ' The sales format follows the combo box selection, not
                         ' ClsRef_DKind.Int_Kind. The buffers filled below and the partner number
                         ' fields chosen later both depend on this selection.
-                        Dim IntVal_UriageDenpyouKind As CYRIBEX_DENPYOU_KIND = CType(Cmb_DenpyouKind.SelectedItem, CYRIBEX_DenpyouKindCtrlInfo).Int_Kind
+                        Dim IntVal_UriageDenpyouKind As NSD_DENPYOU_KIND = CType(Cmb_DenpyouKind.SelectedItem, NSD_DenpyouKindCtrlInfo).Int_Kind
 
                         '各伝票ごとの売上データフィールドにデータをセット
                         Select Case IntVal_UriageDenpyouKind
-                            Case CYRIBEX_DENPYOU_KIND.D_Hyakaten_01
+                            Case NSD_DENPYOU_KIND.D_Hyakaten_01
                                 'データをセット
                                 SetControlToBuff_Hyakaten01(ClsPub_UriageDenpyou_Header_Hyakaten01_FileData, _
                                                             ClsPub_UriageDenpyou_Meisai_Hyakaten01_FileData)
@@ -278,7 +278,7 @@ Partial Public Class SFrm_UriageGetMain
                                     StrVal_FileData_Meisai(IntLoop_I) = ClsPub_UriageDenpyou_Meisai_Hyakaten01_FileData(IntLoop_I).Clone
                                 Next
 
-                            Case CYRIBEX_DENPYOU_KIND.D_Hyakaten_02
+                            Case NSD_DENPYOU_KIND.D_Hyakaten_02
                                 'データをセット
                                 SetControlToBuff_Hyakaten02(ClsPub_UriageDenpyou_Header_Hyakaten02_FileData, _
                                                             ClsPub_UriageDenpyou_Meisai_Hyakaten02_FileData)
@@ -307,7 +307,7 @@ Partial Public Class SFrm_UriageGetMain
                                     StrVal_FileData_Meisai(IntLoop_I) = ClsPub_UriageDenpyou_Meisai_Hyakaten02_FileData(IntLoop_I).Clone
                                 Next
 
-                            Case CYRIBEX_DENPYOU_KIND.D_Kagu
+                            Case NSD_DENPYOU_KIND.D_Kagu
                                 'データをセット
                                 SetControlToBuff_Kagu(ClsPub_UriageDenpyou_Header_Kagu_FileData, _
                                                       ClsPub_UriageDenpyou_Meisai_Kagu_FileData)
@@ -338,7 +338,7 @@ Partial Public Class SFrm_UriageGetMain
                                     StrVal_FileData_Meisai(IntLoop_I) = ClsPub_UriageDenpyou_Meisai_Kagu_FileData(IntLoop_I).Clone
                                 Next
 
-                            Case CYRIBEX_DENPYOU_KIND.D_Kashi
+                            Case NSD_DENPYOU_KIND.D_Kashi
                                 'データをセット
                                 SetControlToBuff_Kashi(ClsPub_UriageDenpyou_Header_Kashi_FileData, _
                                                        ClsPub_UriageDenpyou_Meisai_Kashi_FileData)
@@ -379,7 +379,7 @@ Partial Public Class SFrm_UriageGetMain
                                     StrVal_FileData_Meisai(IntLoop_I) = ClsPub_UriageDenpyou_Meisai_Kashi_FileData(IntLoop_I).Clone
                                 Next
 
-                            Case CYRIBEX_DENPYOU_KIND.D_Gyousai
+                            Case NSD_DENPYOU_KIND.D_Gyousai
                                 'データをセット
                                 SetControlToBuff_Gyousai(ClsPub_UriageDenpyou_Header_Gyousai_FileData, _
                                                          ClsPub_UriageDenpyou_Meisai_Gyousai_FileData)
@@ -408,7 +408,7 @@ Partial Public Class SFrm_UriageGetMain
                                     StrVal_FileData_Meisai(IntLoop_I) = ClsPub_UriageDenpyou_Meisai_Gyousai_FileData(IntLoop_I).Clone
                                 Next
 
-                            Case CYRIBEX_DENPYOU_KIND.D_Type_C
+                            Case NSD_DENPYOU_KIND.D_Type_C
                                 'データをセット
                                 SetControlToBuff_TypeC(ClsPub_UriageDenpyou_Header_TypeC_FileData, _
                                                        ClsPub_UriageDenpyou_Meisai_TypeC_FileData)
@@ -436,7 +436,7 @@ Partial Public Class SFrm_UriageGetMain
                                     End If
                                     StrVal_FileData_Meisai(IntLoop_I) = ClsPub_UriageDenpyou_Meisai_TypeC_FileData(IntLoop_I).Clone
                                 Next
-                            Case CYRIBEX_DENPYOU_KIND.D_Type_E
+                            Case NSD_DENPYOU_KIND.D_Type_E
                                 'データをセット
                                 SetControlToBuff_TypeE(ClsPub_UriageDenpyou_Header_TypeE_FileData, _
                                                        ClsPub_UriageDenpyou_Meisai_TypeE_FileData)
@@ -467,7 +467,7 @@ Partial Public Class SFrm_UriageGetMain
                                     StrVal_FileData_Meisai(IntLoop_I) = ClsPub_UriageDenpyou_Meisai_TypeE_FileData(IntLoop_I).Clone
                                 Next
 
-                            Case CYRIBEX_DENPYOU_KIND.D_Sports
+                            Case NSD_DENPYOU_KIND.D_Sports
                                 'データをセット
                                 SetControlToBuff_Sports(ClsPub_UriageDenpyou_Header_Sports_FileData, _
                                                        ClsPub_UriageDenpyou_Meisai_Sports_FileData)
@@ -499,7 +499,7 @@ Partial Public Class SFrm_UriageGetMain
                                     StrVal_FileData_Meisai(IntLoop_I) = ClsPub_UriageDenpyou_Meisai_Sports_FileData(IntLoop_I).Clone
                                 Next
 
-                            Case CYRIBEX_DENPYOU_KIND.D_Turnaround
+                            Case NSD_DENPYOU_KIND.D_Turnaround
                                 'データをセット
                                 SetControlToBuff_Turnaround(ClsPub_UriageDenpyou_Header_Turnaround_FileData, _
                                                        ClsPub_UriageDenpyou_Meisai_Turnaround_FileData)
@@ -544,13 +544,13 @@ Partial Public Class SFrm_UriageGetMain
                         ' This is the same name-based set as above, and it is done on every queued
                         ' slip. Renaming Int_DenpyouWriteStyle on any record type would stop that
                         ' format from being queued.
-                        StrVal_FileData_Header.GetType.GetField("Int_DenpyouWriteStyle").SetValue(StrVal_FileData_Header, CYRIBEX_DenpyoDataInfo.CYRIBEX_DENPYOU_WRITE_DATA_STYLE.STYLE_INPUT_DATA)
+                        StrVal_FileData_Header.GetType.GetField("Int_DenpyouWriteStyle").SetValue(StrVal_FileData_Header, NSD_DenpyoDataInfo.NSD_DENPYOU_WRITE_DATA_STYLE.STYLE_INPUT_DATA)
 
                         'リストに追加
                         ClsPub_DataFile.NOTSET_ERR_SUCCESS = True
-                        ClsPub_DataFile.ErrNo = CYRIBEX_DATAFILE_ERROR_NO.ERR_SUCCESS
+                        ClsPub_DataFile.ErrNo = NSD_DATAFILE_ERROR_NO.ERR_SUCCESS
 
-                        Dim ClsVal_ReadData As CYRIBEX_PG_OneReadDenpyouInfo = New CYRIBEX_PG_OneReadDenpyouInfo
+                        Dim ClsVal_ReadData As NSD_PG_OneReadDenpyouInfo = New NSD_PG_OneReadDenpyouInfo
 
                         With ClsVal_ReadData
                             ' The source file name, seek range and valid-data flag are stored with
@@ -560,7 +560,7 @@ Partial Public Class SFrm_UriageGetMain
                             .Int64_HeaderEndPoint = IntVal_HeaderEndPoint
                             .Str_DataFileName = StrVal_FileName
 
-                            .Cls_DenpyouDataInfo = New CYRIBEX_DENPYOU_DATA_STYLE_INFO
+                            .Cls_DenpyouDataInfo = New NSD_DENPYOU_DATA_STYLE_INFO
                             With .Cls_DenpyouDataInfo
 
                                 ' Each entry carries exactly one header. The record number and
@@ -571,9 +571,9 @@ Partial Public Class SFrm_UriageGetMain
                                 ' The header record number comes from the class field
                                 ' IntCls64_ReadDataID, not from the seek points passed in.
                                 .Int64_HeaderRecodeNo(0) = IntCls64_ReadDataID
-                                .Int_HeaderFileNo = New CYRIBEX_FILE_NO(0) {}
+                                .Int_HeaderFileNo = New NSD_FILE_NO(0) {}
                                 .Int_HeaderFileNo(0) = ClsRef_DKind.Int_HeaderFileNo
-                                .Int_DataStyle = CYRIBEX_DENPYOU_DATA_STYLE.STYLE_HEAD_MEISAI
+                                .Int_DataStyle = NSD_DENPYOU_DATA_STYLE.STYLE_HEAD_MEISAI
                                 .Str_DenpyouNoField = StrPub_Field_Name_JisyaDenpyouNo
                                 .Str_HeaderMeisaiId_Field = StrPub_Field_Name_DenpyouMeisaiID
                                 .Int_DenpyouNoStyle = Cls_DenpyouNoInfo.Int_DenpyoNoStyle
@@ -584,53 +584,53 @@ Partial Public Class SFrm_UriageGetMain
                                 .Str_Aitesaki_DenpyouNo_Field = Nothing
 
                                 '相手先伝票NO配列
-                                Select Case CType(Cmb_DenpyouKind.SelectedItem, CYRIBEX_DenpyouKindCtrlInfo).Int_Kind
-                                    Case CYRIBEX_DENPYOU_KIND.D_NyukinDenpyou
+                                Select Case CType(Cmb_DenpyouKind.SelectedItem, NSD_DenpyouKindCtrlInfo).Int_Kind
+                                    Case NSD_DENPYOU_KIND.D_NyukinDenpyou
                                         '入金伝票にはなし
-                                    Case CYRIBEX_DENPYOU_KIND.D_Hyakaten_01
+                                    Case NSD_DENPYOU_KIND.D_Hyakaten_01
                                         ReDim .Str_Aitesaki_DenpyouNo_Field(0)
 
                                         .Str_Aitesaki_DenpyouNo_Field(0) = "Str_AitesakiDenpyouNo"
-                                    Case CYRIBEX_DENPYOU_KIND.D_Hyakaten_02
+                                    Case NSD_DENPYOU_KIND.D_Hyakaten_02
                                         ReDim .Str_Aitesaki_DenpyouNo_Field(0)
 
                                         .Str_Aitesaki_DenpyouNo_Field(0) = "Str_AitesakiDenpyouNo"
-                                    Case CYRIBEX_DENPYOU_KIND.D_Kagu
+                                    Case NSD_DENPYOU_KIND.D_Kagu
                                         ReDim .Str_Aitesaki_DenpyouNo_Field(0)
 
                                         .Str_Aitesaki_DenpyouNo_Field(0) = "Str_AitesakiDenpyouNo"
-                                    Case CYRIBEX_DENPYOU_KIND.D_Kashi
+                                    Case NSD_DENPYOU_KIND.D_Kashi
 
                                         ' This kind has two partner number fields. The first
                                         ' depends on the purchase layer's billing target day: the
                                         ' current-month setting uses the purchase number field,
                                         ' any other setting uses the wholesale number field.
                                         ReDim .Str_Aitesaki_DenpyouNo_Field(1)
-                                        Select Case ClsPub_PgInfo.Cls_SystemInfo.Cls_DayPcDateInfo(CYRIBEX_SYSTEM_INFO_PC_DAY_LAYER_INFO.PC_Day_Purchase).Int_SeikyuTaisyouDay
-                                            Case CYRIBEX_SEIKYU_TAISYOU_DAY.DAY_Tougetsu
+                                        Select Case ClsPub_PgInfo.Cls_SystemInfo.Cls_DayPcDateInfo(NSD_SYSTEM_INFO_PC_DAY_LAYER_INFO.PC_Day_Purchase).Int_SeikyuTaisyouDay
+                                            Case NSD_SEIKYU_TAISYOU_DAY.DAY_Tougetsu
                                                 .Str_Aitesaki_DenpyouNo_Field(0) = "Str_ShiireDenpyouNo"
                                             Case Else
                                                 .Str_Aitesaki_DenpyouNo_Field(0) = "Str_OroshiDenpyouNo"
                                         End Select
                                         .Str_Aitesaki_DenpyouNo_Field(1) = "Str_AitesakiDenpyouNo"
-                                    Case CYRIBEX_DENPYOU_KIND.D_Gyousai
+                                    Case NSD_DENPYOU_KIND.D_Gyousai
                                         ReDim .Str_Aitesaki_DenpyouNo_Field(0)
 
                                         .Str_Aitesaki_DenpyouNo_Field(0) = "Str_AitesakiDenpyouNo"
-                                    Case CYRIBEX_DENPYOU_KIND.D_Type_C
+                                    Case NSD_DENPYOU_KIND.D_Type_C
                                         ReDim .Str_Aitesaki_DenpyouNo_Field(0)
 
                                         .Str_Aitesaki_DenpyouNo_Field(0) = "Str_AitesakiDenpyouNo"
-                                    Case CYRIBEX_DENPYOU_KIND.D_Type_E
+                                    Case NSD_DENPYOU_KIND.D_Type_E
                                         ReDim .Str_Aitesaki_DenpyouNo_Field(0)
 
                                         .Str_Aitesaki_DenpyouNo_Field(0) = "Str_AitesakiDenpyouNo"
 
-                                    Case CYRIBEX_DENPYOU_KIND.D_Sports
+                                    Case NSD_DENPYOU_KIND.D_Sports
                                         ReDim .Str_Aitesaki_DenpyouNo_Field(0)
 
                                         .Str_Aitesaki_DenpyouNo_Field(0) = "Str_AitesakiDenpyouNo"
-                                    Case CYRIBEX_DENPYOU_KIND.D_Turnaround
+                                    Case NSD_DENPYOU_KIND.D_Turnaround
                                         ReDim .Str_Aitesaki_DenpyouNo_Field(0)
 
                                         .Str_Aitesaki_DenpyouNo_Field(0) = "Str_AitesakiDenpyouNo"
@@ -671,13 +671,13 @@ Partial Public Class SFrm_UriageGetMain
                                 End If
 
                                 '明細部用ファイルを設定
-                                .Int_MeisaiFileNo = New CYRIBEX_FILE_NO(0) {}
+                                .Int_MeisaiFileNo = New NSD_FILE_NO(0) {}
                                 ' Detail records are written to the detail file number of the kind
                                 ' passed in, not the kind selected in the combo box.
                                 .Int_MeisaiFileNo(0) = ClsRef_DKind.Int_MeisaiFileNo
 
                                 .Str_MeisaiHeaderId_Field = StrPub_Field_Name_DenpyouAtamagakiID
-                                .Int_HeaderMeisaiLinkStyle = CYRIBEXDataFile.CYRIBEX_DENPYOU_DATA_LINK_STYLE.STYLE_HEAD_DATA_IN_MEISAI_ID
+                                .Int_HeaderMeisaiLinkStyle = NSDDataFile.NSD_DENPYOU_DATA_LINK_STYLE.STYLE_HEAD_DATA_IN_MEISAI_ID
 
                             End With
                         End With

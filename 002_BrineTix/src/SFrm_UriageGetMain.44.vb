@@ -22,9 +22,9 @@ Partial Public Class SFrm_UriageGetMain
     ''' <param name="IntVal_DKind"></param>
     ''' <remarks></remarks>
     Private Sub SetGoodsReadNo(ByVal BlnVal_CtrlToBuff As Boolean, _
-                               ByRef ClsRef_DKind As CYRIBEX_DenpyouKindCtrlInfo, ByVal IntVal_GyouIndex As Integer, ByVal IntVal_DKind As CYRIBEX_DENPYOU_KIND)
+                               ByRef ClsRef_DKind As NSD_DenpyouKindCtrlInfo, ByVal IntVal_GyouIndex As Integer, ByVal IntVal_DKind As NSD_DENPYOU_KIND)
 
-        Dim TextBox As CYRIBEXTextBox
+        Dim TextBox As NSDTextBox
 
         ' Every exception is swallowed, so a caller cannot tell whether the copy happened.
         Try
@@ -43,23 +43,23 @@ Partial Public Class SFrm_UriageGetMain
                             ' Each kind has its own buffer array indexed by row. If that array is
                             ' shorter than the box list, the exception is swallowed and nothing is
                             ' copied.
-                            Case CYRIBEX_DENPYOU_KIND.D_Hyakaten_01
+                            Case NSD_DENPYOU_KIND.D_Hyakaten_01
                                 ClsPub_UriageDenpyou_Meisai_Hyakaten01_FileData(IntVal_GyouIndex).Str_Goods_ReadNo = TextBox.SetTextBox.Text
-                            Case CYRIBEX_DENPYOU_KIND.D_Hyakaten_02
+                            Case NSD_DENPYOU_KIND.D_Hyakaten_02
                                 ClsPub_UriageDenpyou_Meisai_Hyakaten02_FileData(IntVal_GyouIndex).Str_Goods_ReadNo = TextBox.SetTextBox.Text
-                            Case CYRIBEX_DENPYOU_KIND.D_Kagu
+                            Case NSD_DENPYOU_KIND.D_Kagu
                                 ClsPub_UriageDenpyou_Meisai_Kagu_FileData(IntVal_GyouIndex).Str_Goods_ReadNo = TextBox.SetTextBox.Text
-                            Case CYRIBEX_DENPYOU_KIND.D_Kashi
+                            Case NSD_DENPYOU_KIND.D_Kashi
                                 ClsPub_UriageDenpyou_Meisai_Kashi_FileData(IntVal_GyouIndex).Str_Goods_ReadNo = TextBox.SetTextBox.Text
-                            Case CYRIBEX_DENPYOU_KIND.D_Gyousai
+                            Case NSD_DENPYOU_KIND.D_Gyousai
                                 ClsPub_UriageDenpyou_Meisai_Gyousai_FileData(IntVal_GyouIndex).Str_Goods_ReadNo = TextBox.SetTextBox.Text
-                            Case CYRIBEX_DENPYOU_KIND.D_Type_C
+                            Case NSD_DENPYOU_KIND.D_Type_C
                                 ClsPub_UriageDenpyou_Meisai_TypeC_FileData(IntVal_GyouIndex).Str_Goods_ReadNo = TextBox.SetTextBox.Text
-                            Case CYRIBEX_DENPYOU_KIND.D_Type_E
+                            Case NSD_DENPYOU_KIND.D_Type_E
                                 ClsPub_UriageDenpyou_Meisai_TypeE_FileData(IntVal_GyouIndex).Str_Goods_ReadNo = TextBox.SetTextBox.Text
-                            Case CYRIBEX_DENPYOU_KIND.D_Sports
+                            Case NSD_DENPYOU_KIND.D_Sports
                                 ClsPub_UriageDenpyou_Meisai_Sports_FileData(IntVal_GyouIndex).Str_Goods_ReadNo = TextBox.SetTextBox.Text
-                            Case CYRIBEX_DENPYOU_KIND.D_Turnaround
+                            Case NSD_DENPYOU_KIND.D_Turnaround
                                 ClsPub_UriageDenpyou_Meisai_Turnaround_FileData(IntVal_GyouIndex).Str_Goods_ReadNo = TextBox.SetTextBox.Text
                         End Select
 
@@ -70,23 +70,23 @@ Partial Public Class SFrm_UriageGetMain
                         Select Case IntVal_DKind
                             ' Same mapping as the copy into the buffer, reversed. A kind without a
                             ' case leaves the box text unchanged.
-                            Case CYRIBEX_DENPYOU_KIND.D_Hyakaten_01
+                            Case NSD_DENPYOU_KIND.D_Hyakaten_01
                                 TextBox.SetTextBox.Text = ClsPub_UriageDenpyou_Meisai_Hyakaten01_FileData(IntVal_GyouIndex).Str_Goods_ReadNo
-                            Case CYRIBEX_DENPYOU_KIND.D_Hyakaten_02
+                            Case NSD_DENPYOU_KIND.D_Hyakaten_02
                                 TextBox.SetTextBox.Text = ClsPub_UriageDenpyou_Meisai_Hyakaten02_FileData(IntVal_GyouIndex).Str_Goods_ReadNo
-                            Case CYRIBEX_DENPYOU_KIND.D_Kagu
+                            Case NSD_DENPYOU_KIND.D_Kagu
                                 TextBox.SetTextBox.Text = ClsPub_UriageDenpyou_Meisai_Kagu_FileData(IntVal_GyouIndex).Str_Goods_ReadNo
-                            Case CYRIBEX_DENPYOU_KIND.D_Kashi
+                            Case NSD_DENPYOU_KIND.D_Kashi
                                 TextBox.SetTextBox.Text = ClsPub_UriageDenpyou_Meisai_Kashi_FileData(IntVal_GyouIndex).Str_Goods_ReadNo
-                            Case CYRIBEX_DENPYOU_KIND.D_Gyousai
+                            Case NSD_DENPYOU_KIND.D_Gyousai
                                 TextBox.SetTextBox.Text = ClsPub_UriageDenpyou_Meisai_Gyousai_FileData(IntVal_GyouIndex).Str_Goods_ReadNo
-                            Case CYRIBEX_DENPYOU_KIND.D_Type_C
+                            Case NSD_DENPYOU_KIND.D_Type_C
                                 TextBox.SetTextBox.Text = ClsPub_UriageDenpyou_Meisai_TypeC_FileData(IntVal_GyouIndex).Str_Goods_ReadNo
-                            Case CYRIBEX_DENPYOU_KIND.D_Type_E
+                            Case NSD_DENPYOU_KIND.D_Type_E
                                 TextBox.SetTextBox.Text = ClsPub_UriageDenpyou_Meisai_TypeE_FileData(IntVal_GyouIndex).Str_Goods_ReadNo
-                            Case CYRIBEX_DENPYOU_KIND.D_Sports
+                            Case NSD_DENPYOU_KIND.D_Sports
                                 TextBox.SetTextBox.Text = ClsPub_UriageDenpyou_Meisai_Sports_FileData(IntVal_GyouIndex).Str_Goods_ReadNo
-                            Case CYRIBEX_DENPYOU_KIND.D_Turnaround
+                            Case NSD_DENPYOU_KIND.D_Turnaround
                                 TextBox.SetTextBox.Text = ClsPub_UriageDenpyou_Meisai_Turnaround_FileData(IntVal_GyouIndex).Str_Goods_ReadNo
                         End Select
                     End If
@@ -107,7 +107,7 @@ Partial Public Class SFrm_UriageGetMain
     ''' 各伝票の最大明細行数を取得する
     ''' </summary>
     ''' <remarks></remarks>
-    Private Function GetMeisaiMaxGyouCount(ByVal Cls_DKind As CYRIBEX_DenpyouKindCtrlInfo) As Integer
+    Private Function GetMeisaiMaxGyouCount(ByVal Cls_DKind As NSD_DenpyouKindCtrlInfo) As Integer
 
         Dim IntLoop As Integer
 
@@ -126,7 +126,7 @@ Partial Public Class SFrm_UriageGetMain
             End If
 
             Select Case Cls_DKind.Int_Kind
-                Case CYRIBEX_DENPYOU_KIND.D_Hyakaten_01
+                Case NSD_DENPYOU_KIND.D_Hyakaten_01
                     GetMeisaiMaxGyouCount = IntCls_MaxMeisaiGyouCount(1)
                     ' Sub-kinds 0 to 8 override the array value: 0, 1, 3, 4 and 5 give 5 rows, and
                     ' 2, 6, 7 and 8 give 6 rows. Only a sub-kind outside 0 to 8, such as 9, keeps
@@ -137,21 +137,21 @@ Partial Public Class SFrm_UriageGetMain
                         Case 2, 6, 7, 8
                             GetMeisaiMaxGyouCount = 6
                     End Select
-                Case CYRIBEX_DENPYOU_KIND.D_Hyakaten_02
+                Case NSD_DENPYOU_KIND.D_Hyakaten_02
                     GetMeisaiMaxGyouCount = IntCls_MaxMeisaiGyouCount(2)
-                Case CYRIBEX_DENPYOU_KIND.D_Kagu
+                Case NSD_DENPYOU_KIND.D_Kagu
                     GetMeisaiMaxGyouCount = IntCls_MaxMeisaiGyouCount(3)
-                Case CYRIBEX_DENPYOU_KIND.D_Kashi
+                Case NSD_DENPYOU_KIND.D_Kashi
                     GetMeisaiMaxGyouCount = IntCls_MaxMeisaiGyouCount(4)
-                Case CYRIBEX_DENPYOU_KIND.D_Gyousai
+                Case NSD_DENPYOU_KIND.D_Gyousai
                     GetMeisaiMaxGyouCount = IntCls_MaxMeisaiGyouCount(5)
-                Case CYRIBEX_DENPYOU_KIND.D_Type_C
+                Case NSD_DENPYOU_KIND.D_Type_C
                     GetMeisaiMaxGyouCount = IntCls_MaxMeisaiGyouCount(6)
-                Case CYRIBEX_DENPYOU_KIND.D_Type_E
+                Case NSD_DENPYOU_KIND.D_Type_E
                     GetMeisaiMaxGyouCount = IntCls_MaxMeisaiGyouCount(7)
-                Case CYRIBEX_DENPYOU_KIND.D_Sports
+                Case NSD_DENPYOU_KIND.D_Sports
                     GetMeisaiMaxGyouCount = IntCls_MaxMeisaiGyouCount(8)
-                Case CYRIBEX_DENPYOU_KIND.D_Turnaround
+                Case NSD_DENPYOU_KIND.D_Turnaround
                     'ターンアラウンドの場合、最大明細行数は選択によって異なる
                     GetMeisaiMaxGyouCount = IntCls_MaxMeisaiGyouCount(9)
                     ' A Turnaround row count depends on the sub-kind: 0 and 2 to 5 give 6, 1 gives

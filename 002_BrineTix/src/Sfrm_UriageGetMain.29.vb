@@ -24,7 +24,7 @@ Partial Public Class SFrm_UriageGetMain
     ''' </summary>
     ''' <param name="ClsVal_CustomerCommonInfo"></param>
     ''' <remarks>BaseCustomerInfo_LostFocus</remarks>
-    Private Sub SetControl_CustomerInfo(ByVal ClsVal_CustomerCommonInfo As CYRIBEXTbl_CustomerCommonInfo)
+    Private Sub SetControl_CustomerInfo(ByVal ClsVal_CustomerCommonInfo As NSDTbl_CustomerCommonInfo)
         Try
             ClsPrv_CustomerCommonInfo = Nothing
             ClsPrv_CustomerCommonInfo = ClsVal_CustomerCommonInfo.Clone
@@ -36,7 +36,7 @@ Partial Public Class SFrm_UriageGetMain
             ''-------------------------------
             ''  デフォルト設定
 
-            Dim Cls_DKind As CYRIBEX_DenpyouKindCtrlInfo = Nothing
+            Dim Cls_DKind As NSD_DenpyouKindCtrlInfo = Nothing
             Dim int_DefaultIndex As Integer = -1
             Dim blnCls_IndexChanged As Boolean = False
             ' The flag is raised for the whole combo update. The Finally lowers it on every exit,
@@ -101,7 +101,7 @@ Partial Public Class SFrm_UriageGetMain
                 Cls_CalcInfo = ClsPub_Table.MyCustomerGroupInfo.Cls_Item(ClsVal_CustomerCommonInfo.Int_GroupNo).Cls_CalcPrintInfo.Clone
             End If
             ' Style_OtherSet defers the rounding method to the current slip kind.
-            If (Me.Cls_CalcInfo.Int_HasuuStyle = CYRIBEXCustomerGroup_Info.CYRIBEX_CalcPrint_HasuuStyle.Style_OtherSet) Then
+            If (Me.Cls_CalcInfo.Int_HasuuStyle = NSDCustomerGroup_Info.NSD_CalcPrint_HasuuStyle.Style_OtherSet) Then
                 ' This line needs Cls_NowDenpyouKind to be set, which the Nothing check above does
                 ' not cover. If it is Nothing, the outer Catch ends the method and no category
                 ' data is loaded.
@@ -112,7 +112,7 @@ Partial Public Class SFrm_UriageGetMain
             ''  客先種類別の情報を読み込み
             ''---------------------------------------------------
             Dim Int_StdCustomerInfoTableNo As TableNo = TableNo.Tbl_Unknown
-            Dim Int_StdSubCustomerInfoTableNo As CYRIBEX_CustomerCommonInfo_LinkDataID = CYRIBEX_CustomerCommonInfo_LinkDataID.ID_UNKNOWN
+            Dim Int_StdSubCustomerInfoTableNo As NSD_CustomerCommonInfo_LinkDataID = NSD_CustomerCommonInfo_LinkDataID.ID_UNKNOWN
             Dim Long_CustomerLinkDataID As Long = 0
             ' The codes here must stay in step with the two Select Case blocks below. An unlisted
             ' code keeps Tbl_Unknown and ID_UNKNOWN, and the record read then decides whether
@@ -120,35 +120,35 @@ Partial Public Class SFrm_UriageGetMain
             Select Case ClsVal_CustomerCommonInfo.Int_StdCustomerStyle
                 Case 10
                     Int_StdCustomerInfoTableNo = TableNo.Tbl_CustomerHyakaten1Info
-                    Int_StdSubCustomerInfoTableNo = CYRIBEX_CustomerCommonInfo_LinkDataID.ID_CustomerHyakaten1Info
+                    Int_StdSubCustomerInfoTableNo = NSD_CustomerCommonInfo_LinkDataID.ID_CustomerHyakaten1Info
                 Case 11
                     Int_StdCustomerInfoTableNo = TableNo.Tbl_CustomerHyakaten02Info
-                    Int_StdSubCustomerInfoTableNo = CYRIBEX_CustomerCommonInfo_LinkDataID.ID_CustomerHyakaten02Info
+                    Int_StdSubCustomerInfoTableNo = NSD_CustomerCommonInfo_LinkDataID.ID_CustomerHyakaten02Info
                 Case 100
                     Int_StdCustomerInfoTableNo = TableNo.Tbl_CustomerKaguInfo
-                    Int_StdSubCustomerInfoTableNo = CYRIBEX_CustomerCommonInfo_LinkDataID.ID_CustomerKaguInfo
+                    Int_StdSubCustomerInfoTableNo = NSD_CustomerCommonInfo_LinkDataID.ID_CustomerKaguInfo
                 Case 200
                     Int_StdCustomerInfoTableNo = TableNo.Tbl_CustomerKashiInfo
-                    Int_StdSubCustomerInfoTableNo = CYRIBEX_CustomerCommonInfo_LinkDataID.ID_CustomerKashiInfo
+                    Int_StdSubCustomerInfoTableNo = NSD_CustomerCommonInfo_LinkDataID.ID_CustomerKashiInfo
                 Case 300
                     Int_StdCustomerInfoTableNo = TableNo.Tbl_CustomerGyousaiInfo
-                    Int_StdSubCustomerInfoTableNo = CYRIBEX_CustomerCommonInfo_LinkDataID.ID_CustomerGyousaiInfo
+                    Int_StdSubCustomerInfoTableNo = NSD_CustomerCommonInfo_LinkDataID.ID_CustomerGyousaiInfo
                 Case 400
                     Int_StdCustomerInfoTableNo = TableNo.Tbl_CustomerTypeCInfo
-                    Int_StdSubCustomerInfoTableNo = CYRIBEX_CustomerCommonInfo_LinkDataID.ID_CustomerTypeCInfo
+                    Int_StdSubCustomerInfoTableNo = NSD_CustomerCommonInfo_LinkDataID.ID_CustomerTypeCInfo
                 Case 500
                     Int_StdCustomerInfoTableNo = TableNo.Tbl_CustomerTypeEInfo
-                    Int_StdSubCustomerInfoTableNo = CYRIBEX_CustomerCommonInfo_LinkDataID.ID_CustomerTypeEInfo
+                    Int_StdSubCustomerInfoTableNo = NSD_CustomerCommonInfo_LinkDataID.ID_CustomerTypeEInfo
                 Case 600
                     Int_StdCustomerInfoTableNo = TableNo.Tbl_CustomerSportsInfo
-                    Int_StdSubCustomerInfoTableNo = CYRIBEX_CustomerCommonInfo_LinkDataID.ID_CustomerSportsInfo
+                    Int_StdSubCustomerInfoTableNo = NSD_CustomerCommonInfo_LinkDataID.ID_CustomerSportsInfo
                 Case 700
                     Int_StdCustomerInfoTableNo = TableNo.Tbl_CustomerTurnaroundInfo
-                    Int_StdSubCustomerInfoTableNo = CYRIBEX_CustomerCommonInfo_LinkDataID.ID_CustomerTurnaroundInfo
+                    Int_StdSubCustomerInfoTableNo = NSD_CustomerCommonInfo_LinkDataID.ID_CustomerTurnaroundInfo
             End Select
 
             Dim Obj_SubCustomerInfo As Object = Nothing
-            Dim Cls_SubTableFileInfo As CYRIBEX_DataFileInfo = Mdl_Common.ClsPub_DataFile.GetFileInfo(Int_StdCustomerInfoTableNo)
+            Dim Cls_SubTableFileInfo As NSD_DataFileInfo = Mdl_Common.ClsPub_DataFile.GetFileInfo(Int_StdCustomerInfoTableNo)
             Dim Int_DataMode As Integer = 0
 
             ' Slot 0 of Int64_LinkDataID holds the link for the common record read below, so the
@@ -168,13 +168,13 @@ Partial Public Class SFrm_UriageGetMain
                 Obj_CustomerInfo = Nothing
 
 
-                Dim Cls_CtrlFileInfo As CYRIBEX_DataFileInfo = Mdl_Common.ClsPub_DataFile.GetFileInfo(3)
+                Dim Cls_CtrlFileInfo As NSD_DataFileInfo = Mdl_Common.ClsPub_DataFile.GetFileInfo(3)
                 ' The common record's own link sits in slot 0. The record is reread from file to
                 ' get its stored print pattern.
                 Long_CustomerLinkDataID = ClsVal_CustomerCommonInfo.Int64_LinkDataID(0)
 
                 If (Mdl_Common.ClsPub_DataFile.Read_DataFile(Obj_CustomerInfo, Int_DataMode, Cls_CtrlFileInfo.FileNo, Long_CustomerLinkDataID, Nothing) = True) Then
-                    Int_PrintPatternNo = CType(Obj_CustomerInfo, CYRIBEXTbl_CustomerCommonInfo).Int_PrintPatternNo
+                    Int_PrintPatternNo = CType(Obj_CustomerInfo, NSDTbl_CustomerCommonInfo).Int_PrintPatternNo
                 End If
 
 
@@ -194,41 +194,41 @@ Partial Public Class SFrm_UriageGetMain
                 Select Case ClsVal_CustomerCommonInfo.Int_StdCustomerStyle
                     Case 10
 
-                        Call SetControl_CustomerInfo_Hyakaten_01(Cls_DKind, CType(Obj_SubCustomerInfo, CYRIBEXTbl_CustomerHyakaten1Info))
+                        Call SetControl_CustomerInfo_Hyakaten_01(Cls_DKind, CType(Obj_SubCustomerInfo, NSDTbl_CustomerHyakaten1Info))
                     Case 11
 
-                        Call SetControl_CustomerInfo_Hyakaten_02(Cls_DKind, CType(Obj_SubCustomerInfo, CYRIBEXTbl_CustomerHyakaten02Info))
+                        Call SetControl_CustomerInfo_Hyakaten_02(Cls_DKind, CType(Obj_SubCustomerInfo, NSDTbl_CustomerHyakaten02Info))
 
                         ' Only style 11 carries tax display settings. They are written to the
                         ' current slip kind after its header fields are filled.
-                        Me.Cls_NowDenpyouKind.BlnCls_SetTaxDispIndex = CBool2(CType(Obj_SubCustomerInfo, CYRIBEXTbl_CustomerHyakaten02Info).Str_TaxCalc1, False)
-                        Me.Cls_NowDenpyouKind.BlnCls_SetTaxCutDispIndex = CBool2(CType(Obj_SubCustomerInfo, CYRIBEXTbl_CustomerHyakaten02Info).Str_TaxCalc2, False)
+                        Me.Cls_NowDenpyouKind.BlnCls_SetTaxDispIndex = CBool2(CType(Obj_SubCustomerInfo, NSDTbl_CustomerHyakaten02Info).Str_TaxCalc1, False)
+                        Me.Cls_NowDenpyouKind.BlnCls_SetTaxCutDispIndex = CBool2(CType(Obj_SubCustomerInfo, NSDTbl_CustomerHyakaten02Info).Str_TaxCalc2, False)
                     Case 100
 
                         'かぐ
-                        Call SetControl_CustomerInfo_Kagu(Cls_DKind, CType(Obj_SubCustomerInfo, CYRIBEXTbl_CustomerKaguInfo))
+                        Call SetControl_CustomerInfo_Kagu(Cls_DKind, CType(Obj_SubCustomerInfo, NSDTbl_CustomerKaguInfo))
                     Case 200
 
-                        Call SetControl_CustomerInfo_Kashi(Cls_DKind, CType(Obj_SubCustomerInfo, CYRIBEXTbl_CustomerKashiInfo))
+                        Call SetControl_CustomerInfo_Kashi(Cls_DKind, CType(Obj_SubCustomerInfo, NSDTbl_CustomerKashiInfo))
                     Case 300
 
-                        Call SetControl_CustomerInfo_Gyousai(Cls_DKind, CType(Obj_SubCustomerInfo, CYRIBEXTbl_CustomerGyousaiInfo))
+                        Call SetControl_CustomerInfo_Gyousai(Cls_DKind, CType(Obj_SubCustomerInfo, NSDTbl_CustomerGyousaiInfo))
                     Case 400
 
                         'Cタイプ
-                        Call SetControl_CustomerInfo_Type_C(Cls_DKind, CType(Obj_SubCustomerInfo, CYRIBEXTbl_CustomerTypeCInfo))
+                        Call SetControl_CustomerInfo_Type_C(Cls_DKind, CType(Obj_SubCustomerInfo, NSDTbl_CustomerTypeCInfo))
                     Case 500
 
                         'Eタイプ
-                        Call SetControl_CustomerInfo_Type_E(Cls_DKind, CType(Obj_SubCustomerInfo, CYRIBEXTbl_CustomerTypeEInfo))
+                        Call SetControl_CustomerInfo_Type_E(Cls_DKind, CType(Obj_SubCustomerInfo, NSDTbl_CustomerTypeEInfo))
                     Case 600
 
                         'スポーツ
-                        Call SetControl_CustomerInfo_Sports(Cls_DKind, CType(Obj_SubCustomerInfo, CYRIBEXTbl_CustomerSportsInfo))
+                        Call SetControl_CustomerInfo_Sports(Cls_DKind, CType(Obj_SubCustomerInfo, NSDTbl_CustomerSportsInfo))
                     Case 700
 
                         'ターンアラウンド
-                        Call SetControl_CustomerInfo_Turnaround(Cls_DKind, CType(Obj_SubCustomerInfo, CYRIBEXTbl_CustomerTurnaroundInfo))
+                        Call SetControl_CustomerInfo_Turnaround(Cls_DKind, CType(Obj_SubCustomerInfo, NSDTbl_CustomerTurnaroundInfo))
 
                 End Select
             End If
@@ -285,10 +285,10 @@ Partial Public Class SFrm_UriageGetMain
     ''' Else ends the loop, so a new field needs the next case number. Any exception is swallowed
     ''' and leaves the remaining fields unwritten.
     ''' </summary>
-    Private Sub SetControl_CustomerInfo_Hyakaten_01(ByRef ClsRef_DKind As CYRIBEX_DenpyouKindCtrlInfo, ByVal ClsVal_CustomerInfo As CYRIBEXTbl_CustomerHyakaten1Info)
+    Private Sub SetControl_CustomerInfo_Hyakaten_01(ByRef ClsRef_DKind As NSD_DenpyouKindCtrlInfo, ByVal ClsVal_CustomerInfo As NSDTbl_CustomerHyakaten1Info)
         Try
 
-            Dim Cls_HeaderIndex As CYRIBEXTableItemIndexInfo
+            Dim Cls_HeaderIndex As NSDTableItemIndexInfo
             ' The second argument picks the index set that maps this header's field enum to
             ' control indexes in ClsRef_DKind. Each filler passes its own number, 1 to 4.
             Cls_HeaderIndex = ClsPub_SystemTableWrite.TableCtrlIndex(TableNo.Tbl_UriageDenpyou, 1)
@@ -297,9 +297,9 @@ Partial Public Class SFrm_UriageGetMain
             Dim Int_ControlIndex As Integer = 0
             ' This is only the starting value. No case writes the own slip number field, so that
             ' field is never overwritten here.
-            Dim Int_ControlArrayTypeIndex As CYRIBEX_Uriage_Header_Hyakaten01_Info_TextIndex = CYRIBEX_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_JisyaDenpyouNo
+            Dim Int_ControlArrayTypeIndex As NSD_Uriage_Header_Hyakaten01_Info_TextIndex = NSD_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_JisyaDenpyouNo
             Dim Str_SetupData As String = Nothing
-            Dim Cls_STblInfo As CYRIBEXTbl_CustomerHyakaten1Info = ClsVal_CustomerInfo
+            Dim Cls_STblInfo As NSDTbl_CustomerHyakaten1Info = ClsVal_CustomerInfo
 
             With Cls_STblInfo
 
@@ -312,61 +312,61 @@ Partial Public Class SFrm_UriageGetMain
                 Do
                     Select Case Int_LoopIx
                         Case 0
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_DenpyouSubKind
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_DenpyouSubKind
                             Str_SetupData = CStr(.Int_Denpyou_Style)
                         Case 1
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_HyakatenCode
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_HyakatenCode
                             Str_SetupData = .Str_HCode
                         Case 2
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_MiseBetu
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_MiseBetu
                             Str_SetupData = .Str_MiseBetu
                         Case 3
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_HyakatenName
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_HyakatenName
                             Str_SetupData = .Str_Name
                         Case 4
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_HinbetuNo
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_HinbetuNo
                             Str_SetupData = .Str_HinbetuNo
                         Case 5
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_TaxKind
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_TaxKind
                             Str_SetupData = .Str_TaxKind
                         Case 6
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_Syubetu1
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_Syubetu1
                             Str_SetupData = .Str_Syubetu1
                         Case 7
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_Syubetu2
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_Syubetu2
                             Str_SetupData = .Str_Syubetu2
                         Case 8
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_TorihikisakiCode
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_TorihikisakiCode
                             Str_SetupData = .Str_TCode
                         Case 9
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_TorihikisakiName
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_TorihikisakiName
                             Str_SetupData = .Str_TName
                         Case 10
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_NouhinArea
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_NouhinArea
                             Str_SetupData = .Str_NouhinArea
                         Case 11
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_MisedasiArea
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_MisedasiArea
                             Str_SetupData = .Str_MisedashiArea
                         Case 12
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_UribaArea
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_UribaArea
                             Str_SetupData = .Str_UribaName
                         Case 13
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_NaisenTEL
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_NaisenTEL
                             Str_SetupData = .Str_NaisenNo
                         Case 14
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_Tantousya
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_Tantousya
                             Str_SetupData = .Str_Tantousya
                         Case 15
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_Meisai_Field_A
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_Meisai_Field_A
                             Str_SetupData = .Str_MeisaiColumnA
                         Case 16
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_Field_B
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_Field_B
                             Str_SetupData = .Str_ColumnB
                         Case 17
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_Field_C
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_Field_C
                             Str_SetupData = .Str_ColumnC
                         Case 18
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_Tekiyo
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_Tekiyo
                             Str_SetupData = .Str_ColumnD
                         Case Else
                             Exit Do
@@ -391,17 +391,17 @@ Partial Public Class SFrm_UriageGetMain
     ''' Same pattern as the style 10 filler, for style 11 with index set 2 and cases 0 to 20. The
     ''' tax display flags are set by the caller, not here.
     ''' </summary>
-    Private Sub SetControl_CustomerInfo_Hyakaten_02(ByRef ClsRef_DKind As CYRIBEX_DenpyouKindCtrlInfo, ByVal ClsVal_CustomerInfo As CYRIBEXTbl_CustomerHyakaten02Info)
+    Private Sub SetControl_CustomerInfo_Hyakaten_02(ByRef ClsRef_DKind As NSD_DenpyouKindCtrlInfo, ByVal ClsVal_CustomerInfo As NSDTbl_CustomerHyakaten02Info)
         Try
 
-            Dim Cls_HeaderIndex As CYRIBEXTableItemIndexInfo
+            Dim Cls_HeaderIndex As NSDTableItemIndexInfo
             Cls_HeaderIndex = ClsPub_SystemTableWrite.TableCtrlIndex(TableNo.Tbl_UriageDenpyou, 2)
 
             Dim Int_LoopIx As Integer = 0
             Dim Int_ControlIndex As Integer = 0
-            Dim Int_ControlArrayTypeIndex As CYRIBEX_Uriage_Header_Hyakaten02_Info_TextIndex = CYRIBEX_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_JisyaDenpyouNo
+            Dim Int_ControlArrayTypeIndex As NSD_Uriage_Header_Hyakaten02_Info_TextIndex = NSD_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_JisyaDenpyouNo
             Dim Str_SetupData As String = Nothing
-            Dim Cls_STblInfo As CYRIBEXTbl_CustomerHyakaten02Info = ClsVal_CustomerInfo
+            Dim Cls_STblInfo As NSDTbl_CustomerHyakaten02Info = ClsVal_CustomerInfo
 
             With Cls_STblInfo
 
@@ -412,67 +412,67 @@ Partial Public Class SFrm_UriageGetMain
                 Do
                     Select Case Int_LoopIx
                         Case 0
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_IDCode
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_IDCode
                             Str_SetupData = .Str_IDCode
                         Case 1
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_HyakatenCode
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_HyakatenCode
                             Str_SetupData = .Str_HCode
                         Case 2
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_MiseCode
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_MiseCode
                             Str_SetupData = .Str_MiseCode
                         Case 3
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_HyakatenName
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_HyakatenName
                             Str_SetupData = .Str_Name
                         Case 4
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_SiireKeitai
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_SiireKeitai
                             Str_SetupData = .Str_SiireKeitai
                         Case 5
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_HinNo
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_HinNo
                             Str_SetupData = .Str_HinbetuNo
                         Case 6
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_Field_A
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_Field_A
                             Str_SetupData = .Str_A
                         Case 7
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_Nefuda
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_Nefuda
                             Str_SetupData = .Str_Nefuda
                         Case 8
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_TaxKind
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_TaxKind
                             Str_SetupData = .Str_TaxKind
                         Case 9
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_NefudaHouhou
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_NefudaHouhou
                             Str_SetupData = .Str_NefudaHouHou
                         Case 10
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_TorihikisakiCode
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_TorihikisakiCode
                             Str_SetupData = .Str_TCode
                         Case 11
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_BR
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_BR
                             Str_SetupData = .Str_BR
                         Case 12
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_TorihikisakiName
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_TorihikisakiName
                             Str_SetupData = .Str_TName
                         Case 13
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_NouhinArea
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_NouhinArea
                             Str_SetupData = .Str_NouhinArea
                         Case 14
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_MisedashiArea
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_MisedashiArea
                             Str_SetupData = .Str_MisedashiArea
                         Case 15
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_UribaArea
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_UribaArea
                             Str_SetupData = .Str_UribaName
                         Case 16
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_Tantousya
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_Tantousya
                             Str_SetupData = .Str_Tantousya
                         Case 17
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_NaisenTEL
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_NaisenTEL
                             Str_SetupData = .Str_NaisenNo
                         Case 18
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_Field_B
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_Field_B
                             Str_SetupData = .Str_ColumnB
                         Case 19
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_Field_C
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_Field_C
                             Str_SetupData = .Str_ColumnC
                         Case 20
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_Field_D
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Hyakaten02_Info_TextIndex.Txt_Field_D
                             Str_SetupData = .Str_ColumnD
                         Case Else
                             Exit Do
@@ -494,17 +494,17 @@ Partial Public Class SFrm_UriageGetMain
     ''' <summary>
     ''' Same pattern for style 100, with index set 3 and cases 0 to 7.
     ''' </summary>
-    Private Sub SetControl_CustomerInfo_Kagu(ByRef ClsRef_DKind As CYRIBEX_DenpyouKindCtrlInfo, ByVal ClsVal_CustomerInfo As CYRIBEXTbl_CustomerKaguInfo)
+    Private Sub SetControl_CustomerInfo_Kagu(ByRef ClsRef_DKind As NSD_DenpyouKindCtrlInfo, ByVal ClsVal_CustomerInfo As NSDTbl_CustomerKaguInfo)
         Try
 
-            Dim Cls_HeaderIndex As CYRIBEXTableItemIndexInfo
+            Dim Cls_HeaderIndex As NSDTableItemIndexInfo
             Cls_HeaderIndex = ClsPub_SystemTableWrite.TableCtrlIndex(TableNo.Tbl_UriageDenpyou, 3)
 
             Dim Int_LoopIx As Integer = 0
             Dim Int_ControlIndex As Integer = 0
-            Dim Int_ControlArrayTypeIndex As CYRIBEX_Uriage_Header_Kagu_Info_TextIndex = CYRIBEX_Uriage_Header_Kagu_Info_TextIndex.Txt_JisyaDenpyouNo
+            Dim Int_ControlArrayTypeIndex As NSD_Uriage_Header_Kagu_Info_TextIndex = NSD_Uriage_Header_Kagu_Info_TextIndex.Txt_JisyaDenpyouNo
             Dim Str_SetupData As String = Nothing
-            Dim Cls_STblInfo As CYRIBEXTbl_CustomerKaguInfo = ClsVal_CustomerInfo
+            Dim Cls_STblInfo As NSDTbl_CustomerKaguInfo = ClsVal_CustomerInfo
 
             With Cls_STblInfo
 
@@ -515,28 +515,28 @@ Partial Public Class SFrm_UriageGetMain
                 Do
                     Select Case Int_LoopIx
                         Case 0
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Kagu_Info_TextIndex.Txt_CustomerName1
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Kagu_Info_TextIndex.Txt_CustomerName1
                             Str_SetupData = .Str_Name
                         Case 1
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Kagu_Info_TextIndex.Txt_EigyousyoCode
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Kagu_Info_TextIndex.Txt_EigyousyoCode
                             Str_SetupData = .Str_EigyousyoCode
                         Case 2
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Kagu_Info_TextIndex.Txt_EigyousyoName
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Kagu_Info_TextIndex.Txt_EigyousyoName
                             Str_SetupData = .Str_EigyousyoName
                         Case 3
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Kagu_Info_TextIndex.Txt_TorihikiKbun
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Kagu_Info_TextIndex.Txt_TorihikiKbun
                             Str_SetupData = .Str_TorihikiKbn
                         Case 4
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Kagu_Info_TextIndex.Txt_OderName
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Kagu_Info_TextIndex.Txt_OderName
                             Str_SetupData = .Str_OrderName
                         Case 5
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Kagu_Info_TextIndex.Txt_TorihikisakiCode
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Kagu_Info_TextIndex.Txt_TorihikisakiCode
                             Str_SetupData = .Str_TCode
                         Case 6
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Kagu_Info_TextIndex.Txt_TorihikisakiName
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Kagu_Info_TextIndex.Txt_TorihikisakiName
                             Str_SetupData = .Str_TName
                         Case 7
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Kagu_Info_TextIndex.Txt_MeisaiBikou
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Kagu_Info_TextIndex.Txt_MeisaiBikou
                             Str_SetupData = .Str_MeisaiBikou
                         Case Else
                             Exit Do
@@ -559,17 +559,17 @@ Partial Public Class SFrm_UriageGetMain
     ''' Same pattern for style 200, with index set 4 and cases 0 to 8. The last case writes the
     ''' numeric calculation style as text.
     ''' </summary>
-    Private Sub SetControl_CustomerInfo_Kashi(ByRef ClsRef_DKind As CYRIBEX_DenpyouKindCtrlInfo, ByVal ClsVal_CustomerInfo As CYRIBEXTbl_CustomerKashiInfo)
+    Private Sub SetControl_CustomerInfo_Kashi(ByRef ClsRef_DKind As NSD_DenpyouKindCtrlInfo, ByVal ClsVal_CustomerInfo As NSDTbl_CustomerKashiInfo)
         Try
 
-            Dim Cls_HeaderIndex As CYRIBEXTableItemIndexInfo
+            Dim Cls_HeaderIndex As NSDTableItemIndexInfo
             Cls_HeaderIndex = ClsPub_SystemTableWrite.TableCtrlIndex(TableNo.Tbl_UriageDenpyou, 4)
 
             Dim Int_LoopIx As Integer = 0
             Dim Int_ControlIndex As Integer = 0
-            Dim Int_ControlArrayTypeIndex As CYRIBEX_Uriage_Header_Kashi_Info_TextIndex = CYRIBEX_Uriage_Header_Kashi_Info_TextIndex.Txt_JisyaDenpyouNo
+            Dim Int_ControlArrayTypeIndex As NSD_Uriage_Header_Kashi_Info_TextIndex = NSD_Uriage_Header_Kashi_Info_TextIndex.Txt_JisyaDenpyouNo
             Dim Str_SetupData As String = Nothing
-            Dim Cls_STblInfo As CYRIBEXTbl_CustomerKashiInfo = ClsVal_CustomerInfo
+            Dim Cls_STblInfo As NSDTbl_CustomerKashiInfo = ClsVal_CustomerInfo
 
             With Cls_STblInfo
 
@@ -580,31 +580,31 @@ Partial Public Class SFrm_UriageGetMain
                 Do
                     Select Case Int_LoopIx
                         Case 0
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Kashi_Info_TextIndex.Txt_TokuisakiName
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Kashi_Info_TextIndex.Txt_TokuisakiName
                             Str_SetupData = .Str_Name
                         Case 1
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Kashi_Info_TextIndex.Txt_1Code
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Kashi_Info_TextIndex.Txt_1Code
                             Str_SetupData = .Str_1Code
                         Case 2
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Kashi_Info_TextIndex.Txt_3Code
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Kashi_Info_TextIndex.Txt_3Code
                             Str_SetupData = .Str_3Code
                         Case 3
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Kashi_Info_TextIndex.Txt_OtodokeCode
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Kashi_Info_TextIndex.Txt_OtodokeCode
                             Str_SetupData = .Str_OtodokeCode
                         Case 4
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Kashi_Info_TextIndex.Txt_ChainCode
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Kashi_Info_TextIndex.Txt_ChainCode
                             Str_SetupData = .Str_ChainCode
                         Case 5
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Kashi_Info_TextIndex.Txt_TorihikisakiCode
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Kashi_Info_TextIndex.Txt_TorihikisakiCode
                             Str_SetupData = .Str_TCode
                         Case 6
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Kashi_Info_TextIndex.Txt_TorihikisakiName
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Kashi_Info_TextIndex.Txt_TorihikisakiName
                             Str_SetupData = .Str_TName
                         Case 7
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Kashi_Info_TextIndex.Txt_MakerCode
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Kashi_Info_TextIndex.Txt_MakerCode
                             Str_SetupData = .Str_MakerCode
                         Case 8
-                            Int_ControlArrayTypeIndex = CYRIBEX_Uriage_Header_Kashi_Info_TextIndex.Txt_CalcStyle
+                            Int_ControlArrayTypeIndex = NSD_Uriage_Header_Kashi_Info_TextIndex.Txt_CalcStyle
                             Str_SetupData = .Int_CalcStyle.ToString
                         Case Else
                             Exit Do
