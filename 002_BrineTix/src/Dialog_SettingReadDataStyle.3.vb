@@ -317,7 +317,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                         Btn_CustomerGroupNo_Write.ImageIndex = 0
                     End If
 
-                    .SetLinkInfoObject = New NSD_PG_CtrlInfo.NSD_PG_Text_LinkInfo(NSDC_Customer.NSD_Customer.NSDSystemTable.TableNo.Tbl_CustomerGroup, IntLoc_TableIndex)
+                    .SetLinkInfoObject = New NSD_PG_CtrlInfo.NSD_PG_Text_LinkInfo(NSDSystemTable.TableNo.Tbl_CustomerGroup, IntLoc_TableIndex)
 
                     DirectCast(.SetLinkInfoObject, NSD_PG_CtrlInfo.NSD_PG_Text_LinkInfo).BlnCls_AutoSearch = True ' 自動検索はする
 

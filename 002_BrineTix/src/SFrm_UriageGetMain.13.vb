@@ -546,13 +546,13 @@ Partial Public Class SFrm_UriageGetMain
         ' mode, the control keeps its previous value.
         Try
 
-            Dim CYRIBEX_Printing_Mode As NSDPrinterInfo.RunInfoEntry.NSD_PrintRun_Mode
+            Dim CYRIBEX_Printing_Mode As CYRIBEXPrinterInfo.RunInfoEntry.CYRIBEX_PrintRun_Mode
 
             ' The mode is looked up for the current job number on each page, so it follows the job
             ' set by SetDenpyouExclusiveNo.
             CYRIBEX_Printing_Mode = ClsPub_DenpyouPrint.GetPrintRunMode(Me.IntCls_DenpyouExclusiveNo)
             Select Case CYRIBEX_Printing_Mode
-                Case NSDPrinterInfo.RunInfoEntry.NSD_PrintRun_Mode.Run_PrinterPrint
+                Case CYRIBEXPrinterInfo.RunInfoEntry.CYRIBEX_PrintRun_Mode.Run_PrinterPrint
                     '実印刷時
 
                     Me.NUD_ReadData.Value = ClsPub_DenpyouPrint.PrintPageNo

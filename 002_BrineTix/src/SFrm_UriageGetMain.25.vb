@@ -486,7 +486,7 @@ Partial Public Class SFrm_UriageGetMain
                     Using MyDialogSelectDKind As New Dialog_SelectDenpyouKind
                         With MyDialogSelectDKind
                             .DKind = Cls_NowDenpyouKind
-                            .FormStyle = Dialog_SelectDenpyouKind.NSD_PG_SelectPrnFormStyle.Style_PrnCoord
+                            .FormStyle = Dialog_SelectDenpyouKind.CYRIBEX_PG_SelectPrnFormStyle.Style_PrnCoord
                             .SourceForm = Me
                             .PatternNo = Cmb_PrintPattern.SelectedIndex
                             '伝票排他番号が変更された時のイベントを設定する
@@ -521,20 +521,20 @@ Partial Public Class SFrm_UriageGetMain
                         .RunInfo = Cls_NowDenpyouKind.Cls_RunInfo
                         ' The dialog edits clones. Cancel leaves the stored layout and printer
                         ' settings as they were.
-                        .PrintLayOutInfoList = DirectCast(LocalPrintInfo.Cls_PPI_List.Clone, NSDPrinterPrintInfo.NSD_P_LayoutInfo())
-                        .InitPrintLayOutInfo = DirectCast(LocalPrintInfo.Cls_PPI_InitData.Clone, NSDPrinterPrintInfo.NSD_P_LayoutInfo)
-                        .PrintSettingInfoList = DirectCast(LocalPrintInfo.Cls_Printer_SettingInfoList.Clone, NSDPrinterInfo.SettingInfo())
+                        .PrintLayOutInfoList = DirectCast(LocalPrintInfo.Cls_PPI_List.Clone, CYRIBEXPrinterPrintInfo.CYRIBEX_P_LayoutInfo())
+                        .InitPrintLayOutInfo = DirectCast(LocalPrintInfo.Cls_PPI_InitData.Clone, CYRIBEXPrinterPrintInfo.CYRIBEX_P_LayoutInfo)
+                        .PrintSettingInfoList = DirectCast(LocalPrintInfo.Cls_Printer_SettingInfoList.Clone, CYRIBEXPrinterInfo.SettingInfo())
                         .Event_P_PrintPreviewShow = LocalPrintInfo.Int_Instance_Event_PrintPreviewShow
                         .InformationFolder = LocalPrintInfo.Str_PrinterInformationFolder
                         If .ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
 
                             ' The results are cloned back so the stored lists do not share arrays
                             ' with the dialog, which is disposed after this block.
-                            LocalPrintInfo.Cls_PPI_List = DirectCast(.PrintLayOutInfoList.Clone, NSDPrinterPrintInfo.NSD_P_LayoutInfo())
-                            LocalPrintInfo.Cls_Printer_SettingInfoList = DirectCast(.PrintSettingInfoList.Clone, NSDPrinterInfo.SettingInfo())
+                            LocalPrintInfo.Cls_PPI_List = DirectCast(.PrintLayOutInfoList.Clone, CYRIBEXPrinterPrintInfo.CYRIBEX_P_LayoutInfo())
+                            LocalPrintInfo.Cls_Printer_SettingInfoList = DirectCast(.PrintSettingInfoList.Clone, CYRIBEXPrinterInfo.SettingInfo())
 
                             '印刷用の情報は変わった分書き込み最適化処理を行っても更新する
-                            Dim MyPrinterInfo As New NSDPrinterInfo
+                            Dim MyPrinterInfo As New CYRIBEXPrinterInfo
                             ' Layout and printer settings are written separately. If the first
                             ' write throws, the second is skipped, while the in-memory lists are
                             ' already updated.
@@ -617,7 +617,7 @@ Partial Public Class SFrm_UriageGetMain
                         With MyDialogSelectDKind
                             .DKind = Cls_NowDenpyouKind
 
-                            .FormStyle = Dialog_SelectDenpyouKind.NSD_PG_SelectPrnFormStyle.Style_SetPrinter
+                            .FormStyle = Dialog_SelectDenpyouKind.CYRIBEX_PG_SelectPrnFormStyle.Style_SetPrinter
                             .PatternNo = Cmb_PrintPattern.SelectedIndex
                             .SourceForm = Me
                             '伝票排他番号が変更された時のイベントを設定する
@@ -646,17 +646,17 @@ Partial Public Class SFrm_UriageGetMain
                         .PatternNo = Cmb_PrintPattern.SelectedIndex
                         .DenpyouName = ClsRef_DKind.Cls_RunInfo.Cls_RunInfo(IntCls_DenpyouExclusiveNo).Str_DenpyouPaperName
                         .RunInfo = ClsRef_DKind.Cls_RunInfo
-                        .PrintSettingInfoList = DirectCast(LocalPrintInfo.Cls_Printer_SettingInfoList.Clone, NSDPrinterInfo.SettingInfo())
-                        .PrintLayoutInfoList = DirectCast(LocalPrintInfo.Cls_PPI_List.Clone, NSDPrinterPrintInfo.NSD_P_LayoutInfo())
-                        .InitPrintLayOutInfo = DirectCast(LocalPrintInfo.Cls_PPI_InitData.Clone, NSDPrinterPrintInfo.NSD_P_LayoutInfo)
+                        .PrintSettingInfoList = DirectCast(LocalPrintInfo.Cls_Printer_SettingInfoList.Clone, CYRIBEXPrinterInfo.SettingInfo())
+                        .PrintLayoutInfoList = DirectCast(LocalPrintInfo.Cls_PPI_List.Clone, CYRIBEXPrinterPrintInfo.CYRIBEX_P_LayoutInfo())
+                        .InitPrintLayOutInfo = DirectCast(LocalPrintInfo.Cls_PPI_InitData.Clone, CYRIBEXPrinterPrintInfo.CYRIBEX_P_LayoutInfo)
 
                         .Event_P_PrintPreviewShow = LocalPrintInfo.Int_Instance_Event_PrintPreviewShow
                         If .ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
 
-                            LocalPrintInfo.Cls_PPI_List = DirectCast(.PrintLayoutInfoList.Clone, NSDPrinterPrintInfo.NSD_P_LayoutInfo())
-                            LocalPrintInfo.Cls_Printer_SettingInfoList = DirectCast(.PrintSettingInfoList.Clone, NSDPrinterInfo.SettingInfo())
+                            LocalPrintInfo.Cls_PPI_List = DirectCast(.PrintLayoutInfoList.Clone, CYRIBEXPrinterPrintInfo.CYRIBEX_P_LayoutInfo())
+                            LocalPrintInfo.Cls_Printer_SettingInfoList = DirectCast(.PrintSettingInfoList.Clone, CYRIBEXPrinterInfo.SettingInfo())
 
-                            Dim MyPrinterInfo As New NSDPrinterInfo
+                            Dim MyPrinterInfo As New CYRIBEXPrinterInfo
                             ' Both lists are saved to the printer information folder after OK.
                             ' Nothing is written on cancel.
                             MyPrinterInfo.WriteInfo_PrinterLayOut(LocalPrintInfo.Str_PrinterInformationFolder, -1, LocalPrintInfo.Cls_PPI_List)

@@ -39,7 +39,7 @@ Partial Public Class SFrm_UriageGetMain
             '----------------------------------------------------------------------
             '   納品伝票情報：テキストボックス
             '----------------------------------------------------------------------
-            Dim Cls_TextBox As CYRIBEXCtrl.NSDTextBox = Nothing
+            Dim Cls_TextBox As NSDCtrl.NSDTextBox = Nothing
 
             '----------------------------------------------------------------------
             '   変換バッファ

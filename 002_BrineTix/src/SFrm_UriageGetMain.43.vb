@@ -606,8 +606,8 @@ Partial Public Class SFrm_UriageGetMain
                                         ' current-month setting uses the purchase number field,
                                         ' any other setting uses the wholesale number field.
                                         ReDim .Str_Aitesaki_DenpyouNo_Field(1)
-                                        Select Case ClsPub_PgInfo.Cls_SystemInfo.Cls_DayPcDateInfo(NSD_SYSTEM_INFO_PC_DAY_LAYER_INFO.PC_Day_Purchase).Int_SeikyuTaisyouDay
-                                            Case NSD_SEIKYU_TAISYOU_DAY.DAY_Tougetsu
+                                        Select Case ClsPub_PgInfo.Cls_SystemInfo.Cls_DayPcDateInfo(CYRIBEX_SYSTEM_INFO_PC_DAY_LAYER_INFO.PC_Day_Purchase).Int_SeikyuTaisyouDay
+                                            Case CYRIBEX_SEIKYU_TAISYOU_DAY.DAY_Tougetsu
                                                 .Str_Aitesaki_DenpyouNo_Field(0) = "Str_ShiireDenpyouNo"
                                             Case Else
                                                 .Str_Aitesaki_DenpyouNo_Field(0) = "Str_OroshiDenpyouNo"

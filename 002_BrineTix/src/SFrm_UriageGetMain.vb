@@ -204,7 +204,7 @@ Partial Public Class SFrm_UriageGetMain
 
     '設定ファイルを一覧に保存するフラグ(falseなら保存しない)
 
-    Private ClsPrv_CustomerCommonInfo As NSD_Tbl_CustomerCommonInfo
+    Private ClsPrv_CustomerCommonInfo As NSDSystemTable.NSDTbl_CustomerCommonInfo
 
     Private IntCls_MaxMeisaiGyouCount() As Integer
 
