@@ -27,6 +27,48 @@ Public Module Mdl_SystemMain
     Public Const CstStr_SettingsFolder As String = "Settings"
     Public Const CstStr_SystemDataFolder As String = "SystemData"
 
+    ''' <summary>読込設定の一覧と、その保存フォルダ（Settings\DenpyouReadData、System_Initializeで設定）</summary>
+    Public ClsPub_DenpyouSettingFileList As NSD_DenpyoDataInfo.NSD_DenpyouSettingFileListInfo
+    Public StrPub_DenpyouReadDataSettingPath As String
+
+    '伝票種類毎の読込・書込バッファ（ヘッダー1件と明細）
+    Public ClsPub_UriageDenpyou_Header_Hyakaten01_Data As NSDSystemTable.NSDTbl_Uriage_Header_Hyakaten01_Info
+    Public ClsPub_UriageDenpyou_Meisai_Hyakaten01_Data() As NSDSystemTable.NSDTbl_Uriage_Meisai_Hyakaten01_Info
+    Public ClsPub_UriageDenpyou_Header_Hyakaten01_FileData As NSDSystemTable.NSDTbl_Uriage_Header_Hyakaten01_Info
+    Public ClsPub_UriageDenpyou_Meisai_Hyakaten01_FileData() As NSDSystemTable.NSDTbl_Uriage_Meisai_Hyakaten01_Info
+    Public ClsPub_UriageDenpyou_Header_Hyakaten02_Data As NSDSystemTable.NSDTbl_Uriage_Header_Hyakaten02_Info
+    Public ClsPub_UriageDenpyou_Meisai_Hyakaten02_Data() As NSDSystemTable.NSDTbl_Uriage_Meisai_Hyakaten02_Info
+    Public ClsPub_UriageDenpyou_Header_Hyakaten02_FileData As NSDSystemTable.NSDTbl_Uriage_Header_Hyakaten02_Info
+    Public ClsPub_UriageDenpyou_Meisai_Hyakaten02_FileData() As NSDSystemTable.NSDTbl_Uriage_Meisai_Hyakaten02_Info
+    Public ClsPub_UriageDenpyou_Header_Kagu_Data As NSDSystemTable.NSDTbl_Uriage_Header_Kagu_Info
+    Public ClsPub_UriageDenpyou_Meisai_Kagu_Data() As NSDSystemTable.NSDTbl_Uriage_Meisai_Kagu_Info
+    Public ClsPub_UriageDenpyou_Header_Kagu_FileData As NSDSystemTable.NSDTbl_Uriage_Header_Kagu_Info
+    Public ClsPub_UriageDenpyou_Meisai_Kagu_FileData() As NSDSystemTable.NSDTbl_Uriage_Meisai_Kagu_Info
+    Public ClsPub_UriageDenpyou_Header_Kashi_Data As NSDSystemTable.NSDTbl_Uriage_Header_Kashi_Info
+    Public ClsPub_UriageDenpyou_Meisai_Kashi_Data() As NSDSystemTable.NSDTbl_Uriage_Meisai_Kashi_Info
+    Public ClsPub_UriageDenpyou_Header_Kashi_FileData As NSDSystemTable.NSDTbl_Uriage_Header_Kashi_Info
+    Public ClsPub_UriageDenpyou_Meisai_Kashi_FileData() As NSDSystemTable.NSDTbl_Uriage_Meisai_Kashi_Info
+    Public ClsPub_UriageDenpyou_Header_Gyousai_Data As NSDSystemTable.NSDTbl_Uriage_Header_Gyousai_Info
+    Public ClsPub_UriageDenpyou_Meisai_Gyousai_Data() As NSDSystemTable.NSDTbl_Uriage_Meisai_Gyousai_Info
+    Public ClsPub_UriageDenpyou_Header_Gyousai_FileData As NSDSystemTable.NSDTbl_Uriage_Header_Gyousai_Info
+    Public ClsPub_UriageDenpyou_Meisai_Gyousai_FileData() As NSDSystemTable.NSDTbl_Uriage_Meisai_Gyousai_Info
+    Public ClsPub_UriageDenpyou_Header_TypeC_Data As NSDSystemTable.NSDTbl_Uriage_Header_TypeC_Info
+    Public ClsPub_UriageDenpyou_Meisai_TypeC_Data() As NSDSystemTable.NSDTbl_Uriage_Meisai_TypeC_Info
+    Public ClsPub_UriageDenpyou_Header_TypeC_FileData As NSDSystemTable.NSDTbl_Uriage_Header_TypeC_Info
+    Public ClsPub_UriageDenpyou_Meisai_TypeC_FileData() As NSDSystemTable.NSDTbl_Uriage_Meisai_TypeC_Info
+    Public ClsPub_UriageDenpyou_Header_TypeE_Data As NSDSystemTable.NSDTbl_Uriage_Header_TypeE_Info
+    Public ClsPub_UriageDenpyou_Meisai_TypeE_Data() As NSDSystemTable.NSDTbl_Uriage_Meisai_TypeE_Info
+    Public ClsPub_UriageDenpyou_Header_TypeE_FileData As NSDSystemTable.NSDTbl_Uriage_Header_TypeE_Info
+    Public ClsPub_UriageDenpyou_Meisai_TypeE_FileData() As NSDSystemTable.NSDTbl_Uriage_Meisai_TypeE_Info
+    Public ClsPub_UriageDenpyou_Header_Sports_Data As NSDSystemTable.NSDTbl_Uriage_Header_Sports_Info
+    Public ClsPub_UriageDenpyou_Meisai_Sports_Data() As NSDSystemTable.NSDTbl_Uriage_Meisai_Sports_Info
+    Public ClsPub_UriageDenpyou_Header_Sports_FileData As NSDSystemTable.NSDTbl_Uriage_Header_Sports_Info
+    Public ClsPub_UriageDenpyou_Meisai_Sports_FileData() As NSDSystemTable.NSDTbl_Uriage_Meisai_Sports_Info
+    Public ClsPub_UriageDenpyou_Header_Turnaround_Data As NSDSystemTable.NSDTbl_Uriage_Header_Turnaround_Info
+    Public ClsPub_UriageDenpyou_Meisai_Turnaround_Data() As NSDSystemTable.NSDTbl_Uriage_Meisai_Turnaround_Info
+    Public ClsPub_UriageDenpyou_Header_Turnaround_FileData As NSDSystemTable.NSDTbl_Uriage_Header_Turnaround_Info
+    Public ClsPub_UriageDenpyou_Meisai_Turnaround_FileData() As NSDSystemTable.NSDTbl_Uriage_Meisai_Turnaround_Info
+
 #Region "起動"
     ''' <summary>Holding Shift while the program starts resets the saved window positions.</summary>
     Public Sub SetStartResetFlag()
@@ -46,6 +88,7 @@ Public Module Mdl_SystemMain
         Dim StrExe As String = IO.Path.GetFileNameWithoutExtension(Application.ExecutablePath)
         StrPub_SystemIniFileName = IO.Path.Combine(StrFolder, "System.ini")
         StrPub_ProgramIniFileName = IO.Path.Combine(StrFolder, StrExe & ".ini")
+        StrPub_DenpyouReadDataSettingPath = IO.Path.Combine(StrFolder, "DenpyouReadData")
         If StrPub_SystemName = "" Then StrPub_SystemName = StrVal_SystemName
         If BlnVal_ReadIni Then
             ReadProgramIni(StrPub_ProgramIniFileName, StrPub_SystemIniFileName, ClsPub_PgInfo)
@@ -134,8 +177,22 @@ Public Module Mdl_SystemMain
     End Function
 #End Region
 
+    ''' <summary>
+    ''' Saves the layout file a slip kind uses (its Str_DenpyoReadDataLayoutFileName) in the program
+    ''' INI, section DenpyouKind_kind number.
+    ''' </summary>
+    Public Sub Write_DenpyouKindInfo(ByVal ClsVal_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo)
+        Dim Ini As New Dictionary(Of String, String)
+        Ini("DenpyouKind_" & CInt(ClsVal_DKind.Int_Kind) & "\DataLayoutFileName") = If(ClsVal_DKind.Str_DenpyoReadDataLayoutFileName, "")
+        IniWrite(StrPub_ProgramIniFileName, Ini)
+    End Sub
+
 #Region "終了"
+    ''' <summary>Releases the program's shared objects at its end.</summary>
     Public Sub Pg_End_Dispose()
+        ClsPub_DataFile = Nothing
+        ClsPub_Table = Nothing
+        ClsPub_SystemTableWrite = Nothing
         If ClsPub_PgImage IsNot Nothing AndAlso ClsPub_PgImage.IMGList IsNot Nothing Then
             ClsPub_PgImage.IMGList.Dispose()
             ClsPub_PgImage.IMGList = Nothing
