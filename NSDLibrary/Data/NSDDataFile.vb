@@ -221,6 +221,27 @@ Partial Public Class NSDDataFile
     End Function
 
     ''' <summary>
+    ''' 共通情報と種類毎の情報をまとめて読む: IntVal_FileNo(0) のレコード Int64Val_RecodeNo と、
+    ''' i=1～ は IntVal_FileNo(i) の、共通情報の Int64_LinkDataID(ClsVal_LinkDataID(i)+1) のレコード(リンクが0なら Nothing)。
+    ''' 共通情報が読めたら True
+    ''' </summary>
+    Public Function Read_DataFile(ByRef ObjRef_Data() As Object, ByRef IntRef_ChangeCount As Integer, ByVal IntVal_FileNo() As NSD_FILE_NO,
+                                  ByVal Int64Val_RecodeNo As Long, ByVal ObjVal_Option As Object, ByVal ObjVal_Option2 As Object,
+                                  ByVal ClsVal_LinkDataID As Array) As Boolean
+        Dim ObjCommon As Object = Nothing
+        If Not Read_DataFile(ObjCommon, IntRef_ChangeCount, IntVal_FileNo(0), Int64Val_RecodeNo, ObjVal_Option) Then Return False
+        ReDim ObjRef_Data(IntVal_FileNo.Length - 1)
+        ObjRef_Data(0) = ObjCommon
+        Dim Int64Links() As Long = CType(ObjCommon.GetType().GetField("Int64_LinkDataID").GetValue(ObjCommon), Long())
+        For IntLoopCnt As Integer = 1 To IntVal_FileNo.Length - 1
+            Dim IntSlot As Integer = CInt(ClsVal_LinkDataID.GetValue(IntLoopCnt)) + 1
+            If Int64Links Is Nothing OrElse IntSlot < 0 OrElse IntSlot >= Int64Links.Length OrElse Int64Links(IntSlot) = 0 Then Continue For
+            Read_DataFile(ObjRef_Data(IntLoopCnt), 0, IntVal_FileNo(IntLoopCnt), Int64Links(IntSlot), ObjVal_Option)
+        Next
+        Return True
+    End Function
+
+    ''' <summary>
     ''' レコードを書き込む。Int64Val_RecodeNo が0なら追加(新しいレコードNoを返す)、
     ''' それ以外は更新(IntVal_ChangeCount が0以外で、ファイルの変更回数と違えば書かずに -1)
     ''' </summary>

@@ -117,6 +117,8 @@ Partial Public Class NSDSystemTable
         Public Int64_LinkDataID() As Long
         Public Str_Memo As String
         Public Date_DataInputLastDay As Date
+        ''' <summary>最終請求日(この日までの請求日の伝票は請求済み)</summary>
+        Public Date_LastSeikyuDay As Date
     End Class
     Public Class NSDTbl_CustomerHyakaten1Info
     End Class

@@ -106,7 +106,15 @@ Partial Public Class NSDSystemTable
             ClsMeisais.Add(ClsTable.GetNewTableData(TableNo.Tbl_UriageMeisai, IntKind))
         Next
         Dim StrNo()() As String = {New String() {"Str_No"}, New String() {"Str_Name"}}
-        Return New Object()() {
+        Dim ClsDefs As New List(Of Object())
+        '取引先・商品の種類毎の台帳(共通情報の Int64_LinkDataID から引く)
+        For IntTable As TableNo = TableNo.Tbl_CustomerHyakaten1Info To TableNo.Tbl_GoodsYubinInfo
+            If IntTable = TableNo.Tbl_GoodsCommonInfo Then Continue For
+            Dim StrName As String = IntTable.ToString().Substring(4)
+            Dim ClsType As Type = GetType(NSDSystemTable).GetNestedType("NSDTbl_" & StrName, Reflection.BindingFlags.Public Or Reflection.BindingFlags.IgnoreCase)
+            ClsDefs.Add(New Object() {IntTable, If(StrName.StartsWith("Customer"), "取引先台帳(", "商品台帳(") & StrName & ")", Activator.CreateInstance(ClsType), New String()() {}})
+        Next
+        Return ClsDefs.Concat(New Object()() {
             New Object() {TableNo.Tbl_ServerKanri, "自社台帳", New NSDMyCompany_Info.NSDMyInfo_MyName, New String()() {}},
             New Object() {TableNo.Tbl_CustomerCommonInfo, "取引先台帳", New NSDTbl_CustomerCommonInfo, StrNo},
             New Object() {TableNo.Tbl_GoodsCommonInfo, "商品台帳", New NSDTbl_GoodsCommonInfo, StrNo},
@@ -117,7 +125,7 @@ Partial Public Class NSDSystemTable
                 New String() {"Int_DenpyouKind"}, New String() {"Int_DenpyouKind", "Date_DenpyouDay"},
                 New String() {"Str_CustomerLinkNo", "Date_SeikyuDay", "Date_DenpyouDay"}}},
             New Object() {TableNo.Tbl_UriageDenpyouMeisai, "売上明細", ClsMeisais.ToArray(), New String()() {New String() {"Str_DenpyouAtamagakiID"}}}
-        }
+        }).ToArray()
     End Function
 
 End Class
