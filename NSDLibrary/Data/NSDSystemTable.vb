@@ -129,3 +129,18 @@ Partial Public Class NSDSystemTable
     End Function
 
 End Class
+
+Partial Public Class NSDSystemTable
+
+    ''' <summary>自社伝票番号の採番方法</summary>
+    Public Class NSDDenpyouNo_Info
+        ''' <summary>0:通番 1:伝票日付の年月毎の通番</summary>
+        Public Int_DenpyoNoStyle As Integer = 0
+
+        ''' <summary>年月毎の通番に使う日付のフィールド名</summary>
+        Public Function GetYmdFieldName() As String
+            Return "Date_DenpyouDay"
+        End Function
+    End Class
+
+End Class
