@@ -92,4 +92,30 @@ Public Class DataFileTest
         Assert.Equal({3L, 2L}, ClsKeys.Select(Function(k) k.Int64_RecodeNo))
     End Sub
 
+    <Fact>
+    Public Sub EverySlipFieldOfTheRegistryIsAFieldOfItsRow()
+        Dim ClsTable As New NSDSystemTable
+        Dim ClsWrite As New TblWrite.CYRIBEXSystemTableWrite
+        For Each IntTable As NSDSystemTable.TableNo In {NSDSystemTable.TableNo.Tbl_UriageDenpyou, NSDSystemTable.TableNo.Tbl_UriageMeisai}
+            For IntKind As Integer = 1 To 9
+                Dim ClsType As Type = ClsTable.GetNewTableData(IntTable, IntKind).GetType()
+                For IntField As Integer = 0 To ClsWrite.GetTableFieldMaxCount(IntTable, IntKind, TblWrite.CYRIBEXSystemTableWrite.NSD_MAX_INDEX_STYLE.Style_All, 0) - 1
+                    Dim StrName As String = ClsWrite.GetTableFieldName(IntTable, IntField, IntKind)
+                    Assert.True(ClsType.GetField(StrName) IsNot Nothing, ClsType.Name & "." & StrName)
+                Next
+            Next
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub MoveOrderIsTheHeaderThenEachLinesInputFields()
+        Dim ClsWrite As New TblWrite.CYRIBEXSystemTableWrite
+        Dim ClsMove As NSDControlMove.NSD_CM_MoveInfo_List = ClsWrite.DenpyouMeisaiMoveInfo(5, 0, 0)
+        Dim ClsLines = ClsMove.List.Where(Function(m) m.IntCls_HeaderMeisaiStyle = NSDControlMove.NSD_CM_HEADER_MEISAI_STYLE.Style_Meisai).ToList()
+        Assert.Equal(NSDControlMove.NSD_CM_HEADER_MEISAI_STYLE.Style_Header, ClsMove.List(0).IntCls_HeaderMeisaiStyle)
+        Assert.Equal(0, ClsLines.Count Mod ClsWrite.GetMaxMeisaiCount(6, 0))
+        Assert.DoesNotContain(CInt(TblWrite.CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Meisai_TypeC_Info_TextIndex.Txt_Goods_LinkNo), ClsLines.Select(Function(m) m.IntCls_IndexNo))
+        Assert.Contains(CInt(TblWrite.CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Meisai_TypeC_Info_TextIndex.Txt_Suu), ClsLines.Select(Function(m) m.IntCls_IndexNo))
+    End Sub
+
 End Class
