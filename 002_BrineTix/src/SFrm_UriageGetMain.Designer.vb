@@ -183,42 +183,42 @@ Partial Class SFrm_UriageGetMain
         Lbl_EditKind.TextAlign = ContentAlignment.MiddleCenter
         Cmb_DenpyouKind = NewCtrl(New ComboBox, "Cmb_DenpyouKind", Nothing, GB_Denpyou, 74, 17, 220, 20)
         Cmb_DenpyouKind.DropDownStyle = ComboBoxStyle.DropDownList
-        Lbl_DenpyouNo = NewCtrl(New Label, "Lbl_DenpyouNo", "伝票番号", GB_Denpyou, 304, 21, 70, 14)
+        Lbl_DenpyouNo = NewCtrl(New Label, "Lbl_DenpyouNo", "伝票番号", GB_Denpyou, 304, 19, 70, 18)
         Txt_JisyaDenpyouNo = NewCtrl(New TextBox, "Txt_JisyaDenpyouNo", Nothing, GB_Denpyou, 378, 17, 180, 19)
-        Lbl_Pattern = NewCtrl(New Label, "Lbl_Pattern", "印刷パターン", GB_Denpyou, 8, 48, 80, 14)
+        Lbl_Pattern = NewCtrl(New Label, "Lbl_Pattern", "印刷パターン", GB_Denpyou, 8, 46, 80, 18)
         Cmb_PrintPattern = NewCtrl(New ComboBox, "Cmb_PrintPattern", Nothing, GB_Denpyou, 94, 45, 200, 20)
         Cmb_PrintPattern.DropDownStyle = ComboBoxStyle.DropDownList
 
         '----- 設定ファイルと読込伝票の表示位置 -----
         Panel1 = NewCtrl(New Panel, "Panel1", Nothing, Me, 588, 34, 560, 68)
         Panel1.BorderStyle = BorderStyle.FixedSingle
-        Label2 = NewCtrl(New Label, "Label2", "設定", Panel1, 6, 10, 60, 14)
+        Label2 = NewCtrl(New Label, "Label2", "設定", Panel1, 6, 8, 60, 18)
         Cmb_SettingFile = NewCtrl(New ComboBox, "Cmb_SettingFile", Nothing, Panel1, 70, 6, 480, 20)
         Cmb_SettingFile.DropDownStyle = ComboBoxStyle.DropDownList
-        Lbl_DispData = NewCtrl(New Label, "Lbl_DispData", "表示伝票", Panel1, 6, 41, 60, 14)
-        Btn_DLeft = NewCtrl(New Button, "Btn_DLeft", "<", Panel1, 70, 36, 24, 22)
+        Lbl_DispData = NewCtrl(New Label, "Lbl_DispData", "表示伝票", Panel1, 6, 39, 60, 18)
+        Btn_DLeft = NewCtrl(New Button, "Btn_DLeft", "<", Panel1, 70, 35, 24, 23)
         NUD_ReadData = NewCtrl(New NumericUpDown, "NUD_ReadData", Nothing, Panel1, 96, 37, 70, 19)
         NUD_ReadData.Maximum = 0
-        Btn_DRight = NewCtrl(New Button, "Btn_DRight", ">", Panel1, 168, 36, 24, 22)
-        Lbl_DispDataCount = NewCtrl(New Label, "Lbl_DispDataCount", "/0", Panel1, 196, 41, 70, 14)
-        Lbl_NextNotGetData = NewCtrl(New Label, "Lbl_NextNotGetData", "未取込の伝票", Panel1, 300, 41, 80, 14)
-        Lbl_NextNotGetData_Value = NewCtrl(New Label, "Lbl_NextNotGetData_Value", "0", Panel1, 384, 41, 60, 14)
+        Btn_DRight = NewCtrl(New Button, "Btn_DRight", ">", Panel1, 168, 35, 24, 23)
+        Lbl_DispDataCount = NewCtrl(New Label, "Lbl_DispDataCount", "/0", Panel1, 196, 39, 70, 18)
+        Lbl_NextNotGetData = NewCtrl(New Label, "Lbl_NextNotGetData", "未取込の伝票", Panel1, 300, 39, 80, 18)
+        Lbl_NextNotGetData_Value = NewCtrl(New Label, "Lbl_NextNotGetData_Value", "0", Panel1, 384, 39, 60, 18)
 
         '----- 得意先・読込ファイル・メッセージ -----
         GB_Customer = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Customer", "得意先", Me, 12, 104, 568, 48)
-        Lbl_Customer = NewCtrl(New Label, "Lbl_Customer", "得意先", GB_Customer, 8, 21, 50, 14)
+        Lbl_Customer = NewCtrl(New Label, "Lbl_Customer", "得意先", GB_Customer, 8, 19, 50, 18)
         Txt_Customer = NewCtrl(New TextBox, "Txt_Customer", Nothing, GB_Customer, 60, 18, 90, 19)
-        Btn_Help_Customer = NewCtrl(New Button, "Btn_Help_Customer", "…", GB_Customer, 150, 18, 19, 19)
+        Btn_Help_Customer = NewCtrl(New Button, "Btn_Help_Customer", "…", GB_Customer, 150, 16, 20, 23)
         Txt_CustomerName = NewCtrl(New TextBox, "Txt_CustomerName", Nothing, GB_Customer, 172, 18, 200, 19)
-        Btn_Write_Customer = NewCtrl(New Button, "Btn_Write_Customer", "登録", GB_Customer, 376, 17, 44, 21)
-        Lbl_Group = NewCtrl(New Label, "Lbl_Group", "グループ", GB_Customer, 426, 21, 50, 14)
-        Lbl_GroupName = NewCtrl(New Label, "Lbl_GroupName", Nothing, GB_Customer, 478, 21, 84, 14)
+        Btn_Write_Customer = NewCtrl(New Button, "Btn_Write_Customer", "登録", GB_Customer, 376, 16, 46, 23)
+        Lbl_Group = NewCtrl(New Label, "Lbl_Group", "グループ", GB_Customer, 426, 19, 50, 18)
+        Lbl_GroupName = NewCtrl(New Label, "Lbl_GroupName", Nothing, GB_Customer, 478, 19, 84, 18)
         GB_FileName = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_FileName", "読込ファイル", Me, 588, 104, 560, 48)
-        Lbl_ReadFileName = NewCtrl(New Label, "Lbl_ReadFileName", "ファイル名", GB_FileName, 8, 21, 64, 14)
+        Lbl_ReadFileName = NewCtrl(New Label, "Lbl_ReadFileName", "ファイル名", GB_FileName, 8, 19, 64, 18)
         Txt_ReadFileName = NewCtrl(New TextBox, "Txt_ReadFileName", Nothing, GB_FileName, 76, 18, 476, 19)
         Txt_ReadFileName.ReadOnly = True
         GB_Msg = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Msg", Nothing, Me, 12, 152, 1136, 38)
-        Lbl_SaikenMsg = NewCtrl(New Label, "Lbl_SaikenMsg", Nothing, GB_Msg, 8, 15, 1120, 16)
+        Lbl_SaikenMsg = NewCtrl(New Label, "Lbl_SaikenMsg", Nothing, GB_Msg, 8, 13, 1120, 20)
         Lbl_SaikenMsg.ForeColor = Color.Red
 
         '----- 伝票種類ごとのパネル（ヘッダー・明細の列名と行パネル・フッター・最後の移動先） -----
@@ -445,7 +445,7 @@ Partial Class SFrm_UriageGetMain
         Me.MainMenuStrip = MenuStrip
         Me.Name = "SFrm_UriageGetMain"
         Me.Text = "売上伝票取込"
-        Me.ClientSize = New Size(1160, 940)
+        Me.ClientSize = New Size(1180, 940)
         Me.AutoScroll = True
         ' The function keys that ProcessCmdKey does not take reach the form through KeyDown.
         Me.KeyPreview = True
