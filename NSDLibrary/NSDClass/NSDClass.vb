@@ -6,6 +6,38 @@ Namespace NSDClass
         Style_Edit = 1
     End Enum
 
+    ''' <summary>画面とデータ（バッファ）の間の写しの向き</summary>
+    Public Enum NSD_PG_SetCtrlBuffStyle
+        BufferToCtrl = 0        'データ → 画面
+        CtrlToBuffer = 1        '画面 → データ
+        mDebug = 2              'どちらにも写さない（印刷時の呼出し）
+    End Enum
+
+    ''' <summary>貸出伝票ヘッダーの取引先コード欄のテキストボックス番号（テーブルの項目番号）</summary>
+    Public Enum NSD_PG_TextBoxStyle
+        TakusoukakeToOtherCompany_1 = TblWrite.CYRIBEXSystemTableWrite.NSD_Uriage_Header_Kashi_Info_TextIndex.Txt_1Code
+        TakusoukakeToOtherCompany_3 = TblWrite.CYRIBEXSystemTableWrite.NSD_Uriage_Header_Kashi_Info_TextIndex.Txt_3Code
+        Gyousha = TblWrite.CYRIBEXSystemTableWrite.NSD_Uriage_Header_Kashi_Info_TextIndex.Txt_OtodokeCode
+        ChainCode = TblWrite.CYRIBEXSystemTableWrite.NSD_Uriage_Header_Kashi_Info_TextIndex.Txt_ChainCode
+    End Enum
+
+    Public Class NSD_PrinterInfo
+
+        ''' <summary>印刷パターン（印刷ボタン）の標準の名前</summary>
+        Public Class NSD_PrinterLayoutStdInfo
+            Implements IDisposable
+
+            ''' <summary>パターン番号 0 から順に「パターン1」「パターン2」…</summary>
+            Public Function GetStdPattenName(ByVal IntVal_PatternNo As Integer) As String
+                Return "パターン" & (IntVal_PatternNo + 1).ToString
+            End Function
+
+            Public Sub Dispose() Implements IDisposable.Dispose
+            End Sub
+        End Class
+
+    End Class
+
     ''' <summary>文字列の分割・切り取り・空白除去</summary>
     Public Class NSD_StringInfo
         Implements IDisposable
