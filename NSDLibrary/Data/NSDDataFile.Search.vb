@@ -28,7 +28,7 @@ Partial Public Class NSDDataFile
     ''' <summary>検索の引数(開始キー、終了キー(Nothing で無し))</summary>
     Public Function GetArgumentInfo(ByVal ClsVal_FileInfo As NSD_DataFileInfo, ByVal IntVal_SearchInfoNo As Integer, ByVal IntVal_Reserve As Integer,
                                     ByVal ObjVal_StartKey As Object, ByVal ClsVal_SearchInfo As NSD_SEARCH_DATA_NAME_INFO,
-                                    ByVal ObjVal_EndKey As Object, Optional ByVal IntVal_Reserve2 As Integer = -1) As NSD_SEARCH_ARGUMENT_INFO
+                                    Optional ByVal ObjVal_EndKey As Object = Nothing, Optional ByVal IntVal_Reserve2 As Integer = -1) As NSD_SEARCH_ARGUMENT_INFO
         Return New NSD_SEARCH_ARGUMENT_INFO With {.Cls_FileInfo = ClsVal_FileInfo, .Int_SearchInfoNo = IntVal_SearchInfoNo,
                                                   .StrCls_StartKey = CType(ObjVal_StartKey, String()), .StrCls_EndKey = CType(ObjVal_EndKey, String())}
     End Function

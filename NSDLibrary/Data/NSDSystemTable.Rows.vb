@@ -119,6 +119,7 @@ Partial Public Class NSDSystemTable
         Public Date_DataInputLastDay As Date
         ''' <summary>最終請求日(この日までの請求日の伝票は請求済み)</summary>
         Public Date_LastSeikyuDay As Date
+        Public Str_DataTrikomiCode As String
     End Class
     Public Class NSDTbl_CustomerHyakaten1Info
     End Class
@@ -145,6 +146,11 @@ Partial Public Class NSDSystemTable
     Public Class NSDTbl_OtodokeInfo
     End Class
     Public Class NSDTbl_UriageCommonHeader
+        Public Str_Customer_LinkNo2 As String
+        ''' <summary>同じ種類の複製(書込前に ID を割り当てるため)</summary>
+        Public Function Clone() As Object
+            Return MemberwiseClone()
+        End Function
         Public Date_DataInputLastDay As Date
         Public Str_Memo As String
         Public Str_TorihikisakiName As String
@@ -165,6 +171,10 @@ Partial Public Class NSDSystemTable
         Public Int_DenpyouWriteStyle As Integer
     End Class
     Public Class NSDTbl_Uriage_Meisai_Common_Info
+        ''' <summary>同じ種類の複製(書込前に ID を割り当てるため)</summary>
+        Public Function Clone() As Object
+            Return MemberwiseClone()
+        End Function
         Public Date_DataInputLastDay As Date
         Public Str_Memo As String
         Public Str_DAtamagaki_LinkNo As String
@@ -279,6 +289,7 @@ Partial Public Class NSDSystemTable
         Public Str_TokuisakiName As String
         Public Str_MakerCode As String
         Public Str_CalcStyle As String
+        Public Str_TokuisakiNameECode As String
     End Class
     Public Class NSDTbl_Uriage_Meisai_Kashi_Info
         Inherits NSDTbl_Uriage_Meisai_Common_Info
