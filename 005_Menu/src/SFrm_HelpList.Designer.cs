@@ -15,7 +15,7 @@ namespace Menu {
 		private Button Btn_Cancel;
 
 		private void InitializeComponent() {
-			Pnl_Search = new Panel { Dock = DockStyle.Top, Height = 34 };
+			Pnl_Search = new Panel { Dock = DockStyle.Top, Size = new Size(600, 34) };
 			Cmb_SearchField = new ComboBox { DropDownStyle = ComboBoxStyle.DropDownList, Location = new Point(8, 6), Width = 150 };
 			Cmb_SearchKind = new ComboBox { DropDownStyle = ComboBoxStyle.DropDownList, Location = new Point(164, 6), Width = 100 };
 			Txt_SearchValue = new TextBox { Location = new Point(270, 6), Width = 200 };
@@ -24,9 +24,9 @@ namespace Menu {
 
 			Lv_List = new ListView { Dock = DockStyle.Fill, View = View.Details, FullRowSelect = true, GridLines = true, HideSelection = false, MultiSelect = false };
 
-			Pnl_Button = new Panel { Dock = DockStyle.Bottom, Height = 38 };
+			Pnl_Button = new Panel { Dock = DockStyle.Bottom, Size = new Size(600, 38) };
 			Btn_OK = new Button { Text = "OK", Anchor = AnchorStyles.Top | AnchorStyles.Right, Location = new Point(436, 7), Width = 75 };
-			Btn_Cancel = new Button { Text = "キャンセル", Anchor = AnchorStyles.Top | AnchorStyles.Right, Location = new Point(517, 7), Width = 75 };
+			Btn_Cancel = new Button { Text = "キャンセル", DialogResult = DialogResult.Cancel, Anchor = AnchorStyles.Top | AnchorStyles.Right, Location = new Point(517, 7), Width = 75 };
 			Pnl_Button.Controls.AddRange(new Control[] { Btn_OK, Btn_Cancel });
 
 			ClientSize = new Size(600, 400);
@@ -44,7 +44,7 @@ namespace Menu {
 			Lv_List.DoubleClick += Btn_OK_Click;
 			Txt_SearchValue.Enter += (s, e) => AcceptButton = Btn_Search;
 			Txt_SearchValue.Leave += (s, e) => AcceptButton = Btn_OK;
-			Shown += SFrm_HelpList_Shown;
+			VisibleChanged += SFrm_HelpList_VisibleChanged;
 			FormClosing += SFrm_HelpList_FormClosing;
 		}
 	}

@@ -60,8 +60,11 @@ namespace Menu {
 		public float FontSizeRate {
 			get { return SngCls_FontSizeRate; }
 			set {
-				SngCls_FontSizeRate = value > 0 ? value : 1F;
-				Font = new Font(Cls_BaseFont.FontFamily, Cls_BaseFont.Size * SngCls_FontSizeRate);
+				float SngLoc_Rate = value > 0 ? value : 1F;
+				Font = new Font(Cls_BaseFont.FontFamily, Cls_BaseFont.Size * SngLoc_Rate);
+				// コントロールの大きさも文字に合わせる
+				Scale(new SizeF(SngLoc_Rate / SngCls_FontSizeRate, SngLoc_Rate / SngCls_FontSizeRate));
+				SngCls_FontSizeRate = SngLoc_Rate;
 			}
 		}
 
@@ -117,9 +120,12 @@ namespace Menu {
 			}
 		}
 
-		private void SFrm_HelpList_Shown(object sender, EventArgs e) {
+		/// <summary>開く度にファイルを読み直す(一覧は作られた後、何度も開かれる)</summary>
+		private void SFrm_HelpList_VisibleChanged(object sender, EventArgs e) {
+			if (!Visible) return;
+			ReadRecords();
 			SetList();
-			Lv_List.Focus();
+			ActiveControl = Lv_List;
 		}
 
 		private void Btn_Search_Click(object sender, EventArgs e) {
@@ -128,6 +134,7 @@ namespace Menu {
 
 		private void Btn_OK_Click(object sender, EventArgs e) {
 			if (Lv_List.SelectedItems.Count == 0) return;
+			SetSearchKeyList();
 			DialogResult = DialogResult.OK;
 		}
 
