@@ -187,6 +187,32 @@ Public Module Mdl_SystemMain
         IniWrite(StrPub_ProgramIniFileName, Ini)
     End Sub
 
+    ''' <summary>
+    ''' Finds the first detail row's items in the layout's item list (the first run of Style_Meisai
+    ''' items, ending before the item whose text box number is the row's first again) and the number
+    ''' of detail rows the list holds. The item list already holds the kind's rows, so IntVal_Kind
+    ''' adds nothing. A list without detail items gives start 0, end -1 and no rows.
+    ''' </summary>
+    Public Sub Init_SetAutoCalcInfo_MeisaiIndex(ByVal ClsVal_Csv As NSD_Denpyou_CSV_Info.NSD_CSV_FileInfo, ByVal IntVal_Kind As NSD_DenpyoDataInfo.NSD_DENPYOU_KIND)
+        With ClsVal_Csv
+            .IntCls_Meisai_1StartIndex = 0
+            .IntCls_Meisai_1EndIndex = -1
+            .IntCls_MaxMeisaiGyouCount = 0
+            If .Cls_DataChangeInfo Is Nothing OrElse .Cls_DataChangeInfo.Cls_ItemList Is Nothing Then Exit Sub
+            Dim Items() As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = .Cls_DataChangeInfo.Cls_ItemList
+            Dim IsMeisai As Predicate(Of NSD_DenpyoDataInfo.NSD_DDI_DCI_Item) = Function(it) it IsNot Nothing AndAlso it.HeaderStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai
+            Dim IntStart As Integer = Array.FindIndex(Items, IsMeisai)
+            If IntStart < 0 Then Exit Sub
+            Dim IntEnd As Integer = IntStart
+            Do While IntEnd + 1 < Items.Length AndAlso IsMeisai(Items(IntEnd + 1)) AndAlso Items(IntEnd + 1).HeaderStyleCtrlIndex <> Items(IntStart).HeaderStyleCtrlIndex
+                IntEnd += 1
+            Loop
+            .IntCls_Meisai_1StartIndex = IntStart
+            .IntCls_Meisai_1EndIndex = IntEnd
+            .IntCls_MaxMeisaiGyouCount = Array.FindAll(Items, IsMeisai).Length \ (IntEnd - IntStart + 1)
+        End With
+    End Sub
+
 #Region "終了"
     ''' <summary>Releases the program's shared objects at its end.</summary>
     Public Sub Pg_End_Dispose()

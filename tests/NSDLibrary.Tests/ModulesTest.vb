@@ -54,6 +54,18 @@ Public Class ModulesTest
         Assert.Equal(Keys.F12, ClsIn.Cls_SystemInfo.Cls_SystemKeyInfo.Int_Key_END)
     End Sub
 
+    <Fact>
+    Public Sub MeisaiIndex_FirstRowAndRowCount()
+        Dim Styles() As Integer = {0, 0, 1, 1, 1, 1, 1, 1, 2}
+        Dim CtrlNo() As Integer = {0, 1, 0, 1, 2, 0, 1, 2, 0}
+        Dim Csv As New NSD_Denpyou_CSV_Info.NSD_CSV_FileInfo
+        Csv.Cls_DataChangeInfo = New NSD_DenpyoDataInfo.NSD_DDI_DataChangeInfo
+        Csv.Cls_DataChangeInfo.Cls_ItemList = Enumerable.Range(0, Styles.Length).Select(Function(i) New NSD_DenpyoDataInfo.NSD_DDI_DCI_Item With {
+            .HeaderStyle = CType(Styles(i), NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_HEADER_STYLE), .HeaderStyleCtrlIndex = CtrlNo(i)}).ToArray
+        Init_SetAutoCalcInfo_MeisaiIndex(Csv, NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Unknown)
+        Assert.Equal({2, 4, 2}, {Csv.IntCls_Meisai_1StartIndex, Csv.IntCls_Meisai_1EndIndex, Csv.IntCls_MaxMeisaiGyouCount})
+    End Sub
+
     <Theory>
     <InlineData(",", "a,""b,c"",""say """"hi"""""",", 4)>
     <InlineData(vbTab, "a" & vbTab & """b" & vbTab & "c""" & vbTab & "x y", 3)>
