@@ -22,7 +22,7 @@ Namespace My
         
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()>  _
         Protected Overrides Sub OnCreateSplashScreen()
-            Me.SplashScreen = Global.BrineTix.SplashScreen1
+            Me.SplashScreen = New Global.UriageSyukei.SplashScreen1
         End Sub
     End Class
 End Namespace
