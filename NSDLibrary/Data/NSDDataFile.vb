@@ -243,9 +243,12 @@ Partial Public Class NSDDataFile
 
     ''' <summary>
     ''' レコードを書き込む。Int64Val_RecodeNo が0なら追加(新しいレコードNoを返す)、
-    ''' それ以外は更新(IntVal_ChangeCount が0以外で、ファイルの変更回数と違えば書かずに -1)
+    ''' それ以外は更新(IntVal_ChangeCount が0以外で、ファイルの変更回数と違えば書かずに -1)。
+    ''' 入力更新日時(Date_DataInputLastDay)があれば今の日時にする
     ''' </summary>
     Private Function WriteRecord(ByVal ClsList As List(Of NSD_Record), ByVal ObjVal_Data As Object, ByVal Int64Val_RecodeNo As Long, ByVal IntVal_ChangeCount As Int32) As Long
+        Dim ClsStamp As Reflection.FieldInfo = ObjVal_Data.GetType().GetField("Date_DataInputLastDay")
+        If ClsStamp IsNot Nothing Then ClsStamp.SetValue(ObjVal_Data, Now)
         If Int64Val_RecodeNo <> 0 Then
             Dim ClsOld As NSD_Record = ClsList.Find(Function(r) r.Int64_RecodeNo = Int64Val_RecodeNo)
             If ClsOld IsNot Nothing Then
