@@ -1,7 +1,7 @@
 ''' <summary>
 ''' システムのデータファイル(台帳と伝票)の読み書きと検索。
 ''' 1テーブル1ファイル(システムデータフォルダの「内部名.txt」、UTF-8)、1行1レコード:
-''' レコードNo[TAB]変更回数[TAB]クラス名[TAB]フィールド名=値[TAB]...
+''' レコードNo[TAB]変更回数[TAB]クラス名[TAB]フィールド名=値[TAB]...(文字列・日付・数値・列挙とその配列のフィールド)
 ''' 値の \ タブ CR LF , は \\ \t \r \n \c と書き、配列はカンマ区切り。
 ''' 検索キーは利用区分2桁(Int_UseKind、無いテーブルは00)+値(日付は yyyy/MM/dd)。
 ''' </summary>
@@ -115,12 +115,18 @@ Partial Public Class NSDDataFile
         Return Convert.ChangeType(StrVal, ClsType, Globalization.CultureInfo.InvariantCulture)
     End Function
 
+    ''' <summary>ファイルに書く型(文字列・日付・数値・列挙とその配列)か</summary>
+    Private Shared Function IsRecordFieldType(ByVal ClsType As Type) As Boolean
+        If ClsType.IsArray Then ClsType = ClsType.GetElementType()
+        Return ClsType.IsPrimitive OrElse ClsType.IsEnum OrElse ClsType Is GetType(String) OrElse ClsType Is GetType(Date) OrElse ClsType Is GetType(Decimal)
+    End Function
+
     Private Shared Function RecordToLine(ByVal ClsRec As NSD_Record) As String
         Dim ClsSb As New Text.StringBuilder
         ClsSb.Append(ClsRec.Int64_RecodeNo).Append(vbTab).Append(ClsRec.Int32_ChangeCount).Append(vbTab).Append(ClsRec.Obj_Data.GetType().Name)
         For Each ClsField As Reflection.FieldInfo In ClsRec.Obj_Data.GetType().GetFields()
             Dim ObjVal As Object = ClsField.GetValue(ClsRec.Obj_Data)
-            If ObjVal Is Nothing Then Continue For
+            If ObjVal Is Nothing OrElse Not IsRecordFieldType(ClsField.FieldType) Then Continue For
             Dim StrVal As String
             If ClsField.FieldType.IsArray Then
                 Dim StrItems As New List(Of String)

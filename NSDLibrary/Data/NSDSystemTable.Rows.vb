@@ -1,5 +1,26 @@
 Partial Public Class NSDSystemTable
 
+    ''' <summary>中身が空かを調べて空にできる行データ(公開フィールドが対象)</summary>
+    Public MustInherit Class NSDTbl_ClearableInfo
+        ''' <summary>どのフィールドも Nothing・空文字・0 なら True</summary>
+        Public Function IsNothing() As Boolean
+            For Each ClsField As Reflection.FieldInfo In Me.GetType().GetFields()
+                Dim ObjVal As Object = ClsField.GetValue(Me)
+                If ObjVal IsNot Nothing AndAlso Not (TypeOf ObjVal Is String AndAlso CStr(ObjVal).Length = 0) AndAlso
+                   Not (ClsField.FieldType.IsValueType AndAlso ObjVal.Equals(Activator.CreateInstance(ClsField.FieldType))) Then Return False
+            Next
+            Return True
+        End Function
+
+        ''' <summary>文字列は空文字、その他は既定値にする</summary>
+        Public Sub Clear()
+            For Each ClsField As Reflection.FieldInfo In Me.GetType().GetFields()
+                ClsField.SetValue(Me, If(ClsField.FieldType Is GetType(String), String.Empty,
+                                         If(ClsField.FieldType.IsValueType, Activator.CreateInstance(ClsField.FieldType), Nothing)))
+            Next
+        End Sub
+    End Class
+
     Public Class NSDTbl_GoodsCommonInfo
         Public Str_RName As String
         Public Int64_LinkDataID() As Long
@@ -105,6 +126,19 @@ Partial Public Class NSDSystemTable
     Public Class NSDTbl_GoodsYubinInfo
     End Class
     Public Class NSDTbl_CustomerCommonInfo
+        Public Int_PrintPatternNo As Integer
+        Public Int_StdCustomerStyle As Integer
+        Public Int_TaxHasuu As Integer
+        Public Sng_TaxRitu As Single
+        Public Str_SeikyuDay1 As String
+        Public Str_SeikyuDay2 As String
+        Public Str_SeikyuDay3 As String
+        Public Str_SeikyuMonth1 As String
+        Public Str_SeikyuMonth2 As String
+        Public Str_SeikyuMonth3 As String
+        Public Str_SimeDay1 As String
+        Public Str_SimeDay2 As String
+        Public Str_SimeDay3 As String
         Public Function Clone() As NSDTbl_CustomerCommonInfo
             Return CType(MemberwiseClone(), NSDTbl_CustomerCommonInfo)
         End Function
@@ -122,28 +156,148 @@ Partial Public Class NSDSystemTable
         Public Str_DataTrikomiCode As String
     End Class
     Public Class NSDTbl_CustomerHyakaten1Info
+        Inherits NSDTbl_ClearableInfo
+        Public Int_Denpyou_Style As Integer
+        Public Str_ColumnB As String
+        Public Str_ColumnC As String
+        Public Str_ColumnD As String
+        Public Str_HCode As String
+        Public Str_HinbetuNo As String
+        Public Str_MeisaiColumnA As String
+        Public Str_MiseBetu As String
+        Public Str_MisedashiArea As String
+        Public Str_NaisenNo As String
+        Public Str_Name As String
+        Public Str_NouhinArea As String
+        Public Str_Syubetu1 As String
+        Public Str_Syubetu2 As String
+        Public Str_TCode As String
+        Public Str_TName As String
+        Public Str_Tantousya As String
+        Public Str_TaxKind As String
+        Public Str_UribaName As String
     End Class
     Public Class NSDTbl_CustomerHyakaten02Info
+        Inherits NSDTbl_ClearableInfo
+        Public Str_A As String
+        Public Str_BR As String
+        Public Str_ColumnB As String
+        Public Str_ColumnC As String
+        Public Str_ColumnD As String
+        Public Str_HCode As String
+        Public Str_HinbetuNo As String
+        Public Str_IDCode As String
+        Public Str_MiseCode As String
+        Public Str_MisedashiArea As String
+        Public Str_NaisenNo As String
+        Public Str_Name As String
+        Public Str_Nefuda As String
+        Public Str_NefudaHouHou As String
+        Public Str_NouhinArea As String
+        Public Str_SiireKeitai As String
+        Public Str_TCode As String
+        Public Str_TName As String
+        Public Str_Tantousya As String
+        Public Str_TaxKind As String
+        Public Str_UribaName As String
         Public Str_TaxCalc1 As String
         Public Str_TaxCalc2 As String
     End Class
     Public Class NSDTbl_CustomerKaguInfo
+        Inherits NSDTbl_ClearableInfo
+        Public Str_EigyousyoCode As String
+        Public Str_EigyousyoName As String
+        Public Str_MeisaiBikou As String
+        Public Str_Name As String
+        Public Str_OrderName As String
+        Public Str_TCode As String
+        Public Str_TName As String
+        Public Str_TorihikiKbn As String
     End Class
     Public Class NSDTbl_CustomerKashiInfo
+        Inherits NSDTbl_ClearableInfo
+        ''' <summary>数量の計算単位(ケース等の単位、バラ)</summary>
+        Public Enum NSD_CALC_STYLE As Integer
+            STYLE_UNIT = 0
+            STYLE_BARA
+        End Enum
+        Public Int_CalcStyle As Integer
+        Public Str_1Code As String
+        Public Str_3Code As String
+        Public Str_ChainCode As String
+        Public Str_MakerCode As String
+        Public Str_Name As String
+        Public Str_OtodokeCode As String
+        Public Str_TCode As String
+        Public Str_TName As String
     End Class
     Public Class NSDTbl_CustomerGyousaiInfo
+        Public Str_BunruiCode As String
+        Public Str_DenpyouKbn As String
+        Public Str_MeisaiBikou As String
+        Public Str_Name As String
+        Public Str_OtodokeAddress As String
+        Public Str_OtodokeCode As String
+        Public Str_OtodokeName As String
+        Public Str_TCode As String
+        Public Str_TKbn As String
+        Public Str_TName As String
     End Class
     Public Class NSDTbl_CustomerTypeCInfo
+        Public Str_BunruiCodeA As String
+        Public Str_BunruiCodeB As String
+        Public Str_Name As String
+        Public Str_TName As String
     End Class
     Public Class NSDTbl_CustomerTypeEInfo
+        Public Str_HatyutenCode As String
+        Public Str_HatyutenName As String
+        Public Str_Hatyuusya As String
+        Public Str_JyuryouCheckCode As String
+        Public Str_JyuryouCheckName As String
+        Public Str_Name As String
+        Public Str_NouhinArea As String
+        Public Str_NouhinKbn As String
+        Public Str_TCode As String
+        Public Str_TName As String
     End Class
     Public Class NSDTbl_CustomerSportsInfo
+        Public Int_Denpyou_Style As Integer
+        Public Str_A_Content As String
+        Public Str_A_Title As String
+        Public Str_Name As String
+        Public Str_TCode As String
+        Public Str_TName As String
+        Public Str_UnsouHouhou As String
+        Public Str_UntinKbn As String
     End Class
     Public Class NSDTbl_CustomerTurnaroundInfo
+        Public Int_Denpyou_Style As Integer
+        Public Str_BunruiCode As String
+        Public Str_DKbn As String
+        Public Str_Field_A As String
+        Public Str_Field_B As String
+        Public Str_Field_C As String
+        Public Str_Field_D As String
+        Public Str_Field_E As String
+        Public Str_Field_F As String
+        Public Str_Field_G As String
+        Public Str_Field_H As String
+        Public Str_Field_I As String
+        Public Str_Field_J As String
+        Public Str_Field_K As String
+        Public Str_Field_L As String
+        Public Str_MiseCode As String
+        Public Str_SyaName As String
+        Public Str_TCode As String
+        Public Str_TName As String
+        Public Str_TenName As String
     End Class
     Public Class NSDTbl_CustomerOtodokeListInfo
     End Class
     Public Class NSDTbl_OtodokeInfo
+        Public Str_Address As String
+        Public Str_Name As String
     End Class
     Public Class NSDTbl_UriageCommonHeader
         Public Str_Customer_LinkNo2 As String
