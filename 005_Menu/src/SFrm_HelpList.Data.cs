@@ -1,5 +1,6 @@
 namespace Menu {
 	using System;
+	using System.Drawing;
 	using System.Linq;
 	using System.Reflection;
 	using System.Windows.Forms;
@@ -31,10 +32,16 @@ namespace Menu {
 			Type ClsLoc_Type = (FileInfo.FileClass is Array ? ((Array)FileInfo.FileClass).GetValue(0) : FileInfo.FileClass).GetType();
 			FieldInfo[] ClsLoc_Fields = ClsLoc_Type.GetFields()
 				.Where(f => !f.FieldType.IsArray && (UseKind || f.Name != Mdl_Common.StrPub_Field_Name_UseKind)).ToArray();
+			float SngLoc_Rate = 1F;
+			if (FontSizeRate != null) {
+				int IntLoc_TextSize = Mdl_Common.ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_DispSize.Int_InputTextSize;
+				Lv_List.Font = new Font(Font.FontFamily, Mdl_Common.GetTextFontSize());
+				if (IntLoc_TextSize >= 0 && IntLoc_TextSize < FontSizeRate.Length && FontSizeRate[IntLoc_TextSize] > 1) SngLoc_Rate = FontSizeRate[IntLoc_TextSize];
+			}
 			foreach (FieldInfo ClsField in ClsLoc_Fields) {
 				// 見出しは型の接頭辞(Str_ など)を除いた名前
 				string StrHeader = ClsField.Name.Substring(ClsField.Name.IndexOf('_') + 1);
-				Lv_List.Columns.Add(StrHeader, 120);
+				Lv_List.Columns.Add(StrHeader, (int)(120 * SngLoc_Rate));
 				Cmb_SearchField.Items.Add(StrHeader);
 			}
 			NSDDataFile.NSD_SEARCH_DATA_NAME_INFO ClsLoc_Search = FileInfo.SearchInfo[SearchInfoNo];

@@ -1,7 +1,6 @@
 namespace Menu {
 	using System;
 	using System.Collections.Generic;
-	using System.Drawing;
 	using System.Windows.Forms;
 
 	/// <summary>
@@ -28,12 +27,8 @@ namespace Menu {
 		/// <summary>読み込んだレコードの行(Tag は検索キー)</summary>
 		private readonly List<ListViewItem> Cls_RecordList = new List<ListViewItem>();
 
-		private float SngCls_FontSizeRate = 1F;
-		private readonly Font Cls_BaseFont;
-
 		public SFrm_HelpList() {
 			InitializeComponent();
-			Cls_BaseFont = Font;
 			Cmb_SearchKind.Items.AddRange(StrCls_SearchKindName);
 			Cmb_SearchKind.SelectedIndex = (int)NSD_HELP_SEARCH_KIND_INDEX.GET_FIRST_EQUAL;
 		}
@@ -56,17 +51,8 @@ namespace Menu {
 		/// <summary>True: 利用区分に関わらず全レコードを一覧する。False: 利用可能のレコードだけ</summary>
 		public bool UseKind { get; set; }
 
-		/// <summary>文字の大きさの倍率(1 で標準)</summary>
-		public float FontSizeRate {
-			get { return SngCls_FontSizeRate; }
-			set {
-				float SngLoc_Rate = value > 0 ? value : 1F;
-				Font = new Font(Cls_BaseFont.FontFamily, Cls_BaseFont.Size * SngLoc_Rate);
-				// コントロールの大きさも文字に合わせる
-				Scale(new SizeF(SngLoc_Rate / SngCls_FontSizeRate, SngLoc_Rate / SngCls_FontSizeRate));
-				SngCls_FontSizeRate = SngLoc_Rate;
-			}
-		}
+		/// <summary>入力文字サイズ毎の幅の比率(SIZE_NORMAL = 1)。設定されていれば一覧を入力文字サイズで表示し、列をこの比率で広げる</summary>
+		public float[] FontSizeRate { get; set; }
 
 		/// <summary>呼出し元のメインテーブルNo.(-1 で無し)</summary>
 		public int CallSourceMainTableNo { get; set; } = -1;
