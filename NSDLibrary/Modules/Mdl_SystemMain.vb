@@ -105,9 +105,9 @@ Public Module Mdl_SystemMain
         FrmVal.KeyPreview = True
     End Sub
 
+    ''' <summary>Records which kind of program the form starts.</summary>
     Public Sub Pg_Initialize(ByVal FrmVal As Form, ByVal IntVal_Style As Cls_Main_Init.NSD_Program_Style)
         IntPub_ProgramStyle = IntVal_Style
-        If FrmVal IsNot Nothing AndAlso StrPub_SystemName <> "" Then FrmVal.Text = StrPub_SystemName
     End Sub
 
     ''' <summary>Puts settings outside their ranges back to their defaults.</summary>
