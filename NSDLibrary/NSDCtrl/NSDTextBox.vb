@@ -221,15 +221,15 @@ Namespace NSDCtrl
             Dim StrNew As String = TxtVal.Text
             If InputString = INPUT_STRING.DateNo Then
                 Dim DateVal As Date
-                StrNew = If(ParseDate(StrVal, DateVal), DateVal.ToString("yyyy/MM/dd"), "")
+                StrNew = If(ParseDate(StrVal, DateVal), DateVal.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "")
             ElseIf InputString = INPUT_STRING.Number OrElse MoneySetKanma Then
                 Dim DecVal As Decimal
                 If Not Decimal.TryParse(StrVal.Replace(",", ""), Globalization.NumberStyles.Number, Globalization.CultureInfo.InvariantCulture, DecVal) Then
                     StrNew = ""
                 ElseIf Not String.IsNullOrEmpty(MoneyChangeFormat) Then
-                    StrNew = DecVal.ToString(MoneyChangeFormat)
+                    StrNew = DecVal.ToString(MoneyChangeFormat, Globalization.CultureInfo.InvariantCulture)
                 ElseIf MoneySetKanma Then
-                    StrNew = DecVal.ToString("#,0.##########")
+                    StrNew = DecVal.ToString("#,0.##########", Globalization.CultureInfo.InvariantCulture)
                 End If
             End If
             If StrNew <> TxtVal.Text Then TxtVal.Text = StrNew
@@ -284,7 +284,7 @@ Namespace NSDCtrl
                 Cal.StartPosition = FormStartPosition.Manual
                 Cal.Location = Txt_Main.PointToScreen(New Point(0, Txt_Main.Height))
                 If Cal.ShowDialog(Owner) = DialogResult.OK Then
-                    Txt_Main.Text = Cal.Value.ToString("yyyy/MM/dd")
+                    Txt_Main.Text = Cal.Value.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)
                 ElseIf LostFocusDataChange Then
                     Txt_Main.Text = Nothing
                 End If
