@@ -72,7 +72,7 @@ Public Class Dialog_CalcPrint
         If SelectGroupItem IsNot Nothing AndAlso SelectGroupItem.Cls_CalcPrintInfo IsNot Nothing Then
             ' Edited as a whole and set back, so the group keeps it whether the property hands
             ' out the group's own object or a copy.
-            Dim ClsInfo As NSDSystemTable.NSDCustomerGroup_Info.NSDCalcPrintInfo = SelectGroupItem.Cls_CalcPrintInfo
+            Dim ClsInfo As NSDSystemTable.NSDCalcPrintInfo = SelectGroupItem.Cls_CalcPrintInfo
             With ClsInfo
                 .Int_HasuuStyle = CType(Cmb_Hasuu.SelectedIndex, NSDSystemTable.NSDCustomerGroup_Info.NSD_CalcPrint_HasuuStyle)
                 .Int_TotalTeiseiCalcStyle = CType(Cmb_TotalTeisei.SelectedIndex, NSDSystemTable.NSDCustomerGroup_Info.NSD_CalcPrint_TotalTeiseiStyle)
