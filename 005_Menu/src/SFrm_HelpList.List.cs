@@ -1,7 +1,6 @@
 namespace Menu {
 	using System;
 	using System.Collections.Generic;
-	using System.Drawing;
 	using System.Windows.Forms;
 
 	/// <summary>
@@ -28,12 +27,8 @@ namespace Menu {
 		/// <summary>読み込んだレコードの行(Tag は検索キー)</summary>
 		private readonly List<ListViewItem> Cls_RecordList = new List<ListViewItem>();
 
-		private float SngCls_FontSizeRate = 1F;
-		private readonly Font Cls_BaseFont;
-
 		public SFrm_HelpList() {
 			InitializeComponent();
-			Cls_BaseFont = Font;
 			Cmb_SearchKind.Items.AddRange(StrCls_SearchKindName);
 			Cmb_SearchKind.SelectedIndex = (int)NSD_HELP_SEARCH_KIND_INDEX.GET_FIRST_EQUAL;
 		}
@@ -56,14 +51,8 @@ namespace Menu {
 		/// <summary>True: 利用区分に関わらず全レコードを一覧する。False: 利用可能のレコードだけ</summary>
 		public bool UseKind { get; set; }
 
-		/// <summary>文字の大きさの倍率(1 で標準)</summary>
-		public float FontSizeRate {
-			get { return SngCls_FontSizeRate; }
-			set {
-				SngCls_FontSizeRate = value > 0 ? value : 1F;
-				Font = new Font(Cls_BaseFont.FontFamily, Cls_BaseFont.Size * SngCls_FontSizeRate);
-			}
-		}
+		/// <summary>入力文字サイズ毎の幅の比率(SIZE_NORMAL = 1)。設定されていれば一覧を入力文字サイズで表示し、列をこの比率で広げる</summary>
+		public float[] FontSizeRate { get; set; }
 
 		/// <summary>呼出し元のメインテーブルNo.(-1 で無し)</summary>
 		public int CallSourceMainTableNo { get; set; } = -1;
@@ -117,9 +106,12 @@ namespace Menu {
 			}
 		}
 
-		private void SFrm_HelpList_Shown(object sender, EventArgs e) {
+		/// <summary>開く度にファイルを読み直す(一覧は作られた後、何度も開かれる)</summary>
+		private void SFrm_HelpList_VisibleChanged(object sender, EventArgs e) {
+			if (!Visible) return;
+			ReadRecords();
 			SetList();
-			Lv_List.Focus();
+			ActiveControl = Lv_List;
 		}
 
 		private void Btn_Search_Click(object sender, EventArgs e) {
@@ -128,6 +120,7 @@ namespace Menu {
 
 		private void Btn_OK_Click(object sender, EventArgs e) {
 			if (Lv_List.SelectedItems.Count == 0) return;
+			SetSearchKeyList();
 			DialogResult = DialogResult.OK;
 		}
 

@@ -105,9 +105,9 @@ Public Module Mdl_SystemMain
         FrmVal.KeyPreview = True
     End Sub
 
+    ''' <summary>Records which kind of program the form starts.</summary>
     Public Sub Pg_Initialize(ByVal FrmVal As Form, ByVal IntVal_Style As Cls_Main_Init.NSD_Program_Style)
         IntPub_ProgramStyle = IntVal_Style
-        If FrmVal IsNot Nothing AndAlso StrPub_SystemName <> "" Then FrmVal.Text = StrPub_SystemName
     End Sub
 
     ''' <summary>Puts settings outside their ranges back to their defaults.</summary>
@@ -185,6 +185,32 @@ Public Module Mdl_SystemMain
         Dim Ini As New Dictionary(Of String, String)
         Ini("DenpyouKind_" & CInt(ClsVal_DKind.Int_Kind) & "\DataLayoutFileName") = If(ClsVal_DKind.Str_DenpyoReadDataLayoutFileName, "")
         IniWrite(StrPub_ProgramIniFileName, Ini)
+    End Sub
+
+    ''' <summary>
+    ''' Finds the first detail row's items in the layout's item list (the first run of Style_Meisai
+    ''' items, ending before the item whose text box number is the row's first again) and the number
+    ''' of detail rows the list holds. The item list already holds the kind's rows, so IntVal_Kind
+    ''' adds nothing. A list without detail items gives start 0, end -1 and no rows.
+    ''' </summary>
+    Public Sub Init_SetAutoCalcInfo_MeisaiIndex(ByVal ClsVal_Csv As NSD_Denpyou_CSV_Info.NSD_CSV_FileInfo, ByVal IntVal_Kind As NSD_DenpyoDataInfo.NSD_DENPYOU_KIND)
+        With ClsVal_Csv
+            .IntCls_Meisai_1StartIndex = 0
+            .IntCls_Meisai_1EndIndex = -1
+            .IntCls_MaxMeisaiGyouCount = 0
+            If .Cls_DataChangeInfo Is Nothing OrElse .Cls_DataChangeInfo.Cls_ItemList Is Nothing Then Exit Sub
+            Dim Items() As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = .Cls_DataChangeInfo.Cls_ItemList
+            Dim IsMeisai As Predicate(Of NSD_DenpyoDataInfo.NSD_DDI_DCI_Item) = Function(it) it IsNot Nothing AndAlso it.HeaderStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai
+            Dim IntStart As Integer = Array.FindIndex(Items, IsMeisai)
+            If IntStart < 0 Then Exit Sub
+            Dim IntEnd As Integer = IntStart
+            Do While IntEnd + 1 < Items.Length AndAlso IsMeisai(Items(IntEnd + 1)) AndAlso Items(IntEnd + 1).HeaderStyleCtrlIndex <> Items(IntStart).HeaderStyleCtrlIndex
+                IntEnd += 1
+            Loop
+            .IntCls_Meisai_1StartIndex = IntStart
+            .IntCls_Meisai_1EndIndex = IntEnd
+            .IntCls_MaxMeisaiGyouCount = Array.FindAll(Items, IsMeisai).Length \ (IntEnd - IntStart + 1)
+        End With
     End Sub
 
 #Region "終了"
