@@ -22,6 +22,9 @@ Partial Public Class NSDSystemTable
     End Class
 
     Public Class NSDTbl_GoodsCommonInfo
+        Public Int_UseKind As Integer
+        Public Str_No As String
+        Public Str_Name As String
         Public Str_RName As String
         Public Int64_LinkDataID() As Long
         Public Str_GenkaTanka1 As String
@@ -37,9 +40,6 @@ Partial Public Class NSDSystemTable
         Public Str_TankaIrisuu2 As String
         Public Str_TankaIrisuu3 As String
         Public Str_TaxKind As String
-        Public Int_UseKind As Integer
-        Public Str_No As String
-        Public Str_Name As String
         Public Date_DataInputLastDay As Date
     End Class
     Public Class NSDTbl_GoodsHyakaten1Info
@@ -126,6 +126,15 @@ Partial Public Class NSDSystemTable
     Public Class NSDTbl_GoodsYubinInfo
     End Class
     Public Class NSDTbl_CustomerCommonInfo
+        Public Function Clone() As NSDTbl_CustomerCommonInfo
+            Return CType(MemberwiseClone(), NSDTbl_CustomerCommonInfo)
+        End Function
+        Public Int_UseKind As Integer
+        Public Str_No As String
+        Public Str_Name As String
+        Public Str_RName As String
+        Public Int_GroupNo As Integer
+        Public Int_SeikyuMoneyKbn As Integer
         Public Int_PrintPatternNo As Integer
         Public Int_StdCustomerStyle As Integer
         Public Int_TaxHasuu As Integer
@@ -139,15 +148,6 @@ Partial Public Class NSDSystemTable
         Public Str_SimeDay1 As String
         Public Str_SimeDay2 As String
         Public Str_SimeDay3 As String
-        Public Function Clone() As NSDTbl_CustomerCommonInfo
-            Return CType(MemberwiseClone(), NSDTbl_CustomerCommonInfo)
-        End Function
-        Public Int_UseKind As Integer
-        Public Str_No As String
-        Public Str_Name As String
-        Public Str_RName As String
-        Public Int_GroupNo As Integer
-        Public Int_SeikyuMoneyKbn As Integer
         Public Int64_LinkDataID() As Long
         Public Str_Memo As String
         Public Date_DataInputLastDay As Date
