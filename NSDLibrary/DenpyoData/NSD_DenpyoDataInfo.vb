@@ -114,7 +114,8 @@ Partial Public Class NSD_DenpyoDataInfo
             .Int64_HeaderRecodeNo = {Int64Val_RecodeNo},
             .Int_DataStyle = NSDDataFile.NSD_DENPYOU_DATA_STYLE.STYLE_HEAD_MEISAI,
             .Int_HeaderMeisaiLinkStyle = NSDDataFile.NSD_DENPYOU_DATA_LINK_STYLE.STYLE_HEAD_DATA_IN_MEISAI_ID,
-            .Int_MeisaiHeaderID_SearchNo = 0}
+            .Int_MeisaiHeaderID_SearchNo = 0,
+            .Str_HeaderMeisaiId_Field = Mdl_Common.StrPub_Field_Name_DenpyouMeisaiID}
         Return Mdl_Common.ClsPub_DataFile.Read_DenpyouFile(ClsRef_Info, 0, NSDDataFile.NSD_DENPYOU_READ_STYLE.STYLE_HEADER_AND_MEISAI)
     End Function
 

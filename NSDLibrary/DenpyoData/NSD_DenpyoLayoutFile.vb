@@ -22,7 +22,7 @@ Friend Class NSD_DenpyoLayoutFile
             ClsDoc.Load(StrVal_FileName)
             Return ReadValue(ClsDoc.DocumentElement, ClsVal_Type)
         Catch ex As Exception
-            If BlnVal_ErrMsg Then MessageBox.Show("ファイルを読み込めません。" & vbCrLf & StrVal_FileName & vbCrLf & ex.Message)
+            If BlnVal_ErrMsg Then Mdl_Msg.NSDMsgBox("ファイルを読み込めません。" & vbCrLf & StrVal_FileName & vbCrLf & ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Exclamation)
             Return Nothing
         End Try
     End Function
