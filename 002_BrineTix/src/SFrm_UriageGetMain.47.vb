@@ -40,8 +40,8 @@ Partial Public Class SFrm_UriageGetMain
 
     '****************************************************************************
     '機能：テキストボックスの伝票内の位置と伝票項目情報を設定する
-    '引数：ClsRef_DKind 伝票種類, BlnVal_FormCtrl フォーム共通の見出しコントロールか,
-    '      IntVal_Index Cls_TextBox 内の位置
+    '引数：ClsRef_DKind 伝票種類, BlnVal_FormCtrl フォーム共通の見出しコントロールか（自社伝票番号・得意先、
+    '      全伝票種類で同じボックス。設定は他と同じ）, IntVal_Index Cls_TextBox 内の位置
     '****************************************************************************
     Private Sub InitControl_SetCommonTextBoxInfo(ByRef ClsRef_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo, _
                                                  ByVal BlnVal_FormCtrl As Boolean, _
@@ -60,9 +60,6 @@ Partial Public Class SFrm_UriageGetMain
                     ' Cls_TextBoxList.
                     .Int_ItemIndex = ClsRef_DKind.Cls_TextBoxList.IndexOf(ClsRef_DKind.Cls_TextBox(IntVal_Index))
                 End With
-                ' The form's own header boxes (slip number, customer) belong to every slip kind:
-                ' their label keeps the form's colour instead of the kind's panel colour.
-                If BlnVal_FormCtrl Then .LabelColorChange = False
             End With
         Catch ex As Exception
         End Try
