@@ -125,6 +125,8 @@ Namespace ClsSystemMain
         Public Int_TaxTaisyouDay As Integer
         ''' <summary>端数処理</summary>
         Public Int_HasuuStyle As Integer
+        ''' <summary>貸出伝票で数量・単価を入力する（自動計算しない）</summary>
+        Public Bln_KashiDenpyouTankaChange As Boolean
     End Class
 
 End Namespace

@@ -286,6 +286,7 @@ Public Module Mdl_SystemMain
                         .Int_SeikyuTaisyouDay = IniInt(Sys, Sec & "SeikyuTaisyouDay", .Int_SeikyuTaisyouDay)
                         .Int_TaxTaisyouDay = IniInt(Sys, Sec & "TaxTaisyouDay", .Int_TaxTaisyouDay)
                         .Int_HasuuStyle = IniInt(Sys, Sec & "HasuuStyle", .Int_HasuuStyle)
+                        .Bln_KashiDenpyouTankaChange = IniBool(Sys, Sec & "KashiDenpyouTankaChange", .Bln_KashiDenpyouTankaChange)
                     End With
                 Next
             End With
