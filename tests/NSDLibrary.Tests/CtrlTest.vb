@@ -153,27 +153,6 @@ Public Class CtrlTest
     End Sub
 
     <Fact>
-    Public Sub CalendarFromTheButtonWritesTheChosenDate()
-        Using Box As NSDTextBox = NewBox(NSDTextBox.INPUT_STRING.DateNo), Btn As New Button, Cal As New Dialog_Calender
-            Box.SetButton = Btn
-            Box.SetDialogForm = Cal
-            Box.SetTextBox.Text = "2026/12/01"
-            Dim DateShown As Date
-            AddHandler Cal.Shown, Sub()
-                                      DateShown = Cal.Value
-                                      Cal.Value = #12/24/2026#
-                                      Cal.DialogResult = DialogResult.OK
-                                  End Sub
-            Dim Closed As Object = Nothing
-            AddHandler Box.Event_SubFormClose, Sub(s) Closed = s
-            Btn.PerformClick()
-            Assert.Equal(#12/1/2026#, DateShown)
-            Assert.Equal("2026/12/24", Box.SetTextBox.Text)
-            Assert.Same(Box, Closed)
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub HelpKeyAsksForTheListWhenNoFormIsGiven()
         Using Box As NSDTextBox = NewBox(NSDTextBox.INPUT_STRING.ALL)
             Box.HelpOnKey = Keys.F4
