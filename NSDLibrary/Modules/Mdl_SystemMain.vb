@@ -5,7 +5,7 @@
 ''' settings per slip header kind. Both live in the Settings folder beside the exe; a relative
 ''' folder in them is taken against the exe's folder.
 ''' </summary>
-Public Module Mdl_SystemMain
+Partial Public Module Mdl_SystemMain
 
     Public StrPub_ProgramIniFileName As String
     Public StrPub_SystemIniFileName As String
