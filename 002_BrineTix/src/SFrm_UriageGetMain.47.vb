@@ -6,15 +6,6 @@ Partial Public Class SFrm_UriageGetMain
 
 #Region "コントロール初期設定（共通）"
 
-    ''' <summary>
-    ''' Creates the controls the designer files declare (Mdl_DesignerCtrl). Their placement on the
-    ''' form is not in these files.
-    ''' </summary>
-    Private Sub InitializeComponent()
-        Me.components = New System.ComponentModel.Container()
-        CreateDeclaredCtrls(Me)
-    End Sub
-
     '****************************************************************************
     '機能：テキストボックスにフォームのイベントを設定する
     '引数：ClsRef_TextBox 対象テキストボックス
