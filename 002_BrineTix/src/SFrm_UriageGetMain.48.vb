@@ -83,7 +83,7 @@ Partial Public Class SFrm_UriageGetMain
 
             Dim ListLoc As ArrayList = Cls_NowDenpyouKind.Cls_TextBoxList
             ' Line numbers start at 1; the offsets below count from the first box of that line.
-            Dim IntTop As Integer = Cls_NowDenpyouKind.Cls_MeisaiInfo.StartTextIndex(ClsVal_DInfo.Int_GyouNo - 1)
+            Dim IntTop As Integer = Cls_NowDenpyouKind.Cls_MeisaiInfo(ClsVal_DInfo.Int_GyouNo - 1).IntCls_StartIndex
             Dim Box = Function(IntOffset As Integer) CType(ListLoc(IntTop + IntOffset), NSDTextBox)
             Dim Num = Function(IntOffset As Integer) Mdl_LowLevelFunction.ConvertDecial(Box(IntOffset).SetTextBox.Text)
             Dim SetNum = Sub(IntOffset As Integer, DecVal As Decimal) Box(IntOffset).SetTextBox.Text = CDbl(DecVal).ToString()

@@ -103,25 +103,15 @@ Partial Public Class SFrm_UriageGetMain
             Dim IntTo As Integer = IntVal_GyouIndex
             If IntVal_GyouIndex < 0 Then
                 IntFrom = 0
-                IntTo = ClsRef_DKind.Int_MeisaiTextIndexList.GetLength(0) - 1
+                IntTo = ClsRef_DKind.Cls_MeisaiInfo.MaxCount - 1
             End If
-
-            Dim IntRow As Integer
-            Dim IntCol As Integer
-            For IntRow = IntFrom To IntTo
+            For IntRow As Integer = IntFrom To IntTo
                 If BlnVal_Clear Then ClearAllDenpyouCtrl(ClsRef_DKind, IntRow)
-                For IntCol = 0 To ClsRef_DKind.Int_MeisaiTextIndexList.GetLength(1) - 1
-                    Dim IntIndex As Integer = ClsRef_DKind.Int_MeisaiTextIndexList(IntRow, IntCol)
-                    If IntIndex < 0 Then Continue For
-                    With ClsRef_DKind.Cls_TextBox(IntIndex)
-                        Dim ClsLoc_Info As NSD_PG_Text_DenpyoInfo = TryCast(.SetObject, NSD_PG_Text_DenpyoInfo)
-                        If ClsLoc_Info Is Nothing OrElse ClsLoc_Info.Cls_FieldInfo Is Nothing Then Continue For
-                        ' The line-number field of the detail table ("GyouNo") carries the row's number.
-                        If Not ClsLoc_Info.Cls_FieldInfo.Str_InsideName.EndsWith("GyouNo") Then Continue For
-                        If BlnVal_EmptyOnly AndAlso Not String.IsNullOrEmpty(.SetTextBox.Text) Then Continue For
-                        .SetTextBox.Text = (IntRow + 1).ToString
-                    End With
-                Next
+                ' The row's line-number box (SetGyouNoText) carries the row's number.
+                Dim ClsLoc_GyouNo As NSDTextBox = ClsRef_DKind.Cls_MeisaiInfo(IntRow).Cls_GyouNoText
+                If ClsLoc_GyouNo Is Nothing Then Continue For
+                If BlnVal_EmptyOnly AndAlso Not String.IsNullOrEmpty(ClsLoc_GyouNo.SetTextBox.Text) Then Continue For
+                ClsLoc_GyouNo.SetTextBox.Text = (IntRow + 1).ToString
             Next
         Catch ex As Exception
         End Try
@@ -129,17 +119,20 @@ Partial Public Class SFrm_UriageGetMain
 
     '********************************************************************************
     '機能：明細１行のコントロール番号の範囲（最初と最後）
-    '備考：見出しのコントロールの後に、明細が行ごとに同じ数ずつ並ぶ
+    '備考：チェックボックスは見出しの後に、明細が行ごとに同じ数ずつ並ぶ
     '********************************************************************************
     Private Sub GetStartEndNo(ByVal IntVal_CtrlKind As NSDSystemTableWrite.NSD_INPUT_CONTROL_KIND, _
                               ByVal ClsVal_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo, _
                               ByVal IntVal_GyouIndex As Integer, _
                               ByRef IntRef_StartNo As Integer, ByRef IntRef_EndNo As Integer)
         Try
-            Dim IntStyle As NSDSystemTableWrite.NSD_MAX_INDEX_STYLE = NSDSystemTableWrite.NSD_MAX_INDEX_STYLE.Style_TextBoxCount
-            If IntVal_CtrlKind = NSDSystemTableWrite.NSD_INPUT_CONTROL_KIND.Kind_CheckBox Then
-                IntStyle = NSDSystemTableWrite.NSD_MAX_INDEX_STYLE.Style_CheckBoxCount
+            If IntVal_CtrlKind = NSDSystemTableWrite.NSD_INPUT_CONTROL_KIND.Kind_TextBox Then
+                ' The text boxes of each row are registered when the slip's controls are set up.
+                IntRef_StartNo = ClsVal_DKind.Cls_MeisaiInfo(IntVal_GyouIndex).IntCls_StartIndex
+                IntRef_EndNo = ClsVal_DKind.Cls_MeisaiInfo(IntVal_GyouIndex).IntCls_EndIndex
+                Exit Sub
             End If
+            Dim IntStyle As NSDSystemTableWrite.NSD_MAX_INDEX_STYLE = NSDSystemTableWrite.NSD_MAX_INDEX_STYLE.Style_CheckBoxCount
             Dim IntDataNo As Integer = GetDataTypeNo(ClsVal_DKind)
             ' The slips of this program are sales slips.
             Dim IntHeader As Integer = ClsPub_SystemTableWrite.GetTableFieldMaxCount(NSDSystemTable.TableNo.Tbl_UriageDenpyou, IntDataNo, IntStyle, _
