@@ -30,7 +30,7 @@ Partial Public Class SFrm_UriageGetMain
             Dim CtrlIndex As Integer = 0
             Dim TextIndex As Integer = 0
             ' This starting value is overwritten in every branch before it is passed on.
-            Dim TI_Enum As NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Hyakaten02_Info_TextIndex = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Hyakaten02_Info_TextIndex.Txt_DAtamagaki_LinkNo
+            Dim TI_Enum As NSDSystemTableWrite.NSD_Uriage_Meisai_Hyakaten02_Info_TextIndex = NSDSystemTableWrite.NSD_Uriage_Meisai_Hyakaten02_Info_TextIndex.Txt_DAtamagaki_LinkNo
 
             If ClsRef_GoodsInfo Is Nothing Then
                 ClsRef_GoodsInfo = New NSDSystemTable.NSDTbl_GoodsHyakaten02Info
@@ -94,7 +94,7 @@ Partial Public Class SFrm_UriageGetMain
             Dim Cst_HeaderKind As NSD_DenpyoDataInfo.NSD_URIAGE_DENPYOU_HEADER_KIND = NSD_DenpyoDataInfo.NSD_URIAGE_DENPYOU_HEADER_KIND.Kagu
             Dim CtrlIndex As Integer = 0
             Dim TextIndex As Integer = 0
-            Dim TI_Enum As NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Kagu_Info_TextIndex = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Kagu_Info_TextIndex.Txt_DAtamagaki_LinkNo
+            Dim TI_Enum As NSDSystemTableWrite.NSD_Uriage_Meisai_Kagu_Info_TextIndex = NSDSystemTableWrite.NSD_Uriage_Meisai_Kagu_Info_TextIndex.Txt_DAtamagaki_LinkNo
 
             If ClsRef_GoodsInfo Is Nothing Then
                 ClsRef_GoodsInfo = New NSDSystemTable.NSDTbl_GoodsKaguInfo
@@ -159,7 +159,7 @@ Partial Public Class SFrm_UriageGetMain
             Dim Cst_HeaderKind As NSD_DenpyoDataInfo.NSD_URIAGE_DENPYOU_HEADER_KIND = NSD_DenpyoDataInfo.NSD_URIAGE_DENPYOU_HEADER_KIND.Kashi
             Dim CtrlIndex As Integer = 0
             Dim TextIndex As Integer = 0
-            Dim TI_Enum As NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_DAtamagaki_LinkNo
+            Dim TI_Enum As NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex = NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_DAtamagaki_LinkNo
 
             If ClsRef_GoodsInfo Is Nothing Then
                 ClsRef_GoodsInfo = New NSDSystemTable.NSDTbl_GoodsKashiInfo
@@ -173,37 +173,37 @@ Partial Public Class SFrm_UriageGetMain
 
                 Select Case CtrlIndex
                     Case 0
-                        TI_Enum = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_HinName
+                        TI_Enum = NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_HinName
                         TextIndex = GetMeisaiTextIndex(Cst_HeaderKind, TI_Enum, IntVal_GyouNo)
                         ClsRef_GoodsInfo.Str_HinName = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, TextIndex)
                     Case 1
-                        TI_Enum = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_CommonCode
+                        TI_Enum = NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_CommonCode
                         TextIndex = GetMeisaiTextIndex(Cst_HeaderKind, TI_Enum, IntVal_GyouNo)
                         ClsRef_GoodsInfo.Str_CommonCode = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, TextIndex)
                     Case 2
-                        TI_Enum = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Hikiai
+                        TI_Enum = NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Hikiai
                         TextIndex = GetMeisaiTextIndex(Cst_HeaderKind, TI_Enum, IntVal_GyouNo)
                         ClsRef_GoodsInfo.Str_Reference = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, TextIndex)
                     Case 3
-                        TI_Enum = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Bikou
+                        TI_Enum = NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Bikou
                         TextIndex = GetMeisaiTextIndex(Cst_HeaderKind, TI_Enum, IntVal_GyouNo)
                         ClsRef_GoodsInfo.Str_MeisaiBikou = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, TextIndex)
                     Case 4
                         ' The no-tax price is stored as the loose-unit cost; case 7 may replace
                         ' it.
-                        TI_Enum = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_NoTaxTanka
+                        TI_Enum = NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_NoTaxTanka
                         TextIndex = GetMeisaiTextIndex(Cst_HeaderKind, TI_Enum, IntVal_GyouNo)
                         ClsRef_GoodsCommonInfo.Str_GenkaTanka1 = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, TextIndex)
                     Case 5
-                        TI_Enum = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Goods_Case_GenkaTanka
+                        TI_Enum = NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Goods_Case_GenkaTanka
                         TextIndex = GetMeisaiTextIndex(Cst_HeaderKind, TI_Enum, IntVal_GyouNo)
                         ClsRef_GoodsCommonInfo.Str_GenkaTanka3 = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, TextIndex)
                     Case 6
-                        TI_Enum = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Goods_Bool_GenkaTanka
+                        TI_Enum = NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Goods_Bool_GenkaTanka
                         TextIndex = GetMeisaiTextIndex(Cst_HeaderKind, TI_Enum, IntVal_GyouNo)
                         ClsRef_GoodsCommonInfo.Str_GenkaTanka2 = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, TextIndex)
                     Case 7
-                        TI_Enum = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Goods_Bara_GenkaTanka
+                        TI_Enum = NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Goods_Bara_GenkaTanka
                         TextIndex = GetMeisaiTextIndex(Cst_HeaderKind, TI_Enum, IntVal_GyouNo)
 
                         ' A loose-unit cost that is non-empty and numeric replaces the no-tax
@@ -217,19 +217,19 @@ Partial Public Class SFrm_UriageGetMain
                             End If
                         End If
                     Case 8
-                        TI_Enum = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_BaikaTanka
+                        TI_Enum = NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_BaikaTanka
                         TextIndex = GetMeisaiTextIndex(Cst_HeaderKind, TI_Enum, IntVal_GyouNo)
                         ClsRef_GoodsCommonInfo.Str_Tanka1 = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, TextIndex)
                     Case 9
-                        TI_Enum = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Goods_Case_Tanka
+                        TI_Enum = NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Goods_Case_Tanka
                         TextIndex = GetMeisaiTextIndex(Cst_HeaderKind, TI_Enum, IntVal_GyouNo)
                         ClsRef_GoodsCommonInfo.Str_Tanka3 = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, TextIndex)
                     Case 10
-                        TI_Enum = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Goods_Bool_Tanka
+                        TI_Enum = NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Goods_Bool_Tanka
                         TextIndex = GetMeisaiTextIndex(Cst_HeaderKind, TI_Enum, IntVal_GyouNo)
                         ClsRef_GoodsCommonInfo.Str_Tanka2 = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, TextIndex)
                     Case 11
-                        TI_Enum = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Goods_Bara_Tanka
+                        TI_Enum = NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Goods_Bara_Tanka
                         TextIndex = GetMeisaiTextIndex(Cst_HeaderKind, TI_Enum, IntVal_GyouNo)
 
                         ' A loose-unit price that is non-empty and numeric replaces the price that
@@ -247,25 +247,25 @@ Partial Public Class SFrm_UriageGetMain
                         ' slot 2 and loose values to slot 1, for cost, price and pack quantity
                         ' alike. The Irisuu1 fields fill Str_IrisuuN and the Irisuu2 fields fill
                         ' Str_TankaIrisuuN.
-                        TI_Enum = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Goods_Case_Irisuu1
+                        TI_Enum = NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Goods_Case_Irisuu1
                         TextIndex = GetMeisaiTextIndex(Cst_HeaderKind, TI_Enum, IntVal_GyouNo)
                         ' Unlike case 16, the case and bool pack quantities get no default when
                         ' empty.
                         ClsRef_GoodsCommonInfo.Str_Irisuu3 = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, TextIndex)
                     Case 13
-                        TI_Enum = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Goods_Case_Irisuu2
+                        TI_Enum = NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Goods_Case_Irisuu2
                         TextIndex = GetMeisaiTextIndex(Cst_HeaderKind, TI_Enum, IntVal_GyouNo)
                         ClsRef_GoodsCommonInfo.Str_TankaIrisuu3 = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, TextIndex)
                     Case 14
-                        TI_Enum = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Goods_Bool_Irisuu1
+                        TI_Enum = NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Goods_Bool_Irisuu1
                         TextIndex = GetMeisaiTextIndex(Cst_HeaderKind, TI_Enum, IntVal_GyouNo)
                         ClsRef_GoodsCommonInfo.Str_Irisuu2 = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, TextIndex)
                     Case 15
-                        TI_Enum = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Goods_Bool_Irisuu2
+                        TI_Enum = NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Goods_Bool_Irisuu2
                         TextIndex = GetMeisaiTextIndex(Cst_HeaderKind, TI_Enum, IntVal_GyouNo)
                         ClsRef_GoodsCommonInfo.Str_TankaIrisuu2 = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, TextIndex)
                     Case 16
-                        TI_Enum = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Goods_Bara_Irisuu
+                        TI_Enum = NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Goods_Bara_Irisuu
                         TextIndex = GetMeisaiTextIndex(Cst_HeaderKind, TI_Enum, IntVal_GyouNo)
                         ClsRef_GoodsCommonInfo.Str_Irisuu1 = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, TextIndex)
                         ' An empty loose-unit pack quantity becomes "1". A non-empty entry is kept
@@ -274,13 +274,13 @@ Partial Public Class SFrm_UriageGetMain
                             ClsRef_GoodsCommonInfo.Str_Irisuu1 = "1"
                         End If
                     Case 17
-                        TI_Enum = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Goods_BoolContents
+                        TI_Enum = NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Goods_BoolContents
                         TextIndex = GetMeisaiTextIndex(Cst_HeaderKind, TI_Enum, IntVal_GyouNo)
                         ' The bool contents go to Str_Content1 and the case contents to
                         ' Str_Content2.
                         ClsRef_GoodsInfo.Str_Content1 = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, TextIndex)
                     Case 18
-                        TI_Enum = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Goods_CaseContents
+                        TI_Enum = NSDSystemTableWrite.NSD_Uriage_Meisai_Kashi_Info_TextIndex.Txt_Goods_CaseContents
                         TextIndex = GetMeisaiTextIndex(Cst_HeaderKind, TI_Enum, IntVal_GyouNo)
                         ClsRef_GoodsInfo.Str_Content2 = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, TextIndex)
                     Case Else
@@ -309,7 +309,7 @@ Partial Public Class SFrm_UriageGetMain
             Dim Cst_HeaderKind As NSD_DenpyoDataInfo.NSD_URIAGE_DENPYOU_HEADER_KIND = NSD_DenpyoDataInfo.NSD_URIAGE_DENPYOU_HEADER_KIND.GyouSaiKaisya
             Dim CtrlIndex As Integer = 0
             Dim TextIndex As Integer = 0
-            Dim TI_Enum As NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Gyousai_Info_TextIndex = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Gyousai_Info_TextIndex.Txt_DAtamagaki_LinkNo
+            Dim TI_Enum As NSDSystemTableWrite.NSD_Uriage_Meisai_Gyousai_Info_TextIndex = NSDSystemTableWrite.NSD_Uriage_Meisai_Gyousai_Info_TextIndex.Txt_DAtamagaki_LinkNo
 
             If ClsRef_GoodsInfo Is Nothing Then
                 ClsRef_GoodsInfo = New NSDSystemTable.NSDTbl_GoodsGyousaiInfo
@@ -320,25 +320,25 @@ Partial Public Class SFrm_UriageGetMain
             While CtrlIndex < 5
                 Select Case CtrlIndex
                     Case 0
-                        TI_Enum = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Gyousai_Info_TextIndex.Txt_HinName
+                        TI_Enum = NSDSystemTableWrite.NSD_Uriage_Meisai_Gyousai_Info_TextIndex.Txt_HinName
                         TextIndex = GetMeisaiTextIndex(Cst_HeaderKind, TI_Enum, IntVal_GyouNo)
                         ClsRef_GoodsInfo.Str_HinName = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, TextIndex)
                     Case 1
-                        TI_Enum = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Gyousai_Info_TextIndex.Txt_Hikiai
+                        TI_Enum = NSDSystemTableWrite.NSD_Uriage_Meisai_Gyousai_Info_TextIndex.Txt_Hikiai
                         TextIndex = GetMeisaiTextIndex(Cst_HeaderKind, TI_Enum, IntVal_GyouNo)
                         ClsRef_GoodsInfo.Str_Reference = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, TextIndex)
                     Case 2
-                        TI_Enum = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Gyousai_Info_TextIndex.Txt_Bikou
+                        TI_Enum = NSDSystemTableWrite.NSD_Uriage_Meisai_Gyousai_Info_TextIndex.Txt_Bikou
                         TextIndex = GetMeisaiTextIndex(Cst_HeaderKind, TI_Enum, IntVal_GyouNo)
                         ClsRef_GoodsInfo.Str_MisaiBikou = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, TextIndex)
                     Case 3
-                        TI_Enum = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Gyousai_Info_TextIndex.Txt_IriSuu
+                        TI_Enum = NSDSystemTableWrite.NSD_Uriage_Meisai_Gyousai_Info_TextIndex.Txt_IriSuu
                         TextIndex = GetMeisaiTextIndex(Cst_HeaderKind, TI_Enum, IntVal_GyouNo)
                         ' The pack quantity goes to slot 1 with no default, so an empty entry
                         ' stays empty here, unlike the "1" the confectionery slip sets.
                         ClsRef_GoodsCommonInfo.Str_Irisuu1 = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, TextIndex)
                     Case 4
-                        TI_Enum = NSD_ConstLibrary.NSDSystemTableWrite.NSD_Uriage_Meisai_Gyousai_Info_TextIndex.Txt_Tanka
+                        TI_Enum = NSDSystemTableWrite.NSD_Uriage_Meisai_Gyousai_Info_TextIndex.Txt_Tanka
                         TextIndex = GetMeisaiTextIndex(Cst_HeaderKind, TI_Enum, IntVal_GyouNo)
                         ClsRef_GoodsCommonInfo.Str_Tanka1 = GetControl_TextValue(NSDStrcInfo.NSD_FieldType.Type_String, ClsVal_DKind, TextIndex)
                     Case Else
