@@ -61,6 +61,8 @@ Namespace NSDClass
             If Cls_Form Is Nothing Then Exit Sub
             Dim Rate As Single = GetStateRate(IntVal_Style)
             Cls_Form.SuspendLayout()
+            ' The form first, so that anchored controls do not move again after being placed.
+            Cls_Form.ClientSize = New Size(CInt(Cls_FormClientSize.Width * Rate), CInt(Cls_FormClientSize.Height * Rate))
             For Each State As InitState In Cls_StateList
                 With State
                     If Not .Bln_Peculiar AndAlso Math.Abs(.Cls_Ctrl.Font.Size - .Sng_FontSize * Rate) > 0.01 Then
@@ -70,7 +72,6 @@ Namespace NSDClass
                                                      CInt(.Cls_Bounds.Width * Rate), CInt(.Cls_Bounds.Height * Rate))
                 End With
             Next
-            Cls_Form.ClientSize = New Size(CInt(Cls_FormClientSize.Width * Rate), CInt(Cls_FormClientSize.Height * Rate))
             Cls_Form.ResumeLayout(True)
         End Sub
 

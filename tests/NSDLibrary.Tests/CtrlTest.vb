@@ -166,4 +166,23 @@ Public Class CtrlTest
         End Using
     End Sub
 
+    <Fact>
+    Public Sub DisplaySizeScalesTheFormButNotThePeculiarTypes()
+        Using Frm As New Form With {.ClientSize = New Size(200, 100)}, State As New NSD_ControlStateInfo
+            Dim Btn As New Button With {.Bounds = New Rectangle(10, 10, 100, 20), .Font = New Font(FontFamily.GenericSansSerif, 10)}
+            Dim Anime As New WaitAnime With {.Bounds = New Rectangle(120, 10, 40, 40), .Font = New Font(FontFamily.GenericSansSerif, 10)}
+            Frm.Controls.AddRange({Btn, Anime})
+            State.UsePeculiarType = {GetType(WaitAnime)}
+            State.GetInitState(Frm)
+            State.SetStateStyle(NSD_ControlStateInfo.NSD_CONTROL_STATE_STYLE.STATE_LARGE)
+            Assert.Equal(New Rectangle(15, 15, 150, 30), Btn.Bounds)
+            Assert.Equal(15.0F, Btn.Font.Size, 2)
+            Assert.Equal(New Rectangle(180, 15, 60, 60), Anime.Bounds)
+            Assert.Equal(10.0F, Anime.Font.Size, 2)
+            Assert.Equal(New Size(300, 150), Frm.ClientSize)
+            State.SetStateStyle(NSD_ControlStateInfo.NSD_CONTROL_STATE_STYLE.STATE_NORMAL)
+            Assert.Equal(New Rectangle(10, 10, 100, 20), Btn.Bounds)
+        End Using
+    End Sub
+
 End Class
