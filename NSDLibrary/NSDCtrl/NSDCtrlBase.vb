@@ -96,7 +96,8 @@ Namespace NSDCtrl
         ''' <summary>フォーカス取得時の色替えとステータス表示</summary>
         Protected Overridable Sub OnCtrlGotFocus(ByVal e As EventArgs)
             BlnCls_Focused = True
-            If BackColorChange AndAlso Not IsReadOnly() Then
+            ' A colour already switched by another wrapper of the same control is not taken as its own.
+            If BackColorChange AndAlso Not IsReadOnly() AndAlso Ctrl_Main.BackColor <> GotFocusColor Then
                 Cls_MainBackColor = Ctrl_Main.BackColor
                 Ctrl_Main.BackColor = GotFocusColor
             End If
@@ -143,7 +144,8 @@ Namespace NSDCtrl
         Private Sub SetLabelColor(ByVal CtrlVal As Control, ByVal BlnVal_GotFocus As Boolean)
             If CtrlVal Is Nothing Then Exit Sub
             If BlnVal_GotFocus Then
-                If Not Cls_LabelForeColor.ContainsKey(CtrlVal) Then Cls_LabelForeColor(CtrlVal) = CtrlVal.ForeColor
+                If CtrlVal.ForeColor = GotFocus_LabelColor Then Exit Sub
+                Cls_LabelForeColor(CtrlVal) = CtrlVal.ForeColor
                 CtrlVal.ForeColor = GotFocus_LabelColor
             ElseIf Cls_LabelForeColor.ContainsKey(CtrlVal) Then
                 CtrlVal.ForeColor = CType(Cls_LabelForeColor(CtrlVal), Color)

@@ -72,20 +72,21 @@ Public Class CtrlTest
     End Sub
 
     <Fact>
-    Public Sub FocusColoursTheBoxAndLabelAndRestoresThem()
-        Using Box As NSDTextBox = NewBox(NSDTextBox.INPUT_STRING.ALL), Lbl As New Label With {.ForeColor = Color.Black}
-            Box.SetLabel = Lbl
-            Box.BackColorChange = True
-            Box.LabelColorChange = True
-            Box.GotFocusColor = Color.Yellow
-            Box.LostFocusColor = Color.White
-            Box.GotFocus_LabelColor = Color.Blue
-            Raise(Box.SetTextBox, "OnGotFocus", EventArgs.Empty)
-            Assert.Equal(Color.Yellow, Box.SetTextBox.BackColor)
+    Public Sub FocusColoursTheBoxAndLabelAndRestoresThemAlsoWhenTwoWrappersShareThem()
+        Using Txt As New TextBox, Lbl As New Label With {.ForeColor = Color.Black}
+            Dim Boxes As New List(Of NSDTextBox)
+            For IntKind As Integer = 0 To 1      'two slip kinds wrap the same box and label
+                Boxes.Add(New NSDTextBox With {.SetTextBox = Txt, .SetLabel = Lbl, .BackColorChange = True, .LabelColorChange = True,
+                                               .GotFocusColor = Color.Yellow, .GotFocus_LabelColor = Color.Blue})
+            Next
+            Txt.BackColor = Color.White
+            Raise(Txt, "OnGotFocus", EventArgs.Empty)
+            Assert.Equal(Color.Yellow, Txt.BackColor)
             Assert.Equal(Color.Blue, Lbl.ForeColor)
-            Raise(Box.SetTextBox, "OnLostFocus", EventArgs.Empty)
-            Assert.Equal(Color.White, Box.SetTextBox.BackColor)
+            Raise(Txt, "OnLostFocus", EventArgs.Empty)
+            Assert.Equal(Color.White, Txt.BackColor)
             Assert.Equal(Color.Black, Lbl.ForeColor)
+            Boxes.ForEach(Sub(b) b.Dispose())
         End Using
     End Sub
 
