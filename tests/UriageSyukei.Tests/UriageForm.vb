@@ -15,6 +15,8 @@ Friend Class UriageForm
     ''' <summary>Each modal window in order: "title: its texts", or for a grid one line per row, cells joined by "|".</summary>
     Public ReadOnly Shown As New List(Of String)
     Public ReadOnly Replies As New Queue(Of DialogResult)
+    ''' <summary>What the user does in the next modal windows before they are answered (e.g. PickRow).</summary>
+    Public ReadOnly Picks As New Queue(Of Action(Of Form))
     Private WithEvents Answer As New Timer With {.Interval = 50}
 
     ''' <summary>Slips of the test: customer record number, billing day, selling total, corrected selling total.</summary>
@@ -81,6 +83,7 @@ Friend Class UriageForm
     Private Sub Answer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Answer.Tick
         For Each FrmOpen As Form In Application.OpenForms.Cast(Of Form).ToArray
             If FrmOpen Is Form OrElse Not FrmOpen.Modal Then Continue For
+            If Picks.Count > 0 Then Picks.Dequeue()(FrmOpen)
             Dim GrdRows As DataGridView = FrmOpen.Controls.OfType(Of DataGridView).FirstOrDefault
             If GrdRows IsNot Nothing Then
                 Shown.Add(String.Join(vbLf, GrdRows.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value)))))
@@ -90,6 +93,19 @@ Friend Class UriageForm
             FrmOpen.DialogResult = If(Replies.Count = 0, DialogResult.OK, Replies.Dequeue)
         Next
     End Sub
+
+    ''' <summary>Selects the list row that shows StrText and presses the window's OK.</summary>
+    Public Shared Function PickRow(ByVal StrText As String) As Action(Of Form)
+        Return Sub(FrmVal As Form)
+                   Dim LstRows As ListView = AllControls(FrmVal).OfType(Of ListView).First
+                   LstRows.Items.Cast(Of ListViewItem).First(Function(r) r.SubItems.Cast(Of ListViewItem.ListViewSubItem).Any(Function(c) c.Text = StrText)).Selected = True
+                   DirectCast(FrmVal.AcceptButton, Button).PerformClick()
+               End Sub
+    End Function
+
+    Private Shared Function AllControls(ByVal CtlVal As Control) As IEnumerable(Of Control)
+        Return CtlVal.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
 
     Private Sub SetField(ByVal StrName As String, ByVal ObjValue As Object)
         Form.GetType.GetField(StrName, BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(Form, ObjValue)

@@ -72,13 +72,24 @@ Public Class UriageSyukeiTest
     <Fact>
     Public Sub Output_OneCustomer_OneGroup_CustomerBeforeDay()
         Using ClsRun As New UriageForm(True, False, ObjSlips)
-            ClsRun.Ctl(Of TextBox)("Txt_Customer1").Text = "1002"
+            ClsRun.Picks.Enqueue(UriageForm.PickRow("1002"))
+            ClsRun.Ctl(Of Button)("Btn_Customer1_Help").PerformClick()
             ClsRun.Output("2024/05/01", "2024/05/31", 0, False)
             ClsRun.Ctl(Of TextBox)("Txt_Customer1").Text = ""
-            ClsRun.Ctl(Of TextBox)("Txt_GroupNo").Text = "2"
+            ClsRun.Picks.Enqueue(UriageForm.PickRow("専門店"))
+            ClsRun.Ctl(Of Button)("Btn_GroupNo_Help").PerformClick()
             ClsRun.Ctl(Of ComboBox)("Cmb_Pattern").SelectedIndex = 1
             ClsRun.Output("2024/05/01", "2024/06/30", 0, False)
-            Assert.Equal({"百貨店|2024/05/31|丸越横浜|3,000", "専門店|山田駅前|2024/05/20|7,000" & vbLf & "専門店|山田駅前|2024/06/30|9,000"}, ClsRun.Shown)
+            Assert.Equal({"取引先一覧: ", "百貨店|2024/05/31|丸越横浜|3,000", "取引先グループ一覧: 専門店", "専門店|山田駅前|2024/05/20|7,000" & vbLf & "専門店|山田駅前|2024/06/30|9,000"}, ClsRun.Shown)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Calendar_WritesThePickedDay()
+        Using ClsRun As New UriageForm(True, False, ObjSlips)
+            ClsRun.Picks.Enqueue(Sub(FrmCalendar As Form) CObj(FrmCalendar).Value = #5/10/2024#)
+            ClsRun.Ctl(Of Button)("Btn_SeikyuDay1_Help").PerformClick()
+            Assert.Equal("2024/05/10", ClsRun.Ctl(Of TextBox)("Txt_SeikyuDay1").Text)
         End Using
     End Sub
 
