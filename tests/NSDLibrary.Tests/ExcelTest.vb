@@ -14,7 +14,6 @@ Public Class ExcelTest
 
     <Fact>
     Public Sub ShownWorkbook_HoldsThePastedCells()
-        IO.File.Delete(ExcelStandIn.Application.StandInFile)
         Using ClsExcel As New NSDExcel
             Dim ObjBook As Object = Nothing
             Dim ObjSheet As Object = Nothing
