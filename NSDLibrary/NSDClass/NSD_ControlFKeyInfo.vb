@@ -2,9 +2,9 @@ Namespace NSDClass
 
     ''' <summary>
     ''' The function-key guide of a form (the buttons on P_KeyInfo): one button per key given with
-    ''' SeyKeyInfo, showing the key and its caption. A key is usable while both its state (Item)
-    ''' and its focus bit (Key_Bit) are on; clicking a usable key runs the form's job for that key,
-    ''' as if the key had been pressed on the form.
+    ''' SeyKeyInfo, showing the key and its caption. A key is usable while it is on (Item, also
+    ''' written Key_Bit and Key_Enabled by the forms); clicking a usable key runs the form's job for
+    ''' that key, as if the key had been pressed on the form.
     ''' </summary>
     Public Class NSD_ControlFKeyInfo
         Implements IDisposable
@@ -17,7 +17,6 @@ Namespace NSDClass
         Private Class KeyInfo
             Public Str_Caption As String
             Public Bln_Item As Boolean = True
-            Public Bln_Bit As Boolean = True
             Public Btn_Key As Button
         End Class
 
@@ -59,7 +58,7 @@ Namespace NSDClass
                     If .Btn_Key.Parent IsNot CtrlVal_Panel Then CtrlVal_Panel.Controls.Add(.Btn_Key)
                     .Btn_Key.Text = ButtonText(Pair.Key)
                     .Btn_Key.SetBounds(IntLeft, 0, IntWidth, CtrlVal_Panel.ClientSize.Height)
-                    .Btn_Key.Enabled = .Bln_Item AndAlso .Bln_Bit
+                    .Btn_Key.Enabled = .Bln_Item
                     IntLeft += IntWidth
                 End With
             Next
@@ -73,7 +72,7 @@ Namespace NSDClass
         ''' <summary>キーの使用可否</summary>
         Default Public Property Item(ByVal KeyVal As Keys) As Boolean
             Get
-                Return Cls_KeyList.ContainsKey(KeyVal) AndAlso Cls_KeyList(KeyVal).Bln_Item AndAlso Cls_KeyList(KeyVal).Bln_Bit
+                Return Cls_KeyList.ContainsKey(KeyVal) AndAlso Cls_KeyList(KeyVal).Bln_Item
             End Get
             Set(value As Boolean)
                 If Not Cls_KeyList.ContainsKey(KeyVal) Then Cls_KeyList(KeyVal) = New KeyInfo
@@ -91,21 +90,19 @@ Namespace NSDClass
             End Set
         End Property
 
-        ''' <summary>フォーカスのあるコントロールによる使用可否（Item と両方 True で使える）</summary>
+        ''' <summary>フォーカスのあるコントロールによる使用可否（Item と同じ）</summary>
         Public Property Key_Bit(ByVal KeyVal As Keys) As Boolean
             Get
-                Return Cls_KeyList.ContainsKey(KeyVal) AndAlso Cls_KeyList(KeyVal).Bln_Bit
+                Return Item(KeyVal)
             End Get
             Set(value As Boolean)
-                If Not Cls_KeyList.ContainsKey(KeyVal) Then Cls_KeyList(KeyVal) = New KeyInfo
-                Cls_KeyList(KeyVal).Bln_Bit = value
-                Refresh(KeyVal)
+                Item(KeyVal) = value
             End Set
         End Property
 
         ''' <summary>
-        ''' ClsVal_Ctrl（FKeyInfo に NSD_ControlFKeyInfo_EnabledInfo を持つもの）のキーの Key_Bit を
-        ''' BlnVal_Enabled にする。BlnVal_Reset の時は、前のコントロールのキーを先に戻す（False）。
+        ''' ClsVal_Ctrl（FKeyInfo に NSD_ControlFKeyInfo_EnabledInfo を持つもの）のキーを
+        ''' BlnVal_Enabled にする。BlnVal_Reset の時は、前のコントロールのキーを先に切る（False）。
         ''' </summary>
         Public Sub SetKeyEnabled(ByVal ClsVal_Ctrl As Object, ByVal BlnVal_Reset As Boolean, ByVal BlnVal_Enabled As Boolean)
             If BlnVal_Reset AndAlso Cls_LastEnabledList IsNot Nothing Then
@@ -132,7 +129,7 @@ Namespace NSDClass
 
         Private Sub Refresh(ByVal KeyVal As Keys)
             With Cls_KeyList(KeyVal)
-                If .Btn_Key IsNot Nothing Then .Btn_Key.Enabled = .Bln_Item AndAlso .Bln_Bit
+                If .Btn_Key IsNot Nothing Then .Btn_Key.Enabled = .Bln_Item
             End With
         End Sub
 

@@ -126,14 +126,11 @@ Public Class CtrlTest
             FKey.KeyPanel = Pnl
             FKey.SeyKeyInfo(Keys.F4, "[ 一覧 ]")
             FKey.SetKeyPanel()
-            FKey.Key_Bit(Keys.F4) = False
-            KeyButton(Pnl, Keys.F4).PerformClick()
-            FKey.Key_Bit(Keys.F4) = True
             FKey(Keys.F4) = False
             KeyButton(Pnl, Keys.F4).PerformClick()
             Assert.Empty(Frm.Jobs)
             Assert.False(KeyButton(Pnl, Keys.F4).Enabled)
-            FKey(Keys.F4) = True
+            FKey.Key_Bit(Keys.F4) = True            'the focused box turns it on again
             KeyButton(Pnl, Keys.F4).PerformClick()
             Assert.Equal({Keys.F4}, Frm.Jobs.ToArray())
         End Using
