@@ -14,10 +14,19 @@ Namespace NSDClass
             Public Cls_Enabled_True_List As ArrayList
         End Class
 
+        ''' <summary>押してもフォーカスを取らないキーボタン（キーは今フォーカスのあるコントロールへ行く）</summary>
+        Private Class KeyButton
+            Inherits Button
+            Public Sub New()
+                SetStyle(ControlStyles.Selectable, False)
+                TabStop = False
+            End Sub
+        End Class
+
         Private Class KeyInfo
             Public Str_Caption As String
             Public Bln_Item As Boolean = True
-            Public Btn_Key As Button
+            Public Btn_Key As KeyButton
         End Class
 
         Private Cls_KeyList As New SortedDictionary(Of Keys, KeyInfo)
@@ -52,7 +61,7 @@ Namespace NSDClass
             For Each Pair As KeyValuePair(Of Keys, KeyInfo) In Cls_KeyList
                 With Pair.Value
                     If .Btn_Key Is Nothing Then
-                        .Btn_Key = New Button With {.Tag = Pair.Key, .TabStop = False}
+                        .Btn_Key = New KeyButton With {.Tag = Pair.Key}
                         AddHandler .Btn_Key.Click, AddressOf KeyButton_Click
                     End If
                     If .Btn_Key.Parent IsNot CtrlVal_Panel Then CtrlVal_Panel.Controls.Add(.Btn_Key)
@@ -133,12 +142,24 @@ Namespace NSDClass
             End With
         End Sub
 
-        ''' <summary>押されたキーのボタン：フォームにそのキーが押された時の処理をさせる</summary>
+        ''' <summary>
+        ''' 押されたキーのボタン：そのキーが押された時と同じに、KeyPreview のフォーム（またはフォーカスの
+        ''' 無い時のフォーム）、次にフォーカスのあるコントロールのキー押下処理を呼ぶ。
+        ''' </summary>
         Private Sub KeyButton_Click(ByVal sender As Object, ByVal e As EventArgs)
             Dim KeyVal As Keys = CType(CType(sender, Button).Tag, Keys)
             If Not Item(KeyVal) OrElse ParentForm Is Nothing Then Exit Sub
-            GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
-                .Invoke(ParentForm, New Object() {New KeyEventArgs(KeyVal)})
+            Dim Ctrl As Control = ParentForm.ActiveControl
+            Do While TypeOf Ctrl Is ContainerControl AndAlso CType(Ctrl, ContainerControl).ActiveControl IsNot Nothing
+                Ctrl = CType(Ctrl, ContainerControl).ActiveControl
+            Loop
+            Dim KeyArgs As New KeyEventArgs(KeyVal)
+            If ParentForm.KeyPreview OrElse Ctrl Is Nothing Then RaiseKeyDown(ParentForm, KeyArgs)
+            If Not KeyArgs.Handled AndAlso Ctrl IsNot Nothing Then RaiseKeyDown(Ctrl, KeyArgs)
+        End Sub
+
+        Private Shared Sub RaiseKeyDown(ByVal CtrlVal As Control, ByVal e As KeyEventArgs)
+            GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(CtrlVal, New Object() {e})
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose

@@ -113,8 +113,8 @@ Public Class CtrlTest
             FKey.SetKeyPanel()
             Assert.Equal(35, Pnl.Height)
             Assert.Contains("[ 出力 ]", KeyButton(Pnl, Keys.F5).Text)
-            KeyButton(Pnl, Keys.F12).PerformClick()
-            KeyButton(Pnl, Keys.F5).PerformClick()
+            Raise(KeyButton(Pnl, Keys.F12), "OnClick", EventArgs.Empty)
+            Raise(KeyButton(Pnl, Keys.F5), "OnClick", EventArgs.Empty)
             Assert.Equal({Keys.F12, Keys.F5}, Frm.Jobs.ToArray())
         End Using
     End Sub
@@ -127,11 +127,11 @@ Public Class CtrlTest
             FKey.SeyKeyInfo(Keys.F4, "[ 一覧 ]")
             FKey.SetKeyPanel()
             FKey(Keys.F4) = False
-            KeyButton(Pnl, Keys.F4).PerformClick()
+            Raise(KeyButton(Pnl, Keys.F4), "OnClick", EventArgs.Empty)
             Assert.Empty(Frm.Jobs)
             Assert.False(KeyButton(Pnl, Keys.F4).Enabled)
             FKey.Key_Bit(Keys.F4) = True            'the focused box turns it on again
-            KeyButton(Pnl, Keys.F4).PerformClick()
+            Raise(KeyButton(Pnl, Keys.F4), "OnClick", EventArgs.Empty)
             Assert.Equal({Keys.F4}, Frm.Jobs.ToArray())
         End Using
     End Sub
