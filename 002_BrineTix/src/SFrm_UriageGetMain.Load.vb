@@ -245,9 +245,15 @@ Partial Public Class SFrm_UriageGetMain
     End Sub
 
     '****************************************************************************
-    '機能：終了時にフォームの位置・大きさを保存する
+    '機能：終了時にフォームの位置・大きさを保存する（最大化中は元の位置・大きさのまま）
     '****************************************************************************
     Private Sub SFrm_UriageGetMain_SaveMyInfo(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        If Me.WindowState = FormWindowState.Normal Then
+            Form_Top = Me.Top
+            Form_Left = Me.Left
+            Form_Height = Me.Height
+            Form_Width = Me.Width
+        End If
         Call WriteMyInfoData()
     End Sub
 
