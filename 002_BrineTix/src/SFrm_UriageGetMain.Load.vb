@@ -103,15 +103,17 @@ Partial Public Class SFrm_UriageGetMain
                 AddHandler Cls_ServerTimer.Elapsed, AddressOf CtrlTimer_Tick
             End If
 
-            '最初の伝票種類
+            '最初の伝票種類と設定（起動中の新規は確認しない）
+            BlnCls_NewMessageSkip = True
             If Cmb_DenpyouKind.Items.Count > 0 Then Cmb_DenpyouKind.SelectedIndex = 0
 
-            '設定一覧（選ぶと画面が新規になる）
+            '設定一覧（選んだ設定で画面が新規になる）
             Call New NSD_DenpyoDataInfo().ReadInfo_DenpyouSettingFileList(Mdl_SystemMain.StrPub_DenpyouReadDataSettingPath, Mdl_SystemMain.ClsPub_DenpyouSettingFileList)
             Call Set_SettingFileList()
 
         Catch ex As Exception
         Finally
+            BlnCls_NewMessageSkip = False
             Me.ResumeLayout()
         End Try
 
