@@ -24,4 +24,17 @@ Module Mdl_DesignerCtrl
             End Try
         Next
     End Sub
+
+    ''' <summary>
+    ''' Names and captions a control (no caption: Nothing) and puts it on its parent; H -1 keeps its own height.
+    ''' </summary>
+    Public Function NewCtrl(Of T As Control)(ByVal Ctrl As T, ByVal StrName As String, ByVal StrText As String, _
+                                             ByVal Parent As Control, ByVal X As Integer, ByVal Y As Integer, _
+                                             ByVal W As Integer, ByVal H As Integer) As T
+        Ctrl.Name = StrName
+        If StrText IsNot Nothing Then Ctrl.Text = StrText
+        Ctrl.SetBounds(X, Y, W, If(H < 0, Ctrl.Height, H))
+        Parent.Controls.Add(Ctrl)
+        Return Ctrl
+    End Function
 End Module

@@ -453,17 +453,6 @@ Partial Class SFrm_UriageGetMain
         Me.PerformLayout()
     End Sub
 
-    ''' <summary>Names and captions a control and puts it on its parent; H -1 keeps its own height.</summary>
-    Private Shared Function NewCtrl(Of T As Control)(ByVal Ctrl As T, ByVal StrName As String, ByVal StrText As String, _
-                                                     ByVal Parent As Control, ByVal X As Integer, ByVal Y As Integer, _
-                                                     ByVal W As Integer, ByVal H As Integer) As T
-        Ctrl.Name = StrName
-        Ctrl.Text = StrText
-        Ctrl.SetBounds(X, Y, W, If(H < 0, Ctrl.Height, H))
-        Parent.Controls.Add(Ctrl)
-        Return Ctrl
-    End Function
-
     ''' <summary>A menu item holding the given items.</summary>
     Private Shared Function NewMenu(ByVal StrName As String, ByVal StrText As String, ByVal ParamArray Items() As ToolStripItem) As ToolStripMenuItem
         Dim Mnu As New ToolStripMenuItem(StrText) With {.Name = StrName}
