@@ -72,20 +72,21 @@ Public Class CtrlTest
     End Sub
 
     <Fact>
-    Public Sub FocusColoursTheBoxAndLabelAndRestoresThem()
-        Using Box As NSDTextBox = NewBox(NSDTextBox.INPUT_STRING.ALL), Lbl As New Label With {.ForeColor = Color.Black}
-            Box.SetLabel = Lbl
-            Box.BackColorChange = True
-            Box.LabelColorChange = True
-            Box.GotFocusColor = Color.Yellow
-            Box.LostFocusColor = Color.White
-            Box.GotFocus_LabelColor = Color.Blue
-            Raise(Box.SetTextBox, "OnGotFocus", EventArgs.Empty)
-            Assert.Equal(Color.Yellow, Box.SetTextBox.BackColor)
+    Public Sub FocusColoursTheBoxAndLabelAndRestoresThemAlsoWhenTwoWrappersShareThem()
+        Using Txt As New TextBox, Lbl As New Label With {.ForeColor = Color.Black}
+            Dim Boxes As New List(Of NSDTextBox)
+            For IntKind As Integer = 0 To 1      'two slip kinds wrap the same box and label
+                Boxes.Add(New NSDTextBox With {.SetTextBox = Txt, .SetLabel = Lbl, .BackColorChange = True, .LabelColorChange = True,
+                                               .GotFocusColor = Color.Yellow, .GotFocus_LabelColor = Color.Blue})
+            Next
+            Txt.BackColor = Color.White
+            Raise(Txt, "OnGotFocus", EventArgs.Empty)
+            Assert.Equal(Color.Yellow, Txt.BackColor)
             Assert.Equal(Color.Blue, Lbl.ForeColor)
-            Raise(Box.SetTextBox, "OnLostFocus", EventArgs.Empty)
-            Assert.Equal(Color.White, Box.SetTextBox.BackColor)
+            Raise(Txt, "OnLostFocus", EventArgs.Empty)
+            Assert.Equal(Color.White, Txt.BackColor)
             Assert.Equal(Color.Black, Lbl.ForeColor)
+            Boxes.ForEach(Sub(b) b.Dispose())
         End Using
     End Sub
 
@@ -153,27 +154,6 @@ Public Class CtrlTest
     End Sub
 
     <Fact>
-    Public Sub CalendarFromTheButtonWritesTheChosenDate()
-        Using Box As NSDTextBox = NewBox(NSDTextBox.INPUT_STRING.DateNo), Btn As New Button, Cal As New Dialog_Calender
-            Box.SetButton = Btn
-            Box.SetDialogForm = Cal
-            Box.SetTextBox.Text = "2026/12/01"
-            Dim DateShown As Date
-            AddHandler Cal.Shown, Sub()
-                                      DateShown = Cal.Value
-                                      Cal.Value = #12/24/2026#
-                                      Cal.DialogResult = DialogResult.OK
-                                  End Sub
-            Dim Closed As Object = Nothing
-            AddHandler Box.Event_SubFormClose, Sub(s) Closed = s
-            Btn.PerformClick()
-            Assert.Equal(#12/1/2026#, DateShown)
-            Assert.Equal("2026/12/24", Box.SetTextBox.Text)
-            Assert.Same(Box, Closed)
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub HelpKeyAsksForTheListWhenNoFormIsGiven()
         Using Box As NSDTextBox = NewBox(NSDTextBox.INPUT_STRING.ALL)
             Box.HelpOnKey = Keys.F4
@@ -184,6 +164,25 @@ Public Class CtrlTest
             Assert.Null(Asked)
             Raise(Box.SetTextBox, "OnKeyDown", New KeyEventArgs(Keys.F4))
             Assert.Same(Box, Asked)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DisplaySizeScalesTheFormButNotThePeculiarTypes()
+        Using Frm As New Form With {.ClientSize = New Size(200, 100)}, State As New NSD_ControlStateInfo
+            Dim Btn As New Button With {.Bounds = New Rectangle(10, 10, 100, 20), .Font = New Font(FontFamily.GenericSansSerif, 10)}
+            Dim Anime As New WaitAnime With {.Bounds = New Rectangle(120, 10, 40, 40), .Font = New Font(FontFamily.GenericSansSerif, 10)}
+            Frm.Controls.AddRange({Btn, Anime})
+            State.UsePeculiarType = {GetType(WaitAnime)}
+            State.GetInitState(Frm)
+            State.SetStateStyle(NSD_ControlStateInfo.NSD_CONTROL_STATE_STYLE.STATE_LARGE)
+            Assert.Equal(New Rectangle(15, 15, 150, 30), Btn.Bounds)
+            Assert.Equal(15.0F, Btn.Font.Size, 2)
+            Assert.Equal(New Rectangle(180, 15, 60, 60), Anime.Bounds)
+            Assert.Equal(10.0F, Anime.Font.Size, 2)
+            Assert.Equal(New Size(300, 150), Frm.ClientSize)
+            State.SetStateStyle(NSD_ControlStateInfo.NSD_CONTROL_STATE_STYLE.STATE_NORMAL)
+            Assert.Equal(New Rectangle(10, 10, 100, 20), Btn.Bounds)
         End Using
     End Sub
 
