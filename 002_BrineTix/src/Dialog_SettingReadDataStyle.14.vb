@@ -1,14 +1,5 @@
 Partial Class Dialog_SettingReadDataStyle
 
-    ''' <summary>
-    ''' Creates the controls the designer files declare (Mdl_DesignerCtrl). Their placement on the
-    ''' dialog is not in these files.
-    ''' </summary>
-    Private Sub InitializeComponent()
-        Me.components = New System.ComponentModel.Container()
-        CreateDeclaredCtrls(Me)
-    End Sub
-
     '----------------------------------------------------------------------------
     '   機能：読込データ構造に伝票種類のグループ情報（グループ無しの設定）を持たせる
     '   引数：ClsRef_Info 読込データ構造, IntVal_Kind 売上伝票ヘッダーの種類（１～９）
