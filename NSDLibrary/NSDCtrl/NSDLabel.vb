@@ -8,18 +8,16 @@ Namespace NSDCtrl
         Implements IDisposable
 
         Private Lbl_Main As Label
-        Private IntCls_MinLine As Integer
         Private IntCls_MaxLine As Integer
         Private Cls_StdFont As Font
         Private BlnCls_AutoSize As Boolean = False
 
         ''' <param name="LblVal">対象ラベル</param>
-        ''' <param name="IntVal_MinLine">最小行数</param>
+        ''' <param name="IntVal_MinLine">最小行数（ラベルの高さは変えない）</param>
         ''' <param name="IntVal_MaxLine">最大行数</param>
         Public Sub New(ByVal LblVal As Label, ByVal IntVal_MinLine As Integer, ByVal IntVal_MaxLine As Integer)
             Lbl_Main = LblVal
-            IntCls_MinLine = Math.Max(1, IntVal_MinLine)
-            IntCls_MaxLine = Math.Max(IntCls_MinLine, IntVal_MaxLine)
+            IntCls_MaxLine = Math.Max(Math.Max(1, IntVal_MinLine), IntVal_MaxLine)
             If Lbl_Main IsNot Nothing Then Cls_StdFont = Lbl_Main.Font
         End Sub
 
