@@ -183,49 +183,49 @@ Partial Class SFrm_UriageGetMain
         Lbl_EditKind.TextAlign = ContentAlignment.MiddleCenter
         Cmb_DenpyouKind = NewCtrl(New ComboBox, "Cmb_DenpyouKind", Nothing, GB_Denpyou, 74, 17, 220, 20)
         Cmb_DenpyouKind.DropDownStyle = ComboBoxStyle.DropDownList
-        Lbl_DenpyouNo = NewCtrl(New Label, "Lbl_DenpyouNo", "伝票番号", GB_Denpyou, 304, 21, 70, 14)
+        Lbl_DenpyouNo = NewCtrl(New Label, "Lbl_DenpyouNo", "伝票番号", GB_Denpyou, 304, 19, 70, 18)
         Txt_JisyaDenpyouNo = NewCtrl(New TextBox, "Txt_JisyaDenpyouNo", Nothing, GB_Denpyou, 378, 17, 180, 19)
-        Lbl_Pattern = NewCtrl(New Label, "Lbl_Pattern", "印刷パターン", GB_Denpyou, 8, 48, 80, 14)
+        Lbl_Pattern = NewCtrl(New Label, "Lbl_Pattern", "印刷パターン", GB_Denpyou, 8, 46, 80, 18)
         Cmb_PrintPattern = NewCtrl(New ComboBox, "Cmb_PrintPattern", Nothing, GB_Denpyou, 94, 45, 200, 20)
         Cmb_PrintPattern.DropDownStyle = ComboBoxStyle.DropDownList
 
         '----- 設定ファイルと読込伝票の表示位置 -----
         Panel1 = NewCtrl(New Panel, "Panel1", Nothing, Me, 588, 34, 560, 68)
         Panel1.BorderStyle = BorderStyle.FixedSingle
-        Label2 = NewCtrl(New Label, "Label2", "設定", Panel1, 6, 10, 60, 14)
+        Label2 = NewCtrl(New Label, "Label2", "設定", Panel1, 6, 8, 60, 18)
         Cmb_SettingFile = NewCtrl(New ComboBox, "Cmb_SettingFile", Nothing, Panel1, 70, 6, 480, 20)
         Cmb_SettingFile.DropDownStyle = ComboBoxStyle.DropDownList
-        Lbl_DispData = NewCtrl(New Label, "Lbl_DispData", "表示伝票", Panel1, 6, 41, 60, 14)
-        Btn_DLeft = NewCtrl(New Button, "Btn_DLeft", "<", Panel1, 70, 36, 24, 22)
+        Lbl_DispData = NewCtrl(New Label, "Lbl_DispData", "表示伝票", Panel1, 6, 39, 60, 18)
+        Btn_DLeft = NewCtrl(New Button, "Btn_DLeft", "<", Panel1, 70, 35, 24, 23)
         NUD_ReadData = NewCtrl(New NumericUpDown, "NUD_ReadData", Nothing, Panel1, 96, 37, 70, 19)
         NUD_ReadData.Maximum = 0
-        Btn_DRight = NewCtrl(New Button, "Btn_DRight", ">", Panel1, 168, 36, 24, 22)
-        Lbl_DispDataCount = NewCtrl(New Label, "Lbl_DispDataCount", "/0", Panel1, 196, 41, 70, 14)
-        Lbl_NextNotGetData = NewCtrl(New Label, "Lbl_NextNotGetData", "未取込の伝票", Panel1, 300, 41, 80, 14)
-        Lbl_NextNotGetData_Value = NewCtrl(New Label, "Lbl_NextNotGetData_Value", "0", Panel1, 384, 41, 60, 14)
+        Btn_DRight = NewCtrl(New Button, "Btn_DRight", ">", Panel1, 168, 35, 24, 23)
+        Lbl_DispDataCount = NewCtrl(New Label, "Lbl_DispDataCount", "/0", Panel1, 196, 39, 70, 18)
+        Lbl_NextNotGetData = NewCtrl(New Label, "Lbl_NextNotGetData", "未取込の伝票", Panel1, 300, 39, 80, 18)
+        Lbl_NextNotGetData_Value = NewCtrl(New Label, "Lbl_NextNotGetData_Value", "0", Panel1, 384, 39, 60, 18)
 
         '----- 得意先・読込ファイル・メッセージ -----
         GB_Customer = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Customer", "得意先", Me, 12, 104, 568, 48)
-        Lbl_Customer = NewCtrl(New Label, "Lbl_Customer", "得意先", GB_Customer, 8, 21, 50, 14)
+        Lbl_Customer = NewCtrl(New Label, "Lbl_Customer", "得意先", GB_Customer, 8, 19, 50, 18)
         Txt_Customer = NewCtrl(New TextBox, "Txt_Customer", Nothing, GB_Customer, 60, 18, 90, 19)
-        Btn_Help_Customer = NewCtrl(New Button, "Btn_Help_Customer", "…", GB_Customer, 150, 18, 19, 19)
+        Btn_Help_Customer = NewCtrl(New Button, "Btn_Help_Customer", "…", GB_Customer, 150, 16, 20, 23)
         Txt_CustomerName = NewCtrl(New TextBox, "Txt_CustomerName", Nothing, GB_Customer, 172, 18, 200, 19)
-        Btn_Write_Customer = NewCtrl(New Button, "Btn_Write_Customer", "登録", GB_Customer, 376, 17, 44, 21)
-        Lbl_Group = NewCtrl(New Label, "Lbl_Group", "グループ", GB_Customer, 426, 21, 50, 14)
-        Lbl_GroupName = NewCtrl(New Label, "Lbl_GroupName", Nothing, GB_Customer, 478, 21, 84, 14)
+        Btn_Write_Customer = NewCtrl(New Button, "Btn_Write_Customer", "登録", GB_Customer, 376, 16, 46, 23)
+        Lbl_Group = NewCtrl(New Label, "Lbl_Group", "グループ", GB_Customer, 426, 19, 50, 18)
+        Lbl_GroupName = NewCtrl(New Label, "Lbl_GroupName", Nothing, GB_Customer, 478, 19, 84, 18)
         GB_FileName = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_FileName", "読込ファイル", Me, 588, 104, 560, 48)
-        Lbl_ReadFileName = NewCtrl(New Label, "Lbl_ReadFileName", "ファイル名", GB_FileName, 8, 21, 64, 14)
+        Lbl_ReadFileName = NewCtrl(New Label, "Lbl_ReadFileName", "ファイル名", GB_FileName, 8, 19, 64, 18)
         Txt_ReadFileName = NewCtrl(New TextBox, "Txt_ReadFileName", Nothing, GB_FileName, 76, 18, 476, 19)
         Txt_ReadFileName.ReadOnly = True
         GB_Msg = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Msg", Nothing, Me, 12, 152, 1136, 38)
-        Lbl_SaikenMsg = NewCtrl(New Label, "Lbl_SaikenMsg", Nothing, GB_Msg, 8, 15, 1120, 16)
+        Lbl_SaikenMsg = NewCtrl(New Label, "Lbl_SaikenMsg", Nothing, GB_Msg, 8, 13, 1120, 20)
         Lbl_SaikenMsg.ForeColor = Color.Red
 
         '----- 伝票種類ごとのパネル（ヘッダー・明細の列名と行パネル・フッター・最後の移動先） -----
         GB_Hyakaten01 = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Hyakaten01", "百貨店その１", Me, 12, 194, 1136, 0)
         GB_Head_Hyakaten01 = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Head_Hyakaten01", "ヘッダー", GB_Hyakaten01, 6, 10, 1124, 0)
         NsdD_Head_Hyakaten01 = NewCtrl(New NSDD_Ctrl.NSDD_Head_Hyakaten01, "NsdD_Head_Hyakaten01", Nothing, GB_Head_Hyakaten01, 6, 14, 1110, -1)
-        GB_Meisai_Hyakaten01 = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Meisai_Hyakaten01", "明細", GB_Hyakaten01, 6, 0, 1124, 192)
+        GB_Meisai_Hyakaten01 = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Meisai_Hyakaten01", "明細", GB_Hyakaten01, 6, 0, 1124, 167)
         Lbl_Hyakaten01_GyouNo = NewCtrl(New Label, "Lbl_Hyakaten01_GyouNo", "行", GB_Meisai_Hyakaten01, 8, 14, 56, 26)
         Lbl_Hyakaten01_GoodsNo = NewCtrl(New Label, "Lbl_Hyakaten01_GoodsNo", "商品No", GB_Meisai_Hyakaten01, 152, 14, 56, 26)
         Lbl_Hyakaten01_A = NewCtrl(New Label, "Lbl_Hyakaten01_A", "A", GB_Meisai_Hyakaten01, 209, 14, 56, 26)
@@ -242,7 +242,7 @@ Partial Class SFrm_UriageGetMain
         Lbl_Hyakaten01_TeiseiBaikaKin = NewCtrl(New Label, "Lbl_Hyakaten01_TeiseiBaikaKin", "訂正売価金額", GB_Meisai_Hyakaten01, 836, 14, 56, 26)
         Lbl_Hyakaten01_BaikaKin = NewCtrl(New Label, "Lbl_Hyakaten01_BaikaKin", "売価金額", GB_Meisai_Hyakaten01, 893, 14, 56, 26)
         Lbl_Hyakaten01_D = NewCtrl(New Label, "Lbl_Hyakaten01_D", "D", GB_Meisai_Hyakaten01, 950, 14, 56, 26)
-        P_Meisai_Hyakaten01 = NewCtrl(New Panel, "P_Meisai_Hyakaten01", Nothing, GB_Meisai_Hyakaten01, 6, 42, 1112, 144)
+        P_Meisai_Hyakaten01 = NewCtrl(New Panel, "P_Meisai_Hyakaten01", Nothing, GB_Meisai_Hyakaten01, 6, 42, 1112, 119)
         GB_Footer_Hyakaten01 = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Footer_Hyakaten01", "フッター", GB_Hyakaten01, 6, 0, 1124, 0)
         NsdD_Footer_Hyakaten011 = NewCtrl(New NSDD_Ctrl.NSDD_Footer_Hyakaten01, "NsdD_Footer_Hyakaten011", Nothing, GB_Footer_Hyakaten01, 6, 14, 1110, -1)
         P_END_Hyakaten01 = NewCtrl(New Panel, "P_END_Hyakaten01", Nothing, GB_Hyakaten01, 6, 0, 1, 1)
@@ -250,7 +250,7 @@ Partial Class SFrm_UriageGetMain
         GB_Hyakaten02 = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Hyakaten02", "百貨店その２", Me, 12, 194, 1136, 0)
         GB_Head_Hyakaten02 = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Head_Hyakaten02", "ヘッダー", GB_Hyakaten02, 6, 10, 1124, 0)
         NsdD_Head_Hyakaten02 = NewCtrl(New NSDD_Ctrl.NSDD_Head_Hyakaten02, "NsdD_Head_Hyakaten02", Nothing, GB_Head_Hyakaten02, 6, 14, 1110, -1)
-        GB_Meisai_Hyakaten02 = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Meisai_Hyakaten02", "明細", GB_Hyakaten02, 6, 0, 1124, 192)
+        GB_Meisai_Hyakaten02 = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Meisai_Hyakaten02", "明細", GB_Hyakaten02, 6, 0, 1124, 167)
         Lbl_Hyakaten02_GyouNo = NewCtrl(New Label, "Lbl_Hyakaten02_GyouNo", "行", GB_Meisai_Hyakaten02, 8, 14, 56, 26)
         Lbl_Hyakaten02_GoodsNo = NewCtrl(New Label, "Lbl_Hyakaten02_GoodsNo", "商品No", GB_Meisai_Hyakaten02, 152, 14, 56, 26)
         Lbl_Hyakaten02_SyouhinCode = NewCtrl(New Label, "Lbl_Hyakaten02_SyouhinCode", "商品コード", GB_Meisai_Hyakaten02, 209, 14, 56, 26)
@@ -266,7 +266,7 @@ Partial Class SFrm_UriageGetMain
         Lbl_Hyakaten02_TeiseiBaikaKin = NewCtrl(New Label, "Lbl_Hyakaten02_TeiseiBaikaKin", "訂正売価金額", GB_Meisai_Hyakaten02, 779, 14, 56, 26)
         Lbl_Hyakaten02_BaikaKin = NewCtrl(New Label, "Lbl_Hyakaten02_BaikaKin", "売価金額", GB_Meisai_Hyakaten02, 836, 14, 56, 26)
         Lbl_Hyakaten02_Bikou = NewCtrl(New Label, "Lbl_Hyakaten02_Bikou", "備考", GB_Meisai_Hyakaten02, 893, 14, 56, 26)
-        P_Meisai_Hyakaten02 = NewCtrl(New Panel, "P_Meisai_Hyakaten02", Nothing, GB_Meisai_Hyakaten02, 6, 42, 1112, 144)
+        P_Meisai_Hyakaten02 = NewCtrl(New Panel, "P_Meisai_Hyakaten02", Nothing, GB_Meisai_Hyakaten02, 6, 42, 1112, 119)
         GB_Footer_Hyakaten02 = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Footer_Hyakaten02", "フッター", GB_Hyakaten02, 6, 0, 1124, 0)
         NsdD_Footer_Hyakaten02 = NewCtrl(New NSDD_Ctrl.NSDD_Footer_Hyakaten02, "NsdD_Footer_Hyakaten02", Nothing, GB_Footer_Hyakaten02, 6, 14, 1110, -1)
         P_End_Hyakaten02 = NewCtrl(New Panel, "P_End_Hyakaten02", Nothing, GB_Hyakaten02, 6, 0, 1, 1)
@@ -274,7 +274,7 @@ Partial Class SFrm_UriageGetMain
         GB_Kagu = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Kagu", "家具", Me, 12, 194, 1136, 0)
         GB_Head_Kagu = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Head_Kagu", "ヘッダー", GB_Kagu, 6, 10, 1124, 0)
         NsdD_Head_Kagu1 = NewCtrl(New NSDD_Ctrl.NSDD_Head_Kagu, "NsdD_Head_Kagu1", Nothing, GB_Head_Kagu, 6, 14, 1110, -1)
-        GB_Meisai_Kagu = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Meisai_Kagu", "明細", GB_Kagu, 6, 0, 1124, 192)
+        GB_Meisai_Kagu = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Meisai_Kagu", "明細", GB_Kagu, 6, 0, 1124, 167)
         Lbl_Kagu_GyouNo = NewCtrl(New Label, "Lbl_Kagu_GyouNo", "行", GB_Meisai_Kagu, 8, 14, 56, 26)
         Lbl_Kagu_GoodsNo = NewCtrl(New Label, "Lbl_Kagu_GoodsNo", "商品No", GB_Meisai_Kagu, 152, 14, 56, 26)
         Lbl_Kagu_HinName = NewCtrl(New Label, "Lbl_Kagu_HinName", "品名", GB_Meisai_Kagu, 209, 14, 56, 26)
@@ -289,7 +289,7 @@ Partial Class SFrm_UriageGetMain
         Lbl_Kagu_TeiseiBaikaKin = NewCtrl(New Label, "Lbl_Kagu_TeiseiBaikaKin", "訂正売価金額", GB_Meisai_Kagu, 722, 14, 56, 26)
         Lbl_Kagu_BaikaKin = NewCtrl(New Label, "Lbl_Kagu_BaikaKin", "売価金額", GB_Meisai_Kagu, 779, 14, 56, 26)
         Lbl_Kagu_Bikou = NewCtrl(New Label, "Lbl_Kagu_Bikou", "備考", GB_Meisai_Kagu, 836, 14, 56, 26)
-        P_Meisai_Kagu = NewCtrl(New Panel, "P_Meisai_Kagu", Nothing, GB_Meisai_Kagu, 6, 42, 1112, 144)
+        P_Meisai_Kagu = NewCtrl(New Panel, "P_Meisai_Kagu", Nothing, GB_Meisai_Kagu, 6, 42, 1112, 119)
         GB_Footer_Kagu = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Footer_Kagu", "フッター", GB_Kagu, 6, 0, 1124, 0)
         NsdD_Footer_Kagu1 = NewCtrl(New NSDD_Ctrl.NSDD_Footer_Kagu, "NsdD_Footer_Kagu1", Nothing, GB_Footer_Kagu, 6, 14, 1110, -1)
         P_End_Kagu = NewCtrl(New Panel, "P_End_Kagu", Nothing, GB_Kagu, 6, 0, 1, 1)
@@ -297,7 +297,7 @@ Partial Class SFrm_UriageGetMain
         GB_Kashi = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Kashi", "貸し服", Me, 12, 194, 1136, 0)
         GB_Head_Kashi = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Head_Kashi", "ヘッダー", GB_Kashi, 6, 10, 1124, 0)
         NsdD_Head_Kashi1 = NewCtrl(New NSDD_Ctrl.NSDD_Head_Kashi, "NsdD_Head_Kashi1", Nothing, GB_Head_Kashi, 6, 14, 1110, -1)
-        GB_Meisai_Kashi = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Meisai_Kashi", "明細", GB_Kashi, 6, 0, 1124, 192)
+        GB_Meisai_Kashi = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Meisai_Kashi", "明細", GB_Kashi, 6, 0, 1124, 167)
         Lbl_Kashi_GyouNo = NewCtrl(New Label, "Lbl_Kashi_GyouNo", "行", GB_Meisai_Kashi, 8, 14, 56, 26)
         Lbl_Kashi_GoodsNo = NewCtrl(New Label, "Lbl_Kashi_GoodsNo", "商品No", GB_Meisai_Kashi, 152, 14, 56, 26)
         Lbl_Kashi_OrosiNewDay = NewCtrl(New Label, "Lbl_Kashi_OrosiNewDay", "卸新日", GB_Meisai_Kashi, 209, 14, 56, 26)
@@ -317,7 +317,7 @@ Partial Class SFrm_UriageGetMain
         Lbl_Kashi_BaikaTanka = NewCtrl(New Label, "Lbl_Kashi_BaikaTanka", "売価単価", GB_Meisai_Kashi, 1007, 14, 56, 26)
         Lbl_Kashi_BaikaKin = NewCtrl(New Label, "Lbl_Kashi_BaikaKin", "売価金額", GB_Meisai_Kashi, 1064, 14, 56, 26)
         Lbl_Kashi_Bikou = NewCtrl(New Label, "Lbl_Kashi_Bikou", "備考", GB_Meisai_Kashi, 1121, 14, 56, 26)
-        P_Meisai_Kashi = NewCtrl(New Panel, "P_Meisai_Kashi", Nothing, GB_Meisai_Kashi, 6, 42, 1112, 144)
+        P_Meisai_Kashi = NewCtrl(New Panel, "P_Meisai_Kashi", Nothing, GB_Meisai_Kashi, 6, 42, 1112, 119)
         GB_Footer_Kashi = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Footer_Kashi", "フッター", GB_Kashi, 6, 0, 1124, 0)
         NsdD_Footer_Kashi1 = NewCtrl(New NSDD_Ctrl.NSDD_Footer_Kashi, "NsdD_Footer_Kashi1", Nothing, GB_Footer_Kashi, 6, 14, 1110, -1)
         P_End_Kashi = NewCtrl(New Panel, "P_End_Kashi", Nothing, GB_Kashi, 6, 0, 1, 1)
@@ -325,7 +325,7 @@ Partial Class SFrm_UriageGetMain
         GB_Gyousai = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Gyousai", "形彩", Me, 12, 194, 1136, 0)
         GB_Head_Gyousai = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Head_Gyousai", "ヘッダー", GB_Gyousai, 6, 10, 1124, 0)
         NsdD_Head_Gyousai1 = NewCtrl(New NSDD_Ctrl.NSDD_Head_Gyousai, "NsdD_Head_Gyousai1", Nothing, GB_Head_Gyousai, 6, 14, 1110, -1)
-        GB_Meisai_Gyousai = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Meisai_Gyousai", "明細", GB_Gyousai, 6, 0, 1124, 192)
+        GB_Meisai_Gyousai = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Meisai_Gyousai", "明細", GB_Gyousai, 6, 0, 1124, 167)
         Lbl_Gyousai_GyouNo = NewCtrl(New Label, "Lbl_Gyousai_GyouNo", "行", GB_Meisai_Gyousai, 8, 14, 56, 26)
         Lbl_Gyousai_GoodsNo = NewCtrl(New Label, "Lbl_Gyousai_GoodsNo", "商品No", GB_Meisai_Gyousai, 152, 14, 56, 26)
         Lbl_Gyousai_HinName = NewCtrl(New Label, "Lbl_Gyousai_HinName", "品名", GB_Meisai_Gyousai, 209, 14, 56, 26)
@@ -337,7 +337,7 @@ Partial Class SFrm_UriageGetMain
         Lbl_Gyousai_Tanka = NewCtrl(New Label, "Lbl_Gyousai_Tanka", "単価", GB_Meisai_Gyousai, 551, 14, 56, 26)
         Lbl_Gyousai_Kin = NewCtrl(New Label, "Lbl_Gyousai_Kin", "金額", GB_Meisai_Gyousai, 608, 14, 56, 26)
         Lbl_Gyousai_Bikou = NewCtrl(New Label, "Lbl_Gyousai_Bikou", "備考", GB_Meisai_Gyousai, 665, 14, 56, 26)
-        P_Meisai_Gyousai = NewCtrl(New Panel, "P_Meisai_Gyousai", Nothing, GB_Meisai_Gyousai, 6, 42, 1112, 144)
+        P_Meisai_Gyousai = NewCtrl(New Panel, "P_Meisai_Gyousai", Nothing, GB_Meisai_Gyousai, 6, 42, 1112, 119)
         GB_Footer_Gyousai = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Footer_Gyousai", "フッター", GB_Gyousai, 6, 0, 1124, 0)
         NsdD_Footer_Gyousai1 = NewCtrl(New NSDD_Ctrl.NSDD_Footer_Gyousai, "NsdD_Footer_Gyousai1", Nothing, GB_Footer_Gyousai, 6, 14, 1110, -1)
         P_End_Gyousai = NewCtrl(New Panel, "P_End_Gyousai", Nothing, GB_Gyousai, 6, 0, 1, 1)
@@ -345,7 +345,7 @@ Partial Class SFrm_UriageGetMain
         GB_TypeC = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_TypeC", "タイプＣ", Me, 12, 194, 1136, 0)
         GB_Head_TypeC = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Head_TypeC", "ヘッダー", GB_TypeC, 6, 10, 1124, 0)
         NsdD_Head_TypeC1 = NewCtrl(New NSDD_Ctrl.NSDD_Head_TypeC, "NsdD_Head_TypeC1", Nothing, GB_Head_TypeC, 6, 14, 1110, -1)
-        GB_Meisai_TypeC = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Meisai_TypeC", "明細", GB_TypeC, 6, 0, 1124, 192)
+        GB_Meisai_TypeC = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Meisai_TypeC", "明細", GB_TypeC, 6, 0, 1124, 167)
         Lbl_TypeC_GyouNo = NewCtrl(New Label, "Lbl_TypeC_GyouNo", "行", GB_Meisai_TypeC, 8, 14, 56, 26)
         Lbl_TypeC_GoodsNo = NewCtrl(New Label, "Lbl_TypeC_GoodsNo", "商品No", GB_Meisai_TypeC, 152, 14, 56, 26)
         Lbl_TypeC_HinName = NewCtrl(New Label, "Lbl_TypeC_HinName", "品名", GB_Meisai_TypeC, 209, 14, 56, 26)
@@ -356,7 +356,7 @@ Partial Class SFrm_UriageGetMain
         Lbl_TypeC_BaikaTanka = NewCtrl(New Label, "Lbl_TypeC_BaikaTanka", "売価単価", GB_Meisai_TypeC, 494, 14, 56, 26)
         Lbl_TypeC_BaikaKin = NewCtrl(New Label, "Lbl_TypeC_BaikaKin", "売価金額", GB_Meisai_TypeC, 551, 14, 56, 26)
         Lbl_TypeC_Bikou = NewCtrl(New Label, "Lbl_TypeC_Bikou", "備考", GB_Meisai_TypeC, 608, 14, 56, 26)
-        P_Meisai_TypeC = NewCtrl(New Panel, "P_Meisai_TypeC", Nothing, GB_Meisai_TypeC, 6, 42, 1112, 144)
+        P_Meisai_TypeC = NewCtrl(New Panel, "P_Meisai_TypeC", Nothing, GB_Meisai_TypeC, 6, 42, 1112, 119)
         GB_Footer_TypeC = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Footer_TypeC", "フッター", GB_TypeC, 6, 0, 1124, 0)
         NsdD_Footer_TypeC1 = NewCtrl(New NSDD_Ctrl.NSDD_Footer_TypeC, "NsdD_Footer_TypeC1", Nothing, GB_Footer_TypeC, 6, 14, 1110, -1)
         P_End_TypeC = NewCtrl(New Panel, "P_End_TypeC", Nothing, GB_TypeC, 6, 0, 1, 1)
@@ -364,7 +364,7 @@ Partial Class SFrm_UriageGetMain
         GB_TypeE = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_TypeE", "タイプＥ", Me, 12, 194, 1136, 0)
         GB_Head_TypeE = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Head_TypeE", "ヘッダー", GB_TypeE, 6, 10, 1124, 0)
         NsdD_Head_TypeE1 = NewCtrl(New NSDD_Ctrl.NSDD_Head_TypeE, "NsdD_Head_TypeE1", Nothing, GB_Head_TypeE, 6, 14, 1110, -1)
-        GB_Meisai_TypeE = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Meisai_TypeE", "明細", GB_TypeE, 6, 0, 1124, 192)
+        GB_Meisai_TypeE = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Meisai_TypeE", "明細", GB_TypeE, 6, 0, 1124, 167)
         Lbl_TypeE_GyouNo = NewCtrl(New Label, "Lbl_TypeE_GyouNo", "行", GB_Meisai_TypeE, 8, 14, 56, 26)
         Lbl_TypeE_GoodsNo = NewCtrl(New Label, "Lbl_TypeE_GoodsNo", "商品No", GB_Meisai_TypeE, 152, 14, 56, 26)
         Lbl_TypeE_OderNo = NewCtrl(New Label, "Lbl_TypeE_OderNo", "注文No", GB_Meisai_TypeE, 209, 14, 56, 26)
@@ -376,7 +376,7 @@ Partial Class SFrm_UriageGetMain
         Lbl_TypeE_Kin = NewCtrl(New Label, "Lbl_TypeE_Kin", "金額", GB_Meisai_TypeE, 551, 14, 56, 26)
         Lbl_TypeE_Check = NewCtrl(New Label, "Lbl_TypeE_Check", "チェック", GB_Meisai_TypeE, 608, 14, 56, 26)
         Lbl_TypeE_Tekiyou = NewCtrl(New Label, "Lbl_TypeE_Tekiyou", "摘要", GB_Meisai_TypeE, 665, 14, 56, 26)
-        P_Meisai_TypeE = NewCtrl(New Panel, "P_Meisai_TypeE", Nothing, GB_Meisai_TypeE, 6, 42, 1112, 144)
+        P_Meisai_TypeE = NewCtrl(New Panel, "P_Meisai_TypeE", Nothing, GB_Meisai_TypeE, 6, 42, 1112, 119)
         GB_Footer_TypeE = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Footer_TypeE", "フッター", GB_TypeE, 6, 0, 1124, 0)
         NsdD_Footer_TypeE1 = NewCtrl(New NSDD_Ctrl.NSDD_Footer_TypeE, "NsdD_Footer_TypeE1", Nothing, GB_Footer_TypeE, 6, 14, 1110, -1)
         P_End_TypeE = NewCtrl(New Panel, "P_End_TypeE", Nothing, GB_TypeE, 6, 0, 1, 1)
@@ -384,7 +384,7 @@ Partial Class SFrm_UriageGetMain
         GB_Sports = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Sports", "スポーツ", Me, 12, 194, 1136, 0)
         GB_Head_Sport = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Head_Sport", "ヘッダー", GB_Sports, 6, 10, 1124, 0)
         NsdD_Head_Sport1 = NewCtrl(New NSDD_Ctrl.NSDD_Head_Sport, "NsdD_Head_Sport1", Nothing, GB_Head_Sport, 6, 14, 1110, -1)
-        GB_Meisai_Sport = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Meisai_Sport", "明細", GB_Sports, 6, 0, 1124, 192)
+        GB_Meisai_Sport = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Meisai_Sport", "明細", GB_Sports, 6, 0, 1124, 167)
         Lbl_Sport2_GyouNo = NewCtrl(New Label, "Lbl_Sport2_GyouNo", "行", GB_Meisai_Sport, 8, 14, 56, 26)
         Lbl_Sport2_GoodsNo = NewCtrl(New Label, "Lbl_Sport2_GoodsNo", "商品No", GB_Meisai_Sport, 152, 14, 56, 26)
         Lbl_Sport2_HinName = NewCtrl(New Label, "Lbl_Sport2_HinName", "品名", GB_Meisai_Sport, 209, 14, 56, 26)
@@ -403,7 +403,7 @@ Partial Class SFrm_UriageGetMain
         Lbl_Sport2_Kin = NewCtrl(New Label, "Lbl_Sport2_Kin", "金額", GB_Meisai_Sport, 950, 14, 56, 26)
         Lbl_Sport2_Bikou = NewCtrl(New Label, "Lbl_Sport2_Bikou", "備考", GB_Meisai_Sport, 1007, 14, 56, 26)
         Lbl_Sport2_Kikaku = NewCtrl(New Label, "Lbl_Sport2_Kikaku", "規格", GB_Meisai_Sport, 1064, 14, 56, 26)
-        P_Meisai_Sport = NewCtrl(New Panel, "P_Meisai_Sport", Nothing, GB_Meisai_Sport, 6, 42, 1112, 144)
+        P_Meisai_Sport = NewCtrl(New Panel, "P_Meisai_Sport", Nothing, GB_Meisai_Sport, 6, 42, 1112, 119)
         GB_Footer_Sport = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Footer_Sport", "フッター", GB_Sports, 6, 0, 1124, 0)
         NsdD_Footer_Sport1 = NewCtrl(New NSDD_Ctrl.NSDD_Footer_Sport, "NsdD_Footer_Sport1", Nothing, GB_Footer_Sport, 6, 14, 1110, -1)
         P_End_Sports = NewCtrl(New Panel, "P_End_Sports", Nothing, GB_Sports, 6, 0, 1, 1)
@@ -411,7 +411,7 @@ Partial Class SFrm_UriageGetMain
         GB_Turnaround = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Turnaround", "ターンアラウンド", Me, 12, 194, 1136, 0)
         GB_Head_Turnaround = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Head_Turnaround", "ヘッダー", GB_Turnaround, 6, 10, 1124, 0)
         NsdD_Head_Turnaround1 = NewCtrl(New NSDD_Ctrl.NSDD_Head_Turnaround, "NsdD_Head_Turnaround1", Nothing, GB_Head_Turnaround, 6, 14, 1110, -1)
-        GB_Meisai_Turnaround = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Meisai_Turnaround", "明細", GB_Turnaround, 6, 0, 1124, 192)
+        GB_Meisai_Turnaround = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Meisai_Turnaround", "明細", GB_Turnaround, 6, 0, 1124, 167)
         Lbl_Turnaround_GyouNo = NewCtrl(New Label, "Lbl_Turnaround_GyouNo", "行", GB_Meisai_Turnaround, 8, 14, 56, 26)
         Lbl_Turnaround_GoodsNo = NewCtrl(New Label, "Lbl_Turnaround_GoodsNo", "商品No", GB_Meisai_Turnaround, 152, 14, 56, 26)
         Lbl_Turnaround_HinName = NewCtrl(New Label, "Lbl_Turnaround_HinName", "品名", GB_Meisai_Turnaround, 209, 14, 56, 26)
@@ -433,7 +433,7 @@ Partial Class SFrm_UriageGetMain
         Lbl_Turnaround_BaikaKin = NewCtrl(New Label, "Lbl_Turnaround_BaikaKin", "売価金額", GB_Meisai_Turnaround, 1121, 14, 56, 26)
         Lbl_Turnaround_TeiseiBaikaKin = NewCtrl(New Label, "Lbl_Turnaround_TeiseiBaikaKin", "訂正売価金額", GB_Meisai_Turnaround, 1178, 14, 56, 26)
         Lbl_Turnaround_Bikou = NewCtrl(New Label, "Lbl_Turnaround_Bikou", "備考", GB_Meisai_Turnaround, 1235, 14, 56, 26)
-        P_Meisai_Turnaround = NewCtrl(New Panel, "P_Meisai_Turnaround", Nothing, GB_Meisai_Turnaround, 6, 42, 1112, 144)
+        P_Meisai_Turnaround = NewCtrl(New Panel, "P_Meisai_Turnaround", Nothing, GB_Meisai_Turnaround, 6, 42, 1112, 119)
         GB_Footer_Turnaround = NewCtrl(New NSDCtrl.NSDGroupBox, "GB_Footer_Turnaround", "フッター", GB_Turnaround, 6, 0, 1124, 0)
         NsdD_Footer_Turnaround1 = NewCtrl(New NSDD_Ctrl.NSDD_Footer_Turnaround, "NsdD_Footer_Turnaround1", Nothing, GB_Footer_Turnaround, 6, 14, 1110, -1)
         P_End_Turnaround = NewCtrl(New Panel, "P_End_Turnaround", Nothing, GB_Turnaround, 6, 0, 1, 1)
@@ -445,24 +445,12 @@ Partial Class SFrm_UriageGetMain
         Me.MainMenuStrip = MenuStrip
         Me.Name = "SFrm_UriageGetMain"
         Me.Text = "売上伝票取込"
-        Me.ClientSize = New Size(1160, 940)
-        Me.AutoScroll = True
+        Me.ClientSize = New Size(1180, 986)
         ' The function keys that ProcessCmdKey does not take reach the form through KeyDown.
         Me.KeyPreview = True
         Me.ResumeLayout(False)
         Me.PerformLayout()
     End Sub
-
-    ''' <summary>Names and captions a control and puts it on its parent; H -1 keeps its own height.</summary>
-    Private Shared Function NewCtrl(Of T As Control)(ByVal Ctrl As T, ByVal StrName As String, ByVal StrText As String, _
-                                                     ByVal Parent As Control, ByVal X As Integer, ByVal Y As Integer, _
-                                                     ByVal W As Integer, ByVal H As Integer) As T
-        Ctrl.Name = StrName
-        Ctrl.Text = StrText
-        Ctrl.SetBounds(X, Y, W, If(H < 0, Ctrl.Height, H))
-        Parent.Controls.Add(Ctrl)
-        Return Ctrl
-    End Function
 
     ''' <summary>A menu item holding the given items.</summary>
     Private Shared Function NewMenu(ByVal StrName As String, ByVal StrText As String, ByVal ParamArray Items() As ToolStripItem) As ToolStripMenuItem

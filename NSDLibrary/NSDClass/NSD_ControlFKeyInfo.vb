@@ -2,9 +2,9 @@ Namespace NSDClass
 
     ''' <summary>
     ''' The function-key guide of a form (the buttons on P_KeyInfo): one button per key given with
-    ''' SeyKeyInfo, showing the key and its caption. A key is usable while both its state (Item)
-    ''' and its focus bit (Key_Bit) are on; clicking a usable key runs the form's job for that key,
-    ''' as if the key had been pressed on the form.
+    ''' SeyKeyInfo, showing the key and its caption. A key is usable while it is on (Item, also
+    ''' written Key_Bit and Key_Enabled by the forms); clicking a usable key runs the form's job for
+    ''' that key, as if the key had been pressed on the form.
     ''' </summary>
     Public Class NSD_ControlFKeyInfo
         Implements IDisposable
@@ -14,11 +14,19 @@ Namespace NSDClass
             Public Cls_Enabled_True_List As ArrayList
         End Class
 
+        ''' <summary>押してもフォーカスを取らないキーボタン（キーは今フォーカスのあるコントロールへ行く）</summary>
+        Private Class KeyButton
+            Inherits Button
+            Public Sub New()
+                SetStyle(ControlStyles.Selectable, False)
+                TabStop = False
+            End Sub
+        End Class
+
         Private Class KeyInfo
             Public Str_Caption As String
             Public Bln_Item As Boolean = True
-            Public Bln_Bit As Boolean = True
-            Public Btn_Key As Button
+            Public Btn_Key As KeyButton
         End Class
 
         Private Cls_KeyList As New SortedDictionary(Of Keys, KeyInfo)
@@ -53,13 +61,13 @@ Namespace NSDClass
             For Each Pair As KeyValuePair(Of Keys, KeyInfo) In Cls_KeyList
                 With Pair.Value
                     If .Btn_Key Is Nothing Then
-                        .Btn_Key = New Button With {.Tag = Pair.Key, .TabStop = False}
+                        .Btn_Key = New KeyButton With {.Tag = Pair.Key}
                         AddHandler .Btn_Key.Click, AddressOf KeyButton_Click
                     End If
                     If .Btn_Key.Parent IsNot CtrlVal_Panel Then CtrlVal_Panel.Controls.Add(.Btn_Key)
                     .Btn_Key.Text = ButtonText(Pair.Key)
                     .Btn_Key.SetBounds(IntLeft, 0, IntWidth, CtrlVal_Panel.ClientSize.Height)
-                    .Btn_Key.Enabled = .Bln_Item AndAlso .Bln_Bit
+                    .Btn_Key.Enabled = .Bln_Item
                     IntLeft += IntWidth
                 End With
             Next
@@ -73,7 +81,7 @@ Namespace NSDClass
         ''' <summary>キーの使用可否</summary>
         Default Public Property Item(ByVal KeyVal As Keys) As Boolean
             Get
-                Return Cls_KeyList.ContainsKey(KeyVal) AndAlso Cls_KeyList(KeyVal).Bln_Item AndAlso Cls_KeyList(KeyVal).Bln_Bit
+                Return Cls_KeyList.ContainsKey(KeyVal) AndAlso Cls_KeyList(KeyVal).Bln_Item
             End Get
             Set(value As Boolean)
                 If Not Cls_KeyList.ContainsKey(KeyVal) Then Cls_KeyList(KeyVal) = New KeyInfo
@@ -91,21 +99,19 @@ Namespace NSDClass
             End Set
         End Property
 
-        ''' <summary>フォーカスのあるコントロールによる使用可否（Item と両方 True で使える）</summary>
+        ''' <summary>フォーカスのあるコントロールによる使用可否（Item と同じ）</summary>
         Public Property Key_Bit(ByVal KeyVal As Keys) As Boolean
             Get
-                Return Cls_KeyList.ContainsKey(KeyVal) AndAlso Cls_KeyList(KeyVal).Bln_Bit
+                Return Item(KeyVal)
             End Get
             Set(value As Boolean)
-                If Not Cls_KeyList.ContainsKey(KeyVal) Then Cls_KeyList(KeyVal) = New KeyInfo
-                Cls_KeyList(KeyVal).Bln_Bit = value
-                Refresh(KeyVal)
+                Item(KeyVal) = value
             End Set
         End Property
 
         ''' <summary>
-        ''' ClsVal_Ctrl（FKeyInfo に NSD_ControlFKeyInfo_EnabledInfo を持つもの）のキーの Key_Bit を
-        ''' BlnVal_Enabled にする。BlnVal_Reset の時は、前のコントロールのキーを先に戻す（False）。
+        ''' ClsVal_Ctrl（FKeyInfo に NSD_ControlFKeyInfo_EnabledInfo を持つもの）のキーを
+        ''' BlnVal_Enabled にする。BlnVal_Reset の時は、前のコントロールのキーを先に切る（False）。
         ''' </summary>
         Public Sub SetKeyEnabled(ByVal ClsVal_Ctrl As Object, ByVal BlnVal_Reset As Boolean, ByVal BlnVal_Enabled As Boolean)
             If BlnVal_Reset AndAlso Cls_LastEnabledList IsNot Nothing Then
@@ -132,16 +138,28 @@ Namespace NSDClass
 
         Private Sub Refresh(ByVal KeyVal As Keys)
             With Cls_KeyList(KeyVal)
-                If .Btn_Key IsNot Nothing Then .Btn_Key.Enabled = .Bln_Item AndAlso .Bln_Bit
+                If .Btn_Key IsNot Nothing Then .Btn_Key.Enabled = .Bln_Item
             End With
         End Sub
 
-        ''' <summary>押されたキーのボタン：フォームにそのキーが押された時の処理をさせる</summary>
+        ''' <summary>
+        ''' 押されたキーのボタン：そのキーが押された時と同じに、KeyPreview のフォーム（またはフォーカスの
+        ''' 無い時のフォーム）、次にフォーカスのあるコントロールのキー押下処理を呼ぶ。
+        ''' </summary>
         Private Sub KeyButton_Click(ByVal sender As Object, ByVal e As EventArgs)
             Dim KeyVal As Keys = CType(CType(sender, Button).Tag, Keys)
             If Not Item(KeyVal) OrElse ParentForm Is Nothing Then Exit Sub
-            GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
-                .Invoke(ParentForm, New Object() {New KeyEventArgs(KeyVal)})
+            Dim Ctrl As Control = ParentForm.ActiveControl
+            Do While TypeOf Ctrl Is ContainerControl AndAlso CType(Ctrl, ContainerControl).ActiveControl IsNot Nothing
+                Ctrl = CType(Ctrl, ContainerControl).ActiveControl
+            Loop
+            Dim KeyArgs As New KeyEventArgs(KeyVal)
+            If ParentForm.KeyPreview OrElse Ctrl Is Nothing Then RaiseKeyDown(ParentForm, KeyArgs)
+            If Not KeyArgs.Handled AndAlso Ctrl IsNot Nothing Then RaiseKeyDown(Ctrl, KeyArgs)
+        End Sub
+
+        Private Shared Sub RaiseKeyDown(ByVal CtrlVal As Control, ByVal e As KeyEventArgs)
+            GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(CtrlVal, New Object() {e})
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
