@@ -22,7 +22,10 @@ Public Class Dialog_PrnCoord
         DGV_Item.Columns.Add("X", "横(mm)")
         DGV_Item.Columns.Add("Y", "縦(mm)")
         DGV_Item.Columns.Add("Size", "文字(pt)")
-        DGV_Item.Columns(1).Width = 180
+        For IntCol As Integer = 2 To 5
+            DGV_Item.Columns(IntCol).Width = 64
+        Next
+        DGV_Item.Columns(1).Width = 200
         DGV_Item.Columns(2).ReadOnly = True
         Dim Btn_Init As New Button With {.Text = "標準に戻す", .Location = New Point(12, 356), .Width = 90}
         AddHandler Btn_Init.Click, Sub() ShowLayout(DirectCast(InitPrintLayOutInfo.Clone, CYRIBEXPrinterPrintInfo.CYRIBEX_P_LayoutInfo))
