@@ -3,6 +3,12 @@ Public Class CYRIBEXPrinterPrintInfo
 
     ''' <summary>伝票ヘッダー区分（NSD_DENPYOU_HEADER_KIND の順）毎の行クラス名の中ほど</summary>
     Private Shared ReadOnly StrCls_KindName() As String = {Nothing, "Hyakaten01", "Hyakaten02", "Kagu", "Kashi", "Gyousai", "TypeC", "TypeE", "Sports", "Turnaround"}
+    ''' <summary>伝票ヘッダー区分の行クラス名の中ほど（売上伝票でない区分は Nothing）</summary>
+    Friend Shared Function GetKindName(ByVal IntVal_HeaderKind As Integer) As String
+        If IntVal_HeaderKind <= 0 OrElse IntVal_HeaderKind >= StrCls_KindName.Length Then Return Nothing
+        Return StrCls_KindName(IntVal_HeaderKind)
+    End Function
+
     ''' <summary>標準レイアウトに載せない管理用の項目</summary>
     Private Shared ReadOnly StrCls_NotPrintField() As String = {"Date_DataInputLastDay", "Str_Memo", "Str_DenpyouMeisaiID", "Str_CustomerLinkNo", "Str_Customer_LinkNo2",
                                                                 "Str_DenpyouPrint", "Str_DAtamagaki_LinkNo", "Str_DenpyouAtamagakiID", "Str_Goods_LinkNo"}
@@ -56,9 +62,10 @@ Public Class CYRIBEXPrinterPrintInfo
         Public Shared Function CreateStdLayout(ByVal IntVal_HeaderKind As Integer, ByVal StrVal_Name As String, ByVal IntVal_MeisaiCount As Integer) As CYRIBEX_P_LayoutInfo
             Dim ClsRet As New CYRIBEX_P_LayoutInfo With {.Str_Name = StrVal_Name}
             Dim ClsItems As New List(Of CYRIBEX_P_ItemInfo)
-            If IntVal_HeaderKind <= 0 OrElse IntVal_HeaderKind >= StrCls_KindName.Length Then Return ClsRet
-            Dim ClsHeader As Type = GetType(NSDSystemTable).GetNestedType("NSDTbl_Uriage_Header_" & StrCls_KindName(IntVal_HeaderKind) & "_Info")
-            Dim ClsMeisai As Type = GetType(NSDSystemTable).GetNestedType("NSDTbl_Uriage_Meisai_" & StrCls_KindName(IntVal_HeaderKind) & "_Info")
+            Dim StrKind As String = GetKindName(IntVal_HeaderKind)
+            If StrKind Is Nothing Then Return ClsRet
+            Dim ClsHeader As Type = GetType(NSDSystemTable).GetNestedType("NSDTbl_Uriage_Header_" & StrKind & "_Info")
+            Dim ClsMeisai As Type = GetType(NSDSystemTable).GetNestedType("NSDTbl_Uriage_Meisai_" & StrKind & "_Info")
             Dim IntNo As Integer = 0
             For Each ClsField As Reflection.FieldInfo In PrintFields(ClsHeader)
                 ClsItems.Add(New CYRIBEX_P_ItemInfo With {.Str_FieldName = ClsField.Name, .Str_Title = FieldTitle(ClsField.Name), .Sng_X = 95 * (IntNo Mod 2), .Sng_Y = 12 + 6 * (IntNo \ 2)})

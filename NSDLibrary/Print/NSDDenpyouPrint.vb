@@ -123,13 +123,14 @@ Public Class NSDDenpyouPrint
     End Sub
 
     ''' <summary>
-    ''' ページの始め: 印刷中の伝票種類を返し、ページ番号を1つ進める。Event_PrintReadData が付いていれば
+    ''' ページの始め: 印刷中の伝票種類を返し、その伝票ヘッダー区分の印刷バッファーを空の伝票にして、ページ番号を1つ進める。Event_PrintReadData が付いていれば
     ''' そのページの伝票を読ませ、印刷する伝票が無ければ BlnRef_NoData を True にする（そのページは描かない）。
     ''' BlnRef_Reprint（再発行）は読んだ伝票を初めて印刷するので False。
     ''' </summary>
     Public Sub PrintPage_Start(ByVal sender As Object, ByVal e As Printing.PrintPageEventArgs, ByRef ClsRef_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo,
                                ByRef BlnRef_NoData As Boolean, ByRef BlnRef_Reprint As Boolean, ByVal IntVal_ExclusiveNo As Integer)
         ClsRef_DKind = ClsCls_DKind
+        Mdl_SystemMain.NewPrintBuffer(DenpyouKind)
         PrintPageNo += 1
         BlnCls_NoData = False
         BlnRef_Reprint = False
