@@ -183,11 +183,14 @@ Partial Class SFrm_UriageGetMain
         Lbl_EditKind.TextAlign = ContentAlignment.MiddleCenter
         Cmb_DenpyouKind = NewCtrl(New ComboBox, "Cmb_DenpyouKind", Nothing, GB_Denpyou, 74, 17, 220, 20)
         Cmb_DenpyouKind.DropDownStyle = ComboBoxStyle.DropDownList
+        ' Mono draws no text in a list item lower than the line of the Japanese (fallback) font.
+        Cmb_DenpyouKind.ItemHeight = 28
         Lbl_DenpyouNo = NewCtrl(New Label, "Lbl_DenpyouNo", "伝票番号", GB_Denpyou, 304, 19, 70, 18)
         Txt_JisyaDenpyouNo = NewCtrl(New TextBox, "Txt_JisyaDenpyouNo", Nothing, GB_Denpyou, 378, 17, 180, 19)
         Lbl_Pattern = NewCtrl(New Label, "Lbl_Pattern", "印刷パターン", GB_Denpyou, 8, 46, 80, 18)
         Cmb_PrintPattern = NewCtrl(New ComboBox, "Cmb_PrintPattern", Nothing, GB_Denpyou, 94, 45, 200, 20)
         Cmb_PrintPattern.DropDownStyle = ComboBoxStyle.DropDownList
+        Cmb_PrintPattern.ItemHeight = 28
 
         '----- 設定ファイルと読込伝票の表示位置 -----
         Panel1 = NewCtrl(New Panel, "Panel1", Nothing, Me, 588, 34, 560, 68)
@@ -195,6 +198,7 @@ Partial Class SFrm_UriageGetMain
         Label2 = NewCtrl(New Label, "Label2", "設定", Panel1, 6, 8, 60, 18)
         Cmb_SettingFile = NewCtrl(New ComboBox, "Cmb_SettingFile", Nothing, Panel1, 70, 6, 480, 20)
         Cmb_SettingFile.DropDownStyle = ComboBoxStyle.DropDownList
+        Cmb_SettingFile.ItemHeight = 28
         Lbl_DispData = NewCtrl(New Label, "Lbl_DispData", "表示伝票", Panel1, 6, 39, 60, 18)
         Btn_DLeft = NewCtrl(New Button, "Btn_DLeft", "<", Panel1, 70, 35, 24, 23)
         NUD_ReadData = NewCtrl(New NumericUpDown, "NUD_ReadData", Nothing, Panel1, 96, 37, 70, 19)
