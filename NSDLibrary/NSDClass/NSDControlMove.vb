@@ -41,26 +41,31 @@ Namespace NSDControlMove
         Public Cls_LastNextCtrl As Control
         Public BlnCls_LastNextCtrl_MoveAndReturn As Boolean = False
 
-        Private Cls_SkipGroupNo As New List(Of Integer)
+        Private Cls_SkipGroupNo As New Dictionary(Of Control, Integer)
         Private Cls_SkipEnd As New Dictionary(Of Integer, Integer)   'グループ先頭の位置 → グループ最後の位置
 
         ''' <summary>移動順の最後にコントロールを加える（IntVal_SkipGroupNo: -1 は読み飛ばし無し）</summary>
         Public Sub AddCtrl(ByVal CtrlVal As Control, Optional ByVal IntVal_SkipGroupNo As Integer = -1)
-            Cls_CtrlList.Add(CtrlVal)
-            Cls_SkipGroupNo.Add(IntVal_SkipGroupNo)
+            If Not Cls_CtrlList.Contains(CtrlVal) Then Cls_CtrlList.Add(CtrlVal)
+            If IntVal_SkipGroupNo <> -1 Then Cls_SkipGroupNo(CtrlVal) = IntVal_SkipGroupNo
         End Sub
 
-        ''' <summary>読み飛ばしグループ（続いて並ぶ同じ番号の範囲）を作る</summary>
+        ''' <summary>読み飛ばしグループ（Cls_CtrlList に続いて並ぶ同じ番号の範囲）を作る</summary>
         Public Sub SetSkipList()
             Cls_SkipEnd.Clear()
             Dim IntStart As Integer = -1
-            For IntLoop As Integer = 0 To Cls_SkipGroupNo.Count
-                Dim IntNo As Integer = If(IntLoop < Cls_SkipGroupNo.Count, Cls_SkipGroupNo(IntLoop), -1)
-                If IntStart >= 0 AndAlso (IntNo <> Cls_SkipGroupNo(IntStart)) Then
+            Dim IntStartNo As Integer = -1
+            For IntLoop As Integer = 0 To Cls_CtrlList.Count
+                Dim IntNo As Integer = -1
+                If IntLoop < Cls_CtrlList.Count AndAlso Not Cls_SkipGroupNo.TryGetValue(CType(Cls_CtrlList(IntLoop), Control), IntNo) Then IntNo = -1
+                If IntStart >= 0 AndAlso IntNo <> IntStartNo Then
                     If IntLoop - 1 > IntStart Then Cls_SkipEnd(IntStart) = IntLoop - 1
                     IntStart = -1
                 End If
-                If IntStart < 0 AndAlso IntNo <> -1 Then IntStart = IntLoop
+                If IntStart < 0 AndAlso IntNo <> -1 Then
+                    IntStart = IntLoop
+                    IntStartNo = IntNo
+                End If
             Next
         End Sub
 

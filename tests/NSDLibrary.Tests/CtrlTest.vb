@@ -183,4 +183,26 @@ Public Class CtrlTest
         End Using
     End Sub
 
+    <Fact>
+    Public Sub MoveOrderSkipsTheRestOfAnEmptyLineAndHiddenBoxes()
+        Dim Boxes() As TextBox = Enumerable.Range(0, 5).Select(Function(i) New TextBox).ToArray()
+        Dim Ends As New Panel
+        Dim Move As New NSDControlMove.NSD_C_MoveInfo With {.Cls_LastNextCtrl = Ends, .Cls_FirstBeforeCtrl = Ends}
+        Move.AddCtrl(Boxes(0))
+        Move.AddCtrl(Boxes(1))
+        Move.AddCtrl(Boxes(2), 1)          'one line: its first box empty skips the rest of the line
+        Move.AddCtrl(Boxes(3), 1)
+        Move.AddCtrl(Boxes(4))
+        Move.SetSkipList()
+        Assert.Same(Boxes(2), Move.GetMoveCtrl(Boxes(1)))
+        Assert.Same(Boxes(4), Move.GetMoveCtrl(Boxes(2)))
+        Boxes(2).Text = "A01"
+        Assert.Same(Boxes(3), Move.GetMoveCtrl(Boxes(2)))
+        Boxes(3).Enabled = False
+        Assert.Same(Boxes(4), Move.GetMoveCtrl(Boxes(2)))
+        Assert.Same(Boxes(2), Move.GetMoveCtrl(Boxes(4), True))
+        Assert.Same(Ends, Move.GetMoveCtrl(Boxes(4)))
+        Assert.Same(Ends, Move.GetMoveCtrl(Boxes(0), True))
+    End Sub
+
 End Class
