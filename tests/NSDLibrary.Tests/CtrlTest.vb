@@ -113,8 +113,8 @@ Public Class CtrlTest
             FKey.SetKeyPanel()
             Assert.Equal(35, Pnl.Height)
             Assert.Contains("[ 出力 ]", KeyButton(Pnl, Keys.F5).Text)
-            KeyButton(Pnl, Keys.F12).PerformClick()
-            KeyButton(Pnl, Keys.F5).PerformClick()
+            Raise(KeyButton(Pnl, Keys.F12), "OnClick", EventArgs.Empty)
+            Raise(KeyButton(Pnl, Keys.F5), "OnClick", EventArgs.Empty)
             Assert.Equal({Keys.F12, Keys.F5}, Frm.Jobs.ToArray())
         End Using
     End Sub
@@ -127,11 +127,11 @@ Public Class CtrlTest
             FKey.SeyKeyInfo(Keys.F4, "[ 一覧 ]")
             FKey.SetKeyPanel()
             FKey(Keys.F4) = False
-            KeyButton(Pnl, Keys.F4).PerformClick()
+            Raise(KeyButton(Pnl, Keys.F4), "OnClick", EventArgs.Empty)
             Assert.Empty(Frm.Jobs)
             Assert.False(KeyButton(Pnl, Keys.F4).Enabled)
             FKey.Key_Bit(Keys.F4) = True            'the focused box turns it on again
-            KeyButton(Pnl, Keys.F4).PerformClick()
+            Raise(KeyButton(Pnl, Keys.F4), "OnClick", EventArgs.Empty)
             Assert.Equal({Keys.F4}, Frm.Jobs.ToArray())
         End Using
     End Sub
@@ -181,6 +181,28 @@ Public Class CtrlTest
             State.SetStateStyle(NSD_ControlStateInfo.NSD_CONTROL_STATE_STYLE.STATE_NORMAL)
             Assert.Equal(New Rectangle(10, 10, 100, 20), Btn.Bounds)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub MoveOrderSkipsTheRestOfAnEmptyLineAndHiddenBoxes()
+        Dim Boxes() As TextBox = Enumerable.Range(0, 5).Select(Function(i) New TextBox).ToArray()
+        Dim Ends As New Panel
+        Dim Move As New NSDControlMove.NSD_C_MoveInfo With {.Cls_LastNextCtrl = Ends, .Cls_FirstBeforeCtrl = Ends}
+        Move.AddCtrl(Boxes(0))
+        Move.AddCtrl(Boxes(1))
+        Move.AddCtrl(Boxes(2), 1)          'one line: its first box empty skips the rest of the line
+        Move.AddCtrl(Boxes(3), 1)
+        Move.AddCtrl(Boxes(4))
+        Move.SetSkipList()
+        Assert.Same(Boxes(2), Move.GetMoveCtrl(Boxes(1)))
+        Assert.Same(Boxes(4), Move.GetMoveCtrl(Boxes(2)))
+        Boxes(2).Text = "A01"
+        Assert.Same(Boxes(3), Move.GetMoveCtrl(Boxes(2)))
+        Boxes(3).Enabled = False
+        Assert.Same(Boxes(4), Move.GetMoveCtrl(Boxes(2)))
+        Assert.Same(Boxes(2), Move.GetMoveCtrl(Boxes(4), True))
+        Assert.Same(Ends, Move.GetMoveCtrl(Boxes(4)))
+        Assert.Same(Ends, Move.GetMoveCtrl(Boxes(0), True))
     End Sub
 
 End Class
