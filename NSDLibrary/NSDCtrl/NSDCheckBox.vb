@@ -51,10 +51,12 @@ Namespace NSDCtrl
         End Sub
 
         Private Sub Check_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+            If Not IsActive Then Exit Sub
             RaiseEvent Event_CheckedChanged(Me, e)
         End Sub
 
         Private Sub Check_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
+            If Not IsActive Then Exit Sub
             RaiseEvent Event_CheckKeyDown(Me, e)
         End Sub
 

@@ -9,6 +9,9 @@ Namespace NSDCtrl
     Public MustInherit Class NSDCtrlBase
         Implements IDisposable
 
+        ''' <summary>コントロール毎の、今働いているラッパー（最後にそのコントロールを設定したもの）</summary>
+        Private Shared ReadOnly Cls_ActiveWrapper As New Runtime.CompilerServices.ConditionalWeakTable(Of Control, NSDCtrlBase)
+
         Private Ctrl_Main As Control
         Private Cls_LabelCtrlList As ArrayList
         Private Cls_LabelColorList As New ArrayList     'AddLabelCtrl の色変更有無
@@ -73,17 +76,32 @@ Namespace NSDCtrl
             End Get
             Set(value As Control)
                 If Ctrl_Main IsNot Nothing Then
+                    If IsActive Then Cls_ActiveWrapper.Remove(Ctrl_Main)
                     RemoveHandler Ctrl_Main.GotFocus, AddressOf Main_GotFocus
                     RemoveHandler Ctrl_Main.LostFocus, AddressOf Main_LostFocus
                     If Ctrl_Main.Parent IsNot Nothing Then RemoveHandler Ctrl_Main.Parent.Paint, AddressOf Parent_Paint
                 End If
                 Ctrl_Main = value
                 If Ctrl_Main IsNot Nothing Then
+                    Cls_ActiveWrapper.Remove(Ctrl_Main)
+                    Cls_ActiveWrapper.Add(Ctrl_Main, Me)
                     AddHandler Ctrl_Main.GotFocus, AddressOf Main_GotFocus
                     AddHandler Ctrl_Main.LostFocus, AddressOf Main_LostFocus
                     If Ctrl_Main.Parent IsNot Nothing Then AddHandler Ctrl_Main.Parent.Paint, AddressOf Parent_Paint
                 End If
             End Set
+        End Property
+
+        ''' <summary>
+        ''' このラッパーが今働いているか。一つのコントロールを幾つものラッパーが包む時（伝票種類毎の
+        ''' 伝票番号・得意先の欄）は、最後にそのコントロールを設定したラッパーだけが色を変え、書式を
+        ''' 整え、イベントを起こす。
+        ''' </summary>
+        Protected ReadOnly Property IsActive As Boolean
+            Get
+                Dim ClsWrapper As NSDCtrlBase = Nothing
+                Return Ctrl_Main IsNot Nothing AndAlso Cls_ActiveWrapper.TryGetValue(Ctrl_Main, ClsWrapper) AndAlso ClsWrapper Is Me
+            End Get
         End Property
 
         ''' <summary>フォーカス中か</summary>
@@ -96,7 +114,7 @@ Namespace NSDCtrl
         ''' <summary>フォーカス取得時の色替えとステータス表示</summary>
         Protected Overridable Sub OnCtrlGotFocus(ByVal e As EventArgs)
             BlnCls_Focused = True
-            ' A colour already switched by another wrapper of the same control is not taken as its own.
+            ' A colour already switched (a label or frame shared with another box) is not taken as its own.
             If BackColorChange AndAlso Not IsReadOnly() AndAlso Ctrl_Main.BackColor <> GotFocusColor Then
                 Cls_MainBackColor = Ctrl_Main.BackColor
                 Ctrl_Main.BackColor = GotFocusColor
@@ -160,11 +178,11 @@ Namespace NSDCtrl
         End Sub
 
         Private Sub Main_GotFocus(ByVal sender As Object, ByVal e As EventArgs)
-            OnCtrlGotFocus(e)
+            If IsActive Then OnCtrlGotFocus(e)
         End Sub
 
         Private Sub Main_LostFocus(ByVal sender As Object, ByVal e As EventArgs)
-            OnCtrlLostFocus(e)
+            If IsActive Then OnCtrlLostFocus(e)
         End Sub
 
         ''' <summary>PaintBorder: フォーカス中のコントロールの周りに BorderColor の枠を描く</summary>

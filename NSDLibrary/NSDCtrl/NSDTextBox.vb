@@ -301,7 +301,7 @@ Namespace NSDCtrl
         End Sub
 
         Private Sub Button_Click(ByVal sender As Object, ByVal e As EventArgs)
-            If RunButton = NSD_TEXT_BUTTON.RUN_HELP Then ShowDialogForm()
+            If IsActive AndAlso RunButton = NSD_TEXT_BUTTON.RUN_HELP Then ShowDialogForm()
         End Sub
 #End Region
 
@@ -335,10 +335,12 @@ Namespace NSDCtrl
         End Sub
 
         Private Sub Text_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
+            If Not IsActive Then Exit Sub
             If Not IsInputChar(e.KeyChar) Then e.Handled = True
         End Sub
 
         Private Sub Text_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
+            If Not IsActive Then Exit Sub
             If HelpOnKey <> Keys.None AndAlso e.KeyCode = HelpOnKey AndAlso (SetDialogForm IsNot Nothing OrElse HelpStyle = NSD_TEXT_HELP_STYLE.Style_HelpList) Then
                 e.Handled = True
                 ShowDialogForm()
@@ -355,10 +357,12 @@ Namespace NSDCtrl
         End Sub
 
         Private Sub Text_PreviewKeyDown(ByVal sender As Object, ByVal e As PreviewKeyDownEventArgs)
+            If Not IsActive Then Exit Sub
             RaiseEvent Event_TextPreviewKeyDown(Me, e)
         End Sub
 
         Private Sub Text_TextChanged(ByVal sender As Object, ByVal e As EventArgs)
+            If Not IsActive Then Exit Sub
             If ChangeOtherTextString AndAlso IsFocused AndAlso OtherTextChangeStyle = NSD_TEXT_CHANGE_OTHER_TEXT_STYLE.STYLE_AddressToZipCode Then
                 For Each ClsOther As NSDTextBox In Cls_ChangeGetTextBoxList
                     If ClsOther.SetTextBox IsNot Nothing Then ClsOther.SetTextBox.Text = Nothing
@@ -369,7 +373,7 @@ Namespace NSDCtrl
 
         ''' <summary>コンボボックスで選んだ番号をテキストに書く</summary>
         Private Sub Combo_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
-            If Txt_Main IsNot Nothing AndAlso Cmb_Select.SelectedIndex >= 0 Then Txt_Main.Text = CStr(Cmb_Select.SelectedIndex)
+            If IsActive AndAlso Cmb_Select.SelectedIndex >= 0 Then Txt_Main.Text = CStr(Cmb_Select.SelectedIndex)
         End Sub
 #End Region
 

@@ -72,21 +72,33 @@ Public Class CtrlTest
     End Sub
 
     <Fact>
-    Public Sub FocusColoursTheBoxAndLabelAndRestoresThemAlsoWhenTwoWrappersShareThem()
-        Using Txt As New TextBox, Lbl As New Label With {.ForeColor = Color.Black}
-            Dim Boxes As New List(Of NSDTextBox)
-            For IntKind As Integer = 0 To 1      'two slip kinds wrap the same box and label
-                Boxes.Add(New NSDTextBox With {.SetTextBox = Txt, .SetLabel = Lbl, .BackColorChange = True, .LabelColorChange = True,
-                                               .GotFocusColor = Color.Yellow, .GotFocus_LabelColor = Color.Blue})
-            Next
-            Txt.BackColor = Color.White
-            Raise(Txt, "OnGotFocus", EventArgs.Empty)
-            Assert.Equal(Color.Yellow, Txt.BackColor)
+    Public Sub FocusColoursTheBoxAndLabelAndRestoresThem()
+        Using Box As NSDTextBox = NewBox(NSDTextBox.INPUT_STRING.ALL), Lbl As New Label With {.ForeColor = Color.Black}
+            Box.SetLabel = Lbl
+            Box.BackColorChange = True
+            Box.LabelColorChange = True
+            Box.GotFocusColor = Color.Yellow
+            Box.LostFocusColor = Color.White
+            Box.GotFocus_LabelColor = Color.Blue
+            Raise(Box.SetTextBox, "OnGotFocus", EventArgs.Empty)
+            Assert.Equal(Color.Yellow, Box.SetTextBox.BackColor)
             Assert.Equal(Color.Blue, Lbl.ForeColor)
-            Raise(Txt, "OnLostFocus", EventArgs.Empty)
-            Assert.Equal(Color.White, Txt.BackColor)
+            Raise(Box.SetTextBox, "OnLostFocus", EventArgs.Empty)
+            Assert.Equal(Color.White, Box.SetTextBox.BackColor)
             Assert.Equal(Color.Black, Lbl.ForeColor)
-            Boxes.ForEach(Sub(b) b.Dispose())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OfTwoWrappersOfOneBoxTheLastBoundActs()
+        Using Txt As New TextBox, Kind1 As New NSDTextBox With {.SetTextBox = Txt}, Kind2 As New NSDTextBox With {.SetTextBox = Txt}
+            Dim Senders As New List(Of Object)
+            AddHandler Kind1.Event_TextGotFocus, Sub(s, e) Senders.Add(s)
+            AddHandler Kind2.Event_TextGotFocus, Sub(s, e) Senders.Add(s)
+            Raise(Txt, "OnGotFocus", EventArgs.Empty)
+            Kind1.SetTextBox = Txt              'the slip kind switched back to kind 1
+            Raise(Txt, "OnGotFocus", EventArgs.Empty)
+            Assert.Equal(New Object() {Kind2, Kind1}, Senders.ToArray())
         End Using
     End Sub
 
