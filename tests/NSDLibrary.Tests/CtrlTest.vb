@@ -89,6 +89,19 @@ Public Class CtrlTest
         End Using
     End Sub
 
+    <Fact>
+    Public Sub OfTwoWrappersOfOneBoxTheLastBoundActs()
+        Using Txt As New TextBox, Kind1 As New NSDTextBox With {.SetTextBox = Txt}, Kind2 As New NSDTextBox With {.SetTextBox = Txt}
+            Dim Senders As New List(Of Object)
+            AddHandler Kind1.Event_TextGotFocus, Sub(s, e) Senders.Add(s)
+            AddHandler Kind2.Event_TextGotFocus, Sub(s, e) Senders.Add(s)
+            Raise(Txt, "OnGotFocus", EventArgs.Empty)
+            Kind1.SetTextBox = Txt              'the slip kind switched back to kind 1
+            Raise(Txt, "OnGotFocus", EventArgs.Empty)
+            Assert.Equal(New Object() {Kind2, Kind1}, Senders.ToArray())
+        End Using
+    End Sub
+
     ''' <summary>A form whose KeyDown does the job of each key (as 002 and 006 do), recording the key.</summary>
     Private Class KeyForm
         Inherits Form
@@ -112,8 +125,8 @@ Public Class CtrlTest
             FKey.SetKeyPanel()
             Assert.Equal(35, Pnl.Height)
             Assert.Contains("[ 出力 ]", KeyButton(Pnl, Keys.F5).Text)
-            KeyButton(Pnl, Keys.F12).PerformClick()
-            KeyButton(Pnl, Keys.F5).PerformClick()
+            Raise(KeyButton(Pnl, Keys.F12), "OnClick", EventArgs.Empty)
+            Raise(KeyButton(Pnl, Keys.F5), "OnClick", EventArgs.Empty)
             Assert.Equal({Keys.F12, Keys.F5}, Frm.Jobs.ToArray())
         End Using
     End Sub
@@ -125,15 +138,12 @@ Public Class CtrlTest
             FKey.KeyPanel = Pnl
             FKey.SeyKeyInfo(Keys.F4, "[ 一覧 ]")
             FKey.SetKeyPanel()
-            FKey.Key_Bit(Keys.F4) = False
-            KeyButton(Pnl, Keys.F4).PerformClick()
-            FKey.Key_Bit(Keys.F4) = True
             FKey(Keys.F4) = False
-            KeyButton(Pnl, Keys.F4).PerformClick()
+            Raise(KeyButton(Pnl, Keys.F4), "OnClick", EventArgs.Empty)
             Assert.Empty(Frm.Jobs)
             Assert.False(KeyButton(Pnl, Keys.F4).Enabled)
-            FKey(Keys.F4) = True
-            KeyButton(Pnl, Keys.F4).PerformClick()
+            FKey.Key_Bit(Keys.F4) = True            'the focused box turns it on again
+            Raise(KeyButton(Pnl, Keys.F4), "OnClick", EventArgs.Empty)
             Assert.Equal({Keys.F4}, Frm.Jobs.ToArray())
         End Using
     End Sub
@@ -164,6 +174,47 @@ Public Class CtrlTest
             Raise(Box.SetTextBox, "OnKeyDown", New KeyEventArgs(Keys.F4))
             Assert.Same(Box, Asked)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub DisplaySizeScalesTheFormButNotThePeculiarTypes()
+        Using Frm As New Form With {.ClientSize = New Size(200, 100)}, State As New NSD_ControlStateInfo
+            Dim Btn As New Button With {.Bounds = New Rectangle(10, 10, 100, 20), .Font = New Font(FontFamily.GenericSansSerif, 10)}
+            Dim Anime As New WaitAnime With {.Bounds = New Rectangle(120, 10, 40, 40), .Font = New Font(FontFamily.GenericSansSerif, 10)}
+            Frm.Controls.AddRange({Btn, Anime})
+            State.UsePeculiarType = {GetType(WaitAnime)}
+            State.GetInitState(Frm)
+            State.SetStateStyle(NSD_ControlStateInfo.NSD_CONTROL_STATE_STYLE.STATE_LARGE)
+            Assert.Equal(New Rectangle(15, 15, 150, 30), Btn.Bounds)
+            Assert.Equal(15.0F, Btn.Font.Size, 2)
+            Assert.Equal(New Rectangle(180, 15, 60, 60), Anime.Bounds)
+            Assert.Equal(10.0F, Anime.Font.Size, 2)
+            Assert.Equal(New Size(300, 150), Frm.ClientSize)
+            State.SetStateStyle(NSD_ControlStateInfo.NSD_CONTROL_STATE_STYLE.STATE_NORMAL)
+            Assert.Equal(New Rectangle(10, 10, 100, 20), Btn.Bounds)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MoveOrderSkipsTheRestOfAnEmptyLineAndHiddenBoxes()
+        Dim Boxes() As TextBox = Enumerable.Range(0, 5).Select(Function(i) New TextBox).ToArray()
+        Dim Ends As New Panel
+        Dim Move As New NSDControlMove.NSD_C_MoveInfo With {.Cls_LastNextCtrl = Ends, .Cls_FirstBeforeCtrl = Ends}
+        Move.AddCtrl(Boxes(0))
+        Move.AddCtrl(Boxes(1))
+        Move.AddCtrl(Boxes(2), 1)          'one line: its first box empty skips the rest of the line
+        Move.AddCtrl(Boxes(3), 1)
+        Move.AddCtrl(Boxes(4))
+        Move.SetSkipList()
+        Assert.Same(Boxes(2), Move.GetMoveCtrl(Boxes(1)))
+        Assert.Same(Boxes(4), Move.GetMoveCtrl(Boxes(2)))
+        Boxes(2).Text = "A01"
+        Assert.Same(Boxes(3), Move.GetMoveCtrl(Boxes(2)))
+        Boxes(3).Enabled = False
+        Assert.Same(Boxes(4), Move.GetMoveCtrl(Boxes(2)))
+        Assert.Same(Boxes(2), Move.GetMoveCtrl(Boxes(4), True))
+        Assert.Same(Ends, Move.GetMoveCtrl(Boxes(4)))
+        Assert.Same(Ends, Move.GetMoveCtrl(Boxes(0), True))
     End Sub
 
 End Class
