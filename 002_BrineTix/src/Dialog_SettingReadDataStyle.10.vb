@@ -368,7 +368,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                         With CType(c.Data, DataGridViewColumn)
                             ' The left button is disabled once a moved column reaches position 0.
                             ' This keeps the next click from pushing DisplayIndex below 0.
-                            .DisplayIndex -= 1
+                            SetDisplayIndex(c.Data, .DisplayIndex - 1)
                             If .DisplayIndex = 0 Then
                                 MoveEnable = False
                             End If
@@ -410,7 +410,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                     For Lp As Integer = (array.Count - 1) To 0 Step -1
                         Dim c As NSDSort.Item_Int32Sort = CType(array(Lp), NSDSort.Item_Int32Sort)
                         With CType(c.Data, DataGridViewColumn)
-                            .DisplayIndex += 1
+                            SetDisplayIndex(c.Data, .DisplayIndex + 1)
                             If .DisplayIndex = (dgv.Columns.Count - 1) Then
                                 MoveEnable = False
                             End If

@@ -326,7 +326,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                                 ' Inserting two items at display index 2 puts them at 2 and 3 and
                                 ' shifts the old ones right. With -1 they stay at the end.
                                 If IntLoc_DisplayIndex <> -1 Then
-                                    .Columns(IntLoc_ColNo - 1).DisplayIndex = IntLoc_DisplayIndex
+                                    SetDisplayIndex(.Columns(IntLoc_ColNo - 1), IntLoc_DisplayIndex)
                                     IntLoc_DisplayIndex += 1
                                 End If
                             Next

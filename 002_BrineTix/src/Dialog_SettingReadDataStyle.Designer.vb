@@ -212,6 +212,8 @@ Partial Class Dialog_SettingReadDataStyle
 
         '----- 読込データ変更設定 -----
         DGV_2 = NewCtrl(New DataGridView, "DGV_2", Nothing, TabPage2, 0, 0, 0, 0)
+        ' The row headers hold the item names.
+        DGV_2.RowHeadersWidth = 160
 
         ' The panels and tab pages grow with the dialog; rows and columns of the grids come from code.
         For Each CtlLoc As Control In New Control() {P_CSV, P_CSV_HeaderMeisai1, P_CSV_HeaderMeisai2, P_Recode, P_Recode_HeaderMeisai1, P_Recode_HeaderMeisai2}
@@ -256,5 +258,21 @@ Partial Class Dialog_SettingReadDataStyle
         Me.ShowInTaskbar = False
         Me.StartPosition = FormStartPosition.CenterParent
         Me.ResumeLayout(False)
+    End Sub
+
+    ''' <summary>
+    ''' Shows a column at the display index given, the others keeping their order (as setting
+    ''' DisplayIndex does in .NET). Mono leaves a column set to another's index behind that one when
+    ''' it comes first in the collection: there every column in turn goes to the end (an index past
+    ''' the last, which Mono takes) in the order wanted.
+    ''' </summary>
+    Private Sub SetDisplayIndex(ByVal ColVal As DataGridViewColumn, ByVal IntVal_Index As Integer)
+        ColVal.DisplayIndex = IntVal_Index
+        If ColVal.DisplayIndex = IntVal_Index Then Exit Sub
+        Dim ColOrder As List(Of DataGridViewColumn) = ColVal.DataGridView.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c IsNot ColVal).OrderBy(Function(c) c.DisplayIndex).ToList
+        ColOrder.Insert(IntVal_Index, ColVal)
+        For Each ColLoc As DataGridViewColumn In ColOrder
+            ColLoc.DisplayIndex = ColOrder.Count
+        Next
     End Sub
 End Class

@@ -161,7 +161,7 @@ Public Class Dialog_StrikethroughInfo
             If BlnVal_CtrlSet = False Then '画面データの取込ならば
 
                 'コントロールデータの取り込み
-                Cls_GroupItem.Cls_PrintStrikethroughInfo.Int_LineStyle = CType(Cmb_LineStyle.SelectedIndex, NSDDenpyouPrint.CYRIBEX_Strikethrough_LineStyle)
+                Cls_GroupItem.Cls_PrintStrikethroughInfo.Int_LineStyle = CType(Cmb_LineStyle.SelectedIndex, Integer)
                 ' IntWk is the grid row and runs on through both loops. Example: NotZero of 3 and
                 ' Zero of 2 use rows 0 header, 1-3 flags, 4 header, 5-6 flags. This must match the
                 ' layout SetCtrl(True) builds.
