@@ -83,6 +83,7 @@ Partial Public Class SFrm_UriageGetMain
             Call JoinControlEvents()
             Call Init_DenpyouComboBox()
             Call Init_Control()
+            Call Init_DenpyouReadDataInfo()
 
             '台帳の登録画面
             Call SetOtherFormInfo(True)
