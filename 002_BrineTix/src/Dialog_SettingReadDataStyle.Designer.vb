@@ -172,15 +172,15 @@ Partial Class Dialog_SettingReadDataStyle
         NUD_SelectTitle.Maximum = CstInt_MaxRowCount - 1
         ' 読込位置のグリッド
         P_CSV_HeaderMeisai1 = NewCtrl(New Panel, "P_CSV_HeaderMeisai1", Nothing, P_CSV, 0, 130, 876, 378)
-        DGV_CSV_1 = NewCtrl(New DataGridView, "DGV_CSV_1", Nothing, P_CSV_HeaderMeisai1, 0, 0, 0, 0)
+        DGV_CSV_1 = NewCtrl(New ColumnGrid, "DGV_CSV_1", Nothing, P_CSV_HeaderMeisai1, 0, 0, 0, 0)
         P_CSV_HeaderMeisai2 = NewCtrl(New Panel, "P_CSV_HeaderMeisai2", Nothing, P_CSV, 0, 130, 876, 378)
         TabControl2 = NewCtrl(New TabControl, "TabControl2", Nothing, P_CSV_HeaderMeisai2, 0, 0, 0, 0)
         TabPage3 = NewCtrl(New TabPage, "TabPage3", "ヘッダー", TabControl2, 0, 0, 0, 0)
         TabPage4 = NewCtrl(New TabPage, "TabPage4", "明細", TabControl2, 0, 0, 0, 0)
         TabPage5 = NewCtrl(New TabPage, "TabPage5", "フッター", TabControl2, 0, 0, 0, 0)
-        DGV_CSV_2_Header = NewCtrl(New DataGridView, "DGV_CSV_2_Header", Nothing, TabPage3, 0, 0, 0, 0)
-        DGV_CSV_2_Meisai = NewCtrl(New DataGridView, "DGV_CSV_2_Meisai", Nothing, TabPage4, 0, 0, 0, 0)
-        DGV_CSV_2_Footer = NewCtrl(New DataGridView, "DGV_CSV_2_Footer", Nothing, TabPage5, 0, 0, 0, 0)
+        DGV_CSV_2_Header = NewCtrl(New ColumnGrid, "DGV_CSV_2_Header", Nothing, TabPage3, 0, 0, 0, 0)
+        DGV_CSV_2_Meisai = NewCtrl(New ColumnGrid, "DGV_CSV_2_Meisai", Nothing, TabPage4, 0, 0, 0, 0)
+        DGV_CSV_2_Footer = NewCtrl(New ColumnGrid, "DGV_CSV_2_Footer", Nothing, TabPage5, 0, 0, 0, 0)
 
         '----- 読込位置設定：レコード単位型式 -----
         P_Recode = NewCtrl(New Panel, "P_Recode", Nothing, TabPage1, 0, 56, 876, 508)
@@ -275,4 +275,31 @@ Partial Class Dialog_SettingReadDataStyle
             ColLoc.DisplayIndex = ColOrder.Count
         Next
     End Sub
+
+    ''' <summary>
+    ''' The read-position grids. Mono fails to clear the columns of a grid while a column is
+    ''' selected (the selection is cleared after the columns are gone), so the selection goes first.
+    ''' </summary>
+    Private Class ColumnGrid
+        Inherits DataGridView
+
+        Protected Overrides Function CreateColumnsInstance() As DataGridViewColumnCollection
+            Return New ColumnCollection(Me)
+        End Function
+
+        Private Class ColumnCollection
+            Inherits DataGridViewColumnCollection
+            Private ReadOnly DGVCls_Grid As DataGridView
+
+            Public Sub New(ByVal DGVVal_Grid As DataGridView)
+                MyBase.New(DGVVal_Grid)
+                DGVCls_Grid = DGVVal_Grid
+            End Sub
+
+            Public Overrides Sub Clear()
+                DGVCls_Grid.ClearSelection()
+                MyBase.Clear()
+            End Sub
+        End Class
+    End Class
 End Class

@@ -31,7 +31,7 @@ Partial Public Class SFrm_UriageGetMain
         End Try
     End Sub
 
-    ''' <summary>伝票の入力項目の一覧（名称は項目の説明、ヘッダー・明細・フッターの別と番号は項目の定義から）</summary>
+    ''' <summary>伝票の入力項目の一覧（名称は項目の説明から、ヘッダー・明細の別は入力先のテーブルから）</summary>
     Private Function GetDenpyouItemList(ByVal ClsVal_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo) As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item()
         Dim ClsRet As New List(Of NSD_DenpyoDataInfo.NSD_DDI_DCI_Item)
         If ClsVal_DKind.Cls_TextBoxList Is Nothing Then Return ClsRet.ToArray
@@ -41,10 +41,14 @@ Partial Public Class SFrm_UriageGetMain
             ClsItem.Name = If(ClsTxt.InputCustomMsg, "").Replace("の表示。", "")
             If ClsItem.Name = "" AndAlso ClsTxt.SetLabel IsNot Nothing Then ClsItem.Name = ClsTxt.SetLabel.Text
             If ClsItem.Name = "" Then ClsItem.Name = "項目" & (ClsRet.Count + 1).ToString
-            Dim ClsInfo As NSD_PG_Text_DenpyoInfo = TryCast(ClsTxt.SetObject, NSD_PG_Text_DenpyoInfo)
-            If ClsInfo IsNot Nothing AndAlso ClsInfo.Cls_FieldInfo IsNot Nothing Then
-                ClsItem.HeaderStyle = CType(ClsInfo.Cls_FieldInfo.Int_HeaderMeisaiStyle, NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_HEADER_STYLE)
-                ClsItem.HeaderStyleCtrlIndex = ClsInfo.Cls_FieldInfo.Int_FieldNo
+            ' The line boxes are those of the line table; within a line an item is numbered from the
+            ' line's first box, so each line numbers its items alike.
+            Dim ClsTable As NSD_PG_CtrlInfo.NSD_PG_TableInfo = TryCast(ClsTxt.TableInfo, NSD_PG_CtrlInfo.NSD_PG_TableInfo)
+            If ClsTable IsNot Nothing AndAlso ClsTable.TableNo = NSDSystemTable.TableNo.Tbl_UriageMeisai Then
+                ClsItem.HeaderStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai
+                ClsItem.HeaderStyleCtrlIndex = ClsTable.TIndex - ClsTable.StdIndex
+            Else
+                ClsItem.HeaderStyleCtrlIndex = ClsRet.Count
             End If
             ' 見本データ：項目名と行番号（\NO）
             ClsItem.SampleData = ClsItem.Name & "\NO"
