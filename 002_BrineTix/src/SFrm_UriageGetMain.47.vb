@@ -73,6 +73,13 @@ Partial Public Class SFrm_UriageGetMain
                     ClsRef_DKind.Int_MeisaiTextIndexList(IntRow, IntCol) = -1
                 Next
             Next
+            '行ごとの税率別金額の位置（-1 は無し。Calc_Tax が読む）
+            With ClsRef_DKind
+                .IntCls_MeisaiTaxMoneyIndex1_1 = Enumerable.Repeat(-1, IntVal_GyouCount).ToArray()
+                .IntCls_MeisaiTaxMoneyIndex1_2 = Enumerable.Repeat(-1, IntVal_GyouCount).ToArray()
+                .IntCls_MeisaiTaxMoneyIndex2_1 = Enumerable.Repeat(-1, IntVal_GyouCount).ToArray()
+                .IntCls_MeisaiTaxMoneyIndex2_2 = Enumerable.Repeat(-1, IntVal_GyouCount).ToArray()
+            End With
         Catch ex As Exception
         End Try
     End Sub

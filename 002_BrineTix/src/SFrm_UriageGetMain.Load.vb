@@ -234,6 +234,8 @@ Partial Public Class SFrm_UriageGetMain
             If ClsDKind Is Nothing OrElse ClsDKind Is Cls_NowDenpyouKind Then Exit Sub
 
             Cls_NowDenpyouKind = ClsDKind
+            '大分類（読込伝票の保存・書込の可否に使う）：百貨店01・02は百貨店、以降はヘッダー区分の1つ前
+            IntCls_DenpyouKind = CType(If(ClsDKind.Get_DenpyouHeaderKind() <= 2, Math.Min(CInt(ClsDKind.Get_DenpyouHeaderKind()), 1), ClsDKind.Get_DenpyouHeaderKind() - 1), NSD_DenpyoDataInfo.NSD_EXCLUSIVE_DENPYOU_LARGE_KIND_NO)
             For Each ClsGB As NSDCtrl.NSDGroupBox In Cls_GB_Denpyou
                 ClsGB.Visible = ClsGB Is ClsDKind.Cls_GB
             Next

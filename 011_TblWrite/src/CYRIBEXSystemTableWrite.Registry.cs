@@ -134,17 +134,17 @@ namespace TblWrite
             return (int)Enum.Parse(type, name);
         }
 
-        /// <summary>項目数(テキストボックス、チェックボックス、またはその合計)。項目の無いテーブルは0</summary>
+        /// <summary>項目数(テキストボックス、チェックボックス)、Style_All は最後の項目番号(呼出し元は 0 To それ で回す)。項目の無いテーブルは0(Style_All は -1)</summary>
         public int GetTableFieldMaxCount(int tableNo, int layout, NSD_MAX_INDEX_STYLE style, NSD_HEADER_FOOTER_MAX_INDEX_STYLE headerFooterStyle)
         {
             Type type = GetTextIndexType(tableNo, layout);
-            if (type == null) return 0;
+            if (type == null) return style == NSD_MAX_INDEX_STYLE.Style_All ? -1 : 0;
             int text = GetEnumValue(type, "TextBoxCount"), check = GetEnumValue(type, "CheckBoxCount");
             switch (style)
             {
                 case NSD_MAX_INDEX_STYLE.Style_TextBoxCount: return text;
                 case NSD_MAX_INDEX_STYLE.Style_CheckBoxCount: return check;
-                default: return text + check;
+                default: return text + check - 1;
             }
         }
 
@@ -154,7 +154,7 @@ namespace TblWrite
             fieldInfo = null;
             if (layout == -1) ClsCls_NowLayout.TryGetValue(tableNo, out layout);
             Type type = GetTextIndexType(tableNo, layout);
-            if (type == null || fieldNo < 0 || fieldNo >= GetTableFieldMaxCount(tableNo, layout, NSD_MAX_INDEX_STYLE.Style_All, NSD_HEADER_FOOTER_MAX_INDEX_STYLE.Style_Normal)) return null;
+            if (type == null || fieldNo < 0 || fieldNo > GetTableFieldMaxCount(tableNo, layout, NSD_MAX_INDEX_STYLE.Style_All, NSD_HEADER_FOOTER_MAX_INDEX_STYLE.Style_Normal)) return null;
             // StartIndex などは項目と同じ値を持つので、項目(Txt_)の名前を選ぶ
             string name = Array.Find(Enum.GetNames(type), n => n.StartsWith("Txt_") && GetEnumValue(type, n) == fieldNo);
             fieldInfo = new NSD_PG_TableFieldInfo
@@ -204,7 +204,7 @@ namespace TblWrite
         /// <summary>項目の入力の決まり: 日付・数量・金額は数字(GetTableFieldName)、コードと番号は半角、名前などはかな</summary>
         private NSDTableItemInputInfo NewInputInfo(int tableNo, int layout)
         {
-            int count = GetTableFieldMaxCount(tableNo, layout, NSD_MAX_INDEX_STYLE.Style_All, NSD_HEADER_FOOTER_MAX_INDEX_STYLE.Style_Normal);
+            int count = GetTableFieldMaxCount(tableNo, layout, NSD_MAX_INDEX_STYLE.Style_All, NSD_HEADER_FOOTER_MAX_INDEX_STYLE.Style_Normal) + 1;
             var info = new NSDTableItemInputInfo { Items = new NSDTableItemInputInfo_Entry[count] };
             for (int i = 0; i < count; i++)
             {

@@ -21,7 +21,7 @@ Public Module Mdl_SystemTableWriteMove
             Dim IntStyle As NSDControlMove.NSD_CM_HEADER_MEISAI_STYLE = If(IntTable = NSDSystemTable.TableNo.Tbl_UriageDenpyou,
                 NSDControlMove.NSD_CM_HEADER_MEISAI_STYLE.Style_Header, NSDControlMove.NSD_CM_HEADER_MEISAI_STYLE.Style_Meisai)
             For IntLine As Integer = 1 To If(IntStyle = NSDControlMove.NSD_CM_HEADER_MEISAI_STYLE.Style_Header, 1, IntLines)
-                For IntField As Integer = 0 To ClsVal_Write.GetTableFieldMaxCount(IntTable, IntKind, TblWrite.CYRIBEXSystemTableWrite.NSD_MAX_INDEX_STYLE.Style_All, 0) - 1
+                For IntField As Integer = 0 To ClsVal_Write.GetTableFieldMaxCount(IntTable, IntKind, TblWrite.CYRIBEXSystemTableWrite.NSD_MAX_INDEX_STYLE.Style_All, 0)
                     If ClsVal_Write.IsDenpyouInputTextBox(IntTable, IntField, 0, False, IntKind) Then
                         ClsList.Add(New NSDControlMove.NSD_CM_MoveInfo With {.IntCls_IndexNo = IntField, .IntCls_HeaderMeisaiStyle = IntStyle})
                     End If

@@ -99,7 +99,7 @@ Public Class DataFileTest
         For Each IntTable As NSDSystemTable.TableNo In {NSDSystemTable.TableNo.Tbl_UriageDenpyou, NSDSystemTable.TableNo.Tbl_UriageMeisai}
             For IntKind As Integer = 1 To 9
                 Dim ClsType As Type = ClsTable.GetNewTableData(IntTable, IntKind).GetType()
-                For IntField As Integer = 0 To ClsWrite.GetTableFieldMaxCount(IntTable, IntKind, TblWrite.CYRIBEXSystemTableWrite.NSD_MAX_INDEX_STYLE.Style_All, 0) - 1
+                For IntField As Integer = 0 To ClsWrite.GetTableFieldMaxCount(IntTable, IntKind, TblWrite.CYRIBEXSystemTableWrite.NSD_MAX_INDEX_STYLE.Style_All, 0)
                     Dim StrName As String = ClsWrite.GetTableFieldName(IntTable, IntField, IntKind)
                     Assert.True(ClsType.GetField(StrName) IsNot Nothing, ClsType.Name & "." & StrName)
                 Next

@@ -14,7 +14,7 @@ public class RegistryTest
     {
         var reg = new R();
         Assert.Equal(expected, reg.GetTableFieldMaxCount(table, layout, R.NSD_MAX_INDEX_STYLE.Style_TextBoxCount, R.NSD_HEADER_FOOTER_MAX_INDEX_STYLE.Style_Normal));
-        Assert.Equal(expected, reg.GetTableFieldMaxCount(table, layout, R.NSD_MAX_INDEX_STYLE.Style_All, R.NSD_HEADER_FOOTER_MAX_INDEX_STYLE.Style_Normal));
+        Assert.Equal(expected - 1, reg.GetTableFieldMaxCount(table, layout, R.NSD_MAX_INDEX_STYLE.Style_All, R.NSD_HEADER_FOOTER_MAX_INDEX_STYLE.Style_Normal));
         Assert.Equal(expected, reg.TableCtrlIndex(table, layout).Items.Length);
     }
 
