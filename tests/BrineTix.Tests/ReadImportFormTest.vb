@@ -1,0 +1,101 @@
+Imports Xunit
+Imports BrineTix
+Imports NSD_DenpyoDataInfo
+
+''' <summary>002 の読込・閲覧・取込を本体の画面（SFrm_UriageGetMain）で行う（issue 12）</summary>
+Public Class ReadImportFormTest
+
+    Private Shared Function Member(ByVal ObjVal As Object, ByVal StrVal_Name As String) As Reflection.MemberInfo
+        Return ObjVal.GetType().GetMember(StrVal_Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance)(0)
+    End Function
+
+    ''' <summary>画面の非公開のフィールド・コントロール</summary>
+    Private Shared Function GetValue(ByVal Frm As SFrm_UriageGetMain, ByVal StrVal_Name As String) As Object
+        Dim ClsMember As Reflection.MemberInfo = Member(Frm, StrVal_Name)
+        If TypeOf ClsMember Is Reflection.PropertyInfo Then Return CType(ClsMember, Reflection.PropertyInfo).GetValue(Frm)
+        Return CType(ClsMember, Reflection.FieldInfo).GetValue(Frm)
+    End Function
+
+    ''' <summary>画面の非公開の処理</summary>
+    Private Shared Function Run(ByVal Frm As SFrm_UriageGetMain, ByVal StrVal_Name As String, ByVal ParamArray ObjVal_Args() As Object) As Object
+        Return CType(Member(Frm, StrVal_Name), Reflection.MethodInfo).Invoke(Frm, ObjVal_Args)
+    End Function
+
+    Private Shared Function Item(ByVal IntVal_Style As NSD_D_DDI_ITEM_HEADER_STYLE, ByVal IntVal_Index As Integer, Optional ByVal IntVal_Start As Integer = 0, Optional ByVal IntVal_Length As Integer = 0) As NSD_DDI_DCI_Item
+        Return New NSD_DDI_DCI_Item With {.HeaderStyle = IntVal_Style, .HeaderStyleCtrlIndex = IntVal_Index, .DataStateNo = IntVal_Start, .DataKetaSuu = IntVal_Length}
+    End Function
+
+    ''' <summary>
+    ''' 百貨店伝票の自分のレイアウト（伝票番号で区切る、1行1明細：伝票番号、商品コード、数量、原価単価）を
+    ''' ファイルに書いて開き、データを読み込む（一括実行と同じくファイル選択の画面は出さない）
+    ''' </summary>
+    Private Shared Sub ReadWithMyLayout(ByVal Frm As SFrm_UriageGetMain, ByVal StrVal_Folder As String, ByVal BlnVal_Recode As Boolean, ByVal ParamArray StrVal_Files() As String)
+        Dim ClsCsv As New NSD_Denpyou_CSV_Info.NSD_CSV_FileInfo With {.Cls_DenpyouData_SelectedItemInfo = {
+            Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Header, 7, 0, 3), Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai, 2, 3, 4),
+            Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai, 7, 7, 2), Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai, 9, 9, 5)}}
+        ClsCsv.Cls_DenpyouData_SelectedItemInfo(0).DataCheck = True
+        If BlnVal_Recode Then ClsCsv.Int_RecodeSize = NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_RECODE_SIZE_STYLE.STYLE_64
+        Dim ClsLayout As New NSD_Denpyo_ReadData_Info With {.IntCls_DenpyouStyle = NSD_DENPYOU_KIND.D_Hyakaten_01, .Cls_Encode = Text.Encoding.UTF8, .Cls_Csv_Info = ClsCsv,
+            .Int_ReadFileStyle = If(BlnVal_Recode, NSD_Denpyo_ReadData_Info.NSD_Denpyo_ReadFile_Style.Style_RecodeType, NSD_Denpyo_ReadData_Info.NSD_Denpyo_ReadFile_Style.Style_Csv)}
+        Dim StrLayout As String = IO.Path.Combine(StrVal_Folder, "mine.NDLF")
+        Assert.True(New NSD_DenpyoDataInfo().WriteInfo_DenpyouReadData(StrLayout, ClsLayout, True))
+        Assert.True(CBool(Run(Frm, "Read_DataLayoutFile", StrLayout, False)))
+        Assert.True(CBool(Run(Frm, "DataRead", New Object() {StrVal_Files})))
+    End Sub
+
+    ''' <summary>表示中の伝票：伝票番号と各明細の「商品コード 数量 原価単価」</summary>
+    Private Shared Function Shown(ByVal Frm As SFrm_UriageGetMain) As String
+        Dim ClsKind As NSD_DenpyouKindCtrlInfo = CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyouKindCtrlInfo)
+        Dim StrLines As New List(Of String) From {ClsKind.Cls_TextBox(ClsKind.Int_HeaderTextCtrlIndexList(7)).SetTextBox.Text}
+        For IntRow As Integer = 0 To ClsKind.Int_MeisaiTextIndexList.GetLength(0) - 1
+            Dim StrCode As String = ClsKind.Cls_TextBox(ClsKind.Int_MeisaiTextIndexList(IntRow, 2)).SetTextBox.Text
+            If StrCode <> "" Then StrLines.Add(String.Join(" ", {2, 7, 9}.Select(Function(i) ClsKind.Cls_TextBox(ClsKind.Int_MeisaiTextIndexList(IntRow, i)).SetTextBox.Text)))
+        Next
+        Return String.Join("|", StrLines)
+    End Function
+
+    Private Shared Sub WithForm(ByVal ClsVal_Test As Action(Of SFrm_UriageGetMain, String))
+        Dim StrFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "h12_" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(StrFolder)
+        Mdl_NSDSystemCommonInformation.BlnPub_Command_Run = True
+        Try
+            Using Frm As New SFrm_UriageGetMain
+                Frm.Show()
+                Application.DoEvents()
+                ClsVal_Test(Frm, StrFolder)
+            End Using
+        Finally
+            Mdl_NSDSystemCommonInformation.BlnPub_Command_Run = False
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CsvOfThreeSlipsIsReadAndBrowsed()
+        WithForm(Sub(Frm, StrFolder)
+                     Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.csv")
+                     IO.File.WriteAllLines(StrFile, {"101,A001,2,100", "101,A002,3,50", "102,B001,1,8000", "103,C001,4,1200"})
+                     ReadWithMyLayout(Frm, StrFolder, False, StrFile)
+                     Dim NUD As NumericUpDown = CType(GetValue(Frm, "NUD_ReadData"), NumericUpDown)
+                     Assert.Equal(3D, NUD.Maximum)
+                     Assert.Equal("101|A001 2 100.00|A002 3 50.00", Shown(Frm))
+                     CType(GetValue(Frm, "Btn_DRight"), Button).PerformClick()
+                     Assert.Equal("102|B001 1 8,000.00", Shown(Frm))
+                     NUD.Value = 3
+                     Assert.Equal("103|C001 4 1,200.00", Shown(Frm))
+                     CType(GetValue(Frm, "Btn_DLeft"), Button).PerformClick()
+                     Assert.Equal("102|B001 1 8,000.00", Shown(Frm))
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FixedLengthFileOfTwoSlipsIsRead()
+        WithForm(Sub(Frm, StrFolder)
+                     Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.dat")
+                     IO.File.WriteAllText(StrFile, String.Concat({"201A001 5  300", "201B001 1 8000", "202C001 2 1200"}.Select(Function(s) s.PadRight(64) & vbCrLf)))
+                     ReadWithMyLayout(Frm, StrFolder, True, StrFile)
+                     Assert.Equal(2D, CType(GetValue(Frm, "NUD_ReadData"), NumericUpDown).Maximum)
+                     Assert.Equal("201|A001 5 300.00|B001 1 8,000.00", Shown(Frm))
+                 End Sub)
+    End Sub
+
+End Class
