@@ -54,18 +54,43 @@ Public Class ReadImportFormTest
         Return String.Join("|", StrLines)
     End Function
 
-    Private Shared Sub WithForm(ByVal ClsVal_Test As Action(Of SFrm_UriageGetMain, String))
+    ''' <summary>ClsVal_Run の間に開いたメッセージ（ダイアログ）に IntVal_Answer で答え、そのメッセージを返す</summary>
+    Private Shared Function Answering(ByVal Frm As Form, ByVal IntVal_Answer As DialogResult, ByVal ClsVal_Run As Action) As List(Of String)
+        Dim StrShown As New List(Of String)
+        Using ClsTimer As New Timer With {.Interval = 100}
+            AddHandler ClsTimer.Tick, Sub()
+                                          For Each ClsForm As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot Frm AndAlso f.Visible AndAlso f.Modal).ToList()
+                                              Dim ClsText As Reflection.FieldInfo = ClsForm.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                              StrShown.Add(If(ClsText Is Nothing, ClsForm.Text, CStr(ClsText.GetValue(ClsForm))))
+                                              ClsForm.DialogResult = IntVal_Answer
+                                          Next
+                                      End Sub
+            ClsTimer.Start()
+            ClsVal_Run()
+        End Using
+        Return StrShown
+    End Function
+
+    ''' <summary>
+    ''' 画面を開いて試す（データは出荷時の台帳の写し）。BlnVal_Command：一括実行として（読込でファイル選択・終了確認を出さない）
+    ''' </summary>
+    Private Shared Sub WithForm(ByVal ClsVal_Test As Action(Of SFrm_UriageGetMain, String), Optional ByVal BlnVal_Command As Boolean = True)
         Dim StrFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "h12_" & Guid.NewGuid().ToString("N"))
-        IO.Directory.CreateDirectory(StrFolder)
-        Mdl_NSDSystemCommonInformation.BlnPub_Command_Run = True
+        IO.Directory.CreateDirectory(IO.Path.Combine(StrFolder, "data"))
+        For Each StrFile As String In IO.Directory.GetFiles(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SystemData"))
+            IO.File.Copy(StrFile, IO.Path.Combine(StrFolder, "data", IO.Path.GetFileName(StrFile)))
+        Next
+        Mdl_NSDSystemCommonInformation.BlnPub_Command_Run = BlnVal_Command
         Try
             Using Frm As New SFrm_UriageGetMain
                 Frm.Show()
                 Application.DoEvents()
+                Mdl_Common.ClsPub_DataFile = New NSDDataFile(IO.Path.Combine(StrFolder, "data"))
                 ClsVal_Test(Frm, StrFolder)
             End Using
         Finally
             Mdl_NSDSystemCommonInformation.BlnPub_Command_Run = False
+            Mdl_ProgramRegKeyCheck.IntPub_PgCommandLineValueCount = 0
         End Try
     End Sub
 
@@ -96,6 +121,43 @@ Public Class ReadImportFormTest
                      Assert.Equal(2D, CType(GetValue(Frm, "NUD_ReadData"), NumericUpDown).Maximum)
                      Assert.Equal("201|A001 5 300.00|B001 1 8,000.00", Shown(Frm))
                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ImportIsRefusedInTheFreeTier()
+        WithForm(Sub(Frm, StrFolder)
+                     Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.csv")
+                     IO.File.WriteAllLines(StrFile, {"101,A001,2,100"})
+                     ReadWithMyLayout(Frm, StrFolder, False, StrFile)
+                     Dim StrShown As List(Of String) = Answering(Frm, DialogResult.OK, Sub() Run(Frm, "WriteData"))
+                     Assert.StartsWith("現在の使用ライセンスでは、取込機能は使えません。", Assert.Single(StrShown))
+                     Assert.False(IO.File.Exists(IO.Path.Combine(StrFolder, "data", "Tbl_UriageDenpyou.txt")))
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CommandLineRunInTheTrialStateSaysSoAndEnds()
+        WithForm(Sub(Frm, StrFolder)
+                     Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.csv")
+                     IO.File.WriteAllLines(StrFile, {"101,A001,2,100"})
+                     ReadWithMyLayout(Frm, StrFolder, False, StrFile)
+                     Mdl_ProgramRegKeyCheck.StrPub_PgCommandLineValue = {"BrineTix.exe", "/F:" & IO.Path.Combine(StrFolder, "mine.NDLF"), "/D:" & StrFile}
+                     Mdl_ProgramRegKeyCheck.IntPub_PgCommandLineValueCount = 3
+                     Dim StrShown As List(Of String) = Answering(Frm, DialogResult.OK, Sub() Run(Frm, "RunCommandLine"))
+                     Assert.Equal({"試用状態で、コマンドライン実行はできません。"}, StrShown)
+                     Assert.False(Frm.Visible)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub EndAsksFirstAndStaysOnNo()
+        WithForm(Sub(Frm, StrFolder)
+                     Dim ClsEnd As ToolStripMenuItem = CType(GetValue(Frm, "TSMI_End"), ToolStripMenuItem)
+                     Assert.Equal({"プログラムを終了します。" & vbCrLf & "よろしいですか？"}, Answering(Frm, DialogResult.No, Sub() ClsEnd.PerformClick()))
+                     Assert.True(Frm.Visible)
+                     Answering(Frm, DialogResult.Yes, Sub() ClsEnd.PerformClick())
+                     Assert.False(Frm.Visible)
+                 End Sub, False)
     End Sub
 
 End Class
