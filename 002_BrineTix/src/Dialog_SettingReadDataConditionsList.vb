@@ -74,7 +74,8 @@ Public Class Dialog_SettingReadDataConditionsList
     Private Function EditOne(ByVal ClsVal_Cond As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item_Conditions) As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item_Conditions
         Using DlgLoc As New Dialog_SettingReadDataConditions
             DlgLoc.ItemName = ItemName
-            DlgLoc.DenpyouDataItemInfo = DenpyouDataItemInfo
+            ' A copy of the array: the dialog empties the one it is given when it is disposed.
+            DlgLoc.DenpyouDataItemInfo = CType(DenpyouDataItemInfo.Clone, NSD_DenpyoDataInfo.NSD_DDI_DCI_Item())
             DlgLoc.ItemConditions = ClsVal_Cond
             If DlgLoc.ShowDialog(Me) <> DialogResult.OK Then Return Nothing
             Return DlgLoc.ItemConditions

@@ -125,7 +125,12 @@ Public Class LayoutDialogTest
     <Fact>
     Public Sub Condition_QuantityZeroSetsThePrice()
         Ctl(Of TabControl)("TabControl1").SelectedIndex = 2
-        Acts.Enqueue(Sub(f) f.Controls.OfType(Of Button).First(Function(b) b.Text = "追加").PerformClick())
+        Dim StrListed As String = Nothing
+        Acts.Enqueue(Sub(f)
+                         f.Controls.OfType(Of Button).First(Function(b) b.Text = "追加").PerformClick()
+                         StrListed = String.Join(vbLf, f.Controls.OfType(Of ListBox).Single.Items.Cast(Of String))
+                         f.DialogResult = DialogResult.OK
+                     End Sub)
         Acts.Enqueue(Sub(f)
                          Ctl(Of TextBox)("Txt_Condition", f).Text = "0"
                          Ctl(Of ComboBox)("Cmb_Calc", f).SelectedIndex = 0
@@ -137,6 +142,7 @@ Public Class LayoutDialogTest
                      End Sub)
         ' The 条件設定 button of the quantity row.
         Dlg.GetType.GetMethod("DGV_2_CellContentClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Dlg, {Ctl(Of DataGridView)("DGV_2"), New DataGridViewCellEventArgs(3, 4)})
+        Assert.Equal("値が 0 の時 → 単価 に 100", StrListed)
         With PressOK().Cls_DataChangeInfo.Cls_ItemList(4).Cls_Conditions.Single
             Assert.Equal("0", .Str_Value)
             Assert.Equal(NSD_D_DDI_FORMULA_NO.NO_Equal, .Int_FormulaNo)
