@@ -131,10 +131,10 @@ Partial Public Class SFrm_UriageGetMain
                     If .Int_ItemIndex = -1 AndAlso .Cls_TextList IsNot Nothing Then .Int_ItemIndex = .Cls_TextList.IndexOf(ObjLoc_Wrapper)
                 End With
 
-                ' The move list holds the form controls in input order; the Enter key on the last
-                ' enabled one writes the slip (TextBox_KeyDown).
+                ' The move list holds the form controls in input order with their skip group; the
+                ' Enter key on the last enabled one writes the slip (TextBox_KeyDown).
                 With .Cls_DKind.Cls_CtrlMoveInfo
-                    If .Cls_CtrlList.IndexOf(CtrlLoc_Ctrl) = -1 Then .Cls_CtrlList.Add(CtrlLoc_Ctrl)
+                    If .Cls_CtrlList.IndexOf(CtrlLoc_Ctrl) = -1 Then .AddCtrl(CtrlLoc_Ctrl, ClsVal_Setting.Int_SkipGroupNo)
                 End With
                 If .Cls_DKind.Cls_CtrlList Is Nothing Then .Cls_DKind.Cls_CtrlList = New ArrayList
                 If .Cls_DKind.Cls_CtrlList.IndexOf(ObjLoc_Wrapper) = -1 Then .Cls_DKind.Cls_CtrlList.Add(ObjLoc_Wrapper)
