@@ -72,21 +72,33 @@ Public Class CtrlTest
     End Sub
 
     <Fact>
-    Public Sub FocusColoursTheBoxAndLabelAndRestoresThemAlsoWhenTwoWrappersShareThem()
-        Using Txt As New TextBox, Lbl As New Label With {.ForeColor = Color.Black}
-            Dim Boxes As New List(Of NSDTextBox)
-            For IntKind As Integer = 0 To 1      'two slip kinds wrap the same box and label
-                Boxes.Add(New NSDTextBox With {.SetTextBox = Txt, .SetLabel = Lbl, .BackColorChange = True, .LabelColorChange = True,
-                                               .GotFocusColor = Color.Yellow, .GotFocus_LabelColor = Color.Blue})
-            Next
-            Txt.BackColor = Color.White
-            Raise(Txt, "OnGotFocus", EventArgs.Empty)
-            Assert.Equal(Color.Yellow, Txt.BackColor)
+    Public Sub FocusColoursTheBoxAndLabelAndRestoresThem()
+        Using Box As NSDTextBox = NewBox(NSDTextBox.INPUT_STRING.ALL), Lbl As New Label With {.ForeColor = Color.Black}
+            Box.SetLabel = Lbl
+            Box.BackColorChange = True
+            Box.LabelColorChange = True
+            Box.GotFocusColor = Color.Yellow
+            Box.LostFocusColor = Color.White
+            Box.GotFocus_LabelColor = Color.Blue
+            Raise(Box.SetTextBox, "OnGotFocus", EventArgs.Empty)
+            Assert.Equal(Color.Yellow, Box.SetTextBox.BackColor)
             Assert.Equal(Color.Blue, Lbl.ForeColor)
-            Raise(Txt, "OnLostFocus", EventArgs.Empty)
-            Assert.Equal(Color.White, Txt.BackColor)
+            Raise(Box.SetTextBox, "OnLostFocus", EventArgs.Empty)
+            Assert.Equal(Color.White, Box.SetTextBox.BackColor)
             Assert.Equal(Color.Black, Lbl.ForeColor)
-            Boxes.ForEach(Sub(b) b.Dispose())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OfTwoWrappersOfOneBoxTheLastBoundActs()
+        Using Txt As New TextBox, Kind1 As New NSDTextBox With {.SetTextBox = Txt}, Kind2 As New NSDTextBox With {.SetTextBox = Txt}
+            Dim Senders As New List(Of Object)
+            AddHandler Kind1.Event_TextGotFocus, Sub(s, e) Senders.Add(s)
+            AddHandler Kind2.Event_TextGotFocus, Sub(s, e) Senders.Add(s)
+            Raise(Txt, "OnGotFocus", EventArgs.Empty)
+            Kind1.SetTextBox = Txt              'the slip kind switched back to kind 1
+            Raise(Txt, "OnGotFocus", EventArgs.Empty)
+            Assert.Equal(New Object() {Kind2, Kind1}, Senders.ToArray())
         End Using
     End Sub
 
@@ -113,8 +125,8 @@ Public Class CtrlTest
             FKey.SetKeyPanel()
             Assert.Equal(35, Pnl.Height)
             Assert.Contains("[ 出力 ]", KeyButton(Pnl, Keys.F5).Text)
-            KeyButton(Pnl, Keys.F12).PerformClick()
-            KeyButton(Pnl, Keys.F5).PerformClick()
+            Raise(KeyButton(Pnl, Keys.F12), "OnClick", EventArgs.Empty)
+            Raise(KeyButton(Pnl, Keys.F5), "OnClick", EventArgs.Empty)
             Assert.Equal({Keys.F12, Keys.F5}, Frm.Jobs.ToArray())
         End Using
     End Sub
@@ -126,15 +138,12 @@ Public Class CtrlTest
             FKey.KeyPanel = Pnl
             FKey.SeyKeyInfo(Keys.F4, "[ 一覧 ]")
             FKey.SetKeyPanel()
-            FKey.Key_Bit(Keys.F4) = False
-            KeyButton(Pnl, Keys.F4).PerformClick()
-            FKey.Key_Bit(Keys.F4) = True
             FKey(Keys.F4) = False
-            KeyButton(Pnl, Keys.F4).PerformClick()
+            Raise(KeyButton(Pnl, Keys.F4), "OnClick", EventArgs.Empty)
             Assert.Empty(Frm.Jobs)
             Assert.False(KeyButton(Pnl, Keys.F4).Enabled)
-            FKey(Keys.F4) = True
-            KeyButton(Pnl, Keys.F4).PerformClick()
+            FKey.Key_Bit(Keys.F4) = True            'the focused box turns it on again
+            Raise(KeyButton(Pnl, Keys.F4), "OnClick", EventArgs.Empty)
             Assert.Equal({Keys.F4}, Frm.Jobs.ToArray())
         End Using
     End Sub
@@ -184,6 +193,28 @@ Public Class CtrlTest
             State.SetStateStyle(NSD_ControlStateInfo.NSD_CONTROL_STATE_STYLE.STATE_NORMAL)
             Assert.Equal(New Rectangle(10, 10, 100, 20), Btn.Bounds)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub MoveOrderSkipsTheRestOfAnEmptyLineAndHiddenBoxes()
+        Dim Boxes() As TextBox = Enumerable.Range(0, 5).Select(Function(i) New TextBox).ToArray()
+        Dim Ends As New Panel
+        Dim Move As New NSDControlMove.NSD_C_MoveInfo With {.Cls_LastNextCtrl = Ends, .Cls_FirstBeforeCtrl = Ends}
+        Move.AddCtrl(Boxes(0))
+        Move.AddCtrl(Boxes(1))
+        Move.AddCtrl(Boxes(2), 1)          'one line: its first box empty skips the rest of the line
+        Move.AddCtrl(Boxes(3), 1)
+        Move.AddCtrl(Boxes(4))
+        Move.SetSkipList()
+        Assert.Same(Boxes(2), Move.GetMoveCtrl(Boxes(1)))
+        Assert.Same(Boxes(4), Move.GetMoveCtrl(Boxes(2)))
+        Boxes(2).Text = "A01"
+        Assert.Same(Boxes(3), Move.GetMoveCtrl(Boxes(2)))
+        Boxes(3).Enabled = False
+        Assert.Same(Boxes(4), Move.GetMoveCtrl(Boxes(2)))
+        Assert.Same(Boxes(2), Move.GetMoveCtrl(Boxes(4), True))
+        Assert.Same(Ends, Move.GetMoveCtrl(Boxes(4)))
+        Assert.Same(Ends, Move.GetMoveCtrl(Boxes(0), True))
     End Sub
 
 End Class
