@@ -31,6 +31,7 @@ Public Class NSDDenpyouPrint
     Public Property KeysList As ArrayList
     Public Property PrintPageNo As Integer
     Public Property PrintEndPageNo As Integer
+    ''' <summary>印刷する伝票の数（0 は数えない）</summary>
     Public Property PrintMaxPageNo As Integer
     ''' <summary>True: PrintPageNo を呼出し側の値から数える。False: 印刷毎に 0 から数える</summary>
     Public Property SkipAutoCountPrintPageNo As Boolean
@@ -155,7 +156,7 @@ Public Class NSDDenpyouPrint
             Exit Sub
         End If
         ClsVal_DKind.Cls_PrintInfo(ClsVal_DKind.Int_DenpyouExclusiveNo).Cls_PPI.DrawPage(e.Graphics, e.MarginBounds)
-        e.HasMorePages = Not BlnVal_PageEnd AndAlso PrintPageNo < PrintEndPageNo AndAlso (KeysList Is Nothing OrElse PrintPageNo < KeysList.Count)
+        e.HasMorePages = Not BlnVal_PageEnd AndAlso PrintPageNo < PrintEndPageNo AndAlso (PrintMaxPageNo <= 0 OrElse PrintPageNo < PrintMaxPageNo)
     End Sub
 
     ''' <summary>

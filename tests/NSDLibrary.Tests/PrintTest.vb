@@ -15,7 +15,7 @@ Public Class PrintTest
         Return New Object() {ClsHeader, ClsMeisai}
     End Function
 
-    ''' <summary>Two read slips printed in one run, as the main form's Kagu page handler does, give two page images that differ.</summary>
+    ''' <summary>Two read slips printed in one run (end page past the last slip), as the main form's Kagu page handler does, give two page images that differ.</summary>
     <Fact>
     Public Sub EachSlipPrintsToItsOwnPngWithItsFields()
         Dim StrOut As String = NewTempFolder()
@@ -36,7 +36,8 @@ Public Class PrintTest
             .DenpyouKind = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Kagu
             .KeysList = ClsSlips
             .PrintPageNo = 0
-            .PrintEndPageNo = 2
+            .PrintEndPageNo = 10
+            .PrintMaxPageNo = ClsSlips.Count
             .SkipAutoCountPrintPageNo = True
             .DispDenpyou_Print(ClsDKind, 0)
         End With
