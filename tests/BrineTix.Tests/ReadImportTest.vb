@@ -1,6 +1,9 @@
 Imports Xunit
 Imports BrineTix
 
+' The forms of these tests share one display: xunit must not run two test classes' forms at once (Mono's drawing crashed).
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>002 の読込・訂正・取込の仕事（issue 12）</summary>
 Public Class ReadImportTest
 
