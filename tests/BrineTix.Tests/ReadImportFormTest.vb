@@ -26,17 +26,24 @@ Public Class ReadImportFormTest
     End Function
 
     ''' <summary>
-    ''' 百貨店伝票の自分のレイアウト（伝票番号で区切る、1行1明細：伝票番号、商品コード、数量、原価単価）を
-    ''' ファイルに書いて開き、データを読み込む（一括実行と同じくファイル選択の画面は出さない）
+    ''' 百貨店伝票の自分のレイアウト（伝票の構造から作り、伝票番号で区切る1行1明細：伝票番号、商品コード、数量、原価単価）を
+    ''' ファイルに書いて開き、データを読み込む（一括実行と同じくファイル選択の画面は出さない）。ClsVal_Change：構造の自動計算などを変える
     ''' </summary>
-    Private Shared Sub ReadWithMyLayout(ByVal Frm As SFrm_UriageGetMain, ByVal StrVal_Folder As String, ByVal BlnVal_Recode As Boolean, ByVal ParamArray StrVal_Files() As String)
-        Dim ClsCsv As New NSD_Denpyou_CSV_Info.NSD_CSV_FileInfo With {.Cls_DenpyouData_SelectedItemInfo = {
-            Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Header, 7, 0, 3), Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai, 2, 3, 4),
-            Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai, 7, 7, 2), Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai, 9, 9, 5)}}
-        ClsCsv.Cls_DenpyouData_SelectedItemInfo(0).DataCheck = True
-        If BlnVal_Recode Then ClsCsv.Int_RecodeSize = NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_RECODE_SIZE_STYLE.STYLE_64
-        Dim ClsLayout As New NSD_Denpyo_ReadData_Info With {.IntCls_DenpyouStyle = NSD_DENPYOU_KIND.D_Hyakaten_01, .Cls_Encode = Text.Encoding.UTF8, .Cls_Csv_Info = ClsCsv,
-            .Int_ReadFileStyle = If(BlnVal_Recode, NSD_Denpyo_ReadData_Info.NSD_Denpyo_ReadFile_Style.Style_RecodeType, NSD_Denpyo_ReadData_Info.NSD_Denpyo_ReadFile_Style.Style_Csv)}
+    Private Shared Sub ReadWithMyLayout(ByVal Frm As SFrm_UriageGetMain, ByVal StrVal_Folder As String, ByVal BlnVal_Recode As Boolean, ByVal StrVal_Files() As String,
+                                        Optional ByVal ClsVal_Change As Action(Of NSD_DenpyouKindCtrlInfo, NSD_DDI_DCI_Item()) = Nothing)
+        Dim ClsKind As NSD_DenpyouKindCtrlInfo = CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyouKindCtrlInfo)
+        Dim ClsLayout As NSD_Denpyo_ReadData_Info = CType(ClsKind.Cls_Read_FileInfo.Clone, NSD_Denpyo_ReadData_Info)
+        With ClsLayout
+            .Int_ReadFileStyle = If(BlnVal_Recode, NSD_Denpyo_ReadData_Info.NSD_Denpyo_ReadFile_Style.Style_RecodeType, NSD_Denpyo_ReadData_Info.NSD_Denpyo_ReadFile_Style.Style_Csv)
+            .Cls_Encode = Text.Encoding.UTF8
+            .Cls_Csv_Info.Int_DataStructure = NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiEqualData
+            .Cls_Csv_Info.Int_RecodeSize = If(BlnVal_Recode, NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_RECODE_SIZE_STYLE.STYLE_64, NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_RECODE_SIZE_STYLE.STYLE_CRLF)
+            .Cls_Csv_Info.Cls_DenpyouData_SelectedItemInfo = {
+                Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Header, 7, 0, 3), Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai, 2, 3, 4),
+                Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai, 7, 7, 2), Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai, 9, 9, 5)}
+            .Cls_Csv_Info.Cls_DenpyouData_SelectedItemInfo(0).DataCheck = True
+            If ClsVal_Change IsNot Nothing Then ClsVal_Change(ClsKind, .Cls_Csv_Info.Cls_DataChangeInfo.Cls_ItemList)
+        End With
         Dim StrLayout As String = IO.Path.Combine(StrVal_Folder, "mine.NDLF")
         Assert.True(New NSD_DenpyoDataInfo().WriteInfo_DenpyouReadData(StrLayout, ClsLayout, True))
         Assert.True(CBool(Run(Frm, "Read_DataLayoutFile", StrLayout, False)))
@@ -99,7 +106,7 @@ Public Class ReadImportFormTest
         WithForm(Sub(Frm, StrFolder)
                      Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.csv")
                      IO.File.WriteAllLines(StrFile, {"101,A001,2,100", "101,A002,3,50", "102,B001,1,8000", "103,C001,4,1200"})
-                     ReadWithMyLayout(Frm, StrFolder, False, StrFile)
+                     ReadWithMyLayout(Frm, StrFolder, False, {StrFile})
                      Dim NUD As NumericUpDown = CType(GetValue(Frm, "NUD_ReadData"), NumericUpDown)
                      Assert.Equal(3D, NUD.Maximum)
                      Assert.Equal("101|A001 2 100.00|A002 3 50.00", Shown(Frm))
@@ -117,9 +124,54 @@ Public Class ReadImportFormTest
         WithForm(Sub(Frm, StrFolder)
                      Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.dat")
                      IO.File.WriteAllText(StrFile, String.Concat({"201A001 5  300", "201B001 1 8000", "202C001 2 1200"}.Select(Function(s) s.PadRight(64) & vbCrLf)))
-                     ReadWithMyLayout(Frm, StrFolder, True, StrFile)
+                     ReadWithMyLayout(Frm, StrFolder, True, {StrFile})
                      Assert.Equal(2D, CType(GetValue(Frm, "NUD_ReadData"), NumericUpDown).Maximum)
                      Assert.Equal("201|A001 5 300.00|B001 1 8,000.00", Shown(Frm))
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CorrectedQuantityRecalculatesTheAmount()
+        WithForm(Sub(Frm, StrFolder)
+                     Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.csv")
+                     IO.File.WriteAllLines(StrFile, {"101,A001,2,100"})
+                     Dim IntQty, IntAmount As Integer
+                     ' 原価金額 = 数量 × 原価単価（端数処理、税の計算あり）。数量が変われば原価金額を計算し直す
+                     ReadWithMyLayout(Frm, StrFolder, False, {StrFile},
+                                      Sub(ClsKind, ClsItems)
+                                          Dim IntIndex As Func(Of Integer, Integer) = Function(i) ClsKind.Cls_TextBoxList.IndexOf(ClsKind.Cls_TextBox(ClsKind.Int_MeisaiTextIndexList(0, i)))
+                                          IntQty = ClsKind.Int_MeisaiTextIndexList(0, 7)
+                                          IntAmount = ClsKind.Int_MeisaiTextIndexList(0, 11)
+                                          ClsItems(IntIndex(7)).Int_AutoCalcSourceIndexNo = {IntIndex(11)}
+                                          With ClsItems(IntIndex(11))
+                                              .Bln_AutoCalc = True
+                                              .Bln_TaxCalc = True
+                                              .Bln_CheckHasuu = True
+                                              .Int_AutoCalcItemIndex = {IntIndex(7), IntIndex(9)}
+                                              .Int_AutoCalcItemFormulaNo = {NSD_D_DDI_ITEM_FormulaNo.Formula_Multiplication, NSD_D_DDI_ITEM_FormulaNo.Formula_Plus}
+                                          End With
+                                      End Sub)
+                     Dim ClsKindNow As NSD_DenpyouKindCtrlInfo = CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyouKindCtrlInfo)
+                     ClsKindNow.Cls_TextBox(IntQty).SetTextBox.Text = "5"
+                     Assert.Equal("500", ClsKindNow.Cls_TextBox(IntAmount).SetTextBox.Text)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AutomaticModeListsTheFilesAndReadsThem()
+        WithForm(Sub(Frm, StrFolder)
+                     IO.File.WriteAllLines(IO.Path.Combine(StrFolder, "a.csv"), {"101,A001,2,100"})
+                     IO.File.WriteAllLines(IO.Path.Combine(StrFolder, "b.csv"), {"102,B001,1,8000"})
+                     ReadWithMyLayout(Frm, StrFolder, False, {IO.Path.Combine(StrFolder, "a.csv")})
+                     With CType(GetValue(Frm, "Cls_NowSettingInfo"), NSD_DenpyouSettingFileInfo)
+                         .Int_DataFileStyle = NSD_DenpyouSettingFileInfo.NSD_DENPYOU_READ_DATA_FILE_STYLE.Style_Read_Auto_AnyFile
+                         .Str_AutoFileName = IO.Path.Combine(StrFolder, "*.csv")
+                     End With
+                     Mdl_NSDSystemCommonInformation.BlnPub_Command_Run = False
+                     Assert.Equal({"読込ファイルの選択"}, Answering(Frm, DialogResult.OK, Sub() Run(Frm, "DataRead", New Object() {Nothing})))
+                     Assert.Equal(2D, CType(GetValue(Frm, "NUD_ReadData"), NumericUpDown).Maximum)
+                     Assert.Equal("101|A001 2 100.00", Shown(Frm))
+                     Assert.True(CType(GetValue(Frm, "TSMI_MoveFile"), ToolStripMenuItem).Enabled)
                  End Sub)
     End Sub
 
@@ -128,7 +180,7 @@ Public Class ReadImportFormTest
         WithForm(Sub(Frm, StrFolder)
                      Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.csv")
                      IO.File.WriteAllLines(StrFile, {"101,A001,2,100"})
-                     ReadWithMyLayout(Frm, StrFolder, False, StrFile)
+                     ReadWithMyLayout(Frm, StrFolder, False, {StrFile})
                      Dim StrShown As List(Of String) = Answering(Frm, DialogResult.OK, Sub() Run(Frm, "WriteData"))
                      Assert.StartsWith("現在の使用ライセンスでは、取込機能は使えません。", Assert.Single(StrShown))
                      Assert.False(IO.File.Exists(IO.Path.Combine(StrFolder, "data", "Tbl_UriageDenpyou.txt")))
@@ -140,7 +192,7 @@ Public Class ReadImportFormTest
         WithForm(Sub(Frm, StrFolder)
                      Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.csv")
                      IO.File.WriteAllLines(StrFile, {"101,A001,2,100"})
-                     ReadWithMyLayout(Frm, StrFolder, False, StrFile)
+                     ReadWithMyLayout(Frm, StrFolder, False, {StrFile})
                      Mdl_ProgramRegKeyCheck.StrPub_PgCommandLineValue = {"BrineTix.exe", "/F:" & IO.Path.Combine(StrFolder, "mine.NDLF"), "/D:" & StrFile}
                      Mdl_ProgramRegKeyCheck.IntPub_PgCommandLineValueCount = 3
                      Dim StrShown As List(Of String) = Answering(Frm, DialogResult.OK, Sub() Run(Frm, "RunCommandLine"))
