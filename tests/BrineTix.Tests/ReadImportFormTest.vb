@@ -176,7 +176,7 @@ Public Class ReadImportFormTest
     End Sub
 
     <Fact>
-    Public Sub ImportIsRefusedInTheFreeTier()
+    Public Sub ImportAndRegistersAreRefusedInTheFreeTier()
         WithForm(Sub(Frm, StrFolder)
                      Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.csv")
                      IO.File.WriteAllLines(StrFile, {"101,A001,2,100"})
@@ -184,6 +184,9 @@ Public Class ReadImportFormTest
                      Dim StrShown As List(Of String) = Answering(Frm, DialogResult.OK, Sub() Run(Frm, "WriteData"))
                      Assert.StartsWith("現在の使用ライセンスでは、取込機能は使えません。", Assert.Single(StrShown))
                      Assert.False(IO.File.Exists(IO.Path.Combine(StrFolder, "data", "Tbl_UriageDenpyou.txt")))
+                     ' 伝票の台帳ボタン（取引先・商品などの登録画面）も同じ
+                     StrShown = Answering(Frm, DialogResult.OK, Sub() Run(Frm, "FromShow_Button_Click", New Button, EventArgs.Empty))
+                     Assert.StartsWith("現在の使用ライセンスでは、他の台帳登録機能は使えません。", Assert.Single(StrShown))
                  End Sub)
     End Sub
 

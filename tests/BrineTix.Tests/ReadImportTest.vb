@@ -55,4 +55,27 @@ Public Class ReadImportTest
         End Using
     End Sub
 
+    <Fact>
+    Public Sub FurnitureBranchListGivesThePickedBranch()
+        Dim StrFolder As String = NewFolder()
+        IO.File.WriteAllLines(IO.Path.Combine(StrFolder, "Tbl_CustomerKaguInfo.txt"), {
+            "1" & vbTab & "1" & vbTab & "NSDTbl_CustomerKaguInfo" & vbTab & "Str_EigyousyoCode=E01" & vbTab & "Str_EigyousyoName=本社",
+            "2" & vbTab & "1" & vbTab & "NSDTbl_CustomerKaguInfo" & vbTab & "Str_EigyousyoCode=E02" & vbTab & "Str_EigyousyoName=横浜営業所",
+            "3" & vbTab & "1" & vbTab & "NSDTbl_CustomerKaguInfo" & vbTab & "Str_EigyousyoCode=E01" & vbTab & "Str_EigyousyoName=本社"}, Text.Encoding.UTF8)
+        Mdl_Common.ClsPub_DataFile = New NSDDataFile(StrFolder)
+        Dim TxtName As New TextBox
+        Using TxtCode As New TextBox With {.Text = "E02"}, Dlg As New Dialog_KaguEigyousyoList
+            Dlg.KaguInfo = New Dialog_KaguEigyousyoList.NSD_Customer_Kagu_EigyousyoInfo
+            Dlg.CodeTextBox = New NSDCtrl.NSDTextBox With {.SetTextBox = TxtCode, .SetOtherTextBoxs = {TxtName}}
+            Dim IntPicked As Integer = -2
+            AddHandler Dlg.KaguEigyousyoListResult, Sub(sender, e) IntPicked = e
+            Dlg.Show()
+            Dlg.AcceptButton.PerformClick()
+            Assert.Equal({"E01", "E02"}, Dlg.KaguInfo.Cls_KaguTableInfo.Str_EigyousyoCodes)
+            Assert.Equal(1, IntPicked)
+            Assert.Equal("横浜営業所", Dlg.KaguInfo.Cls_KaguTableInfo.Str_EigyousyoNames(Dlg.SelectIndex))
+            Assert.Same(TxtName, Dlg.NameTextBox.SetTextBox)
+        End Using
+    End Sub
+
 End Class
