@@ -116,6 +116,11 @@ Public Class ReadImportFormTest
                      Assert.Equal("103|C001 4 1,200.00", Shown(Frm))
                      CType(GetValue(Frm, "Btn_DLeft"), Button).PerformClick()
                      Assert.Equal("102|B001 1 8,000.00", Shown(Frm))
+                     ' 次の未取込：取込済みの伝票（3番目）は飛ばして最初に戻る
+                     Dim ObjSlip3 As Object = CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyouKindCtrlInfo).Cls_ReadData(2)
+                     ObjSlip3.GetType().GetField("Bln_GetData").SetValue(ObjSlip3, True)
+                     Run(Frm, "Move_NextNotGetData")
+                     Assert.Equal("101|A001 2 100.00|A002 3 50.00", Shown(Frm))
                  End Sub)
     End Sub
 
