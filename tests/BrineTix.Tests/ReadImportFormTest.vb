@@ -42,6 +42,11 @@ Public Class ReadImportFormTest
                 Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Header, 7, 0, 3), Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai, 2, 3, 4),
                 Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai, 7, 7, 2), Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai, 9, 9, 5)}
             .Cls_Csv_Info.Cls_DenpyouData_SelectedItemInfo(0).DataCheck = True
+            If BlnVal_Recode Then
+                '固定長の数量・単価は0詰め：0を削る
+                .Cls_Csv_Info.Cls_DenpyouData_SelectedItemInfo(2).ZeroStyle = NSD_D_DDI_ITEM_ZERO_STYLE.Style_ZeroSuppress
+                .Cls_Csv_Info.Cls_DenpyouData_SelectedItemInfo(3).ZeroStyle = NSD_D_DDI_ITEM_ZERO_STYLE.Style_ZeroSuppress
+            End If
             If ClsVal_Change IsNot Nothing Then ClsVal_Change(ClsKind, .Cls_Csv_Info.Cls_DataChangeInfo.Cls_ItemList)
         End With
         Dim StrLayout As String = IO.Path.Combine(StrVal_Folder, "mine.NDLF")
@@ -125,10 +130,22 @@ Public Class ReadImportFormTest
     End Sub
 
     <Fact>
+    Public Sub SlipLongerThanTheFormIsSplitOnRequest()
+        WithForm(Sub(Frm, StrFolder)
+                     Dim StrFile As String = IO.Path.Combine(StrFolder, "long.csv")
+                     IO.File.WriteAllLines(StrFile, Enumerable.Range(1, 6).Select(Function(i) "101,A00" & i & ",1,100"))
+                     Dim StrShown As List(Of String) = Answering(Frm, DialogResult.No, Sub() ReadWithMyLayout(Frm, StrFolder, False, {StrFile}))
+                     Assert.StartsWith("データに明細行を超える伝票が 1 伝票存在します。", Assert.Single(StrShown))
+                     Assert.Equal(2D, CType(GetValue(Frm, "NUD_ReadData"), NumericUpDown).Maximum)
+                     Assert.Equal("101|A001 1 100.00|A002 1 100.00|A003 1 100.00|A004 1 100.00|A005 1 100.00", Shown(Frm))
+                 End Sub)
+    End Sub
+
+    <Fact>
     Public Sub FixedLengthFileOfTwoSlipsIsRead()
         WithForm(Sub(Frm, StrFolder)
                      Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.dat")
-                     IO.File.WriteAllText(StrFile, String.Concat({"201A001 5  300", "201B001 1 8000", "202C001 2 1200"}.Select(Function(s) s.PadRight(64) & vbCrLf)))
+                     IO.File.WriteAllText(StrFile, String.Concat({"201A0010500300", "201B0010108000", "202C0010201200"}.Select(Function(s) s.PadRight(64) & vbCrLf)))
                      ReadWithMyLayout(Frm, StrFolder, True, {StrFile})
                      Assert.Equal(2D, CType(GetValue(Frm, "NUD_ReadData"), NumericUpDown).Maximum)
                      Assert.Equal("201|A001 5 300.00|B001 1 8,000.00", Shown(Frm))
