@@ -74,7 +74,12 @@ Public Class ReadImportFormTest
                                           For Each ClsForm As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot Frm AndAlso f.Visible AndAlso f.Modal).ToList()
                                               Dim ClsText As Reflection.FieldInfo = ClsForm.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                                               StrShown.Add(If(ClsText Is Nothing, ClsForm.Text, CStr(ClsText.GetValue(ClsForm))))
-                                              ClsForm.DialogResult = IntVal_Answer
+                                              '読込ファイルの一覧・移動はその OK ボタンで（選んだファイルを返す・移す）
+                                              If IntVal_Answer = DialogResult.OK AndAlso TypeOf ClsForm Is Dialog_ReadFileList Then
+                                                  ClsForm.AcceptButton.PerformClick()
+                                              Else
+                                                  ClsForm.DialogResult = IntVal_Answer
+                                              End If
                                           Next
                                       End Sub
             ClsTimer.Start()
@@ -194,6 +199,22 @@ Public Class ReadImportFormTest
                      Assert.Equal(2D, CType(GetValue(Frm, "NUD_ReadData"), NumericUpDown).Maximum)
                      Assert.Equal("101|A001 2 100.00", Shown(Frm))
                      Assert.True(CType(GetValue(Frm, "TSMI_MoveFile"), ToolStripMenuItem).Enabled)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ReadFileIsMovedFromTheMenu()
+        WithForm(Sub(Frm, StrFolder)
+                     Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.csv")
+                     IO.File.WriteAllLines(StrFile, {"101,A001,2,100"})
+                     ReadWithMyLayout(Frm, StrFolder, False, {StrFile})
+                     Dim StrDone As String = IO.Path.Combine(StrFolder, "done")
+                     IO.Directory.CreateDirectory(StrDone)
+                     CType(GetValue(Frm, "Cls_NowSettingInfo"), NSD_DenpyouSettingFileInfo).Str_MoveFolderName = StrDone
+                     Assert.Equal({"読込ファイルの移動"}, Answering(Frm, DialogResult.OK, Sub() Run(Frm, "TSMI_MoveFile_Click", Nothing, EventArgs.Empty)))
+                     Assert.True(IO.File.Exists(IO.Path.Combine(StrDone, "slips.csv")))
+                     Assert.False(IO.File.Exists(StrFile))
+                     Assert.False(CType(GetValue(Frm, "TSMI_MoveFile"), ToolStripMenuItem).Enabled)
                  End Sub)
     End Sub
 
