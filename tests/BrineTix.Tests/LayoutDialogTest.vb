@@ -157,3 +157,42 @@ Public Class LayoutDialogTest
     End Sub
 
 End Class
+
+''' <summary>The settings list and the command-line settings of the Tool menu.</summary>
+Public Class SettingsDialogTest
+
+    <Fact>
+    Public Sub SettingList_MovedAndDeleted_TheStartSettingFollows()
+        Dim ClsList As New NSD_DenpyouSettingFileListInfo With {.IntCls_StartItemNo = 1,
+            .Cls_ItemList = {New NSD_DenpyouSettingFileInfo With {.Str_Name = "A", .Str_SettingInfoFileName = "a.NDLF"},
+                             New NSD_DenpyouSettingFileInfo With {.Str_Name = "B", .Str_SettingInfoFileName = "b.NDLF"},
+                             New NSD_DenpyouSettingFileInfo With {.Str_Name = "C", .Str_SettingInfoFileName = "c.NDLF"}}}
+        Using DlgList As New BrineTix.Dialog_SettingFileList With {.SettingFileList = ClsList}
+            DlgList.Show()
+            Dim LstNames As ListBox = DlgList.Controls.OfType(Of ListBox).Single
+            Dim BtnOf = Function(StrText As String) DlgList.Controls.OfType(Of Button).First(Function(b) b.Text = StrText)
+            LstNames.SelectedIndex = 1
+            BtnOf("↑").PerformClick()
+            LstNames.SelectedIndex = 2
+            BtnOf("削除").PerformClick()
+            With DlgList.SettingFileList
+                Assert.Equal({"B", "A"}, .Cls_ItemList.Select(Function(it) it.Str_Name))
+                Assert.Equal(0, .IntCls_StartItemNo)
+            End With
+            LstNames.SelectedIndex = 0
+            BtnOf("削除").PerformClick()
+            Assert.Equal(-1, DlgList.SettingFileList.IntCls_StartItemNo)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CommandLine_NamesTheLayoutDataAndPattern()
+        Using DlgBat As New BrineTix.Dialog_CommandLineBat With {.DataLayoutFileName = "/d/k.NDLF", .DataFile = "/d/u.csv"}
+            DlgBat.Show()
+            DlgBat.Controls.OfType(Of ComboBox).Single.SelectedIndex = 3
+            ' RunCommandLine reads /F: /D: and /P: (the pattern number from 0).
+            Assert.EndsWith("""/F:/d/k.NDLF"" ""/D:/d/u.csv"" /P:2", DlgBat.Controls.OfType(Of TextBox).Single(Function(t) t.ReadOnly).Text)
+        End Using
+    End Sub
+
+End Class
