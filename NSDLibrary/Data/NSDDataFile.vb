@@ -209,7 +209,7 @@ Partial Public Class NSDDataFile
     ''' 1レコード読込。見つかれば ObjRef_Data にレコード、IntRef_ChangeCount に変更回数を入れて True
     ''' </summary>
     Public Function Read_DataFile(ByRef ObjRef_Data As Object, ByRef IntRef_ChangeCount As Integer, ByVal IntVal_FileNo As Integer,
-                                  ByVal Int64Val_RecodeNo As Long, ByVal ObjVal_Option As Object) As Boolean
+                                  ByVal Int64Val_RecodeNo As Long, Optional ByVal ObjVal_Option As Object = Nothing) As Boolean
         Try
             For Each ClsRec As NSD_Record In ReadRecords(IntVal_FileNo)
                 If ClsRec.Int64_RecodeNo = Int64Val_RecodeNo Then

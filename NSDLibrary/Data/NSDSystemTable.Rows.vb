@@ -444,6 +444,8 @@ Partial Public Class NSDSystemTable
         Public Str_MakerCode As String
         Public Str_CalcStyle As String
         Public Str_TokuisakiNameECode As String
+        Public Date_Day01 As Date
+        Public Date_Day02 As Date
     End Class
     Public Class NSDTbl_Uriage_Meisai_Kashi_Info
         Inherits NSDTbl_Uriage_Meisai_Common_Info

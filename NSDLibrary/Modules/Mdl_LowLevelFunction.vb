@@ -40,6 +40,11 @@ Public Module Mdl_LowLevelFunction
         Return BlnVal_Default
     End Function
 
+    ''' <summary>The same as CBool2 (002 calls it under this name).</summary>
+    Public Function IsBool(ByVal ObjVal_Data As Object, ByVal BlnVal_Default As Boolean) As Boolean
+        Return CBool2(ObjVal_Data, BlnVal_Default)
+    End Function
+
     ''' <summary>A copy of the text (Nothing stays Nothing).</summary>
     Public Function CloneStringValue(ByVal StrVal_Data As String) As String
         If StrVal_Data Is Nothing Then Return Nothing

@@ -84,7 +84,14 @@ Namespace NSDClass
 
     End Class
 
-    Namespace NSDMacro
+    ''' <summary>
+    ''' 項目データのマクロ。マクロは1行1式で、上の行から順に計算する。
+    ''' 「$名前=式」は変数に代入、それ以外の行は式の値をその項目の値にする。
+    ''' 式は「&amp;」で文字列をつなぐ。項は "文字列"、$D1…（読込データの1列目…）、$名前（変数）、
+    ''' または数字と + - * / ( ) の計算式（変数を置き換えた後で計算する）。
+    ''' </summary>
+    Public Class NSDMacro
+        Implements IDisposable
 
         ''' <summary>マクロの変数（名前と値）</summary>
         Public Class NSDVariableInfo
@@ -92,7 +99,88 @@ Namespace NSDClass
             Public ObjCls_Value As Object
         End Class
 
-    End Namespace
+        ''' <summary>呼び出し元が持つ変数リスト（要素毎にNSDVariableInfoのリスト）</summary>
+        Public All_VariableList() As ArrayList
+        ''' <summary>呼び出し元が持つ文字列定数</summary>
+        Public All_VariableStartString() As String
+
+        Private ClsCls_Variables As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+        Private StrCls_SourceData() As String = New String() {}
+        Private StrCls_Value As String = ""
+
+        Public Sub ClearVariableList()
+            ClsCls_Variables.Clear()
+            StrCls_Value = ""
+        End Sub
+
+        ''' <summary>マクロを行に分ける（空行は除く）。読込データは$D1…で参照する。</summary>
+        Public Function GetMacros(ByVal StrVal_Macro As String, ByVal StrVal_SourceData() As String, ByVal StrVal_NewLine As String) As String()
+            StrCls_SourceData = If(StrVal_SourceData, New String() {})
+            Return StrVal_Macro.Split(New String() {StrVal_NewLine, vbLf}, StringSplitOptions.RemoveEmptyEntries).
+                Select(Function(s) s.Trim()).Where(Function(s) s.Length > 0).ToArray()
+        End Function
+
+        ''' <summary>1行を計算する（代入または値）</summary>
+        Public Sub Calc_UsedSelect(ByVal StrVal_Line As String)
+            Dim IntEq As Integer = StrVal_Line.IndexOf("="c)
+            If StrVal_Line.StartsWith("$") AndAlso IntEq > 1 AndAlso
+               Text.RegularExpressions.Regex.IsMatch(StrVal_Line.Substring(0, IntEq).Trim(), "^\$\w+$") Then
+                ClsCls_Variables(StrVal_Line.Substring(1, IntEq - 1).Trim()) = Evaluate(StrVal_Line.Substring(IntEq + 1))
+            Else
+                StrCls_Value = Evaluate(StrVal_Line)
+            End If
+        End Sub
+
+        Public Function GetValue() As String
+            Return StrCls_Value
+        End Function
+
+        Private Function Evaluate(ByVal StrVal_Expr As String) As String
+            Dim StrResult As New Text.StringBuilder
+            For Each StrTerm As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(StrVal_Expr, """[^""]*""|[^&]+")
+                Dim StrItem As String = StrTerm.Value.Trim()
+                If StrItem.Length = 0 Then Continue For
+                If StrItem.StartsWith("""") Then
+                    StrResult.Append(StrItem.Substring(1, StrItem.Length - 2))
+                    Continue For
+                End If
+                StrItem = Text.RegularExpressions.Regex.Replace(StrItem, "\$(\w+)", Function(m) VariableValue(m.Groups(1).Value))
+                If Text.RegularExpressions.Regex.IsMatch(StrItem, "^[\d\s\.\+\-\*/\(\),]+$") AndAlso Text.RegularExpressions.Regex.IsMatch(StrItem, "[\+\-\*/]") Then
+                    Try
+                        Using ClsTable As New DataTable
+                            StrItem = Convert.ToString(ClsTable.Compute(StrItem.Replace(",", ""), Nothing), Globalization.CultureInfo.InvariantCulture)
+                        End Using
+                    Catch ex As Exception
+                    End Try
+                End If
+                StrResult.Append(StrItem)
+            Next
+            Return StrResult.ToString()
+        End Function
+
+        Private Function VariableValue(ByVal StrVal_Name As String) As String
+            Dim IntCol As Integer
+            If StrVal_Name.StartsWith("D", StringComparison.OrdinalIgnoreCase) AndAlso Integer.TryParse(StrVal_Name.Substring(1), IntCol) Then
+                Return If(IntCol >= 1 AndAlso IntCol <= StrCls_SourceData.Length, StrCls_SourceData(IntCol - 1), "")
+            End If
+            If ClsCls_Variables.ContainsKey(StrVal_Name) Then Return ClsCls_Variables(StrVal_Name)
+            If All_VariableList IsNot Nothing Then
+                For Each ClsList As ArrayList In All_VariableList
+                    If ClsList Is Nothing Then Continue For
+                    For Each ClsVar As NSDVariableInfo In ClsList
+                        If String.Equals(ClsVar.StrCls_Name, "$" & StrVal_Name, StringComparison.OrdinalIgnoreCase) OrElse
+                           String.Equals(ClsVar.StrCls_Name, StrVal_Name, StringComparison.OrdinalIgnoreCase) Then Return Convert.ToString(ClsVar.ObjCls_Value)
+                    Next
+                Next
+            End If
+            Return ""
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            ClsCls_Variables.Clear()
+        End Sub
+
+    End Class
 
     ''' <summary>コンボボックスの項目：表示文字と値</summary>
     Public Class NSD_CommonItemDataInfo
