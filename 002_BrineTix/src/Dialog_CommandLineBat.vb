@@ -13,8 +13,8 @@ Public Class Dialog_CommandLineBat
     Private WithEvents Cmb_PrintPattern As New ComboBox
     Private Txt_CommandLine As New TextBox
     Private WithEvents Btn_SaveBat As New Button
-    Private WithEvents OK_Button As New Button
-    Private WithEvents Cancel_Button As New Button
+    Private OK_Button As New Button
+    Private Cancel_Button As New Button
 
     ''' <summary>データレイアウトファイル（/F:）</summary>
     Public Property DataLayoutFileName As String
@@ -42,35 +42,20 @@ Public Class Dialog_CommandLineBat
         Me.MaximizeBox = False : Me.MinimizeBox = False : Me.ShowInTaskbar = False
         Me.StartPosition = FormStartPosition.CenterParent
         Me.ClientSize = New Size(600, 210)
-        Dim IntTop As Integer = 12
-        For Each ObjLoc As Object() In New Object()() {New Object() {"データレイアウト", Txt_DataLayoutFileName, Btn_DataLayoutFileName}, _
-                New Object() {"伝票データ", Txt_DataFile, Btn_DataFile}, New Object() {"印刷パターン", Cmb_PrintPattern, Nothing}, _
-                New Object() {"コマンドライン", Txt_CommandLine, Nothing}}
-            Dim LblLoc As New Label With {.Text = CStr(ObjLoc(0))}
-            LblLoc.SetBounds(12, IntTop + 3, 100, 16)
-            CType(ObjLoc(1), Control).SetBounds(116, IntTop, If(ObjLoc(2) Is Nothing, 472, 412), 24)
-            Me.Controls.AddRange(New Control() {LblLoc, CType(ObjLoc(1), Control)})
-            If ObjLoc(2) IsNot Nothing Then
-                CType(ObjLoc(2), Button).Text = "参照..."
-                CType(ObjLoc(2), Button).SetBounds(532, IntTop - 1, 56, 24)
-                Me.Controls.Add(CType(ObjLoc(2), Button))
-            End If
-            IntTop += 32
-        Next
+        AddCaptionedRows(Me, 12, 12, 588, New Object() {"データレイアウト", Txt_DataLayoutFileName, Btn_DataLayoutFileName}, _
+                         New Object() {"伝票データ", Txt_DataFile, Btn_DataFile}, New Object() {"印刷パターン", Cmb_PrintPattern, Nothing}, _
+                         New Object() {"コマンドライン", Txt_CommandLine, Nothing})
         Txt_CommandLine.Multiline = True
         Txt_CommandLine.ReadOnly = True
         Txt_CommandLine.Height = 44
         Cmb_PrintPattern.DropDownStyle = ComboBoxStyle.DropDownList
         Cmb_PrintPattern.Items.Add("指定しない")
-        Using ClsPattern As New NSDClass.NSD_PrinterInfo.NSD_PrinterLayoutStdInfo
-            For IntLoop As Integer = 0 To 10
-                Cmb_PrintPattern.Items.Add(ClsPattern.GetStdPattenName(IntLoop))
-            Next
-        End Using
+        AddStdPatternNames(Cmb_PrintPattern)
         Cmb_PrintPattern.SelectedIndex = 0
         Btn_SaveBat.Text = "バッチファイルに保存..." : Btn_SaveBat.SetBounds(12, 174, 180, 26)
         OK_Button.Text = "OK" : OK_Button.SetBounds(412, 174, 84, 26)
         Cancel_Button.Text = "キャンセル" : Cancel_Button.SetBounds(504, 174, 84, 26)
+        OK_Button.DialogResult = DialogResult.OK : Cancel_Button.DialogResult = DialogResult.Cancel
         Me.AcceptButton = OK_Button : Me.CancelButton = Cancel_Button
         Me.Controls.AddRange(New Control() {Btn_SaveBat, OK_Button, Cancel_Button})
     End Sub
@@ -111,16 +96,6 @@ Public Class Dialog_CommandLineBat
                 NSDMsgBox("バッチファイルを保存できませんでした。" & vbNewLine & ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.None, MessageBoxDefaultButton.Button1, Me)
             End Try
         End Using
-    End Sub
-
-    Private Sub OK_Button_Click(sender As Object, e As EventArgs) Handles OK_Button.Click
-        Me.DialogResult = DialogResult.OK
-        Me.Close()
-    End Sub
-
-    Private Sub Cancel_Button_Click(sender As Object, e As EventArgs) Handles Cancel_Button.Click
-        Me.DialogResult = DialogResult.Cancel
-        Me.Close()
     End Sub
 
 End Class

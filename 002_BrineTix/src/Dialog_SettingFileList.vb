@@ -24,7 +24,7 @@ Public Class Dialog_SettingFileList
     Private WithEvents Cmb_PrintPattern As New ComboBox
     Private WithEvents Chk_Start As New CheckBox
     Private WithEvents OK_Button As New Button
-    Private WithEvents Cancel_Button As New Button
+    Private Cancel_Button As New Button
 
     Private Cls_List As New List(Of NSD_DenpyoDataInfo.NSD_DenpyouSettingFileInfo)
     Private IntCls_StartItemNo As Integer = -1
@@ -64,37 +64,22 @@ Public Class Dialog_SettingFileList
         Btn_Add.Text = "追加" : Btn_Delete.Text = "削除" : Btn_Up.Text = "↑" : Btn_Down.Text = "↓"
         GB_Item.Text = "選択した設定"
         GB_Item.SetBounds(222, 6, 486, 250)
-        Dim IntTop As Integer = 22
-        For Each ObjLoc As Object() In New Object()() {New Object() {"設定名", Txt_Name, Nothing}, _
-                New Object() {"データレイアウト", Txt_LayoutFile, Btn_LayoutFile}, New Object() {"読込方法", Cmb_DataFileStyle, Nothing}, _
-                New Object() {"自動読込ファイル", Txt_AutoFile, Btn_AutoFile}, New Object() {"読込後の移動先", Txt_MoveFolder, Btn_MoveFolder}, _
-                New Object() {"印刷パターン", Cmb_PrintPattern, Nothing}}
-            Dim LblLoc As New Label With {.Text = CStr(ObjLoc(0))}
-            LblLoc.SetBounds(10, IntTop + 3, 110, 16)
-            CType(ObjLoc(1), Control).SetBounds(124, IntTop, If(ObjLoc(2) Is Nothing, 350, 300), 24)
-            GB_Item.Controls.AddRange(New Control() {LblLoc, CType(ObjLoc(1), Control)})
-            If ObjLoc(2) IsNot Nothing Then
-                CType(ObjLoc(2), Button).Text = "参照..."
-                CType(ObjLoc(2), Button).SetBounds(428, IntTop - 1, 48, 24)
-                GB_Item.Controls.Add(CType(ObjLoc(2), Button))
-            End If
-            IntTop += 32
-        Next
+        AddCaptionedRows(GB_Item, 10, 22, 476, New Object() {"設定名", Txt_Name, Nothing}, _
+                         New Object() {"データレイアウト", Txt_LayoutFile, Btn_LayoutFile}, New Object() {"読込方法", Cmb_DataFileStyle, Nothing}, _
+                         New Object() {"自動読込ファイル", Txt_AutoFile, Btn_AutoFile}, New Object() {"読込後の移動先", Txt_MoveFolder, Btn_MoveFolder}, _
+                         New Object() {"印刷パターン", Cmb_PrintPattern, Nothing})
         Chk_Start.Text = "起動時にこの設定を選ぶ"
-        Chk_Start.SetBounds(124, IntTop, 300, 20)
+        Chk_Start.SetBounds(124, 214, 300, 20)
         GB_Item.Controls.Add(Chk_Start)
         Cmb_DataFileStyle.DropDownStyle = ComboBoxStyle.DropDownList
         ' NSD_DENPYOU_READ_DATA_FILE_STYLE の順
         Cmb_DataFileStyle.Items.AddRange(New Object() {"１ファイルを選んで読込", "複数ファイルを選んで読込", "自動読込ファイルをすべて読込"})
         Cmb_PrintPattern.DropDownStyle = ComboBoxStyle.DropDownList
         ' The main form's print-pattern combo holds patterns 0 to 10.
-        Using ClsPattern As New NSDClass.NSD_PrinterInfo.NSD_PrinterLayoutStdInfo
-            For IntLoop As Integer = 0 To 10
-                Cmb_PrintPattern.Items.Add(ClsPattern.GetStdPattenName(IntLoop))
-            Next
-        End Using
+        AddStdPatternNames(Cmb_PrintPattern)
         OK_Button.Text = "OK" : OK_Button.SetBounds(532, 262, 84, 26)
         Cancel_Button.Text = "キャンセル" : Cancel_Button.SetBounds(624, 262, 84, 26)
+        Cancel_Button.DialogResult = DialogResult.Cancel
         Me.CancelButton = Cancel_Button
         Me.Controls.AddRange(New Control() {LB_List, Btn_Add, Btn_Delete, Btn_Up, Btn_Down, GB_Item, OK_Button, Cancel_Button})
     End Sub
@@ -238,12 +223,6 @@ Public Class Dialog_SettingFileList
             End If
         Next
         Me.DialogResult = DialogResult.OK
-        Me.Close()
-    End Sub
-
-    Private Sub Cancel_Button_Click(sender As Object, e As EventArgs) Handles Cancel_Button.Click
-        Me.DialogResult = DialogResult.Cancel
-        Me.Close()
     End Sub
 
 End Class
