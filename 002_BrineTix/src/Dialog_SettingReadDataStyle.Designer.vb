@@ -82,7 +82,7 @@ Partial Class Dialog_SettingReadDataStyle
         GB_Customer = NewCtrl(New GroupBox, "GB_Customer", "顧客", TabPage9, 12, 44, 420, 100)
         Lbl_CustomerGroupNo = NewCtrl(New Label, "Lbl_CustomerGroupNo", "顧客グループ", GB_Customer, 10, 27, 96, 16)
         Txt_CustomerGroupNo = NewCtrl(New TextBox, "Txt_CustomerGroupNo", Nothing, GB_Customer, 110, 24, 56, -1)
-        Btn_CustomerGroupNo_Help = NewCtrl(New Button, "Btn_CustomerGroupNo_Help", "…", GB_Customer, 168, 23, 26, 23)
+        Btn_CustomerGroupNo_Help = NewCtrl(New Button, "Btn_CustomerGroupNo_Help", Nothing, GB_Customer, 168, 23, 26, 23)
         Lbl_CustomerGroupNo_Help = NewCtrl(New Label, "Lbl_CustomerGroupNo_Help", Nothing, GB_Customer, 198, 27, 150, 16)
         Btn_CustomerGroupNo_Write = NewCtrl(New Button, "Btn_CustomerGroupNo_Write", "登録", GB_Customer, 352, 23, 58, 23)
         Lbl_CustomerPriorityNo = NewCtrl(New Label, "Lbl_CustomerPriorityNo", "顧客名", GB_Customer, 10, 63, 96, 16)
