@@ -26,7 +26,7 @@ Partial Public Class SFrm_UriageGetMain
 
             'PG起動許可の取得
             If Fnc_IsRunDebug() Then
-                End
+                Environment.Exit(0)
             End If
 
             Call SetSplashMessage("プログラムの初期データを読み込み中。")
