@@ -11,7 +11,7 @@ Partial Public Class ReadImportFormTest
                      PrinterStandIn.PngPrintController.OutFolder = IO.Path.Combine(StrFolder, "PrintOut")
                      Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.csv")
                      IO.File.WriteAllLines(StrFile, {"101,A001,2,100", "101,A002,3,50", "102,B001,1,8000"})
-                     ReadWithMyLayout(Frm, StrFolder, False, StrFile)
+                     ReadWithMyLayout(Frm, StrFolder, False, {StrFile})
                      Run(Frm, "Btn_Print_Click_Sub")
                      Dim StrPages() As String = IO.Directory.GetFiles(PrinterStandIn.PngPrintController.OutFolder, "*.png")
                      Assert.Equal(2, StrPages.Length)
