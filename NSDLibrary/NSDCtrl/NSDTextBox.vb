@@ -54,8 +54,6 @@ Namespace NSDCtrl
         Public Event Event_TextPreviewKeyDown(ByVal sender As Object, ByVal e As PreviewKeyDownEventArgs)
         ''' <summary>SetDialogForm を閉じた後</summary>
         Public Event Event_SubFormClose(ByVal sender As Object)
-        ''' <summary>一覧（HelpStyle = Style_HelpList）を求められたが SetDialogForm が無い時。呼出し元が連動テーブルの一覧を開く。</summary>
-        Public Event Event_HelpListShow(ByVal sender As Object)
 
         Private Txt_Main As TextBox
         Private Btn_Help As Button
@@ -267,15 +265,11 @@ Namespace NSDCtrl
         ''' <summary>
         ''' SetDialogForm を開く。カレンダーは今の日付を選んで開き、選ばれた日付を書く（選ばずに閉じた時、
         ''' LostFocusDataChange なら消す）。他のフォームには Caller としてこのテキストボックスを渡す。
-        ''' SetDialogForm が無く一覧の指定なら Event_HelpListShow を起こす。
         ''' </summary>
         Public Sub ShowDialogForm()
             Dim Frm As Form = SetDialogForm
             If Txt_Main Is Nothing OrElse (Btn_Help IsNot Nothing AndAlso Not Btn_Help.Enabled) Then Exit Sub
-            If Frm Is Nothing Then
-                If HelpStyle = NSD_TEXT_HELP_STYLE.Style_HelpList Then RaiseEvent Event_HelpListShow(Me)
-                Exit Sub
-            End If
+            If Frm Is Nothing Then Exit Sub
             Dim Owner As Form = Txt_Main.FindForm
             If TypeOf Frm Is Dialog_Calender Then
                 Dim Cal As Dialog_Calender = CType(Frm, Dialog_Calender)

@@ -163,20 +163,6 @@ Public Class CtrlTest
     End Sub
 
     <Fact>
-    Public Sub HelpKeyAsksForTheListWhenNoFormIsGiven()
-        Using Box As NSDTextBox = NewBox(NSDTextBox.INPUT_STRING.ALL)
-            Box.HelpOnKey = Keys.F4
-            Box.HelpStyle = NSDTextBox.NSD_TEXT_HELP_STYLE.Style_HelpList
-            Dim Asked As Object = Nothing
-            AddHandler Box.Event_HelpListShow, Sub(s) Asked = s
-            Raise(Box.SetTextBox, "OnKeyDown", New KeyEventArgs(Keys.F5))
-            Assert.Null(Asked)
-            Raise(Box.SetTextBox, "OnKeyDown", New KeyEventArgs(Keys.F4))
-            Assert.Same(Box, Asked)
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub DisplaySizeScalesTheFormButNotThePeculiarTypes()
         Using Frm As New Form With {.ClientSize = New Size(200, 100)}, State As New NSD_ControlStateInfo
             Dim Btn As New Button With {.Bounds = New Rectangle(10, 10, 100, 20), .Font = New Font(FontFamily.GenericSansSerif, 10)}
