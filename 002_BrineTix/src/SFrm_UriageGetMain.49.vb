@@ -5,10 +5,11 @@ Partial Public Class SFrm_UriageGetMain
 
     '********************************************************************************
     '機能：新規（画面を空にして入力を始める）
-    '引数：BlnVal_Msg 確認してから行う（メニュー・キー）, BlnVal_Clear 伝票の入力欄を空にする,
+    '引数：BlnVal_Msg 確認してから行う（メニュー・キー）, BlnVal_FixData 空にした後に決まった値（行番号）を入れる,
     '      BlnVal_ClearReadData 読込済みの伝票一覧も捨てる
+    '備考：読込済みの伝票を表示する前にも呼ばれ（コントロールの初期化）、前の伝票の明細行を残さない
     '********************************************************************************
-    Private Sub Btn_New_Click_Sub(ByVal BlnVal_Msg As Boolean, ByVal BlnVal_Clear As Boolean, ByVal BlnVal_ClearReadData As Boolean)
+    Private Sub Btn_New_Click_Sub(ByVal BlnVal_Msg As Boolean, ByVal BlnVal_FixData As Boolean, ByVal BlnVal_ClearReadData As Boolean)
         If BlnCls_NewClick Then Exit Sub
         BlnCls_NewClick = True
         Try
@@ -20,16 +21,14 @@ Partial Public Class SFrm_UriageGetMain
             Dim ClsLoc_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo = Cls_NowDenpyouKind
             If ClsLoc_DKind Is Nothing Then Exit Try
 
-            If BlnVal_Clear Then
-                ' Emptying the boxes is not an edit: the formulas and the kind rules stay still.
-                BlnCls_ReadDispData = True
-                Try
-                    ClearAllDenpyouCtrl(ClsLoc_DKind, -1)
-                Finally
-                    BlnCls_ReadDispData = False
-                End Try
-                SetFixData(ClsLoc_DKind, -1, False, False)
-            End If
+            ' Emptying the boxes is not an edit: the formulas and the kind rules stay still.
+            BlnCls_ReadDispData = True
+            Try
+                ClearAllDenpyouCtrl(ClsLoc_DKind, -1)
+            Finally
+                BlnCls_ReadDispData = False
+            End Try
+            If BlnVal_FixData Then SetFixData(ClsLoc_DKind, -1, False, False)
 
             IntCls64_ReadDataID = 0
             BlnCls_EditLock = False
@@ -107,11 +106,18 @@ Partial Public Class SFrm_UriageGetMain
             End If
             For IntRow As Integer = IntFrom To IntTo
                 If BlnVal_Clear Then ClearAllDenpyouCtrl(ClsRef_DKind, IntRow)
-                ' The row's line-number box (SetGyouNoText) carries the row's number.
+                ' The line-number box (SetGyouNoText) of a row that holds data carries the row's number; an empty
+                ' row stays empty, since WriteData_Check counts a row with any text as a detail line.
                 Dim ClsLoc_GyouNo As NSDTextBox = ClsRef_DKind.Cls_MeisaiInfo(IntRow).Cls_GyouNoText
                 If ClsLoc_GyouNo Is Nothing Then Continue For
                 If BlnVal_EmptyOnly AndAlso Not String.IsNullOrEmpty(ClsLoc_GyouNo.SetTextBox.Text) Then Continue For
-                ClsLoc_GyouNo.SetTextBox.Text = (IntRow + 1).ToString
+                Dim BlnLoc_Data As Boolean = False
+                For IntIndex As Integer = ClsRef_DKind.Cls_MeisaiInfo(IntRow).IntCls_StartIndex To ClsRef_DKind.Cls_MeisaiInfo(IntRow).IntCls_EndIndex
+                    Dim ClsLoc_Text As NSDTextBox = ClsRef_DKind.Cls_TextBox(IntIndex)
+                    If ClsLoc_Text IsNot ClsLoc_GyouNo AndAlso ClsLoc_Text IsNot Nothing AndAlso ClsLoc_Text.SetTextBox IsNot Nothing AndAlso
+                       Not String.IsNullOrEmpty(ClsLoc_Text.SetTextBox.Text) Then BlnLoc_Data = True
+                Next
+                ClsLoc_GyouNo.SetTextBox.Text = If(BlnLoc_Data, (IntRow + 1).ToString, Nothing)
             Next
         Catch ex As Exception
         End Try

@@ -54,7 +54,7 @@ namespace TblWrite
         /// <summary>項目1つの入力の決まり</summary>
         public class NSDTableItemInputInfo_Entry
         {
-            /// <summary>列挙の名前(Txt_XXX)</summary>
+            /// <summary>項目名(必須入力などのメッセージに出る。名前の無い項目は列挙の名前 Txt_XXX)</summary>
             public string Str_Name;
             public NSD_INPUT_CONTROL_KIND Int_ControlKind;
             public bool Txt_ReadOnly;
@@ -109,6 +109,12 @@ namespace TblWrite
         private const int Tbl_CustomerCommonInfo = 3, Tbl_GoodsCommonInfo = 14, Tbl_CustomerGroup = 28, Tbl_UriageDenpyou = 37, Tbl_UriageMeisai = 38;
 
         private static readonly string[] StrCst_Kinds = { "Hyakaten01", "Hyakaten02", "Kagu", "Kashi", "Gyousai", "TypeC", "TypeE", "Sports", "Turnaround" };
+
+        private static readonly Dictionary<string, string> StrCst_Captions = new Dictionary<string, string>
+        {
+            { "Txt_JisyaDenpyouNo", "自社伝票番号" }, { "Txt_CustomerLinkNo", "得意先コード" }, { "Txt_CustomerName", "得意先名" }, { "Txt_DenpyouDay", "伝票日付" }, { "Txt_SeikyuDay", "請求日" },
+            { "Txt_Goods_LinkNo", "商品コード" }, { "Txt_HinName", "品名" }, { "Txt_Suu", "数量" }, { "Txt_GenkaTanka", "原価単価" }, { "Txt_GenkaKin", "原価金額" }, { "Txt_BaikaTanka", "売価単価" }, { "Txt_BaikaKin", "売価金額" }
+        };
 
         private readonly Dictionary<long, NSDTableItemInputInfo> ClsCls_InputInfo = new Dictionary<long, NSDTableItemInputInfo>();
         private readonly Dictionary<int, int> ClsCls_NowLayout = new Dictionary<int, int>();
@@ -166,9 +172,11 @@ namespace TblWrite
                 Int_HeaderMeisaiStyle = tableNo == Tbl_UriageMeisai ? 1 : 0,
             };
             if (name.EndsWith("Day")) fieldInfo.Txt_InputString = 2;
-            else if (name.EndsWith("Suu") || name.Contains("Irisuu") || name.Contains("Tanka") || name.EndsWith("Kin")) fieldInfo.Txt_InputString = 1;
+            else if (name.EndsWith("Suu") || name.Contains("Irisuu") || name.Contains("Tanka") || name.EndsWith("Kin") || name.Contains("Total") || name.StartsWith("Txt_Tax") && name != "Txt_TaxKind" || name.StartsWith("Txt_TeiseiTax")) fieldInfo.Txt_InputString = 1;
+            // 伝票日付は必須(取込・書込の前に WriteData_Check が確かめる)
+            if (name == "Txt_DenpyouDay") fieldInfo.Int_NecessaryInput = NSD_NecessaryInput_Style.Style_ON;
             if (name == "Txt_Goods_LinkNo") fieldInfo.Int_LinkTableNo = Tbl_GoodsCommonInfo;
-            else if (name == "Txt_TorihikisakiCode") fieldInfo.Int_LinkTableNo = Tbl_CustomerCommonInfo;
+            else if (name == "Txt_CustomerLinkNo") fieldInfo.Int_LinkTableNo = Tbl_CustomerCommonInfo;
             else if (name == "Txt_GroupNo") fieldInfo.Int_LinkTableNo = Tbl_CustomerGroup;
             if (fieldInfo.Int_LinkTableNo >= 0)
             {
@@ -211,7 +219,8 @@ namespace TblWrite
                 NSD_PG_TableFieldInfo field = null;
                 GetTableFieldName(tableNo, i, ref field, layout);
                 string name = field.Str_Name;
-                var entry = new NSDTableItemInputInfo_Entry { Str_Name = field.Str_Name, Int_ControlKind = field.Int_ControlKind, Int_Specially_InputStyle = field.Int_Specially_InputStyle, Txt_InputString = field.Txt_InputString };
+                string caption;
+                var entry = new NSDTableItemInputInfo_Entry { Str_Name = StrCst_Captions.TryGetValue(name, out caption) ? caption : name, Int_ControlKind = field.Int_ControlKind, Int_NecessaryInput = field.Int_NecessaryInput, Int_Specially_InputStyle = field.Int_Specially_InputStyle, Txt_InputString = field.Txt_InputString };
                 // リンクのIDと入力更新日時は表示しない、行Noは入力しない
                 entry.Bln_InputPgVisible = !name.EndsWith("LinkNo") && !name.EndsWith("DataInputLastDay");
                 entry.Txt_ReadOnly = !entry.Bln_InputPgVisible || name == "Txt_GyouNo";

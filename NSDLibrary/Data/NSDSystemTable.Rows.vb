@@ -42,7 +42,13 @@ Partial Public Class NSDSystemTable
         Public Str_TaxKind As String
         Public Date_DataInputLastDay As Date
     End Class
+    ''' <summary>商品の種類毎の台帳の共通部分: 商品コードと共通情報のレコード番号(002 の商品の照合)</summary>
+    Public MustInherit Class NSDTbl_GoodsKindInfo
+        Public Str_No As String
+        Public Int64_LinkDataParentID As Long
+    End Class
     Public Class NSDTbl_GoodsHyakaten1Info
+        Inherits NSDTbl_GoodsKindInfo
         Public Str_DGetCode As String
         Public Str_A As String
         Public Str_Hikiai As String
@@ -51,6 +57,7 @@ Partial Public Class NSDSystemTable
         Public Str_Unit As String
     End Class
     Public Class NSDTbl_GoodsHyakaten02Info
+        Inherits NSDTbl_GoodsKindInfo
         Public Str_DGetCode As String
         Public Str_Check As String
         Public Str_HinName As String
@@ -59,6 +66,7 @@ Partial Public Class NSDSystemTable
         Public Str_Unit As String
     End Class
     Public Class NSDTbl_GoodsKaguInfo
+        Inherits NSDTbl_GoodsKindInfo
         Public Str_DGetCode As String
         Public Str_HinName As String
         Public Str_Kikaku As String
@@ -66,6 +74,7 @@ Partial Public Class NSDSystemTable
         Public Str_Reference As String
     End Class
     Public Class NSDTbl_GoodsKashiInfo
+        Inherits NSDTbl_GoodsKindInfo
         Public Str_DGetCode As String
         Public Str_CommonCode As String
         Public Str_Content1 As String
@@ -75,18 +84,21 @@ Partial Public Class NSDSystemTable
         Public Str_Reference As String
     End Class
     Public Class NSDTbl_GoodsGyousaiInfo
+        Inherits NSDTbl_GoodsKindInfo
         Public Str_DGetCode As String
         Public Str_HinName As String
         Public Str_MisaiBikou As String
         Public Str_Reference As String
     End Class
     Public Class NSDTbl_GoodsTypeCInfo
+        Inherits NSDTbl_GoodsKindInfo
         Public Str_DGetCode As String
         Public Str_HinName As String
         Public Str_MeisaiBikou As String
         Public Str_Reference As String
     End Class
     Public Class NSDTbl_GoodsTypeEInfo
+        Inherits NSDTbl_GoodsKindInfo
         Public Str_DGetCode As String
         Public Str_Code As String
         Public Str_HinName As String
@@ -95,6 +107,7 @@ Partial Public Class NSDSystemTable
         Public Str_MeisaiTekiyou As String
     End Class
     Public Class NSDTbl_GoodsSportsInfo
+        Inherits NSDTbl_GoodsKindInfo
         Public Str_DGetCode As String
         Public Str_HinName As String
         Public Str_Hinban As String
@@ -108,6 +121,7 @@ Partial Public Class NSDSystemTable
         Public Str_Tani As String
     End Class
     Public Class NSDTbl_GoodsTurnaroundInfo
+        Inherits NSDTbl_GoodsKindInfo
         Public Str_DGetCode As String
         Public Str_Color As String
         Public Str_HinName As String
@@ -118,12 +132,16 @@ Partial Public Class NSDSystemTable
         Public Str_Tani As String
     End Class
     Public Class NSDTbl_GoodsYamatoInfo
+        Inherits NSDTbl_GoodsKindInfo
     End Class
     Public Class NSDTbl_GoodsSagawaInfo
+        Inherits NSDTbl_GoodsKindInfo
     End Class
     Public Class NSDTbl_GoodsSeinouInfo
+        Inherits NSDTbl_GoodsKindInfo
     End Class
     Public Class NSDTbl_GoodsYubinInfo
+        Inherits NSDTbl_GoodsKindInfo
     End Class
     Public Class NSDTbl_CustomerCommonInfo
         Public Function Clone() As NSDTbl_CustomerCommonInfo
@@ -365,6 +383,9 @@ Partial Public Class NSDSystemTable
         Public Str_Meisai_Field_A As String
         Public Str_Field_B As String
         Public Str_Field_C As String
+        Public Str_UriDate, Str_TotalNouhinSuu, Str_TeiseiTotalNouhinSuu, Str_TaxGenka, Str_TeiseiTaxGenka, Str_TaxBaika, Str_TeiseiTaxBaika As String
+        Public Str_TaxGenkaKin1, Str_TaxGenkaKin2, Str_TaxGenkaKin3, Str_TaxBaikaKin1, Str_TaxBaikaKin2, Str_TaxBaikaKin3 As String
+        Public Date_DenpyouMDDay As Date
     End Class
     Public Class NSDTbl_Uriage_Meisai_Hyakaten01_Info
         Inherits NSDTbl_Uriage_Meisai_Common_Info
@@ -372,6 +393,8 @@ Partial Public Class NSDSystemTable
         Public Str_Field_D As String
         Public Str_Unit As String
         Public Str_Hikiai As String
+        Public Str_HatyuSuu, Str_TeiseiSuu, Str_TeiseiGenkaKin, Str_TeiseiBaikaKin As String
+        Public Str_TantoName, Str_GvNum, Str_TagNo, Str_SezMM, Str_CCName, Str_Gift, Str_Amti, Str_Sopr As String
     End Class
     Public Class NSDTbl_Uriage_Header_Hyakaten02_Info
         Inherits NSDTbl_UriageCommonHeader

@@ -106,17 +106,20 @@ Partial Public Class NSDSystemTable
             ClsMeisais.Add(ClsTable.GetNewTableData(TableNo.Tbl_UriageMeisai, IntKind))
         Next
         Dim StrNo()() As String = {New String() {"Str_No"}, New String() {"Str_Name"}}
+        '取引先の 6 は取込コード(002 の Connect_Customer、2～5 は使われないのでコード)
         Dim ClsDefs As New List(Of Object())
         '取引先・商品の種類毎の台帳(共通情報の Int64_LinkDataID から引く)
         For IntTable As TableNo = TableNo.Tbl_CustomerHyakaten1Info To TableNo.Tbl_GoodsYubinInfo
             If IntTable = TableNo.Tbl_GoodsCommonInfo Then Continue For
             Dim StrName As String = IntTable.ToString().Substring(4)
             Dim ClsType As Type = GetType(NSDSystemTable).GetNestedType("NSDTbl_" & StrName, Reflection.BindingFlags.Public Or Reflection.BindingFlags.IgnoreCase)
-            ClsDefs.Add(New Object() {IntTable, If(StrName.StartsWith("Customer"), "取引先台帳(", "商品台帳(") & StrName & ")", Activator.CreateInstance(ClsType), New String()() {}})
+            '百貨店01の商品は 1:品名 2:A欄 5:取込コードで照合する(002 の Connect_Goods、他の索引はコード)
+            Dim StrIndex()() As String = If(IntTable = TableNo.Tbl_GoodsHyakaten1Info, {StrNo(0), New String() {"Str_HinName"}, New String() {"Str_A"}, StrNo(0), StrNo(0), New String() {"Str_DGetCode"}}, New String()() {})
+            ClsDefs.Add(New Object() {IntTable, If(StrName.StartsWith("Customer"), "取引先台帳(", "商品台帳(") & StrName & ")", Activator.CreateInstance(ClsType), StrIndex})
         Next
         Return ClsDefs.Concat(New Object()() {
             New Object() {TableNo.Tbl_ServerKanri, "自社台帳", New NSDMyCompany_Info.NSDMyInfo_MyName, New String()() {}},
-            New Object() {TableNo.Tbl_CustomerCommonInfo, "取引先台帳", New NSDTbl_CustomerCommonInfo, StrNo},
+            New Object() {TableNo.Tbl_CustomerCommonInfo, "取引先台帳", New NSDTbl_CustomerCommonInfo, New String()() {StrNo(0), StrNo(1), StrNo(0), StrNo(0), StrNo(0), StrNo(0), New String() {"Str_DataTrikomiCode"}}},
             New Object() {TableNo.Tbl_GoodsCommonInfo, "商品台帳", New NSDTbl_GoodsCommonInfo, StrNo},
             New Object() {TableNo.Tbl_CustomerGroup, "取引先グループ台帳", New NSDCustomerGroup_Info.NSDCustomerGroupItem_Info, New String()() {New String() {"Int_GroupNo"}}},
             New Object() {TableNo.Tbl_UriageDenpyou, "売上伝票", ClsHeaders.ToArray(), New String()() {

@@ -10,7 +10,7 @@ Partial Public Class ReadImportFormTest
         WithForm(Sub(Frm, StrFolder)
                      PrinterStandIn.PngPrintController.OutFolder = IO.Path.Combine(StrFolder, "PrintOut")
                      Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.csv")
-                     IO.File.WriteAllLines(StrFile, {"101,A001,2,100", "101,A002,3,50", "102,B001,1,8000"})
+                     IO.File.WriteAllLines(StrFile, {"101,A001,2,100,2026/12/15", "101,A002,3,50,2026/12/15", "102,B001,1,8000,2026/12/15"})
                      ReadWithMyLayout(Frm, StrFolder, False, {StrFile})
                      Run(Frm, "Btn_Print_Click_Sub")
                      Dim StrPages() As String = IO.Directory.GetFiles(PrinterStandIn.PngPrintController.OutFolder, "*.png")

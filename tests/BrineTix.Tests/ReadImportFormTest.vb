@@ -26,11 +26,11 @@ Public Class ReadImportFormTest
     End Function
 
     ''' <summary>
-    ''' 百貨店伝票の自分のレイアウト（伝票の構造から作り、伝票番号で区切る1行1明細：伝票番号、商品コード、数量、原価単価）を
+    ''' 百貨店伝票の自分のレイアウト（伝票の構造から作り、伝票番号で区切る1行1明細：伝票番号、商品コード、数量、原価単価、伝票日付）を
     ''' ファイルに書いて開き、データを読み込む（一括実行と同じくファイル選択の画面は出さない）。ClsVal_Change：構造の自動計算などを変える
     ''' </summary>
     Private Shared Sub ReadWithMyLayout(ByVal Frm As SFrm_UriageGetMain, ByVal StrVal_Folder As String, ByVal BlnVal_Recode As Boolean, ByVal StrVal_Files() As String,
-                                        Optional ByVal ClsVal_Change As Action(Of NSD_DenpyouKindCtrlInfo, NSD_DDI_DCI_Item()) = Nothing)
+                                        Optional ByVal ClsVal_Change As Action(Of NSD_DenpyouKindCtrlInfo, NSD_DDI_DCI_Item()) = Nothing, Optional ByVal IntVal_CodeItem As Integer = 2)
         Dim ClsKind As NSD_DenpyouKindCtrlInfo = CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyouKindCtrlInfo)
         Dim ClsLayout As NSD_Denpyo_ReadData_Info = CType(ClsKind.Cls_Read_FileInfo.Clone, NSD_Denpyo_ReadData_Info)
         With ClsLayout
@@ -39,8 +39,9 @@ Public Class ReadImportFormTest
             .Cls_Csv_Info.Int_DataStructure = NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiEqualData
             .Cls_Csv_Info.Int_RecodeSize = If(BlnVal_Recode, NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_RECODE_SIZE_STYLE.STYLE_64, NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_RECODE_SIZE_STYLE.STYLE_CRLF)
             .Cls_Csv_Info.Cls_DenpyouData_SelectedItemInfo = {
-                Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Header, 7, 0, 3), Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai, 2, 3, 4),
-                Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai, 7, 7, 2), Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai, 9, 9, 5)}
+                Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Header, 7, 0, 3), Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai, IntVal_CodeItem, 3, 4),
+                Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai, 7, 7, 2), Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai, 9, 9, 5),
+                Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Header, 5, 14, 10)}
             .Cls_Csv_Info.Cls_DenpyouData_SelectedItemInfo(0).DataCheck = True
             If BlnVal_Recode Then
                 '固定長の数量・単価は0詰め：0を削る
@@ -115,7 +116,7 @@ Public Class ReadImportFormTest
     Public Sub CsvOfThreeSlipsIsReadAndBrowsed()
         WithForm(Sub(Frm, StrFolder)
                      Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.csv")
-                     IO.File.WriteAllLines(StrFile, {"101,A001,2,100", "101,A002,3,50", "102,B001,1,8000", "103,C001,4,1200"})
+                     IO.File.WriteAllLines(StrFile, {"101,A001,2,100,2026/12/15", "101,A002,3,50,2026/12/15", "102,B001,1,8000,2026/12/15", "103,C001,4,1200,2026/12/15"})
                      ReadWithMyLayout(Frm, StrFolder, False, {StrFile})
                      Dim NUD As NumericUpDown = CType(GetValue(Frm, "NUD_ReadData"), NumericUpDown)
                      Assert.Equal(3D, NUD.Maximum)
@@ -138,7 +139,7 @@ Public Class ReadImportFormTest
     Public Sub SlipLongerThanTheFormIsSplitOnRequest()
         WithForm(Sub(Frm, StrFolder)
                      Dim StrFile As String = IO.Path.Combine(StrFolder, "long.csv")
-                     IO.File.WriteAllLines(StrFile, Enumerable.Range(1, 6).Select(Function(i) "101,A00" & i & ",1,100"))
+                     IO.File.WriteAllLines(StrFile, Enumerable.Range(1, 6).Select(Function(i) "101,A00" & i & ",1,100,2026/12/15"))
                      Dim StrShown As List(Of String) = Answering(Frm, DialogResult.No, Sub() ReadWithMyLayout(Frm, StrFolder, False, {StrFile}))
                      Assert.StartsWith("データに明細行を超える伝票が 1 伝票存在します。", Assert.Single(StrShown))
                      Assert.Equal(2D, CType(GetValue(Frm, "NUD_ReadData"), NumericUpDown).Maximum)
@@ -150,7 +151,7 @@ Public Class ReadImportFormTest
     Public Sub FixedLengthFileOfTwoSlipsIsRead()
         WithForm(Sub(Frm, StrFolder)
                      Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.dat")
-                     IO.File.WriteAllText(StrFile, String.Concat({"201A0010500300", "201B0010108000", "202C0010201200"}.Select(Function(s) s.PadRight(64) & vbCrLf)))
+                     IO.File.WriteAllText(StrFile, String.Concat({"201A00105003002026/12/15", "201B00101080002026/12/15", "202C00102012002026/12/15"}.Select(Function(s) s.PadRight(64) & vbCrLf)))
                      ReadWithMyLayout(Frm, StrFolder, True, {StrFile})
                      Assert.Equal(2D, CType(GetValue(Frm, "NUD_ReadData"), NumericUpDown).Maximum)
                      Assert.Equal("201|A001 5 300.00|B001 1 8,000.00", Shown(Frm))
@@ -161,7 +162,7 @@ Public Class ReadImportFormTest
     Public Sub CorrectedQuantityRecalculatesTheAmount()
         WithForm(Sub(Frm, StrFolder)
                      Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.csv")
-                     IO.File.WriteAllLines(StrFile, {"101,A001,2,100"})
+                     IO.File.WriteAllLines(StrFile, {"101,A001,2,100,2026/12/15"})
                      Dim IntQty, IntAmount As Integer
                      ' 原価金額 = 数量 × 原価単価（端数処理、税の計算あり）。数量が変われば原価金額を計算し直す
                      ReadWithMyLayout(Frm, StrFolder, False, {StrFile},
@@ -187,8 +188,8 @@ Public Class ReadImportFormTest
     <Fact>
     Public Sub AutomaticModeListsTheFilesAndReadsThem()
         WithForm(Sub(Frm, StrFolder)
-                     IO.File.WriteAllLines(IO.Path.Combine(StrFolder, "a.csv"), {"101,A001,2,100"})
-                     IO.File.WriteAllLines(IO.Path.Combine(StrFolder, "b.csv"), {"102,B001,1,8000"})
+                     IO.File.WriteAllLines(IO.Path.Combine(StrFolder, "a.csv"), {"101,A001,2,100,2026/12/15"})
+                     IO.File.WriteAllLines(IO.Path.Combine(StrFolder, "b.csv"), {"102,B001,1,8000,2026/12/15"})
                      ReadWithMyLayout(Frm, StrFolder, False, {IO.Path.Combine(StrFolder, "a.csv")})
                      With CType(GetValue(Frm, "Cls_NowSettingInfo"), NSD_DenpyouSettingFileInfo)
                          .Int_DataFileStyle = NSD_DenpyouSettingFileInfo.NSD_DENPYOU_READ_DATA_FILE_STYLE.Style_Read_Auto_AnyFile
@@ -206,7 +207,7 @@ Public Class ReadImportFormTest
     Public Sub ReadFileIsMovedFromTheMenu()
         WithForm(Sub(Frm, StrFolder)
                      Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.csv")
-                     IO.File.WriteAllLines(StrFile, {"101,A001,2,100"})
+                     IO.File.WriteAllLines(StrFile, {"101,A001,2,100,2026/12/15"})
                      ReadWithMyLayout(Frm, StrFolder, False, {StrFile})
                      Dim StrDone As String = IO.Path.Combine(StrFolder, "done")
                      IO.Directory.CreateDirectory(StrDone)
@@ -222,7 +223,7 @@ Public Class ReadImportFormTest
     Public Sub ImportAndRegistersAreRefusedInTheFreeTier()
         WithForm(Sub(Frm, StrFolder)
                      Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.csv")
-                     IO.File.WriteAllLines(StrFile, {"101,A001,2,100"})
+                     IO.File.WriteAllLines(StrFile, {"101,A001,2,100,2026/12/15"})
                      ReadWithMyLayout(Frm, StrFolder, False, {StrFile})
                      Dim StrShown As List(Of String) = Answering(Frm, DialogResult.OK, Sub() Run(Frm, "WriteData"))
                      Assert.StartsWith("現在の使用ライセンスでは、取込機能は使えません。", Assert.Single(StrShown))
@@ -234,10 +235,44 @@ Public Class ReadImportFormTest
     End Sub
 
     <Fact>
+    Public Sub ImportBehindTheGateWritesTheSlipsAndMarksTheSource()
+        WithForm(Sub(Frm, StrFolder)
+                     ' 固定長の2伝票（2番目は伝票日付が空）。取引先は百貨店コードを、商品はA欄を取込コードで照合する（出荷時の台帳）
+                     Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.dat")
+                     IO.File.WriteAllText(StrFile, String.Concat({"101900102001002026/12/15", "10290020100050"}.Select(Function(s) s.PadRight(64) & vbCrLf)))
+                     ReadWithMyLayout(Frm, StrFolder, True, {StrFile}, IntVal_CodeItem:=3)
+                     With CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyouKindCtrlInfo).Cls_Read_FileInfo.Cls_Csv_Info
+                         .Int_CustomerConvert_Hyakaten01 = NSD_CONVERT_CUSTOMER_Hyakaten01.Style_HyakatenCode_Torikomi
+                         .Int_CustomerGroupNo = 1
+                         .Int_GoodsConvert_Hyakaten01 = NSD_CONVERT_GOODS_Hyakaten01.Style_A_Torikomi
+                         .Int_DataGetCheckMarkStyle = NSD_CONVERT_DATAGET_CHECKMARK_STYLE.Style_Check
+                         .Int_DataGetCheckMark_Recode_State = 64
+                         .Str_DataGetCheckMark_Recode = "*"
+                     End With
+                     Mdl_ProgramRegKeyCheck.ClsPub_PG_RUN_INFO.Int32_Priority01 = 2
+                     Try
+                         Dim StrShown As List(Of String) = Answering(Frm, DialogResult.Yes, Sub() Run(Frm, "WriteData"))
+                         Assert.Equal("「伝票日付」を入力してください。", StrShown(1))
+                         Assert.Contains("今回取り込んだ伝票数：" & vbTab & vbTab & vbTab & "1", StrShown(2))
+                     Finally
+                         Mdl_ProgramRegKeyCheck.ClsPub_PG_RUN_INFO.Int32_Priority01 = 0
+                     End Try
+                     Dim StrHeader As String = Assert.Single(IO.File.ReadAllLines(IO.Path.Combine(StrFolder, "data", "Tbl_UriageDenpyou.txt")))
+                     Assert.Contains(vbTab & "Str_CustomerLinkNo=1" & vbTab, StrHeader)
+                     Assert.Contains(vbTab & "Date_DenpyouDay=2026/12/15", StrHeader)
+                     Dim StrMeisai As String = Assert.Single(IO.File.ReadAllLines(IO.Path.Combine(StrFolder, "data", "Tbl_UriageMeisai.txt")))
+                     Assert.Contains(vbTab & "Str_Goods_LinkNo=1" & vbTab, StrMeisai)
+                     Assert.Contains(vbTab & "Str_Suu=2" & vbTab, StrMeisai)
+                     ' 取り込んだ伝票のレコードだけ64桁目に取込済みの印
+                     Assert.Equal({"*", " "}, IO.File.ReadAllLines(StrFile).Select(Function(s) s.Substring(63, 1)))
+                 End Sub)
+    End Sub
+
+    <Fact>
     Public Sub CommandLineRunInTheTrialStateSaysSoAndEnds()
         WithForm(Sub(Frm, StrFolder)
                      Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.csv")
-                     IO.File.WriteAllLines(StrFile, {"101,A001,2,100"})
+                     IO.File.WriteAllLines(StrFile, {"101,A001,2,100,2026/12/15"})
                      ReadWithMyLayout(Frm, StrFolder, False, {StrFile})
                      Mdl_ProgramRegKeyCheck.StrPub_PgCommandLineValue = {"BrineTix.exe", "/F:" & IO.Path.Combine(StrFolder, "mine.NDLF"), "/D:" & StrFile}
                      Mdl_ProgramRegKeyCheck.IntPub_PgCommandLineValueCount = 3
