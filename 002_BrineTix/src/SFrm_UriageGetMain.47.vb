@@ -73,8 +73,9 @@ Partial Public Class SFrm_UriageGetMain
                     ClsRef_DKind.Int_MeisaiTextIndexList(IntRow, IntCol) = -1
                 Next
             Next
-            '行ごとの税率別金額の位置（-1 は無し。Calc_Tax が読む）
+            '行ごとの税率別金額の位置と商品の税区分（-1 は無し。Calc_Tax が読み、読込伝票の表示で商品から入る）
             With ClsRef_DKind
+                .IntCls_TaxRituNo = Enumerable.Repeat(-1, IntVal_GyouCount).ToArray()
                 .IntCls_MeisaiTaxMoneyIndex1_1 = Enumerable.Repeat(-1, IntVal_GyouCount).ToArray()
                 .IntCls_MeisaiTaxMoneyIndex1_2 = Enumerable.Repeat(-1, IntVal_GyouCount).ToArray()
                 .IntCls_MeisaiTaxMoneyIndex2_1 = Enumerable.Repeat(-1, IntVal_GyouCount).ToArray()

@@ -99,11 +99,11 @@ Partial Public Class SFrm_UriageGetMain
                     Select Case ClsField.Str_InsideName
                         Case "Str_DenpyouSubKind"
                             ClsRef_DKind.Cls_TextBoxDenpyouSubKind = ClsRef_DKind.Cls_TextBox(IntIndex)
-                        Case "Str_DenpyouDay"
+                        Case "Date_DenpyouDay"
                             ClsSysInfo.IntCls_SetDay_TextBoxIndex = IntIndex
                             If ClsSysInfo.Int_SeikyuTaisyouDay = 0 Then ClsSysInfo.Int_SeikyuCheckDayIndex = IntIndex
                             If ClsSysInfo.Int_TaxTaisyouDay = 0 Then ClsSysInfo.Int_TaxCheckDayIndex = IntIndex
-                        Case "Str_SeikyuDay"
+                        Case "Date_SeikyuDay"
                             ClsSysInfo.Int_SeikyuDayIndex = IntIndex
                     End Select
                 End With

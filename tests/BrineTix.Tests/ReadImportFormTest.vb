@@ -27,10 +27,11 @@ Public Class ReadImportFormTest
 
     ''' <summary>
     ''' 百貨店伝票の自分のレイアウト（伝票の構造から作り、伝票番号で区切る1行1明細：伝票番号、商品コード、数量、原価単価、伝票日付）を
-    ''' ファイルに書いて開き、データを読み込む（一括実行と同じくファイル選択の画面は出さない）。ClsVal_Change：構造の自動計算などを変える
+    ''' ファイルに書いて開き、データを読み込む（一括実行と同じくファイル選択の画面は出さない）。ClsVal_Change：構造の自動計算などを変える、
+    ''' BlnVal_Match：商品コードの欄はA欄で、読込で商品を照合する
     ''' </summary>
     Private Shared Sub ReadWithMyLayout(ByVal Frm As SFrm_UriageGetMain, ByVal StrVal_Folder As String, ByVal BlnVal_Recode As Boolean, ByVal StrVal_Files() As String,
-                                        Optional ByVal ClsVal_Change As Action(Of NSD_DenpyouKindCtrlInfo, NSD_DDI_DCI_Item()) = Nothing, Optional ByVal IntVal_CodeItem As Integer = 2)
+                                        Optional ByVal ClsVal_Change As Action(Of NSD_DenpyouKindCtrlInfo, NSD_DDI_DCI_Item()) = Nothing, Optional ByVal BlnVal_Match As Boolean = False)
         Dim ClsKind As NSD_DenpyouKindCtrlInfo = CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyouKindCtrlInfo)
         Dim ClsLayout As NSD_Denpyo_ReadData_Info = CType(ClsKind.Cls_Read_FileInfo.Clone, NSD_Denpyo_ReadData_Info)
         With ClsLayout
@@ -39,7 +40,7 @@ Public Class ReadImportFormTest
             .Cls_Csv_Info.Int_DataStructure = NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiEqualData
             .Cls_Csv_Info.Int_RecodeSize = If(BlnVal_Recode, NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_RECODE_SIZE_STYLE.STYLE_64, NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_RECODE_SIZE_STYLE.STYLE_CRLF)
             .Cls_Csv_Info.Cls_DenpyouData_SelectedItemInfo = {
-                Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Header, 7, 0, 3), Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai, IntVal_CodeItem, 3, 4),
+                Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Header, 7, 0, 3), Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai, If(BlnVal_Match, 3, 2), 3, 4),
                 Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai, 7, 7, 2), Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai, 9, 9, 5),
                 Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Header, 5, 14, 10)}
             .Cls_Csv_Info.Cls_DenpyouData_SelectedItemInfo(0).DataCheck = True
@@ -48,6 +49,8 @@ Public Class ReadImportFormTest
                 .Cls_Csv_Info.Cls_DenpyouData_SelectedItemInfo(2).ZeroStyle = NSD_D_DDI_ITEM_ZERO_STYLE.Style_ZeroSuppress
                 .Cls_Csv_Info.Cls_DenpyouData_SelectedItemInfo(3).ZeroStyle = NSD_D_DDI_ITEM_ZERO_STYLE.Style_ZeroSuppress
             End If
+            ' 照合：商品はA欄を取込コードで（出荷時の台帳）
+            If BlnVal_Match Then .Cls_Csv_Info.Int_GoodsConvert_Hyakaten01 = NSD_CONVERT_GOODS_Hyakaten01.Style_A_Torikomi
             If ClsVal_Change IsNot Nothing Then ClsVal_Change(ClsKind, .Cls_Csv_Info.Cls_DataChangeInfo.Cls_ItemList)
         End With
         Dim StrLayout As String = IO.Path.Combine(StrVal_Folder, "mine.NDLF")
@@ -162,9 +165,9 @@ Public Class ReadImportFormTest
     Public Sub CorrectedQuantityRecalculatesTheAmount()
         WithForm(Sub(Frm, StrFolder)
                      Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.csv")
-                     IO.File.WriteAllLines(StrFile, {"101,A001,2,100,2026/12/15"})
+                     IO.File.WriteAllLines(StrFile, {"101,9001,2,100,2026/12/15"})
                      Dim IntQty, IntAmount As Integer
-                     ' 原価金額 = 数量 × 原価単価（端数処理、税の計算あり）。数量が変われば原価金額を計算し直す
+                     ' 原価金額 = 数量 × 原価単価（端数処理、税の計算あり）。数量が変われば原価金額と消費税（商品A001は税率1）を計算し直す
                      ReadWithMyLayout(Frm, StrFolder, False, {StrFile},
                                       Sub(ClsKind, ClsItems)
                                           Dim IntIndex As Func(Of Integer, Integer) = Function(i) ClsKind.Cls_TextBoxList.IndexOf(ClsKind.Cls_TextBox(ClsKind.Int_MeisaiTextIndexList(0, i)))
@@ -178,10 +181,12 @@ Public Class ReadImportFormTest
                                               .Int_AutoCalcItemIndex = {IntIndex(7), IntIndex(9)}
                                               .Int_AutoCalcItemFormulaNo = {NSD_D_DDI_ITEM_FormulaNo.Formula_Multiplication, NSD_D_DDI_ITEM_FormulaNo.Formula_Plus}
                                           End With
-                                      End Sub)
+                                      End Sub, BlnVal_Match:=True)
                      Dim ClsKindNow As NSD_DenpyouKindCtrlInfo = CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyouKindCtrlInfo)
                      ClsKindNow.Cls_TextBox(IntQty).SetTextBox.Text = "5"
                      Assert.Equal("500", ClsKindNow.Cls_TextBox(IntAmount).SetTextBox.Text)
+                     ' 2026/12/15 の税率1は10%（System.ini）
+                     Assert.Equal("50", ClsKindNow.Cls_TextBox(ClsKindNow.IntCls_Header_TaxGenkaKin1_Index).SetTextBox.Text)
                  End Sub)
     End Sub
 
@@ -237,14 +242,13 @@ Public Class ReadImportFormTest
     <Fact>
     Public Sub ImportBehindTheGateWritesTheSlipsAndMarksTheSource()
         WithForm(Sub(Frm, StrFolder)
-                     ' 固定長の2伝票（2番目は伝票日付が空）。取引先は百貨店コードを、商品はA欄を取込コードで照合する（出荷時の台帳）
+                     ' 固定長の2伝票（2番目は伝票日付が空）。商品は読込で、取引先（百貨店コードを取込コードで）は取込で照合する
                      Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.dat")
                      IO.File.WriteAllText(StrFile, String.Concat({"101900102001002026/12/15", "10290020100050"}.Select(Function(s) s.PadRight(64) & vbCrLf)))
-                     ReadWithMyLayout(Frm, StrFolder, True, {StrFile}, IntVal_CodeItem:=3)
+                     ReadWithMyLayout(Frm, StrFolder, True, {StrFile}, BlnVal_Match:=True)
                      With CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyouKindCtrlInfo).Cls_Read_FileInfo.Cls_Csv_Info
                          .Int_CustomerConvert_Hyakaten01 = NSD_CONVERT_CUSTOMER_Hyakaten01.Style_HyakatenCode_Torikomi
                          .Int_CustomerGroupNo = 1
-                         .Int_GoodsConvert_Hyakaten01 = NSD_CONVERT_GOODS_Hyakaten01.Style_A_Torikomi
                          .Int_DataGetCheckMarkStyle = NSD_CONVERT_DATAGET_CHECKMARK_STYLE.Style_Check
                          .Int_DataGetCheckMark_Recode_State = 64
                          .Str_DataGetCheckMark_Recode = "*"
