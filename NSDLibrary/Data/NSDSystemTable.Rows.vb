@@ -420,6 +420,9 @@ Partial Public Class NSDSystemTable
         Public Str_Field_B As String
         Public Str_Field_C As String
         Public Str_Field_D As String
+        Public Str_DenpyouBi, Str_Sime, Str_TotalSuu, Str_TeiseiTotalSuu, Str_TaxGaku, Str_ZeinukiKin, Str_TaxGenkaKin1, Str_TaxGenkaKin2, Str_TaxGenkaKin3, Str_TaxBaikaKin1, Str_TaxBaikaKin2, Str_TaxBaikaKin3 As String
+        Public Str_Yobi1, Str_Yobi2, Str_Yobi3, Str_Yobi4 As String
+        Public Date_KaisyuSimeDay As Date
     End Class
     Public Class NSDTbl_Uriage_Meisai_Hyakaten02_Info
         Inherits NSDTbl_Uriage_Meisai_Common_Info
@@ -427,6 +430,7 @@ Partial Public Class NSDSystemTable
         Public Str_Syougou As String
         Public Str_Unit As String
         Public Str_Bikou As String
+        Public Str_TeiseiSuu, Str_TeiseiGenkaKin, Str_TeiseiBaikaKin, Str_UtizeiRitu, Str_SotozeiRitu, Str_KaiteiDate, Str_EigyoubuCode, Str_JuugyousyaCode, Str_TorikomiDenpyouNo, Str_TorikomiDenpyouGyou, Str_GyouSaisyuSwitch As String
     End Class
     Public Class NSDTbl_Uriage_Header_Kagu_Info
         Inherits NSDTbl_UriageCommonHeader
@@ -439,12 +443,16 @@ Partial Public Class NSDSystemTable
         Public Str_OderName As String
         Public Str_CustomerName1 As String
         Public Str_MeisaiBikou As String
+        Public Str_UriageHenkan, Str_KariDenpyouNo, Str_SeikyuBunrui, Str_Tax, Str_CheckList1, Str_CheckList2, Str_TotalSuu, Str_TeiseiTotalSuu, Str_TaxGenkaKin1, Str_TaxGenkaKin2, Str_TaxGenkaKin3, Str_TaxBaikaKin1 As String
+        Public Str_TaxBaikaKin2, Str_TaxBaikaKin3, Str_SeisanKubun1, Str_SeisanKubun2, Str_SeisanKubun3 As String
+        Public Date_CheckList6Day As Date
     End Class
     Public Class NSDTbl_Uriage_Meisai_Kagu_Info
         Inherits NSDTbl_Uriage_Meisai_Common_Info
         Public Str_Kikaku As String
         Public Str_Hikiai As String
         Public Str_Bikou As String
+        Public Str_TeiseiSuu, Str_TeiseiGenkaKin, Str_TeiseiBaikaKin, Str_GoodsKubun, Str_Label2, Str_Label3, Str_Label4, Str_Label5, Str_Label6, Str_Label7, Str_Label8 As String
     End Class
     Public Class NSDTbl_Uriage_Header_Kashi_Info
         Inherits NSDTbl_UriageCommonHeader
@@ -469,6 +477,11 @@ Partial Public Class NSDSystemTable
         Public Str_TokuisakiNameECode As String
         Public Date_Day01 As Date
         Public Date_Day02 As Date
+        Public Str_DenpyouRows, Str_ZeiKomiKeta, Str_ExtDate, Str_Bikou, Str_GrandTotal, Str_FootItem22, Str_FootItem21, Str_FootItem24, Str_FootItem26, Str_FootItem27, Str_FootItem28, Str_TotalCaseSuu As String
+        Public Str_TotalNiawaseCaseSuu, Str_TotalBallSuu, Str_TotalNiawaseBallSuu, Str_TotalSuu, Str_TaxParValue, Str_TeiseiTaxParValue, Str_TaxInsideRate, Str_TaxInterestWithin, Str_TaxGenkaKin1, Str_TaxGenkaKin2, Str_TaxGenkaKin3, Str_TaxBaikaKin1 As String
+        Public Str_TaxBaikaKin2, Str_TaxBaikaKin3, Str_HeadItem46, Str_HeadItem47, Str_HeadItem48, Str_HeadItem49, Str_HeadItem50, Str_HeadItem51, Str_HeadItem52, Str_HeadItem53, Str_HeadItem54, Str_HeadItem55 As String
+        Public Str_HeadItem56, Str_HeadItem57, Str_HeadItem58, Str_HeadItem59, Str_HeadItem60, Str_DenpyouGenka, Str_TeiseiDenpyouGenka, Str_DenpyouBaika, Str_TeiseiDenpyouBaika As String
+        Public Date_UriageDay, Date_FootExpirationDay, Date_FootSalesDay, Date_FootBillingDay As Date
     End Class
     Public Class NSDTbl_Uriage_Meisai_Kashi_Info
         Inherits NSDTbl_Uriage_Meisai_Common_Info
@@ -489,6 +502,8 @@ Partial Public Class NSDSystemTable
         Public Str_Hikiai As String
         Public Str_NoTaxTanka As String
         Public Str_Bikou As String
+        Public Str_NiawaseCaseSuu, Str_CaseSuu, Str_NiawaseBallSuu, Str_BallSuu, Str_MeisaiItem21, Str_MeisaiItem22, Str_MeisaiItem23, Str_MeisaiItem24, Str_MeisaiItem25, Str_MeisaiItem26, Str_MeisaiItem27 As String
+        Public Date_OrosiNewDay, Date_SyoumiDay As Date
     End Class
     Public Class NSDTbl_Uriage_Header_Gyousai_Info
         Inherits NSDTbl_UriageCommonHeader
@@ -503,6 +518,9 @@ Partial Public Class NSDSystemTable
         Public Str_OtodokesakiName As String
         Public Str_OtodokesakiAddress As String
         Public Str_MeisaiBikou As String
+        Public Str_JuchuuDate, Str_NouhinDate, Str_ShukkaDate, Str_BukaCode, Str_TantousyaCode, Str_KanrenDenpyouNo, Str_KyotenCode, Str_JisyaTantouCode, Str_JisyaBukaCode, Str_GenkaGoukeiKin, Str_SotoGoukeiKin, Str_TotalCaseSuu As String
+        Public Str_TotalHinSuu, Str_TotalNouhinSuu, Str_TaxGenkaKin1, Str_TaxGenkaKin2, Str_TaxGenkaKin3, Str_TaxBaikaKin1, Str_TaxBaikaKin2, Str_TaxBaikaKin3 As String
+        Public Date_UriageSimeDay, Date_ShukkaShijiDay As Date
     End Class
     Public Class NSDTbl_Uriage_Meisai_Gyousai_Info
         Inherits NSDTbl_Uriage_Meisai_Common_Info
@@ -511,6 +529,7 @@ Partial Public Class NSDSystemTable
         Public Str_Tanka As String
         Public Str_Kin As String
         Public Str_Bikou As String
+        Public Str_CaseSuu, Str_NouhinSuu, Str_KubunA, Str_KubunB, Str_Syohi1, Str_Syohi2, Str_Syohi3, Str_Syohi4, Str_Syohi5, Str_WkData As String
     End Class
     Public Class NSDTbl_Uriage_Header_TypeC_Info
         Inherits NSDTbl_UriageCommonHeader
@@ -545,6 +564,8 @@ Partial Public Class NSDSystemTable
         Public Str_NouhinArea As String
         Public Str_JuryoukakuninCode As String
         Public Str_JuryoukakuninName As String
+        Public Str_HeadField11, Str_HeadField13, Str_HeadField12, Str_HeadField14, Str_TotalSuu, Str_FooterField21, Str_FooterField22, Str_TaxGenkaKin1, Str_TaxGenkaKin2, Str_TaxGenkaKin3, Str_TaxBaikaKin1, Str_TaxBaikaKin2 As String
+        Public Str_TaxBaikaKin3, Str_FooterField29, Str_FooterField30, Str_FooterField31, Str_FooterField32 As String
     End Class
     Public Class NSDTbl_Uriage_Meisai_TypeE_Info
         Inherits NSDTbl_Uriage_Meisai_Common_Info
@@ -612,6 +633,9 @@ Partial Public Class NSDSystemTable
         Public Str_Field_J As String
         Public Str_Field_K As String
         Public Str_Field_L As String
+        Public Str_TNaosi, Str_T_HN_Naosi, Str_TaxRate_Naigai_Kbn, Str_Turnaround27, Str_TotalCase, Str_TotalSuu, Str_TeiseiTotalSuu, Str_TaxGenkaKin1, Str_TaxGenkaKin2, Str_TaxGenkaKin3, Str_TaxBaikaKin1, Str_TaxBaikaKin2 As String
+        Public Str_TaxBaikaKin3, Str_TaxGenka, Str_TeiseiTaxGenka, Str_TaxBaika, Str_TeiseiTaxBaika As String
+        Public Date_SeikyuBi2Day, Date_SeikyuBi3Day As Date
     End Class
     Public Class NSDTbl_Uriage_Meisai_Turnaround_Info
         Inherits NSDTbl_Uriage_Meisai_Common_Info
@@ -622,5 +646,7 @@ Partial Public Class NSDSystemTable
         Public Str_IriSuu As String
         Public Str_Unit As String
         Public Str_Bikou As String
+        Public Str_Case, Str_TeiseiSuu, Str_Hikiai, Str_Kbun, Str_TeiseiGenkaKin, Str_TeiseiBaikaKin, Str_Meisai22, Str_Meisai23, Str_Meisai24, Str_Meisai25, Str_Meisai26, Str_Meisai27 As String
+        Public Str_Meisai28, Str_Meisai29 As String
     End Class
 End Class
