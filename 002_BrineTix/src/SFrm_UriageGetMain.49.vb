@@ -5,7 +5,7 @@ Partial Public Class SFrm_UriageGetMain
 
     '********************************************************************************
     '機能：新規（画面を空にして入力を始める）
-    '引数：BlnVal_Msg 確認してから行う（メニュー・キー）, BlnVal_FixData 空にした後に決まった値（行番号）を入れる,
+    '引数：BlnVal_Msg 確認してから行う（メニュー・キー）, BlnVal_FixData 決まった値を入れる（空にした行には行番号も入らないので、ここでは何もしない）,
     '      BlnVal_ClearReadData 読込済みの伝票一覧も捨てる
     '備考：読込済みの伝票を表示する前にも呼ばれ（コントロールの初期化）、前の伝票の明細行を残さない
     '********************************************************************************
@@ -28,7 +28,6 @@ Partial Public Class SFrm_UriageGetMain
             Finally
                 BlnCls_ReadDispData = False
             End Try
-            If BlnVal_FixData Then SetFixData(ClsLoc_DKind, -1, False, False)
 
             IntCls64_ReadDataID = 0
             BlnCls_EditLock = False

@@ -527,7 +527,6 @@ Partial Public Class NSDSystemTable
         Public Str_IriSuu As String
         Public Str_Hikiai As String
         Public Str_Tanka As String
-        Public Str_Kin As String
         Public Str_Bikou As String
         Public Str_CaseSuu, Str_NouhinSuu, Str_KubunA, Str_KubunB, Str_Syohi1, Str_Syohi2, Str_Syohi3, Str_Syohi4, Str_Syohi5, Str_WkData As String
     End Class
