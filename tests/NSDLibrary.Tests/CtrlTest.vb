@@ -2,6 +2,9 @@ Imports Xunit
 Imports NSDCtrl
 Imports NSDClass
 
+'WinForms under Mono is not safe for controls built on several threads at once
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Public Class CtrlTest
 
     ''' <summary>Calls a control's protected On* method, as the window would on focus or a key.</summary>
