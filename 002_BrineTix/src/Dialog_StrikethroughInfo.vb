@@ -9,7 +9,7 @@ Imports CYRIBEXClass
 ''' </summary>
 Public Class Dialog_StrikethroughInfo
 
-    Private Cls_GroupItem As NSDCustomerGroupItem_Info = Nothing
+    Private Cls_GroupItem As CYRIBEXCustomerGroupItem_Info = Nothing
 
 #Region "------< データグリッド コラム番号定義 >------"
 #Region "  << CYRIBEXColumnsNo 列挙体定義 >>"
@@ -75,13 +75,13 @@ Public Class Dialog_StrikethroughInfo
     End Sub
 
     ''' <summary>選択された取り消し線情報を呼び出し元から渡されます</summary>
-    Public Property SelectGroupItem() As NSDCustomerGroupItem_Info
+    Public Property SelectGroupItem() As CYRIBEXCustomerGroupItem_Info
         Get
             ' The same object is read in Load and written back on OK. The caller sees the changes
             ' through the object it passed in.
             Return Cls_GroupItem
         End Get
-        Set(ByVal value As NSDCustomerGroupItem_Info)
+        Set(ByVal value As CYRIBEXCustomerGroupItem_Info)
             Cls_GroupItem = value
         End Set
     End Property
@@ -161,7 +161,7 @@ Public Class Dialog_StrikethroughInfo
             If BlnVal_CtrlSet = False Then '画面データの取込ならば
 
                 'コントロールデータの取り込み
-                Cls_GroupItem.Cls_PrintStrikethroughInfo.Int_LineStyle = CType(Cmb_LineStyle.SelectedIndex, Integer)
+                Cls_GroupItem.Cls_PrintStrikethroughInfo.Int_LineStyle = CType(Cmb_LineStyle.SelectedIndex, CYRIBEXDenpyouPrint.CYRIBEX_Strikethrough_LineStyle)
                 ' IntWk is the grid row and runs on through both loops. Example: NotZero of 3 and
                 ' Zero of 2 use rows 0 header, 1-3 flags, 4 header, 5-6 flags. This must match the
                 ' layout SetCtrl(True) builds.

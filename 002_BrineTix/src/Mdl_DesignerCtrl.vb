@@ -1,30 +1,4 @@
-''' <summary>
-''' フォームが WithEvents で宣言し、デザイナーのコードが作らないコントロールとコンポーネントを作る。
-''' Each one gets a new instance (its parameterless constructor) and its field name, so the code
-''' that touches the controls finds them; placing them on the form is left to the form.
-''' </summary>
 Module Mdl_DesignerCtrl
-    Public Sub CreateDeclaredCtrls(ByVal ObjVal_Form As Object)
-        Dim TypForm As Type = ObjVal_Form.GetType()
-        Dim IntFlags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or _
-                                                  Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.DeclaredOnly
-        For Each ClsProp As Reflection.PropertyInfo In TypForm.GetProperties(IntFlags)
-            Try
-                ' A WithEvents field is a property over the backing field "_" & name.
-                If TypForm.GetField("_" & ClsProp.Name, IntFlags) Is Nothing Then Continue For
-                If Not GetType(ComponentModel.IComponent).IsAssignableFrom(ClsProp.PropertyType) Then Continue For
-                If ClsProp.GetValue(ObjVal_Form, Nothing) IsNot Nothing Then Continue For
-                Dim ObjNew As Object = Activator.CreateInstance(ClsProp.PropertyType)
-                If TypeOf ObjNew Is Control Then CType(ObjNew, Control).Name = ClsProp.Name
-                If TypeOf ObjNew Is ToolStripItem Then CType(ObjNew, ToolStripItem).Name = ClsProp.Name
-                ' Setting through the property attaches the form's Handles methods.
-                ClsProp.SetValue(ObjVal_Form, ObjNew, Nothing)
-            Catch ex As Exception
-                ' A type without a parameterless constructor stays Nothing.
-            End Try
-        Next
-    End Sub
-
     ''' <summary>
     ''' Names and captions a control (no name or caption: Nothing) and puts it on its parent; H -1 keeps its own height.
     ''' </summary>

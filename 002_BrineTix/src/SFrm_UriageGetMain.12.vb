@@ -603,7 +603,7 @@ Partial Public Class SFrm_UriageGetMain
 
             ' The last argument selects the layout and must match the Hyakaten01 header and detail
             ' buffers passed with it.
-            Call SetControlToBuff_DenpyouHeaderMesai(NSDClass.NSD_PG_SetCtrlBuffStyle.CtrlToBuffer, ClsPub_UriageDenpyou_Header_Hyakaten01_Data, ClsPub_UriageDenpyou_Meisai_Hyakaten01_Data, ClsLoc_DKind, 1)
+            Call SetControlToBuff_DenpyouHeaderMesai(NSDClass.NSD_PG_SetCtrlBuffStyle.mDebug, ClsPub_UriageDenpyou_Header_Hyakaten01_Data, ClsPub_UriageDenpyou_Meisai_Hyakaten01_Data, ClsLoc_DKind, 1)
 
             ' Group info is only set when the read file has some. Otherwise nothing is cleared
             ' here.
@@ -639,7 +639,7 @@ Partial Public Class SFrm_UriageGetMain
 
             ' The last argument selects the layout and must match the Hyakaten02 header and detail
             ' buffers passed with it.
-            Call SetControlToBuff_DenpyouHeaderMesai(NSDClass.NSD_PG_SetCtrlBuffStyle.CtrlToBuffer, ClsPub_UriageDenpyou_Header_Hyakaten02_Data, ClsPub_UriageDenpyou_Meisai_Hyakaten02_Data, ClsLoc_DKind, 2)
+            Call SetControlToBuff_DenpyouHeaderMesai(NSDClass.NSD_PG_SetCtrlBuffStyle.mDebug, ClsPub_UriageDenpyou_Header_Hyakaten02_Data, ClsPub_UriageDenpyou_Meisai_Hyakaten02_Data, ClsLoc_DKind, 2)
 
             If ClsLoc_DKind.Cls_Read_FileInfo.Cls_GroupItemInfo IsNot Nothing Then
 

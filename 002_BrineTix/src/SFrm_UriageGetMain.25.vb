@@ -395,7 +395,7 @@ Partial Public Class SFrm_UriageGetMain
                     IntLocalLoopCount_A = 9
             End Select
 
-            Dim CalcPrintInfo As NSDCalcPrintInfo = Nothing
+            Dim CalcPrintInfo As CYRIBEXCalcPrintInfo = Nothing
             If ClsVal_DKind.Cls_Read_FileInfo.Cls_GroupItemInfo.Cls_CalcPrintInfo IsNot Nothing Then
                 ' The group table gets its own copy from Clone rather than the instance held by
                 ' the read settings.

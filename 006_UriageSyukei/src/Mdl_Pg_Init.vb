@@ -11,13 +11,9 @@ Module Mdl_Pg_Init
 
     ''' <summary>
     ''' 自動採番文字列：入力されたコードを、台帳が持つ形（半角、前後の空白なし）にしてから検索させる。
-    ''' 番号の頭（StrVal_Head）があれば数字だけのコードの前に付ける。
     ''' </summary>
     Friend Sub SetAutoNoCount(ByVal ClsVal_FileInfo As NSDDataFile.NSD_DataFileInfo, ByVal IntVal_TableNo As NSDSystemTable.TableNo, ByVal IntVal_GroupNo As Integer, ByVal StrVal_Head As String, ByVal TxtVal_Code As TextBox)
         Dim StrWk_Code As String = StrConv(TxtVal_Code.Text, VbStrConv.Narrow).Trim
-        If Not String.IsNullOrEmpty(StrVal_Head) AndAlso IsNumeric(StrWk_Code) Then
-            StrWk_Code = StrVal_Head & StrWk_Code
-        End If
         TxtVal_Code.Text = StrWk_Code
     End Sub
 End Module

@@ -15,16 +15,13 @@ Public Module Mdl_ProgramRegKeyCheck
 
     ''' <summary>
     ''' Registration-key step at start (キーセット). With no key that can be accepted it sets the free
-    ''' tier and the trial state and returns False. With BlnVal_InputShow it tells the user so.
-    ''' BlnVal_Option is False in every caller and has no effect.
+    ''' tier and the trial state and returns False. BlnVal_InputShow and BlnVal_Option are False in
+    ''' every caller and have no effect.
     ''' </summary>
     Public Function Fnc_RegInputShow(ByVal DateVal_Now As Date, ByVal IntVal_SerialNo As Integer, ByVal IntVal_SerialNoDummy As Integer, _
                                      ByVal BlnVal_InputShow As Boolean, ByVal BlnVal_Option As Boolean) As Boolean
         ClsPub_PG_RUN_INFO.Int32_Priority01 = SYSTEM_KIND.SS_Open
         BlnPub_SampleProgram = False
-        If BlnVal_InputShow Then
-            NSDMsgBox("ライセンスキーが登録されていません。無料版として起動します。", MessageBoxButtons.OK, Nothing, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, Nothing)
-        End If
         Return False
     End Function
 

@@ -10,7 +10,7 @@ Namespace NSDClass
     Public Enum NSD_PG_SetCtrlBuffStyle
         BufferToCtrl = 0        'データ → 画面
         CtrlToBuffer = 1        '画面 → データ
-        mDebug = 2              'どちらにも写さない（印刷時の呼出し）
+        mDebug = CtrlToBuffer   '画面 → データ（印刷時の呼出し）
     End Enum
 
     ''' <summary>貸出伝票ヘッダーの取引先コード欄のテキストボックス番号（テーブルの項目番号）</summary>
