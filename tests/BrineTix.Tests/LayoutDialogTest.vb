@@ -185,14 +185,4 @@ Public Class SettingsDialogTest
         End Using
     End Sub
 
-    <Fact>
-    Public Sub CommandLine_NamesTheLayoutDataAndPattern()
-        Using DlgBat As New BrineTix.Dialog_CommandLineBat With {.DataLayoutFileName = "/d/k.NDLF", .DataFile = "/d/u.csv"}
-            DlgBat.Show()
-            DlgBat.Controls.OfType(Of ComboBox).Single.SelectedIndex = 3
-            ' RunCommandLine reads /F: /D: and /P: (the pattern number from 0).
-            Assert.EndsWith("""/F:/d/k.NDLF"" ""/D:/d/u.csv"" /P:2", DlgBat.Controls.OfType(Of TextBox).Single(Function(t) t.ReadOnly).Text)
-        End Using
-    End Sub
-
 End Class

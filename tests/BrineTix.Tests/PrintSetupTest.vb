@@ -3,9 +3,15 @@ Imports BrineTix
 
 ''' <summary>002 の印刷レイアウトとプリンターの設定（issue 13）</summary>
 Public Class PrintSetupTest
+    Implements IDisposable
 
-    Private Shared Function NewPrintInfo() As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo.NSD_PrintInfo
-        Dim StrFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "h13_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly StrFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "h13_" & Guid.NewGuid().ToString("N"))
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If IO.Directory.Exists(StrFolder) Then IO.Directory.Delete(StrFolder, True)
+    End Sub
+
+    Private Function NewPrintInfo() As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo.NSD_PrintInfo
         Return New NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo.NSD_PrintInfo(StrFolder, CYRIBEXPrinterPrintInfo.CYRIBEX_P_LayoutInfo.CreateStdLayout(NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Kagu, "家具", 6))
     End Function
 

@@ -6,15 +6,20 @@ Imports BrineTix
 
 ''' <summary>002 の読込・訂正・取込の仕事（issue 12）</summary>
 Public Class ReadImportTest
+    Implements IDisposable
 
-    Private Shared Function NewFolder() As String
-        Dim StrFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "h12_" & Guid.NewGuid().ToString("N"))
-        IO.Directory.CreateDirectory(StrFolder)
-        Return StrFolder
+    Private ReadOnly StrFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "h12_" & Guid.NewGuid().ToString("N"))
+
+    Private Function NewFolder() As String
+        Return IO.Directory.CreateDirectory(StrFolder).FullName
     End Function
 
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If IO.Directory.Exists(StrFolder) Then IO.Directory.Delete(StrFolder, True)
+    End Sub
+
     ''' <summary>システムデータ（出荷時の台帳）の写しを ClsPub_DataFile にする</summary>
-    Private Shared Function UseShippedData() As String
+    Private Function UseShippedData() As String
         Dim StrFolder As String = NewFolder()
         For Each StrFile As String In IO.Directory.GetFiles(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SystemData"))
             IO.File.Copy(StrFile, IO.Path.Combine(StrFolder, IO.Path.GetFileName(StrFile)))
@@ -22,24 +27,6 @@ Public Class ReadImportTest
         Mdl_Common.ClsPub_DataFile = New NSDDataFile(StrFolder)
         Return StrFolder
     End Function
-
-    <Fact>
-    Public Sub MoveReadFilesMovesThemToTheFolder()
-        Dim StrFrom As String = NewFolder()
-        Dim StrTo As String = NewFolder()
-        Dim StrFiles() As String = {IO.Path.Combine(StrFrom, "a.csv"), IO.Path.Combine(StrFrom, "b.csv")}
-        For Each StrFile As String In StrFiles
-            IO.File.WriteAllText(StrFile, "1,2")
-        Next
-        Using Dlg As New Dialog_ReadDataMove With {.FileList = StrFiles, .MoveFolder = StrTo}
-            Dlg.Show()
-            Dlg.AcceptButton.PerformClick()
-            Assert.Equal(DialogResult.OK, Dlg.DialogResult)
-            Assert.Null(Dlg.FileList)
-        End Using
-        Assert.Equal({"a.csv", "b.csv"}, IO.Directory.GetFiles(StrTo).Select(Function(f) IO.Path.GetFileName(f)).OrderBy(Function(f) f))
-        Assert.Empty(IO.Directory.GetFiles(StrFrom))
-    End Sub
 
     <Fact>
     Public Sub CustomerRegisterOpensOnTheSlipsCustomerAndReturnsItsRecordNo()

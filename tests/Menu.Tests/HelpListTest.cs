@@ -5,12 +5,18 @@ using System.Windows.Forms;
 using Menu;
 using Xunit;
 
-public class HelpListTest
+public class HelpListTest : IDisposable
 {
-    // 取引先3件(レコードNo 2 は利用区分2で、一覧に出ない)
-    private static SFrm_HelpList NewHelpList()
+    private readonly string folder = Path.Combine(Path.GetTempPath(), "h8_" + Guid.NewGuid().ToString("N"));
+
+    public void Dispose()
     {
-        string folder = Path.Combine(Path.GetTempPath(), "h8_" + Guid.NewGuid().ToString("N"));
+        if (Directory.Exists(folder)) Directory.Delete(folder, true);
+    }
+
+    // 取引先3件(レコードNo 2 は利用区分2で、一覧に出ない)
+    private SFrm_HelpList NewHelpList()
+    {
         Directory.CreateDirectory(folder);
         File.WriteAllLines(Path.Combine(folder, "Tbl_CustomerCommonInfo.txt"), new[] {
             "1\t1\tNSDTbl_CustomerCommonInfo\tInt_UseKind=1\tStr_No=1001\tStr_Name=丸越本店\tInt_GroupNo=9",

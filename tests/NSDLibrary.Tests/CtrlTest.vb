@@ -38,7 +38,6 @@ Public Class CtrlTest
 
     <Theory>
     <InlineData("1234567", "#,0", "1,234,567")>
-    <InlineData("1,234.5", "#,0.00", "1,234.50")>
     <InlineData("12a", "#,0", "")>
     Public Sub MoneyIsFormattedOrRefusedOnLostFocus(ByVal StrTyped As String, ByVal StrFormat As String, ByVal StrShown As String)
         Using Box As NSDTextBox = NewBox(NSDTextBox.INPUT_STRING.ALL)

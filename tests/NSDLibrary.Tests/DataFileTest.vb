@@ -1,9 +1,15 @@
 Imports Xunit
 
 Public Class DataFileTest
+    Implements IDisposable
 
-    Private Shared Function NewDataFile() As NSDDataFile
-        Dim StrFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "h4_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly StrFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "h4_" & Guid.NewGuid().ToString("N"))
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If IO.Directory.Exists(StrFolder) Then IO.Directory.Delete(StrFolder, True)
+    End Sub
+
+    Private Function NewDataFile() As NSDDataFile
         IO.Directory.CreateDirectory(StrFolder)
         For Each StrFile As String In IO.Directory.GetFiles(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SystemData"))
             IO.File.Copy(StrFile, IO.Path.Combine(StrFolder, IO.Path.GetFileName(StrFile)))

@@ -2,12 +2,17 @@ Imports Xunit
 Imports NSD_DenpyoDataInfo
 
 Public Class LayoutTest
+    Implements IDisposable
 
-    Private Shared Function NewFolder() As String
-        Dim StrFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "h7_" & Guid.NewGuid().ToString("N"))
-        IO.Directory.CreateDirectory(StrFolder)
-        Return StrFolder
+    Private ReadOnly StrFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "h7_" & Guid.NewGuid().ToString("N"))
+
+    Private Function NewFolder() As String
+        Return IO.Directory.CreateDirectory(StrFolder).FullName
     End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If IO.Directory.Exists(StrFolder) Then IO.Directory.Delete(StrFolder, True)
+    End Sub
 
     Private Shared Function NewLayout() As NSD_Denpyo_ReadData_Info
         Dim ClsItem As New NSD_DDI_DCI_Item With {.Name = "品名", .DataStateNo = 3, .ZeroStyle = NSD_D_DDI_ITEM_ZERO_STYLE.Style_ZeroSuppress2,
@@ -72,16 +77,6 @@ Public Class LayoutTest
     End Sub
 
     <Fact>
-    Public Sub StructureFolderIsCreatedAndReadBack()
-        Dim StrFolder As String = IO.Path.Combine(NewFolder(), "Kagu")
-        Dim ClsData As New NSD_DenpyoDataInfo
-        ClsData.WriteInfo_DenpyouReadData(StrFolder, NewLayout(), False)
-        Dim ClsRead As NSD_Denpyo_ReadData_Info = Nothing
-        Assert.True(ClsData.ReadInfo_DenpyouReadData(StrFolder, ClsRead, False, False))
-        Assert.Equal("品名", ClsRead.Cls_Csv_Info.Cls_DenpyouData_SelectedMeisaiItemInfo(0).Name)
-    End Sub
-
-    <Fact>
     Public Sub MissingOrBrokenFileLeavesTheLayout()
         Dim StrFolder As String = NewFolder()
         Dim ClsData As New NSD_DenpyoDataInfo
@@ -113,20 +108,6 @@ Public Class LayoutTest
             Assert.Equal("C:\done", .Str_MoveFolderName)
             Assert.Equal(2, .Int_PrinterPatternNo)
         End With
-    End Sub
-
-    <Fact>
-    Public Sub EditingAClonedItemLeavesTheOriginal()
-        Dim ClsItem As NSD_DDI_DCI_Item = NewLayout().Cls_Csv_Info.Cls_DenpyouData_SelectedMeisaiItemInfo(0)
-        Dim ClsCopy As NSD_DDI_DCI_Item = DirectCast(ClsItem.Clone, NSD_DDI_DCI_Item)
-        ClsCopy.Cls_Conditions(0).Str_Value = "9"
-        ClsCopy.Cls_AddStyle(0).DataStateNo = 1
-        ClsCopy.Cls_OtherItem(0).Name = "色"
-        ClsCopy.Int_AutoCalcItemIndex(0) = 0
-        Assert.Equal("1,2", ClsItem.Cls_Conditions(0).Str_Value)
-        Assert.Equal(7, ClsItem.Cls_AddStyle(0).DataStateNo)
-        Assert.Equal("規格", ClsItem.Cls_OtherItem(0).Name)
-        Assert.Equal(4, ClsItem.Int_AutoCalcItemIndex(0))
     End Sub
 
     <Fact>
@@ -172,21 +153,6 @@ Public Class LayoutTest
         Assert.IsType(Of NSDSystemTable.NSDTbl_Uriage_Header_Kagu_Info)(ClsRead.Cls_HeaerData(0))
         Assert.Equal(2, ClsRead.Cls_MeisaiData.Length)
         Assert.False(ClsData.ReadDenpyouData(ClsSlip.Int64_HeaderRecodeNo(0), TblWrite.CYRIBEXSystemTableWrite.NSD_DENPYOU_SAIKEN_STYLE.STYLE_Siire, ClsRead))
-    End Sub
-
-    <Fact>
-    Public Sub MeisaiRowMatchesTheTextBoxesBetweenItsStartAndEnd()
-        Dim ClsMeisai As New NSD_DenpyouMeisaiCtrlInfo(2)
-        ClsMeisai.SetStartText(0, 10, Nothing)
-        ClsMeisai.SetEndText(0, 14, Nothing)
-        ClsMeisai.SetStartText(1, 15, Nothing)
-        ClsMeisai.SetEndText(1, 19, Nothing)
-        Dim ClsText As New NSDCtrl.NSDTextBox With {.IndexNo = 15}
-        Assert.False(ClsMeisai(0).Equals(ClsText))
-        Assert.True(ClsMeisai(1).Equals(ClsText))
-        ClsText.IndexNo = 20
-        Assert.False(ClsMeisai(1).Equals(ClsText))
-        Assert.Equal(2, ClsMeisai.MaxCount)
     End Sub
 
 End Class

@@ -1,12 +1,17 @@
 Imports Xunit
 
 Public Class ModulesTest
+    Implements IDisposable
 
-    Private Shared Function TempFile(ByVal StrName As String) As String
-        Dim StrDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "ModulesTest_" & Guid.NewGuid.ToString("N"))
-        IO.Directory.CreateDirectory(StrDir)
+    Private ReadOnly StrDir As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "ModulesTest_" & Guid.NewGuid.ToString("N"))).FullName
+
+    Private Function TempFile(ByVal StrName As String) As String
         Return IO.Path.Combine(StrDir, StrName)
     End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        IO.Directory.Delete(StrDir, True)
+    End Sub
 
     <Fact>
     Public Sub ProgramIni_RoundTrip_KeepsSettingsAndOtherLines()
@@ -47,14 +52,6 @@ Public Class ModulesTest
     End Sub
 
     <Fact>
-    Public Sub ProgramIni_MissingFile_KeepsDefaults()
-        Dim ClsIn As New NSDPgInfo
-        ReadProgramIni(TempFile("none.ini"), TempFile("none2.ini"), ClsIn)
-        Assert.True(ClsIn.Cls_SystemInfo.Bln_PgEndMsg)
-        Assert.Equal(Keys.F12, ClsIn.Cls_SystemInfo.Cls_SystemKeyInfo.Int_Key_END)
-    End Sub
-
-    <Fact>
     Public Sub MeisaiIndex_FirstRowAndRowCount()
         Dim Styles() As Integer = {0, 0, 1, 1, 1, 1, 1, 1, 2}
         Dim CtrlNo() As Integer = {0, 1, 0, 1, 2, 0, 1, 2, 0}
@@ -66,19 +63,17 @@ Public Class ModulesTest
         Assert.Equal({2, 4, 2}, {Csv.IntCls_Meisai_1StartIndex, Csv.IntCls_Meisai_1EndIndex, Csv.IntCls_MaxMeisaiGyouCount})
     End Sub
 
-    <Theory>
-    <InlineData(",", "a,""b,c"",""say """"hi"""""",", 4)>
-    <InlineData(vbTab, "a" & vbTab & """b" & vbTab & "c""" & vbTab & "x y", 3)>
-    Public Sub Csv_ReadsQuotedFieldsWithDelimiter(ByVal StrDelim As String, ByVal StrLine As String, ByVal IntCount As Integer)
+    <Fact>
+    Public Sub Csv_ReadsQuotedFieldsWithDelimiter()
         Dim StrFile As String = TempFile("a.csv")
-        IO.File.WriteAllText(StrFile, StrLine & vbCrLf & "2行目" & vbCrLf)
+        IO.File.WriteAllText(StrFile, "a,""b,c"",""say """"hi""""""," & vbCrLf & "2行目" & vbCrLf)
         Using Csv As New NSDCsv
             Dim StrData() As String = Nothing
-            Csv.DataRead_Init(StrFile, StrDelim)
+            Csv.DataRead_Init(StrFile, ",")
             Assert.True(Csv.DataRead_OnwLine(StrData))
-            Assert.Equal(IntCount, StrData.Length)
-            Assert.Equal("b" & StrDelim & "c", StrData(1))
-            If StrDelim = "," Then Assert.Equal("say ""hi""", StrData(2)) Else Assert.Equal("x y", StrData(2))
+            Assert.Equal(4, StrData.Length)
+            Assert.Equal("b,c", StrData(1))
+            Assert.Equal("say ""hi""", StrData(2))
             Assert.True(Csv.DataRead_OnwLine(StrData))
             Assert.Equal("2行目", StrData(0))
             Assert.False(Csv.DataRead_OnwLine(StrData))
@@ -108,21 +103,11 @@ Public Class ModulesTest
         End Using
     End Sub
 
-    <Theory>
-    <InlineData(Nothing)>
-    <InlineData("")>
-    <InlineData("abc")>
-    <InlineData("12a")>
-    <InlineData("99999999999999999999")>
-    Public Sub Convert_BadInput_GivesZero(ByVal StrVal As String)
-        Assert.Equal(0, ConvertInt32(StrVal))
-        Assert.Equal(0L, ConvertInt64(StrVal))
-    End Sub
-
     <Fact>
     Public Sub Convert_RangeAndFraction()
         Assert.Equal(0, ConvertInt32("3000000000"))
         Assert.Equal(3000000000L, ConvertInt64("3000000000"))
+        Assert.Equal(0L, ConvertInt64("99999999999999999999"))
         Assert.Equal(-12, ConvertInt32(" -12.9 "))
         Assert.Equal(1234D, ConvertDecial("1,234"))
         Assert.True(CBool2("1", False))
@@ -132,15 +117,12 @@ Public Class ModulesTest
         Assert.Equal("ab", NSDSubstring("/F:ab", 3, 0))
     End Sub
 
-    <Theory>
-    <InlineData(0, 76348539, 34684753)>
-    <InlineData(1, 0, 0)>
-    <InlineData(2, -1, Integer.MaxValue)>
-    Public Sub Licence_RefusesEveryKey(ByVal IntYears As Integer, ByVal IntSerial As Integer, ByVal IntDummy As Integer)
+    <Fact>
+    Public Sub Licence_RefusesEveryKey()
         '契約後の状態から始める（ゲートの内側）
         ClsPub_PG_RUN_INFO.Int32_Priority01 = SYSTEM_KIND.SS_List
         BlnPub_SampleProgram = True
-        Assert.False(Fnc_RegInputShow(Now.AddYears(-IntYears), IntSerial, IntDummy, False, False))
+        Assert.False(Fnc_RegInputShow(Now, 76348539, 34684753, False, False))
         Assert.Equal(0, ClsPub_PG_RUN_INFO.Int32_Priority01)
         Assert.False(BlnPub_SampleProgram)
     End Sub

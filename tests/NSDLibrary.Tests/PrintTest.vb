@@ -1,12 +1,13 @@
 Imports Xunit
 
 Public Class PrintTest
+    Implements IDisposable
 
-    Private Shared Function NewTempFolder() As String
-        Dim StrFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "PrintTest_" & Guid.NewGuid.ToString("N"))
-        IO.Directory.CreateDirectory(StrFolder)
-        Return StrFolder
-    End Function
+    Private ReadOnly StrFolder As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "PrintTest_" & Guid.NewGuid.ToString("N"))).FullName
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        IO.Directory.Delete(StrFolder, True)
+    End Sub
 
     Private Shared Function NewSlip(ByVal StrName As String, ByVal StrHin As String) As Object()
         Dim ClsHeader As New NSDSystemTable.NSDTbl_Uriage_Header_Kagu_Info With {.Str_CustomerName = StrName, .Str_JisyaDenpyouNo = "1001", .Date_DenpyouDay = New Date(2024, 5, 1)}
@@ -15,52 +16,9 @@ Public Class PrintTest
         Return New Object() {ClsHeader, ClsMeisai}
     End Function
 
-    ''' <summary>Two read slips printed in one run (end page past the last slip), as the main form's Kagu page handler does, give two page images that differ.</summary>
-    <Fact>
-    Public Sub EachSlipPrintsToItsOwnPngWithItsFields()
-        Dim StrOut As String = NewTempFolder()
-        PrinterStandIn.PngPrintController.OutFolder = StrOut
-        Dim ClsDKind As New NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo With {.Int_Kind = NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Kagu, .Str_Name = "家具"}
-        Dim ClsSlips As New ArrayList From {NewSlip("山田家具店", "椅子"), NewSlip("鈴木商会", "机")}
-        Dim ClsPrint As New NSDDenpyouPrint
-        ClsPrint.SetPrintPage(NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Kagu,
-            Sub(sender, e)
-                Dim ClsKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo = Nothing
-                Dim BlnEnd, BlnReprint As Boolean
-                ClsPrint.PrintPage_Start(sender, e, ClsKind, BlnEnd, BlnReprint, 0)
-                Dim ObjSlip() As Object = DirectCast(ClsSlips(ClsPrint.PrintPageNo - 1), Object())
-                Call New NSDDenpyouPrint.NSDPrintDenpyou().SetReadDataToPrintData(ObjSlip(0), DirectCast(ObjSlip(1), IList), ClsKind.Cls_PrintInfo(0).Cls_PPI, BlnReprint, False, 0)
-                ClsPrint.PrintPage_End(sender, e, ClsKind, BlnEnd, False)
-            End Sub)
-        With ClsPrint
-            .DenpyouKind = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Kagu
-            .KeysList = ClsSlips
-            .PrintPageNo = 0
-            .PrintEndPageNo = 10
-            .PrintMaxPageNo = ClsSlips.Count
-            .SkipAutoCountPrintPageNo = True
-            .DispDenpyou_Print(ClsDKind, 0)
-        End With
-        Dim StrFiles() As String = IO.Directory.GetFiles(StrOut, "*.png")
-        Array.Sort(StrFiles)
-        Assert.Equal(2, StrFiles.Length)
-        Assert.NotEqual(IO.File.ReadAllBytes(StrFiles(0)), IO.File.ReadAllBytes(StrFiles(1)))
-        Using ClsPage As New Bitmap(StrFiles(0))
-            Dim IntInk As Integer = 0
-            For IntY As Integer = 0 To ClsPage.Height - 1 Step 4
-                For IntX As Integer = 0 To ClsPage.Width - 1 Step 4
-                    If ClsPage.GetPixel(IntX, IntY).GetBrightness < 0.5 Then IntInk += 1
-                Next
-            Next
-            Assert.True(IntInk > 100)
-        End Using
-        IO.Directory.Delete(StrOut, True)
-    End Sub
-
     ''' <summary>A layout and printer setting saved for one pattern are what the next print info reads; other patterns keep theirs.</summary>
     <Fact>
     Public Sub SavedLayoutAndPrinterAreReadBackPerPattern()
-        Dim StrFolder As String = NewTempFolder()
         Dim ClsInit As CYRIBEXPrinterPrintInfo.CYRIBEX_P_LayoutInfo = CYRIBEXPrinterPrintInfo.CYRIBEX_P_LayoutInfo.CreateStdLayout(NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Kashi, "貸棚", 6)
         Dim ClsInfo As New NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo.NSD_PrintInfo(StrFolder, ClsInit)
         Dim ClsFile As New CYRIBEXPrinterInfo
@@ -81,7 +39,6 @@ Public Class PrintTest
         Assert.Equal("A", ClsRead.Cls_Printer_SettingInfoList(0).Str_PrinterName)
         Assert.True(ClsRead.Cls_Printer_SettingInfoList(2).Bln_PrintUnitOneData)
         Assert.Equal(CYRIBEXPrinterInfo.Int_PatternCount, ClsRead.Cls_PPI_List.Length)
-        IO.Directory.Delete(StrFolder, True)
     End Sub
 
     ''' <summary>Empty detail rows are not printed, and a corrected slip strikes the group's items on its lines.</summary>

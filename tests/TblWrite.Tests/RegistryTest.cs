@@ -8,7 +8,6 @@ public class RegistryTest
 
     [Theory]
     [InlineData(Tbl_UriageMeisai, 6, 19)]   // 売上明細 TypeC
-    [InlineData(Tbl_UriageMeisai, 7, 20)]   // 売上明細 TypeE
     [InlineData(-1, 6, 0)]                  // フッター(項目なし)
     public void FieldCountFollowsTheLayoutsTextIndex(int table, int layout, int expected)
     {

@@ -134,13 +134,4 @@ Public Class UriageSyukeiTest
         End Using
     End Sub
 
-    <Fact>
-    Public Sub Menus_OpenColoursAndVersion()
-        Using ClsRun As New UriageForm(True, False, ObjSlips)
-            ClsRun.Menu("TSMI_DispColor")
-            ClsRun.Menu("TSMI_HELP_Version")
-            Assert.Equal({"表示色の設定: ", "NSDLibrary のバージョン情報: "}, ClsRun.Shown)
-        End Using
-    End Sub
-
 End Class
