@@ -105,7 +105,7 @@ Namespace NSDD_Ctrl
                 Else
                     Dim X As Integer = (IntCell Mod IntCls_Columns) * IntCls_CellWidth
                     Dim Y As Integer = (IntCell \ IntCls_Columns) * IntCls_RowHeight
-                    Lbl.SetBounds(X + 2, Y + 5, IntCls_LabelWidth - 4, 14)
+                    Lbl.SetBounds(X + 2, Y + 3, IntCls_LabelWidth - 4, 19)
                     Txt.SetBounds(X + IntCls_LabelWidth, Y + 2, IntCls_HeadTextWidth, 19)
                 End If
                 Txt.TabIndex = IntCell

@@ -92,7 +92,7 @@ Public Class CYRIBEXPrinterPrintInfo
         End Function
 
         Private Shared Function FieldTitle(ByVal StrVal_Field As String) As String
-            Return StrVal_Field.Substring(StrVal_Field.IndexOf("_"c) + 1)
+            Return If(NSDSystemTableWrite.GetFieldCaption(StrVal_Field), StrVal_Field.Substring(StrVal_Field.IndexOf("_"c) + 1))
         End Function
 
         ''' <summary>
