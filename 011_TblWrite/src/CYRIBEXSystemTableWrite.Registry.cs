@@ -140,6 +140,8 @@ namespace TblWrite
             { "Txt_HeadItem58", "ヘッダー項目58" }, { "Txt_HeadItem59", "ヘッダー項目59" }, { "Txt_HeadItem60", "ヘッダー項目60" }, { "Txt_FootItem21", "フッター項目21" }, { "Txt_FootItem22", "フッター項目22" }, { "Txt_FootItem24", "フッター項目24" }, { "Txt_FootItem26", "フッター項目26" }, { "Txt_FootItem27", "フッター項目27" }, { "Txt_FootItem28", "フッター項目28" }, { "Txt_FootSalesDay", "フッター売上日" }, { "Txt_FootBillingDay", "フッター請求日" }, { "Txt_FootExpirationDay", "フッター期限日" },
             { "Txt_MeisaiItem21", "明細項目21" }, { "Txt_MeisaiItem22", "明細項目22" }, { "Txt_MeisaiItem23", "明細項目23" }, { "Txt_MeisaiItem24", "明細項目24" }, { "Txt_MeisaiItem25", "明細項目25" }, { "Txt_MeisaiItem26", "明細項目26" }, { "Txt_MeisaiItem27", "明細項目27" }, { "Txt_Meisai22", "明細項目22" }, { "Txt_Meisai23", "明細項目23" }, { "Txt_Meisai24", "明細項目24" }, { "Txt_Meisai25", "明細項目25" }, { "Txt_Meisai26", "明細項目26" }, { "Txt_Meisai27", "明細項目27" }, { "Txt_Meisai28", "明細項目28" }, { "Txt_Meisai29", "明細項目29" },
             { "Txt_No", "コード" }, { "Txt_Name", "名称" }, { "Txt_RName", "フリガナ" }, { "Txt_Tanka1", "単価1" }, { "Txt_GenkaTanka1", "原価単価1" }, { "Txt_Irisuu1", "入数1" },
+            // 項目番号の無い行データの項目(印刷の見出し)
+            { "Txt_Goods_ReadNo", "読込商品コード" }, { "Txt_Day01", "日付1" }, { "Txt_Day02", "日付2" }, { "Txt_1CodeECode", "1コード(E)" }, { "Txt_1CodeName", "1コード名" }, { "Txt_3CodeECode", "3コード(E)" }, { "Txt_3CodeName", "3コード名" }, { "Txt_ChainCodeECode", "チェーンコード(E)" }, { "Txt_ChainCodeName", "チェーン名" }, { "Txt_OtodokeCodeECode", "届先コード(E)" }, { "Txt_OtodokeCodeName", "届先名" }, { "Txt_TokuisakiNameECode", "得意先名称(E)" },
         };
 
         /// <summary>項目の日本語名(列挙の名前 Txt_XXX でも行データのフィールド名 Str_XXX・Date_XXX でも引ける。無ければ null)</summary>

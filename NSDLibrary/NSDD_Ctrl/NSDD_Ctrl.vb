@@ -107,6 +107,8 @@ Namespace NSDD_Ctrl
                     Dim Y As Integer = (IntCell \ IntCls_Columns) * IntCls_RowHeight
                     Lbl.SetBounds(X + 2, Y + 3, IntCls_LabelWidth - 4, 19)
                     Txt.SetBounds(X + IntCls_LabelWidth, Y + 2, IntCls_HeadTextWidth, 19)
+                    ' Shown once the form gives the box a field, captioned with the field's name (SFrm_UriageGetMain.12.vb).
+                    Lbl.Visible = False : Txt.Visible = False
                 End If
                 Txt.TabIndex = IntCell
                 Me.Controls.Add(Lbl)

@@ -10,6 +10,10 @@ Public Class StartTest
         Return CType(Frm.Controls.Find(StrName, True)(0), T)
     End Function
 
+    Private Shared Function Descendants(ByVal Ctrl As Control) As IEnumerable(Of Control)
+        Return Ctrl.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(Descendants(c)))
+    End Function
+
     <Fact>
     Public Sub Start_ListsTheCompanysKinds_AndTheKindSwitchShowsThatPanel()
         ' The program asks before it closes; a command-line run does not.
@@ -43,6 +47,10 @@ Public Class StartTest
                 Next
                 ' The line rows of the shown kind are made at start.
                 Assert.NotEmpty(Find(Of Panel)(Frm, "P_Meisai_Turnaround").Controls)
+                ' Its header and footer boxes (the named labels; a line's row number has none) are captioned with their fields' Japanese names, and only the boxes that hold a field show.
+                Dim ClsLabels As List(Of Label) = Descendants(Find(Of Control)(Frm, "GB_Turnaround")).OfType(Of Label).Where(Function(l) TypeOf l.Parent Is NSDD_Ctrl.NSDD_Ctrl AndAlso l.Visible AndAlso l.Name <> "").ToList
+                Assert.Equal(45, ClsLabels.Count)
+                Assert.All(ClsLabels, Sub(l) Assert.Matches("[^\x00-\x7F]", l.Text))
 
                 Frm.Close()
             End Using

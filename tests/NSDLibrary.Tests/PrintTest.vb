@@ -54,6 +54,8 @@ Public Class PrintTest
             Next
             Assert.True(IntInk > 100)
         End Using
+        ' The standard layout titles each field with its Japanese name.
+        Assert.All(ClsDKind.Cls_PrintInfo(0).Cls_PPI.Cls_Item, Sub(it) Assert.Matches("[^\x00-\x7F]", it.Str_Title))
         IO.Directory.Delete(StrOut, True)
     End Sub
 

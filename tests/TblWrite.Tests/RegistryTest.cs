@@ -31,4 +31,21 @@ public class RegistryTest
         Assert.Equal(1, reg[Tbl_UriageMeisai, 6].Items[(int)R.CYRIBEX_Uriage_Meisai_TypeC_Info_TextIndex.Txt_Suu].Txt_InputString);
         Assert.Equal(2, reg[Tbl_UriageDenpyou, 1].Items[(int)R.NSD_Uriage_Header_Hyakaten01_Info_TextIndex.Txt_DenpyouDay].Txt_InputString);
     }
+
+    /// <summary>項目名は画面・ステータスバー・メッセージに出る: 台帳と9種類の伝票の全項目に日本語の名前がある</summary>
+    [Fact]
+    public void EveryFieldHasAJapaneseName()
+    {
+        var reg = new R();
+        reg.Init_InputInfo(null, -1, -1);
+        int count = 0;
+        foreach (int table in new[] { 3, 14, Tbl_UriageDenpyou, Tbl_UriageMeisai })
+            for (int layout = 1; layout <= 9; layout++)
+                foreach (var item in reg[table, layout].Items)
+                {
+                    Assert.Matches("[^\\x00-\\x7F]", item.Str_Name);
+                    count++;
+                }
+        Assert.True(count > 500);
+    }
 }
