@@ -75,7 +75,7 @@ Namespace NSDD_Ctrl
         Protected Sub New(ByVal IndexEnum As Type, ByVal BlnVal_Line As Boolean, ByVal ParamArray IntVal_Extra() As Integer)
             BlnCls_Line = BlnVal_Line
             Dim Names As New SortedDictionary(Of Integer, String)
-            ' Declaration order, so a box is captioned by the first name given to its index.
+            ' Declaration order, so a box is named by the first name given to its index (the form captions it with its field's name).
             For Each Field As Reflection.FieldInfo In IndexEnum.GetFields(Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static)
                 Dim IntIndex As Integer = CInt(Field.GetValue(Nothing))
                 If IntIndex >= 0 AndAlso Not Names.ContainsKey(IntIndex) Then Names.Add(IntIndex, Field.Name)
