@@ -75,7 +75,7 @@ Namespace NSDD_Ctrl
         Protected Sub New(ByVal IndexEnum As Type, ByVal BlnVal_Line As Boolean, ByVal ParamArray IntVal_Extra() As Integer)
             BlnCls_Line = BlnVal_Line
             Dim Names As New SortedDictionary(Of Integer, String)
-            ' Declaration order, so a box is captioned by the first name given to its index.
+            ' Declaration order, so a box is named by the first name given to its index (the form captions it with its field's name).
             For Each Field As Reflection.FieldInfo In IndexEnum.GetFields(Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static)
                 Dim IntIndex As Integer = CInt(Field.GetValue(Nothing))
                 If IntIndex >= 0 AndAlso Not Names.ContainsKey(IntIndex) Then Names.Add(IntIndex, Field.Name)
@@ -105,8 +105,10 @@ Namespace NSDD_Ctrl
                 Else
                     Dim X As Integer = (IntCell Mod IntCls_Columns) * IntCls_CellWidth
                     Dim Y As Integer = (IntCell \ IntCls_Columns) * IntCls_RowHeight
-                    Lbl.SetBounds(X + 2, Y + 5, IntCls_LabelWidth - 4, 14)
+                    Lbl.SetBounds(X + 2, Y + 3, IntCls_LabelWidth - 4, 19)
                     Txt.SetBounds(X + IntCls_LabelWidth, Y + 2, IntCls_HeadTextWidth, 19)
+                    ' Shown once the form gives the box a field, captioned with the field's name (SFrm_UriageGetMain.12.vb).
+                    Lbl.Visible = False : Txt.Visible = False
                 End If
                 Txt.TabIndex = IntCell
                 Me.Controls.Add(Lbl)

@@ -19,6 +19,8 @@ Partial Public Class ReadImportFormTest
                      Dim ClsKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo = CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo)
                      Dim ClsLast As CYRIBEXPrinterPrintInfo.CYRIBEX_P_LayoutInfo = ClsKind.Cls_PrintInfo(0).Cls_PPI
                      Assert.Equal({"B001"}, ClsLast.Cls_Item.First(Function(it) it.Str_FieldName = "Str_Goods_ReadNo").StrCls_Value)
+                     ' The standard layout titles each field with its Japanese name.
+                     Assert.All(ClsLast.Cls_Item, Sub(it) Assert.Matches("[^\x00-\x7F]", it.Str_Title))
                  End Sub)
     End Sub
 
