@@ -310,6 +310,10 @@ Partial Public Class SFrm_UriageGetMain
                 .BackColorChange = True
                 'コントロールのラベルの色をフォーカスで設定されている色に変更を行う 
                 .LabelColorChange = True
+                'フォーカスで設定されている色（表示色の設定）
+                .GotFocusColor = ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_SystemColorInfo.Color_InputTextBackColor
+                .GotFocus_LabelColor = ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_SystemColorInfo.Color_TitleForColor
+                .TextBoxForColor = ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_SystemColorInfo.Color_TextForColor
 
 
                 'ステータスバーに文字の説明する為のオブジェクトの設定を行う 

@@ -188,10 +188,20 @@ Partial Public Module Mdl_SystemMain
     End Sub
 
     ''' <summary>
+    ''' 明細の自動計算（金額、数量、単価：明細の項目名から Txt_ を除いたもの）。訂正金額は訂正数が空なら
+    ''' 同じ行の数量で計算する（合計訂正の計算方法が訂正と数量の時）。先に書いた金額の計算が優先。
+    ''' </summary>
+    Private ReadOnly StrCst_AutoCalc(,) As String = {{"GenkaKin", "Suu", "GenkaTanka"}, {"GenkaKin", "Suu", "Tanka"}, {"BaikaKin", "Suu", "BaikaTanka"}, {"Kin", "Suu", "Tanka"},
+                                                     {"TeiseiGenkaKin", "TeiseiSuu", "GenkaTanka"}, {"TeiseiBaikaKin", "TeiseiSuu", "BaikaTanka"}}
+
+    ''' <summary>
     ''' Finds the first detail row's items in the layout's item list (the first run of Style_Meisai
     ''' items, ending before the item whose text box number is the row's first again) and the number
-    ''' of detail rows the list holds. The item list already holds the kind's rows, so IntVal_Kind
-    ''' adds nothing. A list without detail items gives start 0, end -1 and no rows.
+    ''' of detail rows the list holds. A list without detail items gives start 0, end -1 and no rows.
+    ''' Then sets up every row's line items for the kind (its detail field names in the table
+    ''' registry): conditions can be set on each, and each amount is its row's quantity times
+    ''' unit price (StrCst_AutoCalc), rounded, with the tax calculated again; the quantity and
+    ''' unit price recalculate the amounts that use them.
     ''' </summary>
     Public Sub Init_SetAutoCalcInfo_MeisaiIndex(ByVal ClsVal_Csv As NSD_Denpyou_CSV_Info.NSD_CSV_FileInfo, ByVal IntVal_Kind As NSD_DenpyoDataInfo.NSD_DENPYOU_KIND)
         With ClsVal_Csv
@@ -210,6 +220,46 @@ Partial Public Module Mdl_SystemMain
             .IntCls_Meisai_1StartIndex = IntStart
             .IntCls_Meisai_1EndIndex = IntEnd
             .IntCls_MaxMeisaiGyouCount = Array.FindAll(Items, IsMeisai).Length \ (IntEnd - IntStart + 1)
+            '明細の項目名 → 行内の位置
+            Dim IntFields As New Dictionary(Of String, Integer)
+            Dim ClsField As NSDSystemTableWrite.NSD_PG_TableFieldInfo = Nothing
+            For IntPos As Integer = 0 To IntEnd - IntStart
+                If ClsPub_SystemTableWrite IsNot Nothing AndAlso ClsPub_SystemTableWrite.GetTableFieldName(NSDSystemTable.TableNo.Tbl_UriageMeisai, Items(IntStart + IntPos).HeaderStyleCtrlIndex, ClsField, IntVal_Kind) IsNot Nothing Then
+                    IntFields(ClsField.Str_Name.Substring(4)) = IntPos
+                End If
+            Next
+            For IntRow As Integer = 0 To .IntCls_MaxMeisaiGyouCount - 1
+                Dim IntBase As Integer = IntStart + IntRow * (IntEnd - IntStart + 1)
+                Dim IntSources As New Dictionary(Of Integer, List(Of Integer))
+                For IntPos As Integer = IntBase To IntBase + IntEnd - IntStart
+                    Items(IntPos).Bln_SetConditions = True
+                    Items(IntPos).Int_AutoCalcSourceIndexNo = Nothing
+                    IntSources(IntPos) = New List(Of Integer)
+                Next
+                Dim IntDone As New List(Of Integer)
+                For IntCalc As Integer = 0 To StrCst_AutoCalc.GetLength(0) - 1
+                    Dim IntC As Integer = IntCalc
+                    Dim IntPosOf() As Integer = Enumerable.Range(0, 3).Select(Function(i) If(IntFields.ContainsKey(StrCst_AutoCalc(IntC, i)), IntBase + IntFields(StrCst_AutoCalc(IntC, i)), -1)).ToArray
+                    If IntPosOf.Contains(-1) OrElse IntDone.Contains(IntPosOf(0)) Then Continue For
+                    IntDone.Add(IntPosOf(0))
+                    With Items(IntPosOf(0))
+                        .Int_AutoCalcItemIndex = {IntPosOf(1), IntPosOf(2)}
+                        '計算式は項目毎（項目の後の式、最後の項目の式は使わない）
+                        .Int_AutoCalcItemFormulaNo = {NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_FormulaNo.Formula_Multiplication, NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_FormulaNo.Formula_Plus}
+                        .Bln_CheckHasuu = True
+                        .Bln_TaxCalc = True
+                        '訂正数と数量の組
+                        .Bln_CheckTotalTeisei = StrCst_AutoCalc(IntCalc, 1) = "TeiseiSuu" AndAlso IntFields.ContainsKey("Suu")
+                        .Int_AutoCalcSubItemIndex = If(.Bln_CheckTotalTeisei, {IntBase + IntFields("Suu"), IntPosOf(2)}, Nothing)
+                        For Each IntSource As Integer In .Int_AutoCalcItemIndex.Concat(If(.Int_AutoCalcSubItemIndex, New Integer() {}))
+                            If Not IntSources(IntSource).Contains(IntPosOf(0)) Then IntSources(IntSource).Add(IntPosOf(0))
+                        Next
+                    End With
+                Next
+                For Each IntSource As Integer In IntSources.Keys
+                    If IntSources(IntSource).Count > 0 Then Items(IntSource).Int_AutoCalcSourceIndexNo = IntSources(IntSource).ToArray
+                Next
+            Next
         End With
     End Sub
 

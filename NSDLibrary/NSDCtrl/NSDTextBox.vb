@@ -61,6 +61,7 @@ Namespace NSDCtrl
         Private Cls_ComboBackColor As Color = Color.Empty
         Private Cls_StdFont As Font
         Private IntCls_StdWidth As Integer = -1
+        Private StrCls_LastText As String
 
         '--- 呼出し元の情報 ---
         Public Property IndexNo As Integer = -1
@@ -347,6 +348,16 @@ Namespace NSDCtrl
                     Cmb_Select.SelectedIndex = IntIndex
                 End If
             End If
+            ' Enter moves to the next box of the slip's move order, Shift+Enter to the one before; the
+            ' last box keeps Enter for the form (writing the slip).
+            Dim ClsKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo = TryCast(ParentInfo, NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo)
+            If e.KeyCode = Keys.Enter AndAlso Not e.Control AndAlso ClsKind IsNot Nothing AndAlso ClsKind.Cls_CtrlMoveInfo IsNot Nothing Then
+                Dim CtrlNext As Control = ClsKind.Cls_CtrlMoveInfo.GetMoveCtrl(Txt_Main, e.Shift)
+                If CtrlNext IsNot Nothing AndAlso (e.Shift OrElse ClsKind.Cls_CtrlMoveInfo.Cls_CtrlList.Contains(CtrlNext)) Then
+                    e.SuppressKeyPress = True
+                    CtrlNext.Focus()
+                End If
+            End If
             RaiseEvent Event_TextKeyDown(Me, e)
         End Sub
 
@@ -356,7 +367,11 @@ Namespace NSDCtrl
         End Sub
 
         Private Sub Text_TextChanged(ByVal sender As Object, ByVal e As EventArgs)
+            ' A number only given or rid of its separators ("1000" and "1,000") has not changed.
+            Dim StrLast As String = StrCls_LastText
+            StrCls_LastText = Txt_Main.Text
             If Not IsActive Then Exit Sub
+            If (InputString = INPUT_STRING.Number OrElse MoneySetKanma) AndAlso StrLast IsNot Nothing AndAlso StrLast.Replace(",", "") = Txt_Main.Text.Replace(",", "") Then Exit Sub
             If ChangeOtherTextString AndAlso IsFocused AndAlso OtherTextChangeStyle = NSD_TEXT_CHANGE_OTHER_TEXT_STYLE.STYLE_AddressToZipCode Then
                 For Each ClsOther As NSDTextBox In Cls_ChangeGetTextBoxList
                     If ClsOther.SetTextBox IsNot Nothing Then ClsOther.SetTextBox.Text = Nothing

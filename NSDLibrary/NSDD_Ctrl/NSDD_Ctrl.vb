@@ -223,7 +223,8 @@ Namespace NSDD_Ctrl
                 If Not Cls_Cmb.TryGetValue(IntVal_Index, Cmb) Then
                     Dim Txt As TextBox = Ctrl_Txt(IntVal_Index)
                     If Txt Is Nothing Then Return Nothing
-                    Cmb = New ComboBox With {.Name = "Cmb_" & IntVal_Index, .DropDownStyle = ComboBoxStyle.DropDownList}
+                    ' ItemHeight as the main form's combos: Mono draws no text in a list row lower than the Japanese font's line.
+                    Cmb = New ComboBox With {.Name = "Cmb_" & IntVal_Index, .DropDownStyle = ComboBoxStyle.DropDownList, .ItemHeight = 28}
                     Cmb.SetBounds(Txt.Right + 2, Txt.Top, IntCls_CellWidth - IntCls_LabelWidth - IntCls_HeadTextWidth - 8, Txt.Height)
                     Me.Controls.Add(Cmb)
                     Cls_Cmb.Add(IntVal_Index, Cmb)
