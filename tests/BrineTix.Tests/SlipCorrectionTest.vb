@@ -1,0 +1,85 @@
+Imports Xunit
+Imports BrineTix
+Imports NSD_DenpyoDataInfo
+
+''' <summary>読み込んだ伝票の訂正：自動計算、Enter の移動、表示色（issue 18）</summary>
+Partial Public Class ReadImportFormTest
+
+    ''' <summary>2行の百貨店伝票を自分のレイアウトで読み、構造で原価金額・売価金額（1行目）を自動計算にする</summary>
+    Private Shared Function ReadTwoLinesWithAutoCalc(ByVal Frm As SFrm_UriageGetMain, ByVal StrFolder As String) As NSD_DenpyouKindCtrlInfo
+        Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.csv")
+        IO.File.WriteAllLines(StrFile, {"101,9001,2,100,2026/12/15", "101,9002,3,50,2026/12/15"})
+        ReadWithMyLayout(Frm, StrFolder, False, {StrFile},
+                         Sub(ClsKind, ClsItems)
+                             For Each IntField As Integer In {11, 15}
+                                 ClsItems(ClsKind.Cls_TextBoxList.IndexOf(ClsKind.Cls_TextBox(ClsKind.Int_MeisaiTextIndexList(0, IntField)))).Bln_AutoCalc = True
+                             Next
+                         End Sub, BlnVal_Match:=True)
+        Return CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyouKindCtrlInfo)
+    End Function
+
+    Private Shared Function Box(ByVal ClsKind As NSD_DenpyouKindCtrlInfo, ByVal IntRow As Integer, ByVal IntField As Integer) As TextBox
+        Return ClsKind.Cls_TextBox(ClsKind.Int_MeisaiTextIndexList(IntRow, IntField)).SetTextBox
+    End Function
+
+    <Fact>
+    Public Sub EveryLineCalculatesItsAmountsByTheKindsOwnFormulas()
+        WithForm(Sub(Frm, StrFolder)
+                     Dim ClsKind As NSD_DenpyouKindCtrlInfo = ReadTwoLinesWithAutoCalc(Frm, StrFolder)
+                     ' 2行目：売価単価を入れると売価金額、数量を変えると原価金額と売価金額（数量 × 単価）
+                     Box(ClsKind, 1, 13).Text = "80"
+                     Assert.Equal("240", Box(ClsKind, 1, 15).Text)
+                     Box(ClsKind, 1, 7).Text = "4"
+                     Assert.Equal({"200", "320"}, {Box(ClsKind, 1, 11).Text, Box(ClsKind, 1, 15).Text})
+                     ' 明細の項目は条件設定ができる
+                     Assert.All(ClsKind.Cls_Read_FileInfo.Cls_Csv_Info.Cls_DataChangeInfo.Cls_ItemList.Where(Function(i) i.HeaderStyle = NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai), Sub(i) Assert.True(i.Bln_SetConditions))
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AmountOfAThousandOrMoreIsWrittenWithItsSeparator()
+        WithForm(Sub(Frm, StrFolder)
+                     Dim ClsKind As NSD_DenpyouKindCtrlInfo = ReadTwoLinesWithAutoCalc(Frm, StrFolder)
+                     Box(ClsKind, 0, 7).Text = "15"
+                     Assert.Equal("1,500", Box(ClsKind, 0, 11).Text)
+                     Assert.Equal("150", ClsKind.Cls_TextBox(ClsKind.IntCls_Header_TaxGenkaKin1_Index).SetTextBox.Text)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub EnterMovesToTheNextBoxAndShiftEnterBack()
+        WithForm(Sub(Frm, StrFolder)
+                     Dim ClsKind As NSD_DenpyouKindCtrlInfo = CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyouKindCtrlInfo)
+                     Dim ClsKeyDown As Reflection.MethodInfo = GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                     Box(ClsKind, 0, 7).Focus()
+                     ClsKeyDown.Invoke(Box(ClsKind, 0, 7), {New KeyEventArgs(Keys.Enter)})
+                     Application.DoEvents()
+                     Assert.True(Box(ClsKind, 0, 8).Focused)
+                     ClsKeyDown.Invoke(Box(ClsKind, 0, 8), {New KeyEventArgs(Keys.Enter Or Keys.Shift)})
+                     Application.DoEvents()
+                     Assert.True(Box(ClsKind, 0, 7).Focused)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FocusColoursComeFromTheColourSettings()
+        With Mdl_Common.ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_SystemColorInfo
+            Dim ClsBack As Color = .Color_InputTextBackColor, ClsTitle As Color = .Color_TitleForColor
+            .Color_InputTextBackColor = Color.Aqua
+            .Color_TitleForColor = Color.Red
+            Try
+                WithForm(Sub(Frm, StrFolder)
+                             Dim ClsKind As NSD_DenpyouKindCtrlInfo = CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyouKindCtrlInfo)
+                             Dim ClsBox As NSDCtrl.NSDTextBox = ClsKind.Cls_TextBox(ClsKind.Int_MeisaiTextIndexList(0, 7))
+                             GetType(Control).GetMethod("OnGotFocus", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ClsBox.SetTextBox, {EventArgs.Empty})
+                             Assert.Equal(Color.Aqua.ToArgb, ClsBox.SetTextBox.BackColor.ToArgb)
+                             Assert.Equal(Color.Red.ToArgb, ClsBox.SetLabel.ForeColor.ToArgb)
+                         End Sub)
+            Finally
+                .Color_InputTextBackColor = ClsBack
+                .Color_TitleForColor = ClsTitle
+            End Try
+        End With
+    End Sub
+
+End Class
