@@ -88,7 +88,8 @@ Partial Public Class SFrm_UriageGetMain
     '****************************************************************************
     '機能：１行の訂正数と数量のテキストボックスを結び付ける
     '引数：IntVal_TeiseiIndex 訂正数の位置, IntVal_SuuIndex 数量の位置（未設定は -1）
-    '備考：合計訂正の計算で訂正数が空の時に代わりに使う数量（Int_AutoCalcSubItemIndex の元）
+    '備考：合計訂正の計算で訂正数が空の時に代わりに使う数量。自動計算の Int_AutoCalcSubItemIndex は
+    '      Init_SetAutoCalcInfo_MeisaiIndex が同じ組を伝票種類の明細の項目名（TeiseiSuu・Suu）から作る
     '****************************************************************************
     Private Sub InitControl_SetTeiseiSuu(ByRef ClsRef_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo, _
                                          ByVal IntVal_TeiseiIndex As Integer, _

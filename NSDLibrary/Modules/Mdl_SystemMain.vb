@@ -188,20 +188,20 @@ Partial Public Module Mdl_SystemMain
     End Sub
 
     ''' <summary>
-    ''' 明細の自動計算（金額、数量、単価：明細の項目名から Txt_ を除いたもの）。訂正金額は訂正数が空なら
-    ''' 同じ行の数量で計算する（合計訂正の計算方法が訂正と数量の時）。先に書いた金額の計算が優先。
+    ''' 明細の自動計算（金額 = 単価 × 数量：明細の項目名から Txt_ を除いたもの）。先に書いた金額の計算が優先。
+    ''' 訂正金額は、訂正数が空なら空にし、合計訂正の計算方法が訂正と数量の時は同じ行の数量で計算する。
     ''' </summary>
-    Private ReadOnly StrCst_AutoCalc(,) As String = {{"GenkaKin", "Suu", "GenkaTanka"}, {"GenkaKin", "Suu", "Tanka"}, {"BaikaKin", "Suu", "BaikaTanka"}, {"Kin", "Suu", "Tanka"},
-                                                     {"TeiseiGenkaKin", "TeiseiSuu", "GenkaTanka"}, {"TeiseiBaikaKin", "TeiseiSuu", "BaikaTanka"}}
+    Private ReadOnly StrCst_AutoCalc(,) As String = {{"GenkaKin", "GenkaTanka", "Suu"}, {"GenkaKin", "Tanka", "Suu"}, {"BaikaKin", "BaikaTanka", "Suu"}, {"Kin", "Tanka", "Suu"},
+                                                     {"TeiseiGenkaKin", "GenkaTanka", "TeiseiSuu"}, {"TeiseiBaikaKin", "BaikaTanka", "TeiseiSuu"}}
 
     ''' <summary>
     ''' Finds the first detail row's items in the layout's item list (the first run of Style_Meisai
     ''' items, ending before the item whose text box number is the row's first again) and the number
     ''' of detail rows the list holds. A list without detail items gives start 0, end -1 and no rows.
     ''' Then sets up every row's line items for the kind (its detail field names in the table
-    ''' registry): conditions can be set on each, and each amount is its row's quantity times
-    ''' unit price (StrCst_AutoCalc), rounded, with the tax calculated again; the quantity and
-    ''' unit price recalculate the amounts that use them.
+    ''' registry): conditions can be set on each, and each amount is its row's unit price times
+    ''' quantity (StrCst_AutoCalc), rounded, with the tax calculated again; the unit price and
+    ''' quantity recalculate the amounts that use them.
     ''' </summary>
     Public Sub Init_SetAutoCalcInfo_MeisaiIndex(ByVal ClsVal_Csv As NSD_Denpyou_CSV_Info.NSD_CSV_FileInfo, ByVal IntVal_Kind As NSD_DenpyoDataInfo.NSD_DENPYOU_KIND)
         With ClsVal_Csv
@@ -249,8 +249,8 @@ Partial Public Module Mdl_SystemMain
                         .Bln_CheckHasuu = True
                         .Bln_TaxCalc = True
                         '訂正数と数量の組
-                        .Bln_CheckTotalTeisei = StrCst_AutoCalc(IntCalc, 1) = "TeiseiSuu" AndAlso IntFields.ContainsKey("Suu")
-                        .Int_AutoCalcSubItemIndex = If(.Bln_CheckTotalTeisei, {IntBase + IntFields("Suu"), IntPosOf(2)}, Nothing)
+                        .Bln_CheckTotalTeisei = StrCst_AutoCalc(IntCalc, 2) = "TeiseiSuu" AndAlso IntFields.ContainsKey("Suu")
+                        .Int_AutoCalcSubItemIndex = If(.Bln_CheckTotalTeisei, {IntPosOf(1), IntBase + IntFields("Suu")}, Nothing)
                         For Each IntSource As Integer In .Int_AutoCalcItemIndex.Concat(If(.Int_AutoCalcSubItemIndex, New Integer() {}))
                             If Not IntSources(IntSource).Contains(IntPosOf(0)) Then IntSources(IntSource).Add(IntPosOf(0))
                         Next
