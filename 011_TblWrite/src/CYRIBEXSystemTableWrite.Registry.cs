@@ -95,7 +95,8 @@ namespace TblWrite
             /// <summary>リンク先の項目番号</summary>
             public string Str_LinkFieldNo;
             public bool Bln_CtrlDataInput = true;
-            public int Int_SkipGroupNo;
+            /// <summary>キー移動の読み飛ばしグループ(-1 で無し)</summary>
+            public int Int_SkipGroupNo = -1;
             public string Str_ComboBoxContents;
             public NSD_NecessaryInput_Style Int_NecessaryInput;
             public NSD_INPUT_SPECIALLY_STYLE Int_Specially_InputStyle;
