@@ -630,6 +630,15 @@ Partial Public Class SFrm_UriageGetMain
 
                     End If
 
+                    '移動順の次（シフトで前）の項目へ。最後の項目は上の書込み
+                    If e.Control = False AndAlso Cls_NowDenpyouKind IsNot Nothing AndAlso Cls_NowDenpyouKind.Cls_CtrlMoveInfo IsNot Nothing Then
+                        Dim CtrlLoc_Next As Control = Cls_NowDenpyouKind.Cls_CtrlMoveInfo.GetMoveCtrl(sender, e.Shift)
+                        If CtrlLoc_Next IsNot Nothing AndAlso (e.Shift OrElse Cls_NowDenpyouKind.Cls_CtrlMoveInfo.Cls_CtrlList.Contains(CtrlLoc_Next)) Then
+                            e.SuppressKeyPress = True
+                            CtrlLoc_Next.Focus()
+                        End If
+                    End If
+
             End Select
 
         Catch ex As Exception

@@ -348,16 +348,6 @@ Namespace NSDCtrl
                     Cmb_Select.SelectedIndex = IntIndex
                 End If
             End If
-            ' Enter moves to the next box of the slip's move order, Shift+Enter to the one before; the
-            ' last box keeps Enter for the form (writing the slip).
-            Dim ClsKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo = TryCast(ParentInfo, NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo)
-            If e.KeyCode = Keys.Enter AndAlso Not e.Control AndAlso ClsKind IsNot Nothing AndAlso ClsKind.Cls_CtrlMoveInfo IsNot Nothing Then
-                Dim CtrlNext As Control = ClsKind.Cls_CtrlMoveInfo.GetMoveCtrl(Txt_Main, e.Shift)
-                If CtrlNext IsNot Nothing AndAlso (e.Shift OrElse ClsKind.Cls_CtrlMoveInfo.Cls_CtrlList.Contains(CtrlNext)) Then
-                    e.SuppressKeyPress = True
-                    CtrlNext.Focus()
-                End If
-            End If
             RaiseEvent Event_TextKeyDown(Me, e)
         End Sub
 

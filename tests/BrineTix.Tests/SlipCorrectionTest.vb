@@ -51,12 +51,14 @@ Partial Public Class ReadImportFormTest
         WithForm(Sub(Frm, StrFolder)
                      Dim ClsKind As NSD_DenpyouKindCtrlInfo = CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyouKindCtrlInfo)
                      Dim ClsKeyDown As Reflection.MethodInfo = GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                     ' 最初の欄（空の伝票番号）からも進む
-                     Dim TxtFirst As Control = CType(ClsKind.Cls_CtrlMoveInfo.Cls_CtrlList(0), Control)
-                     TxtFirst.Focus()
-                     ClsKeyDown.Invoke(TxtFirst, {New KeyEventArgs(Keys.Enter)})
-                     Application.DoEvents()
-                     Assert.False(TxtFirst.Focused)
+                     ' 空の伝票番号（最初の欄）からも、伝票種類に共通の得意先の欄からも進む
+                     For Each IntPos As Integer In {0, 1}
+                         Dim CtrlBox As Control = CType(ClsKind.Cls_CtrlMoveInfo.Cls_CtrlList(IntPos), Control)
+                         CtrlBox.Focus()
+                         ClsKeyDown.Invoke(CtrlBox, {New KeyEventArgs(Keys.Enter)})
+                         Application.DoEvents()
+                         Assert.False(CtrlBox.Focused)
+                     Next
                      Box(ClsKind, 0, 7).Focus()
                      ClsKeyDown.Invoke(Box(ClsKind, 0, 7), {New KeyEventArgs(Keys.Enter)})
                      Application.DoEvents()
