@@ -166,8 +166,8 @@ Partial Public Class SFrm_UriageGetMain
                     If Read_DataLayoutFile(ofd.FileName, True) Then
                         ' The file name is stored and saved only after the layout has loaded
                         ' without error, so a rejected file never becomes the remembered one.
-                        Cls_DKindInfo.Str_DenpyoReadDataLayoutFileName = ofd.FileName
-                        Mdl_SystemMain.Write_DenpyouKindInfo(Cls_DKindInfo)
+                        Cls_NowDenpyouKind.Str_DenpyoReadDataLayoutFileName = ofd.FileName
+                        Mdl_SystemMain.Write_DenpyouKindInfo(Cls_NowDenpyouKind)
 
                         ' The screen is cleared after a new layout is applied.
                         Btn_New_Click_Sub(False, True, True)

@@ -126,14 +126,14 @@ Partial Public Class SFrm_UriageGetMain
                     Case NSD_CONVERT_DATAGET_CHECKMARK_STYLE.Style_NotCheck
 
                     Case NSD_CONVERT_DATAGET_CHECKMARK_STYLE.Style_Check
-                        ' The mark position is 1-based. The data must hold at least position plus
-                        ' mark length characters, and the comparison starts at position minus one.
-                        ' With position 3 and a two-character mark, the data needs five characters
+                        ' The mark position is 1-based. The data must hold at least position minus
+                        ' one plus mark length characters, and the comparison starts at position minus
+                        ' one. With position 3 and a two-character mark, the data needs four characters
                         ' and the characters at index 2 and 3 must match.
                         If .Int_DataGetCheckMark_Recode_State > 0 AndAlso Not String.IsNullOrEmpty(.Str_DataGetCheckMark_Recode) Then
                             Try
                                 If Not String.IsNullOrEmpty(StrVal_Data) AndAlso _
-                                    StrVal_Data.Length >= (.Int_DataGetCheckMark_Recode_State + .Str_DataGetCheckMark_Recode.Length) AndAlso _
+                                    StrVal_Data.Length >= (.Int_DataGetCheckMark_Recode_State - 1 + .Str_DataGetCheckMark_Recode.Length) AndAlso _
                                     StrVal_Data.Substring(.Int_DataGetCheckMark_Recode_State - 1, .Str_DataGetCheckMark_Recode.Length) = .Str_DataGetCheckMark_Recode Then
                                     IsGetData_Recode = True
                                 End If
@@ -170,11 +170,11 @@ Partial Public Class SFrm_UriageGetMain
         Get_DataRead_Recode = Nothing
 
         Try
-            ' The start position is 0-based, and the data must be longer than start plus digit
-            ' count: a 5-digit field from position 2 needs at least 8 characters. Anything
+            ' The start position is 0-based, and the data must hold start plus digit count
+            ' characters: a 5-digit field from position 2 needs at least 7 characters. Anything
             ' shorter, a negative start or a zero digit count yields Nothing.
             If Not StrVal_ReadData Is Nothing AndAlso _
-               StrVal_ReadData.Length - 1 >= (ClsVal_Mark.IntCls_DataStateNo + ClsVal_Mark.IntCls_DataKetaSuu) AndAlso _
+               StrVal_ReadData.Length >= (ClsVal_Mark.IntCls_DataStateNo + ClsVal_Mark.IntCls_DataKetaSuu) AndAlso _
                ClsVal_Mark.IntCls_DataStateNo >= 0 AndAlso _
                ClsVal_Mark.IntCls_DataKetaSuu > 0 Then
                 'マーク読込の場合マーク対象データの読込

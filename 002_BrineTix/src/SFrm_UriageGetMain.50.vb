@@ -52,6 +52,8 @@ Partial Public Class SFrm_UriageGetMain
                 If .Cls_TextBoxList Is Nothing Then .Cls_TextBoxList = New ArrayList
                 If .Cls_GoodsIDTextBoxList Is Nothing Then .Cls_GoodsIDTextBoxList = New ArrayList
                 ReDim .Int_HeaderTextIndexList(IntHeadLast)
+                ReDim .Int_HeaderTextCtrlIndexList(IntHeadLast)
+                ReDim .Int_FooterTextCtrlIndexList(IntHeadLast)
                 InitControl_MeisaiReDim(ClsRef_DKind, IntRows, IntMeisaiLast)
                 .Cls_MeisaiInfo = New NSD_DenpyoDataInfo.NSD_DenpyouMeisaiCtrlInfo(IntRows)
             End With
@@ -66,6 +68,7 @@ Partial Public Class SFrm_UriageGetMain
                 ClsRef_DKind.Cls_TextBox(IntIndex) = New NSDTextBox
                 InitControl_OneTextBox(ClsRef_DKind, IntIndex, IntField, IntVal_DataNo, TblHead)
                 ClsRef_DKind.Int_HeaderTextIndexList(IntField) = IntIndex
+                ClsRef_DKind.Cls_TextBox(IntIndex).TableInfo = New NSD_PG_CtrlInfo.NSD_PG_TableInfo With {.TableNo = TblHead, .TIndex = IntIndex}
                 Dim BlnFormCtrl As Boolean = (IntField <= 2)
                 With ClsRef_DKind.Cls_TextBox(IntIndex)
                     Select Case IntField
@@ -90,9 +93,11 @@ Partial Public Class SFrm_UriageGetMain
                             If CtrlVal_Head.Ctrl_Txt(IntField) IsNot Nothing Then
                                 .SetTextBox = CtrlVal_Head.Ctrl_Txt(IntField) : .SetLabel = CtrlVal_Head.Ctrl_Label(IntField)
                                 .AddLabelCtrl(GBVal_Head, False)
+                                ClsRef_DKind.Int_HeaderTextCtrlIndexList(IntField) = IntIndex
                             Else
                                 .SetTextBox = CtrlVal_Foot.Ctrl_Txt(IntField) : .SetLabel = CtrlVal_Foot.Ctrl_Label(IntField)
                                 .AddLabelCtrl(GBVal_Foot, False)
+                                ClsRef_DKind.Int_FooterTextCtrlIndexList(IntField) = IntIndex
                             End If
                     End Select
                     .LostFocusDataChange = True
@@ -125,6 +130,7 @@ Partial Public Class SFrm_UriageGetMain
                     ClsRef_DKind.Cls_TextBox(IntIndex) = New NSDTextBox
                     InitControl_OneTextBox(ClsRef_DKind, IntIndex, IntField, IntVal_DataNo, TblMeisai)
                     ClsRef_DKind.Int_MeisaiTextIndexList(IntRow, IntField) = IntIndex
+                    ClsRef_DKind.Cls_TextBox(IntIndex).TableInfo = New NSD_PG_CtrlInfo.NSD_PG_TableInfo With {.TableNo = TblMeisai, .TIndex = IntIndex, .StdIndex = IntHeadBoxes + IntMeisaiBoxes * IntRow}
                     With ClsRef_DKind.Cls_TextBox(IntIndex)
                         .SetTextBox = CtrlVal_Meisai(IntRow).Ctrl_Txt(IntField)
                         .AddLabelCtrl(GBVal_Meisai, False)

@@ -80,13 +80,13 @@ Partial Public Class SFrm_UriageGetMain
             Call SetTextBoxInitInfo()
 
             '伝票種類コンボと各伝票の画面
+            '台帳の登録画面（家具の営業所一覧は伝票の画面が使う）
+            Call SetOtherFormInfo(True)
+
             Call JoinControlEvents()
             Call Init_DenpyouComboBox()
             Call Init_Control()
             Call Init_DenpyouReadDataInfo()
-
-            '台帳の登録画面
-            Call SetOtherFormInfo(True)
 
             'フォームの位置・大きさ
             Call ReadMyInfoData()

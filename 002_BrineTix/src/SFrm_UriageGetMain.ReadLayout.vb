@@ -11,6 +11,7 @@ Partial Public Class SFrm_UriageGetMain
             For Each ClsDKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo In Cmb_DenpyouKind.Items
                 With ClsDKind
                     .Str_DenpyoReadStructureInformationFolder = IO.Path.Combine(Mdl_SystemMain.StrPub_DenpyouReadDataSettingPath, "Kind" & CInt(.Int_Kind).ToString)
+                    Call Mdl_SystemMain.Read_DenpyouKindInfo(ClsDKind)
                     Dim ClsLoc_Csv As New NSD_Denpyou_CSV_Info.NSD_CSV_FileInfo With {
                         .Cls_DataChangeInfo = New NSD_DenpyoDataInfo.NSD_DDI_DataChangeInfo With {.Cls_ItemList = GetDenpyouItemList(ClsDKind)}}
                     Call Mdl_SystemMain.Init_SetAutoCalcInfo_MeisaiIndex(ClsLoc_Csv, .Int_Kind)
@@ -41,15 +42,33 @@ Partial Public Class SFrm_UriageGetMain
             ClsItem.Name = If(ClsTxt.InputCustomMsg, "").Replace("の表示。", "")
             If ClsItem.Name = "" AndAlso ClsTxt.SetLabel IsNot Nothing Then ClsItem.Name = ClsTxt.SetLabel.Text
             If ClsItem.Name = "" Then ClsItem.Name = "項目" & (ClsRet.Count + 1).ToString
-            ' The line boxes are those of the line table; within a line an item is numbered from the
-            ' line's first box, so each line numbers its items alike.
-            Dim ClsTable As NSD_PG_CtrlInfo.NSD_PG_TableInfo = TryCast(ClsTxt.TableInfo, NSD_PG_CtrlInfo.NSD_PG_TableInfo)
-            If ClsTable IsNot Nothing AndAlso ClsTable.TableNo = NSDSystemTable.TableNo.Tbl_UriageMeisai Then
-                ClsItem.HeaderStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai
-                ClsItem.HeaderStyleCtrlIndex = ClsTable.TIndex - ClsTable.StdIndex
-            Else
-                ClsItem.HeaderStyleCtrlIndex = ClsRet.Count
+            ' Each item names its box as the readers find it: a line box by its column in
+            ' Int_MeisaiTextIndexList (as GetMeisaiIndex maps it), a header or footer box by its
+            ' place in Int_HeaderTextCtrlIndexList / Int_FooterTextCtrlIndexList. A box in none
+            ' of them (the slip number, the customer boxes) is not offered.
+            Dim IntBox As Integer = Array.IndexOf(ClsVal_DKind.Cls_TextBox, ClsTxt)
+            Dim IntAt As Integer = -1
+            If IntBox <> ClsVal_DKind.IntCls_JisyaDenpyouNo_TextBoxIndex AndAlso ClsVal_DKind.Int_HeaderTextCtrlIndexList IsNot Nothing Then IntAt = Array.IndexOf(ClsVal_DKind.Int_HeaderTextCtrlIndexList, IntBox)
+            If IntAt = -1 AndAlso IntBox <> ClsVal_DKind.IntCls_JisyaDenpyouNo_TextBoxIndex AndAlso ClsVal_DKind.Int_FooterTextCtrlIndexList IsNot Nothing Then
+                IntAt = Array.IndexOf(ClsVal_DKind.Int_FooterTextCtrlIndexList, IntBox)
+                If IntAt <> -1 Then ClsItem.HeaderStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_HEADER_STYLE.Style_Footer
             End If
+            If IntAt = -1 AndAlso ClsVal_DKind.Int_MeisaiTextIndexList IsNot Nothing Then
+                For IntCol As Integer = 0 To ClsVal_DKind.Int_MeisaiTextIndexList.GetLength(1) - 1
+                    For IntRow As Integer = 0 To ClsVal_DKind.Int_MeisaiTextIndexList.GetLength(0) - 1
+                        If ClsVal_DKind.Int_MeisaiTextIndexList(IntRow, IntCol) = IntBox Then IntAt = IntCol
+                    Next
+                Next
+                If IntAt <> -1 Then
+                    ClsItem.HeaderStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai
+                    Dim IntCol As Integer = IntAt
+                    For IntIndex As Integer = ClsVal_DKind.Int_MeisaiTextIndexList.GetLength(1) - 1 To 0 Step -1
+                        If GetMeisaiIndex(ClsVal_DKind, IntIndex) = IntCol Then IntAt = IntIndex
+                    Next
+                End If
+            End If
+            If IntAt = -1 Then ClsItem.DispStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DISP_STYLE.Style_NotDispPerfect
+            ClsItem.HeaderStyleCtrlIndex = Math.Max(IntAt, 0)
             ' 見本データ：項目名と行番号（\NO）
             ClsItem.SampleData = ClsItem.Name & "\NO"
             ClsRet.Add(ClsItem)

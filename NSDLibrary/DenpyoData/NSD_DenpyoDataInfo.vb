@@ -126,9 +126,10 @@ Partial Public Class NSD_DenpyoDataInfo
     End Function
 
     ''' <summary>取込レイアウトを読む（パスの意味は WriteInfo_DenpyouReadData と同じ）。
-    ''' 読めなければ ClsRef_Info はそのままで False を返し、BlnVal_ErrMsg が True ならその旨を表示する。</summary>
+    ''' 読めなければ ClsRef_Info は空のレイアウト（伝票種類なし）で False を返し、BlnVal_ErrMsg が True ならその旨を表示する。</summary>
     Public Function ReadInfo_DenpyouReadData(ByVal StrVal_Path As String, ByRef ClsRef_Info As NSD_Denpyo_ReadData_Info, ByVal BlnVal_ErrMsg As Boolean, ByVal BlnVal_File As Boolean) As Boolean
         Dim ClsRead As Object = NSD_DenpyoLayoutFile.Read(GetLayoutFileName(StrVal_Path, BlnVal_File), GetType(NSD_Denpyo_ReadData_Info), BlnVal_ErrMsg)
+        ClsRef_Info = New NSD_Denpyo_ReadData_Info
         If ClsRead Is Nothing Then Return False
         ClsRef_Info = DirectCast(ClsRead, NSD_Denpyo_ReadData_Info)
         Return True

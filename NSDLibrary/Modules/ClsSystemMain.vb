@@ -114,8 +114,9 @@ Namespace ClsSystemMain
         Public Bln_Day2InitTime As Boolean
         Public IntCls_SetDay2_TextBoxIndex() As Integer = {-1, -1, 0}
         Public Bln_Day2PcDateTime As Boolean
+        ''' <summary>日付3を自動セットする（(0)元の選択 (1)先 (2)加算日数 (3)(4)元）</summary>
         Public Bln_Day3InitTime As Boolean
-        Public IntCls_SetDay3_TextBoxIndex() As Integer = {-1, -1, 0}
+        Public IntCls_SetDay3_TextBoxIndex() As Integer = {-1, -1, 0, -1, -1}
         Public Int_SeikyuCheckDayIndex As Integer = -1
         Public Int_SeikyuDayIndex As Integer = -1
         Public Int_TaxCheckDayIndex As Integer = -1

@@ -187,6 +187,12 @@ Partial Public Module Mdl_SystemMain
         IniWrite(StrPub_ProgramIniFileName, Ini)
     End Sub
 
+    ''' <summary>Reads back the layout file name Write_DenpyouKindInfo saved for the kind (none leaves it as it is).</summary>
+    Public Sub Read_DenpyouKindInfo(ByVal ClsVal_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo)
+        Dim StrName As String = Nothing
+        If IniRead(StrPub_ProgramIniFileName).TryGetValue("DenpyouKind_" & CInt(ClsVal_DKind.Int_Kind) & "\DataLayoutFileName", StrName) Then ClsVal_DKind.Str_DenpyoReadDataLayoutFileName = StrName
+    End Sub
+
     ''' <summary>
     ''' Finds the first detail row's items in the layout's item list (the first run of Style_Meisai
     ''' items, ending before the item whose text box number is the row's first again) and the number
