@@ -263,6 +263,13 @@ Public Class Dialog_ItemProperty
 
     Private Sub Dialog_ItemProperty_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
+        ' Mono lays a number box's edit area under its spin buttons, where a right-aligned value is hidden.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then
+            For Each ClsNud As NumericUpDown In New NumericUpDown() {NUD_GetNo, NUD_Decimal, NUD_KetaSuu, NUD_Sign_KetaSuu, NUD_AddCrLf}
+                ClsNud.TextAlign = HorizontalAlignment.Left
+            Next
+        End If
+
         Try
 
             ' Everything edited before OK lives on this clone. Cls_SelectedItemInfo is written

@@ -269,6 +269,9 @@ Public Class ReadImportFormTest
                      Assert.Contains(vbTab & "Str_Suu=2" & vbTab, StrMeisai)
                      ' 取り込んだ伝票のレコードだけ64桁目に取込済みの印
                      Assert.Equal({"*", " "}, IO.File.ReadAllLines(StrFile).Select(Function(s) s.Substring(63, 1)))
+                     ' 読み直すと、印のある伝票は取込済み：未取込は2番目だけ
+                     Assert.True(CBool(Run(Frm, "DataRead", New Object() {New String() {StrFile}})))
+                     Assert.Equal("1", CType(GetValue(Frm, "Lbl_NextNotGetData_Value"), Label).Text)
                  End Sub)
     End Sub
 

@@ -1,0 +1,136 @@
+Imports Xunit
+Imports BrineTix
+Imports NSD_DenpyoDataInfo
+
+''' <summary>読込レイアウトの項目と伝票のボックス、レイアウトファイルの記憶（issue 19）</summary>
+Partial Public Class ReadImportFormTest
+
+    Private Shared Function Kind(ByVal Frm As SFrm_UriageGetMain, ByVal IntVal_Kind As NSD_DENPYOU_KIND) As NSD_DenpyouKindCtrlInfo
+        Return CType(GetValue(Frm, "Cmb_DenpyouKind"), ComboBox).Items.Cast(Of NSD_DenpyouKindCtrlInfo).First(Function(k) k.Int_Kind = IntVal_Kind)
+    End Function
+
+    ''' <summary>
+    ''' 表示中の伝票種類の項目一覧（レイアウトの画面が出すもの）から、ボックス IntVal_Boxes の項目を順に列（固定長は IntVal_Widths の桁）に置いた
+    ''' 自分のレイアウトを保存して開き、StrVal_Lines を読み込む
+    ''' </summary>
+    Private Shared Sub ReadByItems(ByVal Frm As SFrm_UriageGetMain, ByVal StrVal_Folder As String, ByVal IntVal_Boxes() As Integer, ByVal StrVal_Lines() As String,
+                                   Optional ByVal IntVal_Widths() As Integer = Nothing, Optional ByVal ClsVal_Change As Action(Of NSD_Denpyou_CSV_Info.NSD_CSV_FileInfo) = Nothing)
+        Dim ClsKind As NSD_DenpyouKindCtrlInfo = CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyouKindCtrlInfo)
+        Dim ClsLayout As NSD_Denpyo_ReadData_Info = CType(ClsKind.Cls_Read_FileInfo.Clone, NSD_Denpyo_ReadData_Info)
+        Dim ClsItems As New List(Of NSD_DDI_DCI_Item)
+        Dim IntStart As Integer = 0
+        For IntCol As Integer = 0 To IntVal_Boxes.Length - 1
+            Dim ClsItem As NSD_DDI_DCI_Item = CType(ClsLayout.Cls_Csv_Info.Cls_DataChangeInfo.Cls_ItemList(ClsKind.Cls_TextBoxList.IndexOf(ClsKind.Cls_TextBox(IntVal_Boxes(IntCol)))).Clone, NSD_DDI_DCI_Item)
+            ClsItem.DataStateNo = If(IntVal_Widths Is Nothing, IntCol, IntStart)
+            If IntVal_Widths IsNot Nothing Then ClsItem.DataKetaSuu = IntVal_Widths(IntCol) : IntStart += IntVal_Widths(IntCol)
+            ClsItems.Add(ClsItem)
+        Next
+        ClsItems(0).DataCheck = True
+        With ClsLayout
+            .Int_ReadFileStyle = If(IntVal_Widths Is Nothing, NSD_Denpyo_ReadData_Info.NSD_Denpyo_ReadFile_Style.Style_Csv, NSD_Denpyo_ReadData_Info.NSD_Denpyo_ReadFile_Style.Style_RecodeType)
+            .Cls_Encode = Text.Encoding.UTF8
+            .Cls_Csv_Info.Int_DataStructure = NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiEqualData
+            .Cls_Csv_Info.Int_RecodeSize = NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_RECODE_SIZE_STYLE.STYLE_CRLF
+            .Cls_Csv_Info.Cls_DenpyouData_SelectedItemInfo = ClsItems.ToArray
+            If ClsVal_Change IsNot Nothing Then ClsVal_Change(.Cls_Csv_Info)
+        End With
+        Dim StrLayout As String = IO.Path.Combine(StrVal_Folder, "items.NDLF")
+        Assert.True(New NSD_DenpyoDataInfo().WriteInfo_DenpyouReadData(StrLayout, ClsLayout, True))
+        Assert.True(CBool(Run(Frm, "Read_DataLayoutFile", StrLayout, False)))
+        Dim StrFile As String = IO.Path.Combine(StrVal_Folder, "slips.txt")
+        IO.File.WriteAllText(StrFile, String.Concat(StrVal_Lines.Select(Function(s) s & vbCrLf)))
+        Assert.True(CBool(Run(Frm, "DataRead", New Object() {New String() {StrFile}})))
+    End Sub
+
+    Private Shared Function Box(ByVal Frm As SFrm_UriageGetMain, ByVal IntVal_Box As Integer) As String
+        Return CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyouKindCtrlInfo).Cls_TextBox(IntVal_Box).SetTextBox.Text
+    End Function
+
+    <Fact>
+    Public Sub EachColumnGoesToTheBoxItsItemNames()
+        WithForm(Sub(Frm, StrFolder)
+                     ' 百貨店1：取引先の取込コード（見出し7）、伝票日付（見出し5）、請求日（フッター）、商品コード・数量・原価単価（明細）
+                     Dim K As NSD_DenpyouKindCtrlInfo = Kind(Frm, NSD_DENPYOU_KIND.D_Hyakaten_01)
+                     Dim IntBoxes() As Integer = {K.Int_HeaderTextCtrlIndexList(7), K.Int_HeaderTextCtrlIndexList(5), K.Int_FooterTextCtrlIndexList(1),
+                                                  K.Int_MeisaiTextIndexList(0, 2), K.Int_MeisaiTextIndexList(0, 7), K.Int_MeisaiTextIndexList(0, 9)}
+                     ' 入れる先のないボックス（自社伝票番号・得意先）は項目に出ない
+                     Dim ClsList() As NSD_DDI_DCI_Item = K.Cls_Read_FileInfo.Cls_Csv_Info.Cls_DataChangeInfo.Cls_ItemList
+                     Assert.Equal({NSD_D_DDI_ITEM_DISP_STYLE.Style_NotDispPerfect, NSD_D_DDI_ITEM_DISP_STYLE.Style_NotDispPerfect},
+                                  {ClsList(K.Cls_TextBoxList.IndexOf(K.Cls_TextBox(K.IntCls_JisyaDenpyouNo_TextBoxIndex))).DispStyle, ClsList(K.Cls_TextBoxList.IndexOf(K.Cls_TextBoxCustomer)).DispStyle})
+                     ReadByItems(Frm, StrFolder, IntBoxes, {"101,2026/12/15,2026/12/31,A001,2,100", "101,2026/12/15,2026/12/31,A002,3,50"},
+                                 ClsVal_Change:=Sub(c)
+                                                    c.Int_CustomerConvert_Hyakaten01 = NSD_CONVERT_CUSTOMER_Hyakaten01.Style_HyakatenCode_Torikomi
+                                                    c.Int_CustomerGroupNo = 1
+                                                End Sub)
+                     Assert.Equal({"101", "2026/12/15", "2026/12/31", "A001", "2", "100.00", "A002"},
+                                  IntBoxes.Select(Function(b) Box(Frm, b)).Concat({Box(Frm, K.Int_MeisaiTextIndexList(1, 2))}))
+                     ' 取引先は取込コードで照合され、得意先の欄に入る。伝票番号の欄には何も入らない
+                     Assert.Equal({"1001", ""}, {K.Cls_TextBoxCustomer.SetTextBox.Text, Box(Frm, K.IntCls_JisyaDenpyouNo_TextBoxIndex)})
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TypeCOffersItsLineItemsAndReadsThemIntoTheLines()
+        WithForm(Sub(Frm, StrFolder)
+                     Dim Cmb As ComboBox = CType(GetValue(Frm, "Cmb_DenpyouKind"), ComboBox)
+                     Cmb.SelectedItem = Kind(Frm, NSD_DENPYOU_KIND.D_Type_C)
+                     Dim K As NSD_DenpyouKindCtrlInfo = Kind(Frm, NSD_DENPYOU_KIND.D_Type_C)
+                     Assert.Contains(K.Cls_Read_FileInfo.Cls_Csv_Info.Cls_DataChangeInfo.Cls_ItemList, Function(it) it.HeaderStyle = NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai)
+                     ' 伝票日付（見出し）、数量・原価単価（明細）
+                     Dim IntBoxes() As Integer = {K.Int_HeaderTextIndexList(4), K.Int_MeisaiTextIndexList(0, 4), K.Int_MeisaiTextIndexList(0, 6), K.Int_MeisaiTextIndexList(1, 4)}
+                     ReadByItems(Frm, StrFolder, IntBoxes.Take(3).ToArray, {"2026/12/15,4,100", "2026/12/15,6,50"})
+                     Assert.Equal({"2026/12/15", "4", "100", "6"}, IntBoxes.Select(Function(b) Box(Frm, b)))
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LayoutOpenedForAnotherKindIsKeptUnderThatKindAcrossARestart()
+        WithForm(Sub(Frm, StrFolder)
+                     Dim StrIni As String = Mdl_SystemMain.StrPub_ProgramIniFileName
+                     Dim StrIniKept As String = If(IO.File.Exists(StrIni), IO.File.ReadAllText(StrIni), Nothing)
+                     Try
+                         Dim ClsLayout As NSD_Denpyo_ReadData_Info = CType(Kind(Frm, NSD_DENPYOU_KIND.D_Type_C).Cls_Read_FileInfo.Clone, NSD_Denpyo_ReadData_Info)
+                         ClsLayout.IntCls_DenpyouStyle = NSD_DENPYOU_KIND.D_Type_C
+                         Dim StrLayout As String = IO.Path.Combine(StrFolder, "typec.NDLF")
+                         Assert.True(New NSD_DenpyoDataInfo().WriteInfo_DenpyouReadData(StrLayout, ClsLayout, True))
+                         ' 百貨店1を表示中に、ファイル ▸ 開く で Type C のレイアウトを開く
+                         Kind(Frm, NSD_DENPYOU_KIND.D_Hyakaten_01).Str_DenpyoReadDataLayoutFileName = StrLayout
+                         ' ファイル選択の画面は始めから前回のファイルを選んでいる：開くボタン
+                         Using ClsTimer As New Timer With {.Interval = 100}
+                             AddHandler ClsTimer.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot Frm AndAlso f.Modal).ToList.ForEach(Sub(f) f.AcceptButton.PerformClick())
+                             ClsTimer.Start()
+                             Run(Frm, "TSMI_Read_DataLayoutFile_Click", Nothing, EventArgs.Empty)
+                         End Using
+                         Assert.Equal(NSD_DENPYOU_KIND.D_Type_C, CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyouKindCtrlInfo).Int_Kind)
+                         ' 起動し直すと、Type C にそのファイル名が戻る（百貨店1には記録されない）
+                         Using Frm2 As New SFrm_UriageGetMain
+                             Frm2.Show()
+                             Application.DoEvents()
+                             Assert.Equal({StrLayout, Nothing}, {Kind(Frm2, NSD_DENPYOU_KIND.D_Type_C).Str_DenpyoReadDataLayoutFileName, Kind(Frm2, NSD_DENPYOU_KIND.D_Hyakaten_01).Str_DenpyoReadDataLayoutFileName})
+                         End Using
+                     Finally
+                         If StrIniKept Is Nothing Then IO.File.Delete(StrIni) Else IO.File.WriteAllText(StrIni, StrIniKept)
+                     End Try
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub MissingLayoutFileGetsTheProgramsMessage()
+        WithForm(Sub(Frm, StrFolder)
+                     Dim StrShown As List(Of String) = Answering(Frm, DialogResult.OK, Sub() Assert.False(CBool(Run(Frm, "Read_DataLayoutFile", IO.Path.Combine(StrFolder, "gone.NDLF"), True))))
+                     Assert.StartsWith("データレイアウトファイルが正しく読み込めません。", Assert.Single(StrShown))
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RecordLinesKeepTheFieldThatEndsTheLine()
+        WithForm(Sub(Frm, StrFolder)
+                     ' 改行区切りの固定長：伝票番号3桁、商品コード4桁、原価単価4桁（行末）
+                     Dim K As NSD_DenpyouKindCtrlInfo = Kind(Frm, NSD_DENPYOU_KIND.D_Hyakaten_01)
+                     ReadByItems(Frm, StrFolder, {K.Int_HeaderTextCtrlIndexList(7), K.Int_MeisaiTextIndexList(0, 2), K.Int_MeisaiTextIndexList(0, 9)}, {"201A0010300", "201B0018000"},
+                                 {3, 4, 4})
+                     Assert.Equal({"300.00", "8,000.00"}, {Box(Frm, K.Int_MeisaiTextIndexList(0, 9)), Box(Frm, K.Int_MeisaiTextIndexList(1, 9))})
+                 End Sub)
+    End Sub
+
+End Class
