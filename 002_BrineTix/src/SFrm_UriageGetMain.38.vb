@@ -225,7 +225,7 @@ Partial Public Class SFrm_UriageGetMain
                     Dim strLo_FileCapacity(0 To FileLength - 1) As Byte
                     Using ClsLo_FileStream As New System.IO.FileStream(strFileName, IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite)
                         Try
-                            ClsLo_FileStream.Read(strLo_FileCapacity, 0, strLo_FileCapacity.Length - 1)
+                            ClsLo_FileStream.Read(strLo_FileCapacity, 0, strLo_FileCapacity.Length)
                         Catch ex As Exception
                         Finally
                             ClsLo_FileStream.Close()
