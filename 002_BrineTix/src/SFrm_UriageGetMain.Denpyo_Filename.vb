@@ -404,7 +404,7 @@ Partial Public Class SFrm_UriageGetMain
 
                             Using fs As New System.IO.FileStream(strLocal_FileName, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite)
                                 Try
-                                    fs.Read(btLocal_file, 0, btLocal_file.Length - 1)
+                                    fs.Read(btLocal_file, 0, btLocal_file.Length)
                                 Catch ex As Exception
 
                                     'エラー

@@ -11,7 +11,7 @@ Partial Public Class ReadImportFormTest
 
     ''' <summary>
     ''' 表示中の伝票種類の項目一覧（レイアウトの画面が出すもの）から、ボックス IntVal_Boxes の項目を順に列（固定長は IntVal_Widths の桁）に置いた
-    ''' 自分のレイアウトを保存して開き、StrVal_Lines を読み込む
+    ''' 自分のレイアウトを保存して開き、StrVal_Lines（改行区切り、最後の行の後に改行なし）を読み込む
     ''' </summary>
     Private Shared Sub ReadByItems(ByVal Frm As SFrm_UriageGetMain, ByVal StrVal_Folder As String, ByVal IntVal_Boxes() As Integer, ByVal StrVal_Lines() As String,
                                    Optional ByVal IntVal_Widths() As Integer = Nothing, Optional ByVal ClsVal_Change As Action(Of NSD_Denpyou_CSV_Info.NSD_CSV_FileInfo) = Nothing)
@@ -38,7 +38,7 @@ Partial Public Class ReadImportFormTest
         Assert.True(New NSD_DenpyoDataInfo().WriteInfo_DenpyouReadData(StrLayout, ClsLayout, True))
         Assert.True(CBool(Run(Frm, "Read_DataLayoutFile", StrLayout, False)))
         Dim StrFile As String = IO.Path.Combine(StrVal_Folder, "slips.txt")
-        IO.File.WriteAllText(StrFile, String.Concat(StrVal_Lines.Select(Function(s) s & vbCrLf)))
+        IO.File.WriteAllText(StrFile, String.Join(vbCrLf, StrVal_Lines))
         Assert.True(CBool(Run(Frm, "DataRead", New Object() {New String() {StrFile}})))
     End Sub
 
@@ -119,6 +119,22 @@ Partial Public Class ReadImportFormTest
         WithForm(Sub(Frm, StrFolder)
                      Dim StrShown As List(Of String) = Answering(Frm, DialogResult.OK, Sub() Assert.False(CBool(Run(Frm, "Read_DataLayoutFile", IO.Path.Combine(StrFolder, "gone.NDLF"), True))))
                      Assert.StartsWith("データレイアウトファイルが正しく読み込めません。", Assert.Single(StrShown))
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TakenInMarkEndingTheFileIsSeen()
+        WithForm(Sub(Frm, StrFolder)
+                     ' 64バイトのレコード（改行なし）の64桁目が取込済みの印：2番目の伝票の印はファイルの最後のバイト
+                     ReadByItems(Frm, StrFolder, {Kind(Frm, NSD_DENPYOU_KIND.D_Hyakaten_01).Int_HeaderTextCtrlIndexList(7)}, {"201".PadRight(64) & "202".PadRight(63) & "*"}, {3},
+                                 Sub(c)
+                                     c.Int_RecodeSize = NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_RECODE_SIZE_STYLE.STYLE_64
+                                     c.Int_CrlfCode = NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_CRLF_CODE_STYLE.STYLE_Nothing
+                                     c.Int_DataGetCheckMarkStyle = NSD_CONVERT_DATAGET_CHECKMARK_STYLE.Style_Check
+                                     c.Int_DataGetCheckMark_Recode_State = 64
+                                     c.Str_DataGetCheckMark_Recode = "*"
+                                 End Sub)
+                     Assert.Equal({"2", "1"}, {CType(GetValue(Frm, "NUD_ReadData"), NumericUpDown).Maximum.ToString, CType(GetValue(Frm, "Lbl_NextNotGetData_Value"), Label).Text})
                  End Sub)
     End Sub
 

@@ -82,7 +82,7 @@ Public Class LayoutTest
     End Sub
 
     <Fact>
-    Public Sub MissingOrBrokenFileLeavesTheLayout()
+    Public Sub MissingOrBrokenFileGivesAnEmptyLayout()
         Dim StrFolder As String = NewFolder()
         Dim ClsData As New NSD_DenpyoDataInfo
         Dim ClsKeep As NSD_Denpyo_ReadData_Info = NewLayout()
@@ -90,7 +90,9 @@ Public Class LayoutTest
         Assert.False(ClsData.ReadInfo_DenpyouReadData(IO.Path.Combine(StrFolder, "none.NDLF"), ClsRead, False, True))
         IO.File.WriteAllText(IO.Path.Combine(StrFolder, "bad.NDLF"), "<NSD_Denpyo_ReadData_Info><Int_ReadFileStyle>x")
         Assert.False(ClsData.ReadInfo_DenpyouReadData(IO.Path.Combine(StrFolder, "bad.NDLF"), ClsRead, False, True))
-        Assert.Same(ClsKeep, ClsRead)
+        ' 読めなければ伝票種類のない空のレイアウト（呼び出し元のレイアウトはそのまま）
+        Assert.NotSame(ClsKeep, ClsRead)
+        Assert.Equal(NSD_DENPYOU_KIND.D_Unknown, ClsRead.IntCls_DenpyouStyle)
     End Sub
 
     <Fact>
