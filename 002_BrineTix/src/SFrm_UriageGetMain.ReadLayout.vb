@@ -48,10 +48,13 @@ Partial Public Class SFrm_UriageGetMain
             ' of them (the slip number, the customer boxes) is not offered.
             Dim IntBox As Integer = Array.IndexOf(ClsVal_DKind.Cls_TextBox, ClsTxt)
             Dim IntAt As Integer = -1
-            If IntBox <> ClsVal_DKind.IntCls_JisyaDenpyouNo_TextBoxIndex AndAlso ClsVal_DKind.Int_HeaderTextCtrlIndexList IsNot Nothing Then IntAt = Array.IndexOf(ClsVal_DKind.Int_HeaderTextCtrlIndexList, IntBox)
-            If IntAt = -1 AndAlso IntBox <> ClsVal_DKind.IntCls_JisyaDenpyouNo_TextBoxIndex AndAlso ClsVal_DKind.Int_FooterTextCtrlIndexList IsNot Nothing Then
-                IntAt = Array.IndexOf(ClsVal_DKind.Int_FooterTextCtrlIndexList, IntBox)
-                If IntAt <> -1 Then ClsItem.HeaderStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_HEADER_STYLE.Style_Footer
+            ' The places the lists leave unfilled hold 0, the slip number's box.
+            If IntBox <> ClsVal_DKind.IntCls_JisyaDenpyouNo_TextBoxIndex Then
+                If ClsVal_DKind.Int_HeaderTextCtrlIndexList IsNot Nothing Then IntAt = Array.IndexOf(ClsVal_DKind.Int_HeaderTextCtrlIndexList, IntBox)
+                If IntAt = -1 AndAlso ClsVal_DKind.Int_FooterTextCtrlIndexList IsNot Nothing Then
+                    IntAt = Array.IndexOf(ClsVal_DKind.Int_FooterTextCtrlIndexList, IntBox)
+                    If IntAt <> -1 Then ClsItem.HeaderStyle = NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_HEADER_STYLE.Style_Footer
+                End If
             End If
             If IntAt = -1 AndAlso ClsVal_DKind.Int_MeisaiTextIndexList IsNot Nothing Then
                 For IntCol As Integer = 0 To ClsVal_DKind.Int_MeisaiTextIndexList.GetLength(1) - 1
