@@ -187,6 +187,12 @@ Partial Public Module Mdl_SystemMain
         IniWrite(StrPub_ProgramIniFileName, Ini)
     End Sub
 
+    ''' <summary>Reads back the layout file name Write_DenpyouKindInfo saved for the kind (none leaves it as it is).</summary>
+    Public Sub Read_DenpyouKindInfo(ByVal ClsVal_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo)
+        Dim StrName As String = Nothing
+        If IniRead(StrPub_ProgramIniFileName).TryGetValue("DenpyouKind_" & CInt(ClsVal_DKind.Int_Kind) & "\DataLayoutFileName", StrName) Then ClsVal_DKind.Str_DenpyoReadDataLayoutFileName = StrName
+    End Sub
+
     ''' <summary>
     ''' 明細の自動計算（金額 = 単価 × 数量：明細の項目名から Txt_ を除いたもの）。先に書いた金額の計算が優先。
     ''' 訂正金額は、訂正数が空なら空にし、合計訂正の計算方法が訂正と数量の時は同じ行の数量で計算する。
