@@ -152,6 +152,11 @@ Public Class SFrm_GoodsMain
         IntCls_TableNo = NSDSystemTable.TableNo.Tbl_GoodsCommonInfo
         Text = "商品台帳"
     End Sub
+
+    ''' <summary>OK：商品は選んだ行のレコードNo を0番に持つ配列で返す（伝票の SetDenpyou_GoodsID が (0) で読む）</summary>
+    Protected Overrides Sub RunOK(ByVal ClsVal_Item As ListViewItem)
+        If (CallDenpyouIn OrElse CallOtherIn) AndAlso WriteIDList IsNot Nothing Then WriteIDList.Add(New Long() {CLng(ClsVal_Item.Tag)})
+    End Sub
 End Class
 
 ''' <summary>お届け先台帳。CustomerRecodeNo：伝票の取引先のレコードNo（題名にその取引先を出す）</summary>

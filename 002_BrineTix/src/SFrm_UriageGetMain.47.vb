@@ -24,6 +24,17 @@ Partial Public Class SFrm_UriageGetMain
                 AddHandler .Event_TextKeyDown, AddressOf Me.TextKeyDown
                 AddHandler .Event_TextPreviewKeyDown, AddressOf TextBox_PreviewKeyDown
                 AddHandler .Event_SubFormClose, AddressOf Me.SubFormClose
+                ' 得意先の欄は全伝票種類で同じボックス：台帳登録は最初に設定した種類のもの（Cls_FKeyInfo_CustomerNo）を使う
+                If .SetOtherFormObject Is Nothing AndAlso Cls_FKeyInfo_CustomerNo IsNot Nothing AndAlso Cls_FKeyInfo_CustomerNo.SetTextBox Is .SetTextBox Then
+                    .SetOtherFormObject = Cls_FKeyInfo_CustomerNo.SetOtherFormObject
+                End If
+                ' 台帳登録ボタン（…・登録）：押されたボタンの Tag から開く台帳とテキストボックスを知る（外すのは Dispose_Control_TextBox_SetStdInfo）
+                Dim Cls_PgInfo As NSD_PG_CtrlInfo.NSD_PG_OtherFormRunInfo = TryCast(.SetOtherFormObject, NSD_PG_CtrlInfo.NSD_PG_OtherFormRunInfo)
+                If Cls_PgInfo IsNot Nothing AndAlso Cls_PgInfo.Cls_Button IsNot Nothing Then
+                    Cls_PgInfo.Cls_Button.Tag = New NSD_PG_CtrlInfo.NSD_PG_WriteButtonInfo With {.Int_TableNo = Cls_PgInfo.Int_Form_TableNo, .Int_CtrlTableNo = Cls_PgInfo.Int_Form_CtrlTableNo, .Cls_TextBox = ClsRef_TextBox}
+                    RemoveHandler Cls_PgInfo.Cls_Button.Click, AddressOf FromShow_Button_Click
+                    AddHandler Cls_PgInfo.Cls_Button.Click, AddressOf FromShow_Button_Click
+                End If
             End With
         Catch ex As Exception
         End Try

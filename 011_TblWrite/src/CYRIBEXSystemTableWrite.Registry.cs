@@ -221,8 +221,8 @@ namespace TblWrite
                 string name = field.Str_Name;
                 string caption;
                 var entry = new NSDTableItemInputInfo_Entry { Str_Name = StrCst_Captions.TryGetValue(name, out caption) ? caption : name, Int_ControlKind = field.Int_ControlKind, Int_NecessaryInput = field.Int_NecessaryInput, Int_Specially_InputStyle = field.Int_Specially_InputStyle, Txt_InputString = field.Txt_InputString };
-                // リンクのIDと入力更新日時は表示しない、行Noは入力しない
-                entry.Bln_InputPgVisible = !name.EndsWith("LinkNo") && !name.EndsWith("DataInputLastDay");
+                // リンクのID(得意先・商品コードの欄は除く)と入力更新日時は表示しない、行Noは入力しない
+                entry.Bln_InputPgVisible = (!name.EndsWith("LinkNo") || name == "Txt_CustomerLinkNo" || name == "Txt_Goods_LinkNo") && !name.EndsWith("DataInputLastDay");
                 entry.Txt_ReadOnly = !entry.Bln_InputPgVisible || name == "Txt_GyouNo";
                 if (entry.Txt_InputString != 0) entry.Txt_IMEMode = ImeMode.Disable;
                 else if (name.EndsWith("Code") || name.EndsWith("No")) entry.Txt_IMEMode = ImeMode.Off;

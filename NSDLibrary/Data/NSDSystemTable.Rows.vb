@@ -317,6 +317,15 @@ Partial Public Class NSDSystemTable
         Public Str_Address As String
         Public Str_Name As String
     End Class
+    ''' <summary>単価台帳・担当者台帳のレコード(台帳登録画面の一覧のコードと名称)</summary>
+    Public Class NSDTbl_Tanka
+        Public Str_No As String
+        Public Str_Name As String
+    End Class
+    Public Class NSDTbl_Tantousya
+        Public Str_No As String
+        Public Str_Name As String
+    End Class
     Public Class NSDTbl_UriageCommonHeader
         Public Str_Customer_LinkNo2 As String
         ''' <summary>同じ種類の複製(書込前に ID を割り当てるため)</summary>

@@ -122,6 +122,9 @@ Partial Public Class NSDSystemTable
             New Object() {TableNo.Tbl_CustomerCommonInfo, "取引先台帳", New NSDTbl_CustomerCommonInfo, New String()() {StrNo(0), StrNo(1), StrNo(0), StrNo(0), StrNo(0), StrNo(0), New String() {"Str_DataTrikomiCode"}}},
             New Object() {TableNo.Tbl_GoodsCommonInfo, "商品台帳", New NSDTbl_GoodsCommonInfo, StrNo},
             New Object() {TableNo.Tbl_CustomerGroup, "取引先グループ台帳", New NSDCustomerGroup_Info.NSDCustomerGroupItem_Info, New String()() {New String() {"Int_GroupNo"}}},
+            New Object() {TableNo.Tbl_Tanka, "単価台帳", New NSDTbl_Tanka, StrNo},
+            New Object() {TableNo.Tbl_Tantousya, "担当者台帳", New NSDTbl_Tantousya, StrNo},
+            New Object() {TableNo.Tbl_OtodokeInfo, "お届け先台帳", New NSDTbl_OtodokeInfo, New String()() {StrNo(1)}},
             New Object() {TableNo.Tbl_UriageDenpyou, "売上伝票", ClsHeaders.ToArray(), New String()() {
                 New String() {"Str_JisyaDenpyouNo"}, New String() {"Date_DenpyouDay"}, New String() {"Str_CustomerLinkNo"},
                 New String() {"Str_AitesakiDenpyouNo"}, New String() {"Str_CustomerLinkNo", "Date_DenpyouDay"}, New String() {"Date_SeikyuDay"},

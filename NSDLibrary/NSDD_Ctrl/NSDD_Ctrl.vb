@@ -14,8 +14,9 @@ Namespace NSDD_Ctrl
 
         ''' <summary>
         ''' The button beside a box. The files name the same button in several ways: one calendar
-        ''' button, one help-list button (the drop-down button of a line) and one write button
-        ''' (the data-kind button of a line, moved onto the help button's place by the form).
+        ''' button, one help button (the drop-down button of a line, hidden by the form) and one write
+        ''' button (the data-kind button of a line, moved onto the help button's place by the form), which
+        ''' is the button the form gives the register (Set_HelpList; the line's … button).
         ''' </summary>
         Enum NSDButtonKind
             '日付（カレンダー）ボタン
@@ -25,20 +26,20 @@ Namespace NSDD_Ctrl
             DayButtonKind = DateButton
             Kind_Fdate = DateButton
             Btn_ctrl = DateButton
-            'ヘルプ一覧ボタン
-            HelpButton = 3
-            Help = HelpButton
-            Btn_Help = HelpButton
-            Btn_HelpList = HelpButton
-            Btn_MeisaiHelpList = HelpButton
-            HelpListButtonKind = HelpButton
-            Kind_HELPList = HelpButton
-            GoodsHelpButtonKind = HelpButton
-            CustomerInfo = HelpButton
-            NSDButtonKind_DropDown = HelpButton
-            Ctl_StockButton01 = HelpButton
-            '更新（データ区分）ボタン
-            Write = 4
+            'ヘルプ（ドロップダウン）ボタン
+            Help = 1
+            NSDButtonKind_DropDown = Help
+            Ctl_StockButton01 = Help
+            '更新（データ区分）ボタン：台帳の一覧・登録
+            Write = 3
+            HelpButton = Write
+            Btn_Help = Write
+            Btn_HelpList = Write
+            Btn_MeisaiHelpList = Write
+            HelpListButtonKind = Write
+            Kind_HELPList = Write
+            GoodsHelpButtonKind = Write
+            CustomerInfo = Write
             NSDButtonKind_CanelDataKind = Write
             Btn_Kensaku = Write
             Ctl_StockButton02 = Write

@@ -112,6 +112,7 @@ Public Class ReadImportFormTest
         Finally
             Mdl_NSDSystemCommonInformation.BlnPub_Command_Run = False
             Mdl_ProgramRegKeyCheck.IntPub_PgCommandLineValueCount = 0
+            IO.Directory.Delete(StrFolder, True)
         End Try
     End Sub
 

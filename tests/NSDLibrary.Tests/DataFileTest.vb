@@ -114,7 +114,7 @@ Public Class DataFileTest
         Dim ClsLines = ClsMove.List.Where(Function(m) m.IntCls_HeaderMeisaiStyle = NSDControlMove.NSD_CM_HEADER_MEISAI_STYLE.Style_Meisai).ToList()
         Assert.Equal(NSDControlMove.NSD_CM_HEADER_MEISAI_STYLE.Style_Header, ClsMove.List(0).IntCls_HeaderMeisaiStyle)
         Assert.Equal(0, ClsLines.Count Mod ClsWrite.GetMaxMeisaiCount(6, 0))
-        Assert.DoesNotContain(CInt(TblWrite.CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Meisai_TypeC_Info_TextIndex.Txt_Goods_LinkNo), ClsLines.Select(Function(m) m.IntCls_IndexNo))
+        Assert.DoesNotContain(CInt(TblWrite.CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Meisai_TypeC_Info_TextIndex.Txt_DAtamagaki_LinkNo), ClsLines.Select(Function(m) m.IntCls_IndexNo))
         Assert.Contains(CInt(TblWrite.CYRIBEXSystemTableWrite.CYRIBEX_Uriage_Meisai_TypeC_Info_TextIndex.Txt_Suu), ClsLines.Select(Function(m) m.IntCls_IndexNo))
     End Sub
 

@@ -41,7 +41,7 @@ Public Class SlipCtrlTest
     Public Sub HelpAndWriteButtonsOfALineAreTwoButtonsWhatEverTheirSpelling()
         Using row As New NSDD_Meisai_TypeE()
             Dim Help As Button = row.Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.Help, 2)
-            Assert.Same(Help, row.Ctrl_Button(3, 2))
+            Assert.Same(row.Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.Write, 2), row.Ctrl_Button(3, 2))
             Assert.NotSame(Help, row.Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.Write, 2))
             Assert.Same(row, Help.Parent)
         End Using
