@@ -109,16 +109,13 @@ Partial Public Class NSDSystemTable
             End Property
         End Class
 
-        ''' <summary>グループNo を添字とするグループ(台帳に無いNoは名称なし)</summary>
-        Public Cls_Item(255) As NSDCustomerGroupItem_Info
+        ''' <summary>グループNo を添字とする、台帳にあるグループ(0 はグループ無し。最大のNoまでの間で台帳に無いNoは名称なし)</summary>
+        Public Cls_Item() As NSDCustomerGroupItem_Info = {New NSDCustomerGroupItem_Info}
 
         ''' <summary>グループ無しの取引先に使う、伝票ヘッダーの種類(1～9)毎の設定</summary>
         Public Cls_NoGroupItem(StrCst_Kinds.Length) As NSDCustomerGroupItem_Info
 
         Public Sub New()
-            For IntLoopCnt As Integer = 0 To Cls_Item.Length - 1
-                Cls_Item(IntLoopCnt) = New NSDCustomerGroupItem_Info With {.Int_GroupNo = IntLoopCnt}
-            Next
             For IntLoopCnt As Integer = 0 To Cls_NoGroupItem.Length - 1
                 Cls_NoGroupItem(IntLoopCnt) = New NSDCustomerGroupItem_Info
             Next

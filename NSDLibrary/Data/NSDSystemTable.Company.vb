@@ -24,10 +24,15 @@ Partial Public Class NSDSystemTable
         Get
             If ClsCls_MyCustomerGroupInfo Is Nothing Then
                 ClsCls_MyCustomerGroupInfo = New NSDCustomerGroup_Info
-                For Each ClsItem As NSDCustomerGroup_Info.NSDCustomerGroupItem_Info In ReadAll(TableNo.Tbl_CustomerGroup)
-                    If ClsItem.Int_GroupNo >= 0 AndAlso ClsItem.Int_GroupNo < ClsCls_MyCustomerGroupInfo.Cls_Item.Length Then
-                        ClsCls_MyCustomerGroupInfo.Cls_Item(ClsItem.Int_GroupNo) = ClsItem
-                    End If
+                Dim ClsItems As List(Of NSDCustomerGroup_Info.NSDCustomerGroupItem_Info) = ReadAll(TableNo.Tbl_CustomerGroup).
+                    Cast(Of NSDCustomerGroup_Info.NSDCustomerGroupItem_Info).Where(Function(i) i.Int_GroupNo >= 0 AndAlso i.Int_GroupNo <= 255).ToList()
+                ' グループNo 0 から台帳にある最大のNoまで
+                ReDim ClsCls_MyCustomerGroupInfo.Cls_Item(ClsItems.Select(Function(i) i.Int_GroupNo).DefaultIfEmpty(0).Max())
+                For IntNo As Integer = 0 To ClsCls_MyCustomerGroupInfo.Cls_Item.Length - 1
+                    ClsCls_MyCustomerGroupInfo.Cls_Item(IntNo) = New NSDCustomerGroup_Info.NSDCustomerGroupItem_Info With {.Int_GroupNo = IntNo}
+                Next
+                For Each ClsItem As NSDCustomerGroup_Info.NSDCustomerGroupItem_Info In ClsItems
+                    ClsCls_MyCustomerGroupInfo.Cls_Item(ClsItem.Int_GroupNo) = ClsItem
                 Next
             End If
             Return ClsCls_MyCustomerGroupInfo

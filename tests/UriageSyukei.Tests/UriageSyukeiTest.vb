@@ -106,6 +106,22 @@ Public Class UriageSyukeiTest
     End Sub
 
     <Fact>
+    Public Sub GroupNo_OnlyAGroupThatExists()
+        Using ClsRun As New UriageForm(True, False, ObjSlips)
+            ClsRun.Form.Activate()
+            Dim StrSeen As New List(Of String)
+            For Each StrNo As String In {"2", "7"}
+                ClsRun.Ctl(Of TextBox)("Txt_GroupNo").Focus()
+                ClsRun.Ctl(Of TextBox)("Txt_GroupNo").Text = StrNo
+                ClsRun.Ctl(Of TextBox)("Txt_SeikyuDay1").Focus()
+                Application.DoEvents()
+                StrSeen.Add(ClsRun.Ctl(Of TextBox)("Txt_GroupNo").Text & " " & ClsRun.Ctl(Of Label)("Lbl_GroupNo_Help").Text)
+            Next
+            Assert.Equal({"2 専門店", "0 グループ指定なし"}, StrSeen)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Output_PressedAgain_StopsTheSearch()
         Using ClsRun As New UriageForm(True, False, ObjSlips)
             AddHandler ClsPub_DataFile.Event_SearchOneDataCheck, Sub() ClsRun.Menu("TSMI_PrintOut")
