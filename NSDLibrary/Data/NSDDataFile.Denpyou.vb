@@ -112,12 +112,10 @@ Partial Public Class NSDDataFile
                 Dim ClsMeisai As New List(Of Object)
                 Dim Int64No As New List(Of Long)
                 Dim IntCount As New List(Of Int32)
-                For Each ClsRec As NSD_Record In ReadRecords(.Int_MeisaiFileNo(0))
-                    If GetFieldText(ClsRec.Obj_Data, StrField) = StrLink Then
-                        ClsMeisai.Add(ClsRec.Obj_Data)
-                        Int64No.Add(ClsRec.Int64_RecodeNo)
-                        IntCount.Add(ClsRec.Int32_ChangeCount)
-                    End If
+                For Each ClsRec As NSD_Record In GetCache(.Int_MeisaiFileNo(0)).Find(StrField, StrLink)
+                    ClsMeisai.Add(CopyRecord(ClsRec).Obj_Data)
+                    Int64No.Add(ClsRec.Int64_RecodeNo)
+                    IntCount.Add(ClsRec.Int32_ChangeCount)
                 Next
                 .Cls_MeisaiData = ClsMeisai.ToArray()
                 .Int64_MeisaiRecodeNo = Int64No.ToArray()

@@ -71,7 +71,39 @@ Partial Public Class NSDDataFile
         Public Int64_RecodeNo As Long
         Public Int32_ChangeCount As Int32
         Public Obj_Data As Object
+        ''' <summary>ファイルから読んだ行(CopyRecord で同じ内容の新しいレコードを作る)</summary>
+        Public Str_Line As String
     End Class
+
+    ''' <summary>
+    ''' 読んだファイルのレコード。ファイルの更新日時と長さが変わるか、書き込むまで使う。
+    ''' 呼出し側が変えてもよいよう、レコードのデータは CopyRecord で渡す
+    ''' </summary>
+    Private Class NSD_FileCache
+        Public Date_LastWrite As Date
+        Public Int64_Length As Long
+        ''' <summary>ファイルの順のレコード</summary>
+        Public Records As New List(Of NSD_Record)
+        ''' <summary>レコードNo毎のレコード(同じNoが2つあれば先の方)</summary>
+        Public ByNo As New Dictionary(Of Long, NSD_Record)
+        ''' <summary>フィールド名毎の、値からレコード(ファイルの順)への索引(初めて使うとき作る)</summary>
+        Private ReadOnly ByField As New Dictionary(Of String, ILookup(Of String, NSD_Record))
+
+        ''' <summary>フィールド StrVal_Field が StrVal_Value のレコード(ファイルの順)</summary>
+        Public Function Find(ByVal StrVal_Field As String, ByVal StrVal_Value As String) As IEnumerable(Of NSD_Record)
+            Dim ClsIndex As ILookup(Of String, NSD_Record) = Nothing
+            If Not ByField.TryGetValue(StrVal_Field, ClsIndex) Then
+                ClsIndex = Records.ToLookup(Function(r) If(GetFieldText(r.Obj_Data, StrVal_Field), ""))
+                ByField(StrVal_Field) = ClsIndex
+            End If
+            Return ClsIndex(StrVal_Value)
+        End Function
+    End Class
+
+    ''' <summary>ファイル番号毎の読んだレコード</summary>
+    Private ReadOnly ClsCls_Cache As New Dictionary(Of Integer, NSD_FileCache)
+    ''' <summary>クラス名毎のレコードのクラス</summary>
+    Private Shared ReadOnly ClsCls_RecordType As New Concurrent.ConcurrentDictionary(Of String, Type)
 
     Private Function GetFilePath(ByVal IntVal_FileNo As Integer) As String
         Return IO.Path.Combine(StrCls_DataFolder, GetFileInfo(IntVal_FileNo).Name & ".txt")
@@ -157,7 +189,8 @@ Partial Public Class NSDDataFile
         Dim ClsRec As New NSD_Record
         ClsRec.Int64_RecodeNo = CLng(StrCols(0))
         ClsRec.Int32_ChangeCount = CInt(StrCols(1))
-        Dim ClsType As Type = FindRecordType(GetType(NSDSystemTable), StrCols(2))
+        ClsRec.Str_Line = StrLine
+        Dim ClsType As Type = ClsCls_RecordType.GetOrAdd(StrCols(2), Function(s) FindRecordType(GetType(NSDSystemTable), s))
         ClsRec.Obj_Data = Activator.CreateInstance(ClsType)
         For IntLoopCnt As Integer = 3 To StrCols.Length - 1
             Dim IntPos As Integer = StrCols(IntLoopCnt).IndexOf("="c)
@@ -179,16 +212,36 @@ Partial Public Class NSDDataFile
         Return ClsRec
     End Function
 
-    ''' <summary>ファイルの全レコード(レコードNo順)。ファイルが無ければ空</summary>
-    Private Function ReadRecords(ByVal IntVal_FileNo As Integer) As List(Of NSD_Record)
-        Dim ClsList As New List(Of NSD_Record)
-        Dim StrPath As String = GetFilePath(IntVal_FileNo)
-        If IO.File.Exists(StrPath) Then
-            For Each StrLine As String In IO.File.ReadAllLines(StrPath, Text.Encoding.UTF8)
-                If StrLine.Length <> 0 Then ClsList.Add(LineToRecord(StrLine))
+    ''' <summary>読んだレコードと同じ内容の新しいレコード</summary>
+    Private Shared Function CopyRecord(ByVal ClsVal_Rec As NSD_Record) As NSD_Record
+        Return LineToRecord(ClsVal_Rec.Str_Line)
+    End Function
+
+    ''' <summary>ファイルの読んだレコード(前に読んでからファイルが変わっていれば読み直す)。ファイルが無ければ空</summary>
+    Private Function GetCache(ByVal IntVal_FileNo As Integer) As NSD_FileCache
+        Dim ClsFile As New IO.FileInfo(GetFilePath(IntVal_FileNo))
+        Dim ClsCache As NSD_FileCache = Nothing
+        If ClsCls_Cache.TryGetValue(IntVal_FileNo, ClsCache) AndAlso ClsFile.Exists AndAlso
+           ClsCache.Date_LastWrite = ClsFile.LastWriteTimeUtc AndAlso ClsCache.Int64_Length = ClsFile.Length Then Return ClsCache
+        ClsCache = New NSD_FileCache
+        ClsCls_Cache.Remove(IntVal_FileNo)
+        If ClsFile.Exists Then
+            ClsCache.Date_LastWrite = ClsFile.LastWriteTimeUtc
+            ClsCache.Int64_Length = ClsFile.Length
+            For Each StrLine As String In IO.File.ReadAllLines(ClsFile.FullName, Text.Encoding.UTF8)
+                If StrLine.Length = 0 Then Continue For
+                Dim ClsRec As NSD_Record = LineToRecord(StrLine)
+                ClsCache.Records.Add(ClsRec)
+                If Not ClsCache.ByNo.ContainsKey(ClsRec.Int64_RecodeNo) Then ClsCache.ByNo.Add(ClsRec.Int64_RecodeNo, ClsRec)
             Next
+            ClsCls_Cache(IntVal_FileNo) = ClsCache
         End If
-        Return ClsList
+        Return ClsCache
+    End Function
+
+    ''' <summary>ファイルの全レコード(ファイルの順、呼出し側が変えてよい新しいレコード)。ファイルが無ければ空</summary>
+    Private Function ReadRecords(ByVal IntVal_FileNo As Integer) As List(Of NSD_Record)
+        Return GetCache(IntVal_FileNo).Records.Select(AddressOf CopyRecord).ToList()
     End Function
 
     ''' <summary>ファイルの全レコードのデータ(レコードNo順)</summary>
@@ -203,6 +256,7 @@ Partial Public Class NSDDataFile
         Next
         IO.Directory.CreateDirectory(StrCls_DataFolder)
         IO.File.WriteAllLines(GetFilePath(IntVal_FileNo), StrLines, New Text.UTF8Encoding(False))
+        ClsCls_Cache.Remove(IntVal_FileNo)
     End Sub
 
     ''' <summary>
@@ -211,14 +265,13 @@ Partial Public Class NSDDataFile
     Public Function Read_DataFile(ByRef ObjRef_Data As Object, ByRef IntRef_ChangeCount As Integer, ByVal IntVal_FileNo As Integer,
                                   ByVal Int64Val_RecodeNo As Long, Optional ByVal ObjVal_Option As Object = Nothing) As Boolean
         Try
-            For Each ClsRec As NSD_Record In ReadRecords(IntVal_FileNo)
-                If ClsRec.Int64_RecodeNo = Int64Val_RecodeNo Then
-                    ObjRef_Data = ClsRec.Obj_Data
-                    IntRef_ChangeCount = ClsRec.Int32_ChangeCount
-                    SetSuccess()
-                    Return True
-                End If
-            Next
+            Dim ClsRec As NSD_Record = Nothing
+            If GetCache(IntVal_FileNo).ByNo.TryGetValue(Int64Val_RecodeNo, ClsRec) Then
+                ObjRef_Data = CopyRecord(ClsRec).Obj_Data
+                IntRef_ChangeCount = ClsRec.Int32_ChangeCount
+                SetSuccess()
+                Return True
+            End If
             ErrNo = NSD_DATAFILE_ERROR_NO.ERR_NOT_FOUND
         Catch ex As Exception
             ErrNo = NSD_DATAFILE_ERROR_NO.ERR_FILE
