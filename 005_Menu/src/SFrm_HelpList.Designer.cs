@@ -42,8 +42,8 @@ namespace Menu {
 			Btn_Search.Click += Btn_Search_Click;
 			Btn_OK.Click += Btn_OK_Click;
 			Lv_List.DoubleClick += Btn_OK_Click;
-			Txt_SearchValue.Enter += (s, e) => AcceptButton = Btn_Search;
-			Txt_SearchValue.Leave += (s, e) => AcceptButton = Btn_OK;
+			Txt_SearchValue.PreviewKeyDown += (s, e) => e.IsInputKey |= e.KeyCode == Keys.Enter;
+			Txt_SearchValue.KeyDown += Txt_SearchValue_KeyDown;
 			VisibleChanged += SFrm_HelpList_VisibleChanged;
 			FormClosing += SFrm_HelpList_FormClosing;
 		}

@@ -118,6 +118,13 @@ namespace Menu {
 			SetList();
 		}
 
+		/// <summary>検索値の欄の Enter は一覧の OK でなく検索(Enter はこの欄の入力キー)</summary>
+		private void Txt_SearchValue_KeyDown(object sender, KeyEventArgs e) {
+			if (e.KeyCode != Keys.Enter) return;
+			e.SuppressKeyPress = true;
+			SetList();
+		}
+
 		private void Btn_OK_Click(object sender, EventArgs e) {
 			if (Lv_List.SelectedItems.Count == 0) return;
 			SetSearchKeyList();

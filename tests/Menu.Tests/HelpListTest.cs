@@ -1,6 +1,7 @@
 using System;
 using System.IO;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using Menu;
 using Xunit;
@@ -17,7 +18,9 @@ public class HelpListTest
             "2\t1\tNSDTbl_CustomerCommonInfo\tInt_UseKind=2\tStr_No=1002\tStr_Name=丸越横浜\tInt_GroupNo=10",
             "3\t1\tNSDTbl_CustomerCommonInfo\tInt_UseKind=1\tStr_No=0999\tStr_Name=さくら\tInt_GroupNo=10" });
         Mdl_Common.ClsPub_DataFile = new NSDDataFile(folder);
-        return new SFrm_HelpList { Title = "取引先一覧", FileInfo = Mdl_Common.ClsPub_DataFile.GetFileInfo("Tbl_CustomerCommonInfo") };
+        var form = new SFrm_HelpList { Title = "取引先一覧", FileInfo = Mdl_Common.ClsPub_DataFile.GetFileInfo("Tbl_CustomerCommonInfo") };
+        form.FormClosed += (s, e) => Directory.Delete(folder, true);
+        return form;
     }
 
     private static T Find<T>(Control parent, Func<T, bool> match = null) where T : Control
@@ -66,6 +69,32 @@ public class HelpListTest
     {
         var form = NewHelpList();
         Assert.Equal(SFrm_HelpList.NSD_HELPLIST_RESULT_STYLE.Style_Cancel, Run(form, list => form.CancelButton.PerformClick()));
+    }
+
+    /// <summary>Enter をメッセージループと同じ順で欄に送る: PreProcessControlMessage、使われなければ欄の WndProc</summary>
+    private static void PressEnter(Control box)
+    {
+        Message msg = Message.Create(box.Handle, 0x100, (IntPtr)Keys.Enter, IntPtr.Zero);
+        if (box.PreProcessControlMessage(ref msg) == PreProcessControlState.MessageProcessed) return;
+        typeof(Control).GetMethod("WndProc", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(box, new object[] { msg });
+    }
+
+    [Fact]
+    public void EnterInTheSearchBox_FiltersTheList()
+    {
+        var form = NewHelpList();
+        string[] codes = null;
+        var result = Run(form, list =>
+        {
+            var box = Find<TextBox>(form);
+            box.Focus();
+            box.Text = "09";
+            PressEnter(box);
+            codes = list.Items.Cast<ListViewItem>().Select(i => i.Text).ToArray();
+            form.Close();
+        });
+        Assert.Equal(new[] { "0999" }, codes);
+        Assert.Equal(SFrm_HelpList.NSD_HELPLIST_RESULT_STYLE.Style_Cancel, result);
     }
 
     [Theory]
