@@ -287,9 +287,9 @@ Partial Public Class SFrm_UriagesyuukeiMain
       'イベントトリガー生成
       If Cls_ServerTimer Is Nothing Then
         '生成
-        Cls_ServerTimer = New Timers.Timer
+        Cls_ServerTimer = New Timers.Timer With {.SynchronizingObject = Me}
 
-        ' Timers.Timer raises Elapsed on a thread-pool thread, not on the UI thread. It stays
+        ' SynchronizingObject makes Timers.Timer raise Elapsed on the form's thread. It stays
         ' disabled here until something enables it.
         Cls_ServerTimer.Interval = 500    '表示時間
 

@@ -585,16 +585,16 @@ Partial Public Class SFrm_UriagesyuukeiMain
                 'アニメーション一旦停止
                 Me.SetWaiteAnimeStop(False)
                 ' The prompt appears only after cancel is pressed and before a stop is confirmed.
-                ' Yes stops both the data file search and the output.
+                ' Yes stops both the data file search and the output. The request is cleared
+                ' before the prompt, so a timer tick while it is open does not open another one,
+                ' and after No the prompt is not shown again until cancel is pressed again.
+                Me.BlnCls_SearchStopCheck = False
                 If NSDMsgBox("出力を中止します。" & vbCrLf & "よろしいですか？", MessageBoxButtons.YesNo, Nothing, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1, Nothing) = Windows.Forms.DialogResult.Yes Then
                     ClsPub_DataFile.SearchStop = True       '== データ取得の中止 ==
                     Me.BlnCls_SearchStop = True             '== 印刷処理の中止 ==
                 Else
                     'アニメーション再開
                     Call Me.SetWaiteAnimeStop(True)
-                    ' No clears the request, so the prompt is not shown again until cancel is
-                    ' pressed again.
-                    Me.BlnCls_SearchStopCheck = False
                 End If
             End If
 

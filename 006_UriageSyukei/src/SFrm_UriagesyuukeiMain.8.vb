@@ -517,6 +517,9 @@ Partial Public Class SFrm_UriagesyuukeiMain
                 ' Only the animation timer is paused while the dialog is open. It restarts on No
                 ' and stays stopped on Yes.
                 Call SetWaiteAnimeStop(False)
+                ' Clearing the request before the prompt keeps a timer tick from opening another
+                ' one, and after No keeps it from returning until a new stop request sets it again.
+                BlnCls_SearchStopCheck = False
 
                 'メッセージボックスの表示
                 If Mdl_Msg.NSDMsgBox("検索を中止します。" & vbCrLf & "よろしいですか？", _
@@ -528,9 +531,6 @@ Partial Public Class SFrm_UriagesyuukeiMain
                     ObjRef_SearchOneDataCheckInfo.Bln_Stop = True
                 Else
                     Call SetWaiteAnimeStop(True)
-                    ' Clearing the request flag keeps the prompt from returning until a new stop
-                    ' request sets it again.
-                    BlnCls_SearchStopCheck = False
                 End If
             End If
         Catch ex As Exception
@@ -546,14 +546,13 @@ Partial Public Class SFrm_UriagesyuukeiMain
         Try
             'Escキーが押されていない、かつ、中止処理中でなければ
             If BlnCls_SearchStop = False AndAlso BlnCls_SearchStopCheck = True Then
+                BlnCls_SearchStopCheck = False
                 'メッセージボックスの表示
                 If Mdl_Msg.NSDMsgBox("検索を中止します。" & vbCrLf & "よろしいですか？", _
                       MessageBoxButtons.YesNo, Nothing, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1, Nothing) = DialogResult.Yes Then
                     '検索中断可能な状態にする
                     ClsPub_DataFile.SearchStop = True
                     BlnCls_SearchStop = True
-                Else
-                    BlnCls_SearchStopCheck = False
                 End If
             End If
         Catch ex As Exception
@@ -570,14 +569,13 @@ Partial Public Class SFrm_UriagesyuukeiMain
         Try
             'Escキーが押されていない、かつ、中止処理中でなければ
             If BlnCls_SearchStop = False AndAlso BlnCls_SearchStopCheck = True Then
+                BlnCls_SearchStopCheck = False
                 'メッセージボックスの表示
                 If Mdl_Msg.NSDMsgBox("検索を中止します。" & vbCrLf & "よろしいですか？", _
                       MessageBoxButtons.YesNo, Nothing, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1, Nothing) = DialogResult.Yes Then
                     '検索中断可能な状態にする
                     ClsPub_DataFile.SearchStop = True
                     BlnCls_SearchStop = True
-                Else
-                    BlnCls_SearchStopCheck = False
                 End If
             End If
         Catch ex As Exception
