@@ -25,23 +25,18 @@ Partial Public Class ReadImportFormTest
     ''' <summary>ClsVal_Run の間に開いた台帳登録画面の「題名:コード,…」を返し、StrVal_Pick のコードの行を選んで OK（無ければキャンセル）</summary>
     Private Shared Function Picking(ByVal StrVal_Pick As String, ByVal ClsVal_Run As Action) As List(Of String)
         Dim StrShown As New List(Of String)
-        Using ClsTimer As New Timer With {.Interval = 100}
-            AddHandler ClsTimer.Tick, Sub()
-                                          For Each ClsForm As SFrm_DaityouMain In Application.OpenForms.OfType(Of SFrm_DaityouMain).Where(Function(f) f.Visible).ToList()
-                                              Dim ClsList As ListView = ClsForm.Controls.OfType(Of ListView).Single()
-                                              StrShown.Add(ClsForm.Text & ":" & String.Join(",", ClsList.Items.Cast(Of ListViewItem).Select(Function(i) i.Text)))
-                                              Dim ClsItem As ListViewItem = ClsList.Items.Cast(Of ListViewItem).FirstOrDefault(Function(i) i.Text = StrVal_Pick)
-                                              If ClsItem Is Nothing Then
-                                                  ClsForm.CancelButton.PerformClick()
-                                              Else
-                                                  ClsItem.Selected = True
-                                                  ClsForm.AcceptButton.PerformClick()
-                                              End If
-                                          Next
-                                      End Sub
-            ClsTimer.Start()
-            ClsVal_Run()
-        End Using
+        WhileOpen(Function(f) TypeOf f Is SFrm_DaityouMain,
+                  Sub(ClsForm)
+                      Dim ClsList As ListView = ClsForm.Controls.OfType(Of ListView).Single()
+                      StrShown.Add(ClsForm.Text & ":" & String.Join(",", ClsList.Items.Cast(Of ListViewItem).Select(Function(i) i.Text)))
+                      Dim ClsItem As ListViewItem = ClsList.Items.Cast(Of ListViewItem).FirstOrDefault(Function(i) i.Text = StrVal_Pick)
+                      If ClsItem Is Nothing Then
+                          ClsForm.CancelButton.PerformClick()
+                      Else
+                          ClsItem.Selected = True
+                          ClsForm.AcceptButton.PerformClick()
+                      End If
+                  End Sub, ClsVal_Run)
         Return StrShown
     End Function
 

@@ -73,24 +73,32 @@ Public Class ReadImportFormTest
     ''' <summary>ClsVal_Run の間に開いたメッセージ（ダイアログ）に IntVal_Answer で答え、そのメッセージを返す</summary>
     Private Shared Function Answering(ByVal Frm As Form, ByVal IntVal_Answer As DialogResult, ByVal ClsVal_Run As Action) As List(Of String)
         Dim StrShown As New List(Of String)
+        WhileOpen(Function(f) f IsNot Frm AndAlso f.Modal,
+                  Sub(ClsForm)
+                      Dim ClsText As Reflection.FieldInfo = ClsForm.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                      StrShown.Add(If(ClsText Is Nothing, ClsForm.Text, CStr(ClsText.GetValue(ClsForm))))
+                      '読込ファイルの一覧・移動はその OK ボタンで（選んだファイルを返す・移す）
+                      If IntVal_Answer = DialogResult.OK AndAlso TypeOf ClsForm Is Dialog_ReadFileList Then
+                          ClsForm.AcceptButton.PerformClick()
+                      Else
+                          ClsForm.DialogResult = IntVal_Answer
+                      End If
+                  End Sub, ClsVal_Run)
+        Return StrShown
+    End Function
+
+    ''' <summary>ClsVal_Run の間、開いて見えている ClsVal_Which の画面ごとに ClsVal_Answer を行う</summary>
+    Private Shared Sub WhileOpen(ByVal ClsVal_Which As Func(Of Form, Boolean), ByVal ClsVal_Answer As Action(Of Form), ByVal ClsVal_Run As Action)
         Using ClsTimer As New Timer With {.Interval = 100}
             AddHandler ClsTimer.Tick, Sub()
-                                          For Each ClsForm As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot Frm AndAlso f.Visible AndAlso f.Modal).ToList()
-                                              Dim ClsText As Reflection.FieldInfo = ClsForm.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                                              StrShown.Add(If(ClsText Is Nothing, ClsForm.Text, CStr(ClsText.GetValue(ClsForm))))
-                                              '読込ファイルの一覧・移動はその OK ボタンで（選んだファイルを返す・移す）
-                                              If IntVal_Answer = DialogResult.OK AndAlso TypeOf ClsForm Is Dialog_ReadFileList Then
-                                                  ClsForm.AcceptButton.PerformClick()
-                                              Else
-                                                  ClsForm.DialogResult = IntVal_Answer
-                                              End If
+                                          For Each ClsForm As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible AndAlso ClsVal_Which(f)).ToList()
+                                              ClsVal_Answer(ClsForm)
                                           Next
                                       End Sub
             ClsTimer.Start()
             ClsVal_Run()
         End Using
-        Return StrShown
-    End Function
+    End Sub
 
     ''' <summary>
     ''' 画面を開いて試す（データは出荷時の台帳の写し）。BlnVal_Command：一括実行として（読込でファイル選択・終了確認を出さない）
