@@ -133,6 +133,8 @@ Public Class Dialog_SettingReadDataConditions
     Private Sub Dialog_SettingReadDataConditions_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
 
+            ' Mono は TextRenderer で測ると枠を日本語の行より低くし、文字を描かない：Graphics で測って描く
+            Lbl_NameValue.UseCompatibleTextRendering = True
             '項目名                  2013/07/20 
             Lbl_NameValue.Text = StrCls_ItemName
 

@@ -25,4 +25,36 @@ Partial Class Dialog_SettingReadDataStyle
         End Try
     End Sub
 
+    '----------------------------------------------------------------------------
+    '   機能：自動計算の列（DGV_2 の２列目）の表示と選んだ値を Cls_AutoCalc_ItemData で対応させる
+    '   備考：Mono の DataSource 付きコンボセルは値（Boolean）をそのまま文字で表示し、編集は今の値を
+    '         選ばずに始め、選んだ表示文字を Boolean として読めずに確定できない（DataError）
+    '----------------------------------------------------------------------------
+    Private Sub DGV_2_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles DGV_2.CellFormatting
+        If e.ColumnIndex <> 2 OrElse Not TypeOf e.Value Is Boolean Then Exit Sub
+        For Each RowLoc As System.Data.DataRow In Cls_AutoCalc_ItemData.Rows
+            If RowLoc("Value").Equals(e.Value) Then
+                e.Value = RowLoc("Display")
+                e.FormattingApplied = True
+            End If
+        Next
+    End Sub
+
+    Private Sub DGV_2_EditingControlShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs) Handles DGV_2.EditingControlShowing
+        If DGV_2.CurrentCell.ColumnIndex = 2 AndAlso TypeOf e.Control Is ComboBox Then
+            With DirectCast(e.Control, ComboBox)
+                ' 一覧の行の高さは主画面のコンボボックスと同じく文字の高さの２倍（Mono は行より高い日本語の文字を描かない）
+                .ItemHeight = .Font.Height * 2
+                .SelectedValue = DGV_2.CurrentCell.Value
+            End With
+        End If
+    End Sub
+
+    Private Sub DGV_2_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles DGV_2.DataError
+        If e.ColumnIndex <> 2 OrElse Not TypeOf DGV_2.EditingControl Is ComboBox Then Exit Sub
+        ' 選んだ項目の値を入れて編集を終える
+        DGV_2.Rows(e.RowIndex).Cells(2).Value = DirectCast(DGV_2.EditingControl, ComboBox).SelectedValue
+        DGV_2.CancelEdit()
+    End Sub
+
 End Class

@@ -178,6 +178,8 @@ Partial Public Class SFrm_UriageGetMain
             Else
                 CmbRef_Cmb.Font = CtrlVal_FontCtrl.Font
             End If
+            ' 一覧の行の高さは文字に合わせる（設計の 28 は標準の 9pt の文字の高さの２倍）
+            CmbRef_Cmb.ItemHeight = CmbRef_Cmb.Font.Height * 2
 
             If Cls_CmbBoxList Is Nothing Then Cls_CmbBoxList = New ArrayList
             Dim ClsLoc_Info As NSDClass.NSD_Combobox_Info
@@ -198,8 +200,39 @@ Partial Public Class SFrm_UriageGetMain
             AddHandler CmbRef_Cmb.LostFocus, AddressOf Me.Cmb_LostFocus
             AddHandler CmbRef_Cmb.SelectedIndexChanged, AddressOf Me.Cmb_SelectedIndexChanged
             AddHandler CmbRef_Cmb.KeyDown, AddressOf Me.Cmb_KeyDown
+            AddHandler CmbRef_Cmb.GotFocus, AddressOf Me.Cmb_SetDropDownWidth
+            ' Mono は枠の高さ（英字の文字の高さ）を超える日本語の行を枠に描かない：文字はここで描く
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then
+                CmbRef_Cmb.DrawMode = DrawMode.OwnerDrawFixed
+                AddHandler CmbRef_Cmb.DrawItem, AddressOf Me.Cmb_DrawItem
+            End If
         Catch ex As Exception
         End Try
+    End Sub
+
+    '****************************************************************************
+    '機能：コンボボックスの枠と一覧の１行を描く（InitControl_ComboBox が Mono で使う）
+    '****************************************************************************
+    Private Sub Cmb_DrawItem(ByVal sender As Object, ByVal e As DrawItemEventArgs)
+        e.DrawBackground()
+        If e.Index >= 0 Then
+            With DirectCast(sender, ComboBox)
+                TextRenderer.DrawText(e.Graphics, .GetItemText(.Items(e.Index)), e.Font, e.Bounds, e.ForeColor, TextFormatFlags.SingleLine Or TextFormatFlags.VerticalCenter Or TextFormatFlags.NoPrefix)
+            End With
+        End If
+        e.DrawFocusRectangle()
+    End Sub
+
+    '****************************************************************************
+    '機能：コンボボックスの一覧の幅を一番長い項目の文字に合わせる（大きな文字でも項目名を全て見せる）
+    '備考：一覧を開く前のフォーカスを得た時に合わせる（Mono は DropDown を一覧を開いた後に起こす）
+    '****************************************************************************
+    Private Sub Cmb_SetDropDownWidth(ByVal sender As Object, ByVal e As System.EventArgs)
+        With DirectCast(sender, ComboBox)
+            For Each ObjItem As Object In .Items
+                .DropDownWidth = Math.Max(.DropDownWidth, TextRenderer.MeasureText(.GetItemText(ObjItem), .Font).Width + SystemInformation.VerticalScrollBarWidth)
+            Next
+        End With
     End Sub
 
     '****************************************************************************

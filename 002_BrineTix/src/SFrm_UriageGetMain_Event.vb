@@ -581,6 +581,11 @@ Partial Public Class SFrm_UriageGetMain
 
     End Sub
 
+    ''' <summary>得意先の「…」ボタン：得意先欄の F1 と同じく、得意先の台帳登録ボタンで台帳を開く（F1 と同じく登録ボタンが有効な時）</summary>
+    Private Sub Btn_Help_Customer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_Help_Customer.Click
+        If Btn_Write_Customer.Enabled Then Call FromShow_Button_Click(Btn_Write_Customer, Nothing)
+    End Sub
+
     ''' <summary>
     ''' テーブル上の最終項目にフォーカスがある時の
     ''' キーイベント処理

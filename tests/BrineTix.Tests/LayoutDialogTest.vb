@@ -30,7 +30,8 @@ Public Class LayoutDialogTest
         Dim ClsItems(StrItems.Length - 1) As NSD_DDI_DCI_Item
         For IntLoop As Integer = 0 To ClsItems.Length - 1
             ClsItems(IntLoop) = New NSD_DDI_DCI_Item With {.IntCls_ID = IntLoop, .Name = StrItems(IntLoop), .SampleData = "S" & IntLoop,
-                .HeaderStyle = If(IntLoop < 3, NSD_D_DDI_ITEM_HEADER_STYLE.Style_Header, NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai)}
+                .HeaderStyle = If(IntLoop < 3, NSD_D_DDI_ITEM_HEADER_STYLE.Style_Header, NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai),
+                .Int_AutoCalcItemIndex = If(IntLoop >= 4, {4}, Nothing)}
         Next
         Dim ClsCsv As New NSD_Denpyou_CSV_Info.NSD_CSV_FileInfo With {.Int_DataChangeInfoItem_SetDispCount = ClsItems.Length - 1,
             .Cls_DataChangeInfo = New NSD_DDI_DataChangeInfo With {.Cls_ItemList = ClsItems}}
@@ -125,13 +126,20 @@ Public Class LayoutDialogTest
     <Fact>
     Public Sub Condition_QuantityZeroSetsThePrice()
         Ctl(Of TabControl)("TabControl1").SelectedIndex = 2
-        Dim StrListed As String = Nothing
+        Dim StrListed As String = Nothing, StrName As String = Nothing
         Acts.Enqueue(Sub(f)
                          f.Controls.OfType(Of Button).First(Function(b) b.Text = "追加").PerformClick()
                          StrListed = String.Join(vbLf, f.Controls.OfType(Of ListBox).Single.Items.Cast(Of String))
                          f.DialogResult = DialogResult.OK
                      End Sub)
         Acts.Enqueue(Sub(f)
+                         ' The name as drawn: dark pixels along the middle of the box.
+                         With Ctl(Of Label)("Lbl_NameValue", f)
+                             Using BmpName As New Bitmap(.Width, .Height)
+                                 .DrawToBitmap(BmpName, New Rectangle(Point.Empty, .Size))
+                                 If Enumerable.Range(2, .Width - 4).Any(Function(x) BmpName.GetPixel(x, .Height \ 2).GetBrightness < 0.5) Then StrName = .Text
+                             End Using
+                         End With
                          Ctl(Of TextBox)("Txt_Condition", f).Text = "0"
                          Ctl(Of ComboBox)("Cmb_Calc", f).SelectedIndex = 0
                          With Ctl(Of ComboBox)("Cmb_ChangeItem", f)
@@ -140,14 +148,34 @@ Public Class LayoutDialogTest
                          Ctl(Of TextBox)("Txt_ChangeValue", f).Text = "100"
                          Ctl(Of Button)("OK_Button", f).PerformClick()
                      End Sub)
-        ' The 条件設定 button of the quantity row.
-        Dlg.GetType.GetMethod("DGV_2_CellContentClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Dlg, {Ctl(Of DataGridView)("DGV_2"), New DataGridViewCellEventArgs(3, 4)})
+        ' The 条件設定 button of the quantity row; the dialogs measure their text as the program's start sets.
+        Application.SetCompatibleTextRenderingDefault(False)
+        Try
+            Dlg.GetType.GetMethod("DGV_2_CellContentClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Dlg, {Ctl(Of DataGridView)("DGV_2"), New DataGridViewCellEventArgs(3, 4)})
+        Finally
+            Application.SetCompatibleTextRenderingDefault(True)
+        End Try
         Assert.Equal("値が 0 の時 → 単価 に 100", StrListed)
+        Assert.Equal("数量", StrName)
         With PressOK().Cls_DataChangeInfo.Cls_ItemList(4).Cls_Conditions.Single
             Assert.Equal("0", .Str_Value)
             Assert.Equal(NSD_D_DDI_FORMULA_NO.NO_Equal, .Int_FormulaNo)
             Assert.Equal(5, .Int_Change_No)
             Assert.Equal("100", .Str_ChangeValue)
+        End With
+    End Sub
+
+    <Fact>
+    Public Sub AutoCalc_PickedInTheGrid_ShownAndKeptByOK()
+        Ctl(Of TabControl)("TabControl1").SelectedIndex = 2
+        Dim DGV As DataGridView = Ctl(Of DataGridView)("DGV_2")
+        DGV.CurrentCell = DGV.Rows(5).Cells(2)
+        DGV.BeginEdit(True)
+        DirectCast(DGV.EditingControl, ComboBox).SelectedIndex = 1
+        DGV.EndEdit()
+        Assert.Equal({"しない", "する"}, {DGV.Rows(4).Cells(2).FormattedValue, DGV.Rows(5).Cells(2).FormattedValue})
+        With PressOK().Cls_DataChangeInfo
+            Assert.Equal({False, True}, {.Cls_ItemList(4).Bln_AutoCalc, .Cls_ItemList(5).Bln_AutoCalc})
         End With
     End Sub
 

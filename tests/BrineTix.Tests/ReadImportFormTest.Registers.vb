@@ -66,11 +66,12 @@ Partial Public Class ReadImportFormTest
                      Dim ClsGoods As NSDCtrl.NSDTextBox = CType(ClsKind.Cls_GoodsIDTextBoxList(0), NSDCtrl.NSDTextBox)
                      Dim StrShown As List(Of String) = Answering(Frm, DialogResult.OK, Sub()
                                                                                             CType(GetValue(Frm, "Btn_Write_Customer"), Button).PerformClick()
+                                                                                            CType(GetValue(Frm, "Btn_Help_Customer"), Button).PerformClick()
                                                                                             CType(ClsGoods.SetOtherFormObject, NSD_PG_CtrlInfo.NSD_PG_OtherFormRunInfo).Cls_Button.PerformClick()
                                                                                             PressF1(ClsKind.Cls_TextBoxCustomer.SetTextBox)
                                                                                             PressF1(ClsGoods.SetTextBox)
                                                                                         End Sub)
-                     Assert.Equal(4, StrShown.Count)
+                     Assert.Equal(5, StrShown.Count)
                      Assert.All(StrShown, Sub(s) Assert.StartsWith("現在の使用ライセンスでは、他の台帳登録機能は使えません。", s))
                  End Sub)
     End Sub
@@ -88,7 +89,7 @@ Partial Public Class ReadImportFormTest
                          IO.File.AppendAllLines(IO.Path.Combine(StrFolder, "data", "Tbl_GoodsHyakaten1Info.txt"), {"3" & vbTab & "1" & vbTab & "NSDTbl_GoodsHyakaten1Info" & vbTab & "Str_No=A003" & vbTab & "Int64_LinkDataParentID=5" & vbTab & "Str_DGetCode=9003"})
                          Dim ClsGoods As NSDCtrl.NSDTextBox = CType(ClsKind.Cls_GoodsIDTextBoxList(0), NSDCtrl.NSDTextBox)
                          Dim ClsOther As Func(Of NSDSystemTable.TableNo, Button) = Function(t) New Button With {.Tag = New NSD_PG_CtrlInfo.NSD_PG_WriteButtonInfo With {.Int_TableNo = t, .Cls_TextBox = ClsGoods}}
-                         Assert.Equal({"取引先台帳:1001,1002,2001,2002"}, Picking("1002", Sub() CType(GetValue(Frm, "Btn_Write_Customer"), Button).PerformClick()))
+                         Assert.Equal({"取引先台帳:1001,1002,2001,2002"}, Picking("1002", Sub() CType(GetValue(Frm, "Btn_Help_Customer"), Button).PerformClick()))
                          Assert.Equal({"商品台帳:A001,A002,B001,C001,A003"}, Picking("A003", Sub() PressF1(ClsGoods.SetTextBox)))
                          Assert.Equal("1002|A003 A001", Codes(ClsKind))
                          ' 単価（商品の Ctrl+…）・担当者・お届け先の台帳
