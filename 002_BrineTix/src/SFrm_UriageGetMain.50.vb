@@ -68,7 +68,6 @@ Partial Public Class SFrm_UriageGetMain
                 ClsRef_DKind.Cls_TextBox(IntIndex) = New NSDTextBox
                 InitControl_OneTextBox(ClsRef_DKind, IntIndex, IntField, IntVal_DataNo, TblHead)
                 ClsRef_DKind.Int_HeaderTextIndexList(IntField) = IntIndex
-                ClsRef_DKind.Cls_TextBox(IntIndex).TableInfo = New NSD_PG_CtrlInfo.NSD_PG_TableInfo With {.TableNo = TblHead, .TIndex = IntIndex}
                 Dim BlnFormCtrl As Boolean = (IntField <= 2)
                 With ClsRef_DKind.Cls_TextBox(IntIndex)
                     Select Case IntField
@@ -130,7 +129,6 @@ Partial Public Class SFrm_UriageGetMain
                     ClsRef_DKind.Cls_TextBox(IntIndex) = New NSDTextBox
                     InitControl_OneTextBox(ClsRef_DKind, IntIndex, IntField, IntVal_DataNo, TblMeisai)
                     ClsRef_DKind.Int_MeisaiTextIndexList(IntRow, IntField) = IntIndex
-                    ClsRef_DKind.Cls_TextBox(IntIndex).TableInfo = New NSD_PG_CtrlInfo.NSD_PG_TableInfo With {.TableNo = TblMeisai, .TIndex = IntIndex, .StdIndex = IntHeadBoxes + IntMeisaiBoxes * IntRow}
                     With ClsRef_DKind.Cls_TextBox(IntIndex)
                         .SetTextBox = CtrlVal_Meisai(IntRow).Ctrl_Txt(IntField)
                         .AddLabelCtrl(GBVal_Meisai, False)
