@@ -207,7 +207,7 @@ Partial Public Module Mdl_SystemMain
     ''' Then sets up every row's line items for the kind (its detail field names in the table
     ''' registry): conditions can be set on each, and each amount is its row's unit price times
     ''' quantity (StrCst_AutoCalc), rounded, with the tax calculated again; the unit price and
-    ''' quantity recalculate the amounts that use them.
+    ''' quantity recalculate the amounts that use them. Kashi slips keep their own rule (no formulas).
     ''' </summary>
     Public Sub Init_SetAutoCalcInfo_MeisaiIndex(ByVal ClsVal_Csv As NSD_Denpyou_CSV_Info.NSD_CSV_FileInfo, ByVal IntVal_Kind As NSD_DenpyoDataInfo.NSD_DENPYOU_KIND)
         With ClsVal_Csv
@@ -242,6 +242,8 @@ Partial Public Module Mdl_SystemMain
                     Items(IntPos).Int_AutoCalcSourceIndexNo = Nothing
                     IntSources(IntPos) = New List(Of Integer)
                 Next
+                '貸衣裳の金額は伝票の独自の計算（条件設定だけ）
+                If IntVal_Kind = NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Kashi Then Continue For
                 Dim IntDone As New List(Of Integer)
                 For IntCalc As Integer = 0 To StrCst_AutoCalc.GetLength(0) - 1
                     Dim IntC As Integer = IntCalc
