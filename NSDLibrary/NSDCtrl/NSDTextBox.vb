@@ -133,6 +133,7 @@ Namespace NSDCtrl
                     AddHandler Txt_Main.KeyPress, AddressOf Text_KeyPress
                     AddHandler Txt_Main.PreviewKeyDown, AddressOf Text_PreviewKeyDown
                     AddHandler Txt_Main.TextChanged, AddressOf Text_TextChanged
+                    StrCls_LastText = Txt_Main.Text
                     ResetStdFont()
                 End If
             End Set
@@ -357,7 +358,7 @@ Namespace NSDCtrl
         End Sub
 
         Private Sub Text_TextChanged(ByVal sender As Object, ByVal e As EventArgs)
-            ' A number only given or rid of its separators ("1000" and "1,000") has not changed.
+            ' 区切りを付けた・外しただけの数（"1000" と "1,000"）は変更ではない
             Dim StrLast As String = StrCls_LastText
             StrCls_LastText = Txt_Main.Text
             If Not IsActive Then Exit Sub
