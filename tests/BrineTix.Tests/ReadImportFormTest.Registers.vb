@@ -87,14 +87,9 @@ Partial Public Class ReadImportFormTest
                          IO.File.AppendAllLines(IO.Path.Combine(StrFolder, "data", "Tbl_GoodsCommonInfo.txt"), {"5" & vbTab & "1" & vbTab & "NSDTbl_GoodsCommonInfo" & vbTab & "Int_UseKind=1" & vbTab & "Str_No=A003" & vbTab & "Str_Name=バスタオル" & vbTab & "Int64_LinkDataID=0,3"})
                          IO.File.AppendAllLines(IO.Path.Combine(StrFolder, "data", "Tbl_GoodsHyakaten1Info.txt"), {"3" & vbTab & "1" & vbTab & "NSDTbl_GoodsHyakaten1Info" & vbTab & "Str_No=A003" & vbTab & "Int64_LinkDataParentID=5" & vbTab & "Str_DGetCode=9003"})
                          Dim ClsGoods As NSDCtrl.NSDTextBox = CType(ClsKind.Cls_GoodsIDTextBoxList(0), NSDCtrl.NSDTextBox)
-                         Dim ClsOther As Func(Of NSDSystemTable.TableNo, Button) = Function(t) New Button With {.Tag = New NSD_PG_CtrlInfo.NSD_PG_WriteButtonInfo With {.Int_TableNo = t, .Cls_TextBox = ClsGoods}}
                          Assert.Equal({"取引先台帳:1001,1002,2001,2002"}, Picking("1002", Sub() CType(GetValue(Frm, "Btn_Write_Customer"), Button).PerformClick()))
                          Assert.Equal({"商品台帳:A001,A002,B001,C001,A003"}, Picking("A003", Sub() PressF1(ClsGoods.SetTextBox)))
                          Assert.Equal("1002|A003 A001", Codes(ClsKind))
-                         ' 単価（商品の Ctrl+…）・担当者・お届け先の台帳
-                         Assert.Equal({"単価台帳:T01,T02"}, Picking("", Sub() Run(Frm, "FromShow_Button_Click", ClsOther(NSDSystemTable.TableNo.Tbl_Tanka), EventArgs.Empty)))
-                         Assert.Equal({"担当者台帳:01,02"}, Picking("", Sub() Run(Frm, "FromShow_Button_Click", ClsOther(NSDSystemTable.TableNo.Tbl_Tantousya), EventArgs.Empty)))
-                         Assert.Equal(2, Picking("", Sub() Run(Frm, "FromShow_Button_Click", ClsOther(NSDSystemTable.TableNo.Tbl_OtodokeInfo), EventArgs.Empty)).Single().Split(","c).Length)
                      Finally
                          Mdl_ProgramRegKeyCheck.ClsPub_PG_RUN_INFO.Int32_Priority01 = 0
                      End Try

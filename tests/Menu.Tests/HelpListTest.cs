@@ -25,7 +25,6 @@ public class HelpListTest : IDisposable
             "3\t1\tNSDTbl_CustomerCommonInfo\tInt_UseKind=1\tStr_No=0999\tStr_Name=さくら\tInt_GroupNo=10" });
         Mdl_Common.ClsPub_DataFile = new NSDDataFile(folder);
         var form = new SFrm_HelpList { Title = "取引先一覧", FileInfo = Mdl_Common.ClsPub_DataFile.GetFileInfo("Tbl_CustomerCommonInfo") };
-        form.FormClosed += (s, e) => Directory.Delete(folder, true);
         return form;
     }
 
