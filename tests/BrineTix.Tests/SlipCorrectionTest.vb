@@ -5,13 +5,13 @@ Imports NSD_DenpyoDataInfo
 ''' <summary>読み込んだ伝票の訂正：自動計算、Enter の移動、表示色（issue 18）</summary>
 Partial Public Class ReadImportFormTest
 
-    ''' <summary>2行の百貨店伝票を自分のレイアウトで読み、構造で原価金額・売価金額（1行目）を自動計算にする</summary>
-    Private Shared Function ReadTwoLinesWithAutoCalc(ByVal Frm As SFrm_UriageGetMain, ByVal StrFolder As String) As NSD_DenpyouKindCtrlInfo
+    ''' <summary>2行の百貨店伝票を自分のレイアウトで読み、構造で明細の項目 IntFields（1行目）を自動計算にする</summary>
+    Private Shared Function ReadTwoLinesWithAutoCalc(ByVal Frm As SFrm_UriageGetMain, ByVal StrFolder As String, ByVal ParamArray IntFields() As Integer) As NSD_DenpyouKindCtrlInfo
         Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.csv")
         IO.File.WriteAllLines(StrFile, {"101,9001,2,100,2026/12/15", "101,9002,3,50,2026/12/15"})
         ReadWithMyLayout(Frm, StrFolder, False, {StrFile},
                          Sub(ClsKind, ClsItems)
-                             For Each IntField As Integer In {11, 15}
+                             For Each IntField As Integer In IntFields
                                  ClsItems(ClsKind.Cls_TextBoxList.IndexOf(ClsKind.Cls_TextBox(ClsKind.Int_MeisaiTextIndexList(0, IntField)))).Bln_AutoCalc = True
                              Next
                          End Sub, BlnVal_Match:=True)
@@ -25,7 +25,7 @@ Partial Public Class ReadImportFormTest
     <Fact>
     Public Sub EveryLineCalculatesItsAmountsByTheKindsOwnFormulas()
         WithForm(Sub(Frm, StrFolder)
-                     Dim ClsKind As NSD_DenpyouKindCtrlInfo = ReadTwoLinesWithAutoCalc(Frm, StrFolder)
+                     Dim ClsKind As NSD_DenpyouKindCtrlInfo = ReadTwoLinesWithAutoCalc(Frm, StrFolder, 11, 15)
                      ' 2行目：売価単価を入れると売価金額、数量を変えると原価金額と売価金額（数量 × 単価）
                      Box(ClsKind, 1, 13).Text = "80"
                      Assert.Equal("240", Box(ClsKind, 1, 15).Text)
@@ -37,9 +37,23 @@ Partial Public Class ReadImportFormTest
     End Sub
 
     <Fact>
+    Public Sub CorrectedAmountFollowsTheCorrectedQuantityAndWithoutItTheQuantity()
+        WithForm(Sub(Frm, StrFolder)
+                     ' 訂正原価金額 = 原価単価 × 訂正数（合計訂正の計算方法：訂正と数量）
+                     Dim ClsKind As NSD_DenpyouKindCtrlInfo = ReadTwoLinesWithAutoCalc(Frm, StrFolder, 10)
+                     CType(GetValue(Frm, "Cls_CalcInfo"), NSDSystemTable.NSDCalcPrintInfo).Int_TotalTeiseiCalcStyle = NSDSystemTable.NSDCustomerGroup_Info.NSD_CalcPrint_TotalTeiseiStyle.Style_TeiseiAndSuu
+                     Box(ClsKind, 0, 6).Text = "1"
+                     Assert.Equal("100", Box(ClsKind, 0, 10).Text)
+                     ' 訂正数を空にすると数量（2）で
+                     Box(ClsKind, 0, 6).Text = ""
+                     Assert.Equal("200", Box(ClsKind, 0, 10).Text)
+                 End Sub)
+    End Sub
+
+    <Fact>
     Public Sub AmountOfAThousandOrMoreIsWrittenWithItsSeparator()
         WithForm(Sub(Frm, StrFolder)
-                     Dim ClsKind As NSD_DenpyouKindCtrlInfo = ReadTwoLinesWithAutoCalc(Frm, StrFolder)
+                     Dim ClsKind As NSD_DenpyouKindCtrlInfo = ReadTwoLinesWithAutoCalc(Frm, StrFolder, 11, 15)
                      Box(ClsKind, 0, 7).Text = "15"
                      Assert.Equal("1,500", Box(ClsKind, 0, 11).Text)
                      Assert.Equal("150", ClsKind.Cls_TextBox(ClsKind.IntCls_Header_TaxGenkaKin1_Index).SetTextBox.Text)
