@@ -132,6 +132,28 @@ Public Class UriageSyukeiTest
     End Sub
 
     <Fact>
+    Public Sub Output_TimerTickWhileTheStopPromptIsOpen_OpensNoSecondPrompt()
+        Using ClsRun As New UriageForm(True, False, ObjSlips), TmrSecond As New Timer With {.Interval = 50}
+            ' The timer ticks while the stop prompt is answered; a second prompt would be answered No here and counted.
+            Dim IntSecond As Integer = 0
+            AddHandler TmrSecond.Tick, Sub()
+                                           IntSecond += 1
+                                           Application.OpenForms(Application.OpenForms.Count - 1).DialogResult = DialogResult.No
+                                       End Sub
+            Dim ClsFlags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+            ClsRun.Picks.Enqueue(Sub(f)
+                                     TmrSecond.Start()
+                                     ClsRun.Form.GetType.GetMethod("CtrlTimer_Tick", ClsFlags).Invoke(ClsRun.Form, {ClsRun.Form.GetType.GetField("Cls_ServerTimer", ClsFlags).GetValue(ClsRun.Form), EventArgs.Empty})
+                                     TmrSecond.Stop()
+                                 End Sub)
+            AddHandler ClsPub_DataFile.Event_SearchOneDataCheck, Sub() ClsRun.Menu("TSMI_PrintOut")
+            ClsRun.Replies.Enqueue(DialogResult.Yes)
+            ClsRun.Output("2024/05/01", "2024/05/31", 0, False)
+            Assert.Equal(0, IntSecond)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Settings_SavedOnChangeAndAtTheEnd()
         Using ClsRun As New UriageForm(True, False, ObjSlips)
             ClsRun.Menu("TSMI_InputTxtSize_04")
