@@ -57,7 +57,7 @@ Partial Public Class NSDDataFile
         Try
             Dim StrFields() As String = ClsVal_SearchInfo.FieldNames
             Dim ClsHits As New List(Of NSD_DATA_SearchKeyInfo)
-            For Each ClsRec As NSD_Record In GetCache(ClsVal_Arg.Cls_FileInfo.FileNo).Records
+            For Each ClsRec As NSD_Record In GetCache(ClsVal_Arg.Cls_FileInfo.FileNo).Cls_Records
                 If BlnVal_Event Then
                     Dim ClsCheck As New NSD_SEARCH_ONE_DATA_CHECK_INFO With {.Int64_RecodeNo = ClsRec.Int64_RecodeNo}
                     RaiseEvent Event_SearchOneDataCheck(Me, ClsCheck)

@@ -83,18 +83,18 @@ Partial Public Class NSDDataFile
         Public Date_LastWrite As Date
         Public Int64_Length As Long
         ''' <summary>ファイルの順のレコード</summary>
-        Public Records As New List(Of NSD_Record)
+        Public Cls_Records As New List(Of NSD_Record)
         ''' <summary>レコードNo毎のレコード(同じNoが2つあれば先の方)</summary>
-        Public ByNo As New Dictionary(Of Long, NSD_Record)
+        Public Cls_ByNo As New Dictionary(Of Long, NSD_Record)
         ''' <summary>フィールド名毎の、値からレコード(ファイルの順)への索引(初めて使うとき作る)</summary>
-        Private ReadOnly ByField As New Dictionary(Of String, ILookup(Of String, NSD_Record))
+        Private ReadOnly ClsCls_ByField As New Dictionary(Of String, ILookup(Of String, NSD_Record))
 
         ''' <summary>フィールド StrVal_Field が StrVal_Value のレコード(ファイルの順)</summary>
         Public Function Find(ByVal StrVal_Field As String, ByVal StrVal_Value As String) As IEnumerable(Of NSD_Record)
             Dim ClsIndex As ILookup(Of String, NSD_Record) = Nothing
-            If Not ByField.TryGetValue(StrVal_Field, ClsIndex) Then
-                ClsIndex = Records.ToLookup(Function(r) If(GetFieldText(r.Obj_Data, StrVal_Field), ""))
-                ByField(StrVal_Field) = ClsIndex
+            If Not ClsCls_ByField.TryGetValue(StrVal_Field, ClsIndex) Then
+                ClsIndex = Cls_Records.ToLookup(Function(r) If(GetFieldText(r.Obj_Data, StrVal_Field), ""))
+                ClsCls_ByField(StrVal_Field) = ClsIndex
             End If
             Return ClsIndex(StrVal_Value)
         End Function
@@ -103,7 +103,7 @@ Partial Public Class NSDDataFile
     ''' <summary>ファイル番号毎の読んだレコード</summary>
     Private ReadOnly ClsCls_Cache As New Dictionary(Of Integer, NSD_FileCache)
     ''' <summary>クラス名毎のレコードのクラス</summary>
-    Private Shared ReadOnly ClsCls_RecordType As New Concurrent.ConcurrentDictionary(Of String, Type)
+    Private Shared ReadOnly ClsCls_RecordType As New Dictionary(Of String, Type)
 
     Private Function GetFilePath(ByVal IntVal_FileNo As Integer) As String
         Return IO.Path.Combine(StrCls_DataFolder, GetFileInfo(IntVal_FileNo).Name & ".txt")
@@ -190,7 +190,8 @@ Partial Public Class NSDDataFile
         ClsRec.Int64_RecodeNo = CLng(StrCols(0))
         ClsRec.Int32_ChangeCount = CInt(StrCols(1))
         ClsRec.Str_Line = StrLine
-        Dim ClsType As Type = ClsCls_RecordType.GetOrAdd(StrCols(2), Function(s) FindRecordType(GetType(NSDSystemTable), s))
+        If Not ClsCls_RecordType.ContainsKey(StrCols(2)) Then ClsCls_RecordType(StrCols(2)) = FindRecordType(GetType(NSDSystemTable), StrCols(2))
+        Dim ClsType As Type = ClsCls_RecordType(StrCols(2))
         ClsRec.Obj_Data = Activator.CreateInstance(ClsType)
         For IntLoopCnt As Integer = 3 To StrCols.Length - 1
             Dim IntPos As Integer = StrCols(IntLoopCnt).IndexOf("="c)
@@ -231,8 +232,8 @@ Partial Public Class NSDDataFile
             For Each StrLine As String In IO.File.ReadAllLines(ClsFile.FullName, Text.Encoding.UTF8)
                 If StrLine.Length = 0 Then Continue For
                 Dim ClsRec As NSD_Record = LineToRecord(StrLine)
-                ClsCache.Records.Add(ClsRec)
-                If Not ClsCache.ByNo.ContainsKey(ClsRec.Int64_RecodeNo) Then ClsCache.ByNo.Add(ClsRec.Int64_RecodeNo, ClsRec)
+                ClsCache.Cls_Records.Add(ClsRec)
+                If Not ClsCache.Cls_ByNo.ContainsKey(ClsRec.Int64_RecodeNo) Then ClsCache.Cls_ByNo.Add(ClsRec.Int64_RecodeNo, ClsRec)
             Next
             ClsCls_Cache(IntVal_FileNo) = ClsCache
         End If
@@ -241,7 +242,7 @@ Partial Public Class NSDDataFile
 
     ''' <summary>ファイルの全レコード(ファイルの順、呼出し側が変えてよい新しいレコード)。ファイルが無ければ空</summary>
     Private Function ReadRecords(ByVal IntVal_FileNo As Integer) As List(Of NSD_Record)
-        Return GetCache(IntVal_FileNo).Records.Select(AddressOf CopyRecord).ToList()
+        Return GetCache(IntVal_FileNo).Cls_Records.Select(AddressOf CopyRecord).ToList()
     End Function
 
     ''' <summary>ファイルの全レコードのデータ(レコードNo順)</summary>
@@ -266,7 +267,7 @@ Partial Public Class NSDDataFile
                                   ByVal Int64Val_RecodeNo As Long, Optional ByVal ObjVal_Option As Object = Nothing) As Boolean
         Try
             Dim ClsRec As NSD_Record = Nothing
-            If GetCache(IntVal_FileNo).ByNo.TryGetValue(Int64Val_RecodeNo, ClsRec) Then
+            If GetCache(IntVal_FileNo).Cls_ByNo.TryGetValue(Int64Val_RecodeNo, ClsRec) Then
                 ObjRef_Data = CopyRecord(ClsRec).Obj_Data
                 IntRef_ChangeCount = ClsRec.Int32_ChangeCount
                 SetSuccess()
