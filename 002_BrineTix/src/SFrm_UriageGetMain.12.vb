@@ -360,7 +360,12 @@ Partial Public Class SFrm_UriageGetMain
                 '入力時にステータスバーに表示する内容を設定 
                 .InputCustomMsg = ClsVal_TableItemInputInfo.Items(IntVal_Index).Str_Name
                 ' ヘッダー・フッターの項目名ラベルも同じ項目名（明細の列見出しはそのまま）
-                If TypeOf .SetLabel?.Parent Is NSDD_Ctrl.NSDD_Ctrl Then .SetLabel.Text = .InputCustomMsg : .SetLabel.Visible = ClsVal_TableItemInputInfo.Items(IntVal_Index).Bln_InputPgVisible
+                If .SetLabel IsNot Nothing Then
+                    If TypeOf .SetLabel.Parent Is NSDD_Ctrl.NSDD_Ctrl Then
+                        .SetLabel.Text = .InputCustomMsg
+                        .SetLabel.Visible = ClsVal_TableItemInputInfo.Items(IntVal_Index).Bln_InputPgVisible
+                    End If
+                End If
                 '入力可能な文字状態を設定
                 '数字(Int_Num)、小数点(Int_Period)、英字小文字(Int_En)、
                 '英字大文字(Int_EN_BIG)、記号(Int_Marks)、日本語(Int_JP) 

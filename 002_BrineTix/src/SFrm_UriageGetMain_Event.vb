@@ -584,6 +584,7 @@ Partial Public Class SFrm_UriageGetMain
     ''' <summary>
     ''' テーブル上の最終項目にフォーカスがある時の
     ''' キーイベント処理
+    ''' Enter は今の伝票種類の移動順で次の項目へ（Shift+Enter で前へ）
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
