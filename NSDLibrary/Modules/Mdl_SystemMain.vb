@@ -242,7 +242,7 @@ Partial Public Module Mdl_SystemMain
                     Items(IntPos).Int_AutoCalcSourceIndexNo = Nothing
                     IntSources(IntPos) = New List(Of Integer)
                 Next
-                '貸衣裳の金額は伝票の独自の計算（条件設定だけ）
+                '貸し服の伝票の金額は伝票の独自の計算（条件設定だけ）
                 If IntVal_Kind = NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Kashi Then Continue For
                 Dim IntDone As New List(Of Integer)
                 For IntCalc As Integer = 0 To StrCst_AutoCalc.GetLength(0) - 1
