@@ -167,10 +167,17 @@ Partial Public Class SFrm_UriageGetMain
 
             ' The goods-number fill above must come first, so the lines copied into the controls
             ' here already carry their Str_Goods_ReadNo.
-            SetControlToBuff_DenpyouHeaderMesai(NSDClass.NSD_PG_SetCtrlBuffStyle.BufferToCtrl, _
-                                                Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0), _
-                                                Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_MeisaiData, _
-                                                Cls_DKind, i_MeisaiCount)
+            ' Showing a read slip is not an edit: it keeps the values it was read with, and the formulas
+            ' and tax (with this slip's tax kinds, set below) run at its next edit.
+            BlnCls_ReadDispData = True
+            Try
+                SetControlToBuff_DenpyouHeaderMesai(NSDClass.NSD_PG_SetCtrlBuffStyle.BufferToCtrl, _
+                                                    Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0), _
+                                                    Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_MeisaiData, _
+                                                    Cls_DKind, i_MeisaiCount)
+            Finally
+                BlnCls_ReadDispData = False
+            End Try
 
 
             i_FileIndex = 0
