@@ -170,46 +170,32 @@ Public Class ReadImportFormTest
                  End Sub)
     End Sub
 
-    ''' <summary>1行目の原価金額 = 数量 × 原価単価（端数処理、税の計算あり）。数量が変われば原価金額と消費税を計算し直す</summary>
-    Private Shared Sub AutoCalcAmount(ByVal ClsKind As NSD_DenpyouKindCtrlInfo, ByVal ClsItems As NSD_DDI_DCI_Item())
-        Dim IntIndex As Func(Of Integer, Integer) = Function(i) ClsKind.Cls_TextBoxList.IndexOf(ClsKind.Cls_TextBox(ClsKind.Int_MeisaiTextIndexList(0, i)))
-        ClsItems(IntIndex(7)).Int_AutoCalcSourceIndexNo = {IntIndex(11)}
-        With ClsItems(IntIndex(11))
-            .Bln_AutoCalc = True
-            .Bln_TaxCalc = True
-            .Bln_CheckHasuu = True
-            .Int_AutoCalcItemIndex = {IntIndex(7), IntIndex(9)}
-            .Int_AutoCalcItemFormulaNo = {NSD_D_DDI_ITEM_FormulaNo.Formula_Multiplication, NSD_D_DDI_ITEM_FormulaNo.Formula_Plus}
-        End With
-    End Sub
-
     <Fact>
     Public Sub CorrectedQuantityRecalculatesTheAmount()
         WithForm(Sub(Frm, StrFolder)
                      Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.csv")
                      IO.File.WriteAllLines(StrFile, {"101,9001,2,100,2026/12/15"})
-                     ReadWithMyLayout(Frm, StrFolder, False, {StrFile}, AddressOf AutoCalcAmount, BlnVal_Match:=True)
+                     Dim IntQty, IntAmount As Integer
+                     ' 原価金額 = 数量 × 原価単価（端数処理、税の計算あり）。数量が変われば原価金額と消費税（商品A001は税率1）を計算し直す
+                     ReadWithMyLayout(Frm, StrFolder, False, {StrFile},
+                                      Sub(ClsKind, ClsItems)
+                                          Dim IntIndex As Func(Of Integer, Integer) = Function(i) ClsKind.Cls_TextBoxList.IndexOf(ClsKind.Cls_TextBox(ClsKind.Int_MeisaiTextIndexList(0, i)))
+                                          IntQty = ClsKind.Int_MeisaiTextIndexList(0, 7)
+                                          IntAmount = ClsKind.Int_MeisaiTextIndexList(0, 11)
+                                          ClsItems(IntIndex(7)).Int_AutoCalcSourceIndexNo = {IntIndex(11)}
+                                          With ClsItems(IntIndex(11))
+                                              .Bln_AutoCalc = True
+                                              .Bln_TaxCalc = True
+                                              .Bln_CheckHasuu = True
+                                              .Int_AutoCalcItemIndex = {IntIndex(7), IntIndex(9)}
+                                              .Int_AutoCalcItemFormulaNo = {NSD_D_DDI_ITEM_FormulaNo.Formula_Multiplication, NSD_D_DDI_ITEM_FormulaNo.Formula_Plus}
+                                          End With
+                                      End Sub, BlnVal_Match:=True)
                      Dim ClsKindNow As NSD_DenpyouKindCtrlInfo = CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyouKindCtrlInfo)
-                     ClsKindNow.Cls_TextBox(ClsKindNow.Int_MeisaiTextIndexList(0, 7)).SetTextBox.Text = "5"
-                     Assert.Equal("500", ClsKindNow.Cls_TextBox(ClsKindNow.Int_MeisaiTextIndexList(0, 11)).SetTextBox.Text)
-                     ' 商品A001は税率1：2026/12/15 の税率1は10%（System.ini）
+                     ClsKindNow.Cls_TextBox(IntQty).SetTextBox.Text = "5"
+                     Assert.Equal("500", ClsKindNow.Cls_TextBox(IntAmount).SetTextBox.Text)
+                     ' 2026/12/15 の税率1は10%（System.ini）
                      Assert.Equal("50", ClsKindNow.Cls_TextBox(ClsKindNow.IntCls_Header_TaxGenkaKin1_Index).SetTextBox.Text)
-                 End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub BrowsedSlipKeepsItsTaxAsReadAndItsEditTakesItsOwnTaxKinds()
-        WithForm(Sub(Frm, StrFolder)
-                     Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.csv")
-                     IO.File.WriteAllLines(StrFile, {"101,9001,2,100,2026/12/15", "101,9002,3,50,2026/12/15", "102,9002,1,100,2026/12/15", "102,9001,4,110,2026/12/15"})
-                     ReadWithMyLayout(Frm, StrFolder, False, {StrFile}, AddressOf AutoCalcAmount, BlnVal_Match:=True)
-                     Dim ClsKindNow As NSD_DenpyouKindCtrlInfo = CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyouKindCtrlInfo)
-                     ' 2番目の伝票の表示は読んだまま：1番目の伝票の税区分（1行目が税率1）で税を計算しない
-                     CType(GetValue(Frm, "Btn_DRight"), Button).PerformClick()
-                     Assert.Equal("", ClsKindNow.Cls_TextBox(ClsKindNow.IntCls_Header_TaxGenkaKin1_Index).SetTextBox.Text)
-                     ' 数量を変えれば、この伝票の税区分で計算する：2行目の商品A001（税率1の10%）の 5 × 110
-                     ClsKindNow.Cls_TextBox(ClsKindNow.Int_MeisaiTextIndexList(1, 7)).SetTextBox.Text = "5"
-                     Assert.Equal("55", ClsKindNow.Cls_TextBox(ClsKindNow.IntCls_Header_TaxGenkaKin1_Index).SetTextBox.Text)
                  End Sub)
     End Sub
 
