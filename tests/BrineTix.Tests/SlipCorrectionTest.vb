@@ -5,10 +5,10 @@ Imports NSD_DenpyoDataInfo
 ''' <summary>読み込んだ伝票の訂正：自動計算、Enter の移動、表示色（issue 18）</summary>
 Partial Public Class ReadImportFormTest
 
-    ''' <summary>2行の百貨店伝票を自分のレイアウトで読み、構造で明細の項目 IntFields（1行目）を自動計算にする</summary>
+    ''' <summary>2行の百貨店伝票（と2番目の伝票）を自分のレイアウトで読み、構造で明細の項目 IntFields（1行目）を自動計算にする</summary>
     Private Shared Function ReadTwoLinesWithAutoCalc(ByVal Frm As SFrm_UriageGetMain, ByVal StrFolder As String, ByVal ParamArray IntFields() As Integer) As NSD_DenpyouKindCtrlInfo
         Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.csv")
-        IO.File.WriteAllLines(StrFile, {"101,9001,2,100,2026/12/15", "101,9002,3,50,2026/12/15"})
+        IO.File.WriteAllLines(StrFile, {"101,9001,2,100,2026/12/15", "101,9002,3,50,2026/12/15", "102,9002,1,100,2026/12/15", "102,9001,4,110,2026/12/15"})
         ReadWithMyLayout(Frm, StrFolder, False, {StrFile}, AutoCalcOn(IntFields), BlnVal_Match:=True)
         Return CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyouKindCtrlInfo)
     End Function
@@ -67,10 +67,7 @@ Partial Public Class ReadImportFormTest
     <Fact>
     Public Sub BrowsedSlipKeepsItsTaxAsReadAndItsEditTakesItsOwnTaxKinds()
         WithForm(Sub(Frm, StrFolder)
-                     Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.csv")
-                     IO.File.WriteAllLines(StrFile, {"101,9001,2,100,2026/12/15", "101,9002,3,50,2026/12/15", "102,9002,1,100,2026/12/15", "102,9001,4,110,2026/12/15"})
-                     ReadWithMyLayout(Frm, StrFolder, False, {StrFile}, AutoCalcOn(11), BlnVal_Match:=True)
-                     Dim ClsKind As NSD_DenpyouKindCtrlInfo = CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyouKindCtrlInfo)
+                     Dim ClsKind As NSD_DenpyouKindCtrlInfo = ReadTwoLinesWithAutoCalc(Frm, StrFolder, 11)
                      ' 2番目の伝票の表示は読んだまま：1番目の伝票の税区分（1行目が税率1）で税を計算しない
                      CType(GetValue(Frm, "Btn_DRight"), Button).PerformClick()
                      Assert.Equal("", ClsKind.Cls_TextBox(ClsKind.IntCls_Header_TaxGenkaKin1_Index).SetTextBox.Text)
