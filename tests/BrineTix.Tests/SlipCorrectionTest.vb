@@ -9,17 +9,13 @@ Partial Public Class ReadImportFormTest
     Private Shared Function ReadTwoLinesWithAutoCalc(ByVal Frm As SFrm_UriageGetMain, ByVal StrFolder As String, ByVal ParamArray IntFields() As Integer) As NSD_DenpyouKindCtrlInfo
         Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.csv")
         IO.File.WriteAllLines(StrFile, {"101,9001,2,100,2026/12/15", "101,9002,3,50,2026/12/15", "102,9002,1,100,2026/12/15", "102,9001,4,110,2026/12/15"})
-        ReadWithMyLayout(Frm, StrFolder, False, {StrFile}, AutoCalcOn(IntFields), BlnVal_Match:=True)
+        ReadWithMyLayout(Frm, StrFolder, False, {StrFile},
+                         Sub(ClsKind, ClsItems)
+                             For Each IntField As Integer In IntFields
+                                 ClsItems(ClsKind.Cls_TextBoxList.IndexOf(ClsKind.Cls_TextBox(ClsKind.Int_MeisaiTextIndexList(0, IntField)))).Bln_AutoCalc = True
+                             Next
+                         End Sub, BlnVal_Match:=True)
         Return CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyouKindCtrlInfo)
-    End Function
-
-    ''' <summary>構造で明細の項目 IntFields（1行目）を自動計算にする（ReadWithMyLayout の ClsVal_Change）</summary>
-    Private Shared Function AutoCalcOn(ByVal ParamArray IntFields() As Integer) As Action(Of NSD_DenpyouKindCtrlInfo, NSD_DDI_DCI_Item())
-        Return Sub(ClsKind, ClsItems)
-                   For Each IntField As Integer In IntFields
-                       ClsItems(ClsKind.Cls_TextBoxList.IndexOf(ClsKind.Cls_TextBox(ClsKind.Int_MeisaiTextIndexList(0, IntField)))).Bln_AutoCalc = True
-                   Next
-               End Sub
     End Function
 
     Private Shared Function Box(ByVal ClsKind As NSD_DenpyouKindCtrlInfo, ByVal IntRow As Integer, ByVal IntField As Integer) As TextBox
