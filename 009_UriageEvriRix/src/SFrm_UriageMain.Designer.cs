@@ -13,6 +13,7 @@ namespace Uriage_EvriRix
             {
                 Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(e_Write_Err);
                 var Err = e_Write_Err;
+                System.Windows.Forms.MessageBox.Show(Err.Message, this.Text, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error);
                 Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
             }
         }
