@@ -1096,7 +1096,7 @@ namespace Uriage_EvriRix
                                     // loop bound takes the smaller of the two lengths. With 3
                                     // operands and 2 formulas, operands 1 and 2 use formulas 0 and
                                     // 1.
-                                    int loopTo7 = ItemInfo.Int_AutoCalcItemFormulaNo.Length - 1;
+                                    int loopTo7 = ItemInfo.Int_AutoCalcItemFormulaNo.Length;
                                     if (loopTo7 > ItemInfo.Int_AutoCalcItemIndex.Length - 1)
                                     {
                                         loopTo7 = ItemInfo.Int_AutoCalcItemIndex.Length - 1;
