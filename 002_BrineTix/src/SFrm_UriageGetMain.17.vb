@@ -126,12 +126,12 @@ Partial Public Class SFrm_UriageGetMain
                             If ClsDInfo_Item.Int_AutoCalcItemFormulaNo Is Nothing Then GoTo TaxCalc_Check
 
                             Dim IntCnt_TargetIndex As Integer
-                            ' The operand count follows the formula list, capped by the operand
-                            ' list. Formula k sits between operand k and operand k+1. Example:
-                            ' formulas {Multiplication, Plus} and operands {qty, price, disc} give
-                            ' TargetIndex 1, so the result is qty * price; "3" and "1200" give
-                            ' 3600.
-                            IntCnt_TargetIndex = ClsDInfo_Item.Int_AutoCalcItemFormulaNo.Length - 1
+                            ' Formula k sits between operand k and operand k+1, so the operands
+                            ' run to one past the formula list, capped by the operand list.
+                            ' Example: formulas {Multiplication, Plus} and operands {qty, price,
+                            ' disc} give TargetIndex 2, so the result is qty * price + disc; "3",
+                            ' "1200" and "100" give 3700.
+                            IntCnt_TargetIndex = ClsDInfo_Item.Int_AutoCalcItemFormulaNo.Length
 
                             If IntCnt_TargetIndex > ClsDInfo_Item.Int_AutoCalcItemIndex.Length - 1 Then
                                 IntCnt_TargetIndex = ClsDInfo_Item.Int_AutoCalcItemIndex.Length - 1
