@@ -574,8 +574,9 @@ Partial Public Class SFrm_UriageGetMain
             End If
 
         Catch ex As Exception
-            ' Any exception ends the import with no summary and no count refresh; Finally still
-            ' disposes File.
+            ' Any exception ends the import with its message, no summary and no count refresh;
+            ' Finally still disposes File.
+            NSDMsgBox(ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Me)
             Exit Sub
 
         Finally

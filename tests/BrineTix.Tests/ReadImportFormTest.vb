@@ -285,6 +285,33 @@ Public Class ReadImportFormTest
     End Sub
 
     <Fact>
+    Public Sub ImportThatCannotMarkItsSourceSaysWhy()
+        WithForm(Sub(Frm, StrFolder)
+                     ' 取り込んだ伝票に印を付ける読込ファイルが、読込の後になくなった
+                     Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.dat")
+                     IO.File.WriteAllText(StrFile, "101900102001002026/12/15".PadRight(64) & vbCrLf)
+                     ReadWithMyLayout(Frm, StrFolder, True, {StrFile}, BlnVal_Match:=True)
+                     With CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyouKindCtrlInfo).Cls_Read_FileInfo.Cls_Csv_Info
+                         .Int_CustomerConvert_Hyakaten01 = NSD_CONVERT_CUSTOMER_Hyakaten01.Style_HyakatenCode_Torikomi
+                         .Int_CustomerGroupNo = 1
+                         .Int_DataGetCheckMarkStyle = NSD_CONVERT_DATAGET_CHECKMARK_STYLE.Style_Check
+                         .Int_DataGetCheckMark_Recode_State = 64
+                         .Str_DataGetCheckMark_Recode = "*"
+                     End With
+                     IO.File.Delete(StrFile)
+                     Mdl_ProgramRegKeyCheck.ClsPub_PG_RUN_INFO.Int32_Priority01 = 2
+                     Try
+                         ' 確認の後、取込の終了ではなく、止まった訳を出す
+                         Dim StrShown As List(Of String) = Answering(Frm, DialogResult.Yes, Sub() Run(Frm, "WriteData"))
+                         Assert.Equal(2, StrShown.Count)
+                         Assert.Contains("slips.dat", StrShown(1))
+                     Finally
+                         Mdl_ProgramRegKeyCheck.ClsPub_PG_RUN_INFO.Int32_Priority01 = 0
+                     End Try
+                 End Sub)
+    End Sub
+
+    <Fact>
     Public Sub CommandLineRunInTheTrialStateSaysSoAndEnds()
         WithForm(Sub(Frm, StrFolder)
                      Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.csv")
