@@ -998,8 +998,7 @@ namespace Uriage_EvriRix
                                                     // and the Type and Tegaki layouts, 6–8 for layout 2,
                                                     // 6–9 for layout 3, all for layout 4. The array must
                                                     // hold at least 10 entries for layouts 2 and 3.
-                                                    var loopTo = Cls_InputMeisai_Turnaround.Length - 1;
-                                                    for (var i = 6; i <= loopTo; i++)
+                                                    for (var i = 6; i < Cls_InputMeisai_Turnaround.Length; i++)
                                                     {
                                                         ((Control)this.Cls_InputMeisai_Turnaround[i]).Enabled = false;
                                                         ((Control)this.Cls_InputMeisai_Turnaround[i]).Visible = false;
@@ -1016,8 +1015,7 @@ namespace Uriage_EvriRix
                                                         ((Control)this.Cls_InputMeisai_Turnaround[i]).Visible = true;
                                                     }
 
-                                                    var loopTo2 = Cls_InputMeisai_Turnaround.Length - 1;
-                                                    for (var i = 9; i <= loopTo2; i++)
+                                                    for (var i = 9; i < Cls_InputMeisai_Turnaround.Length; i++)
                                                     {
                                                         ((Control)this.Cls_InputMeisai_Turnaround[i]).Enabled = false;
                                                         ((Control)this.Cls_InputMeisai_Turnaround[i]).Visible = false;
@@ -1034,8 +1032,7 @@ namespace Uriage_EvriRix
                                                         ((Control)this.Cls_InputMeisai_Turnaround[i]).Visible = true;
                                                     }
 
-                                                    var loopTo4 = Cls_InputMeisai_Turnaround.Length - 1;
-                                                    for (var i = 10; i <= loopTo4; i++)
+                                                    for (var i = 10; i < Cls_InputMeisai_Turnaround.Length; i++)
                                                     {
                                                         ((Control)this.Cls_InputMeisai_Turnaround[i]).Enabled = false;
                                                         ((Control)this.Cls_InputMeisai_Turnaround[i]).Visible = false;
@@ -1046,8 +1043,7 @@ namespace Uriage_EvriRix
 
                                             case SFrm_UriageMain.NSD_PG_D_Turnaround_DKind.D_Turnaround_4:
                                                 {
-                                                    var loopTo5 = Cls_InputMeisai_Turnaround.Length - 1;
-                                                    for (var i = 6; i <= loopTo5; i++)
+                                                    for (var i = 6; i < Cls_InputMeisai_Turnaround.Length; i++)
                                                     {
                                                         ((Control)this.Cls_InputMeisai_Turnaround[i]).Enabled = true;
                                                         ((Control)this.Cls_InputMeisai_Turnaround[i]).Visible = true;
@@ -1076,8 +1072,7 @@ namespace Uriage_EvriRix
                             // stops the same item from being handled twice in one chain.
                             if (ItemInfo.Int_AutoCalcSourceIndexNo != null)
                             {
-                                var loopTo6 = ItemInfo.Int_AutoCalcSourceIndexNo.Length - 1;
-                                for (index = 0; index <= loopTo6; index++)
+                                for (index = 0; index < ItemInfo.Int_AutoCalcSourceIndexNo.Length; index++)
                                 {
                                     var Calc_Textbox = (NSDTextBox)data.Cls_TextList[ItemInfo.Int_AutoCalcSourceIndexNo[index]];
                                     this.TextBox_TextChanged(Calc_Textbox, e);
@@ -1096,10 +1091,10 @@ namespace Uriage_EvriRix
                                     // loop bound takes the smaller of the two lengths. With 3
                                     // operands and 2 formulas, operands 1 and 2 use formulas 0 and
                                     // 1.
-                                    int loopTo7 = ItemInfo.Int_AutoCalcItemFormulaNo.Length;
-                                    if (loopTo7 > ItemInfo.Int_AutoCalcItemIndex.Length - 1)
+                                    int lastOperandIndex = ItemInfo.Int_AutoCalcItemFormulaNo.Length;
+                                    if (lastOperandIndex > ItemInfo.Int_AutoCalcItemIndex.Length - 1)
                                     {
-                                        loopTo7 = ItemInfo.Int_AutoCalcItemIndex.Length - 1;
+                                        lastOperandIndex = ItemInfo.Int_AutoCalcItemIndex.Length - 1;
                                     }
 
                                     bool Bln_Check = true;
@@ -1110,7 +1105,7 @@ namespace Uriage_EvriRix
                                     // skipped, and the correction flag below is set to 0.
                                     if (ItemInfo.Bln_CheckTotalTeisei)
                                     {
-                                        for (index = 0; index <= loopTo7; index++)
+                                        for (index = 0; index <= lastOperandIndex; index++)
                                         {
                                             // A fixed value takes the place of the operand's text
                                             // box.
@@ -1155,7 +1150,7 @@ namespace Uriage_EvriRix
                                         // correction-kind item stops here. For total corrections
                                         // in "correction and quantity" mode, the sub-item at the
                                         // same position is used instead.
-                                        calc_Ten_G = (object)((NSDTextBox)data.Cls_TextList[ItemInfo.Int_AutoCalcItemIndex[0]]).SetTextBox.Text;
+                                        calc_Ten_G = ((NSDTextBox)data.Cls_TextList[ItemInfo.Int_AutoCalcItemIndex[0]]).SetTextBox.Text;
 
                                         if (!Mdl_Common.NSDIsNullOrEmpty(Conversions.ToString(calc_Ten_G)))
                                         {
@@ -1168,7 +1163,7 @@ namespace Uriage_EvriRix
                                         else if (ItemInfo.Bln_CheckTotalTeisei == true && this.Cls_CalcInfo.Int_TotalTeiseiCalcStyle == NSDSystemTable.NSDCustomerGroup_Info.NSD_CalcPrint_TotalTeiseiStyle.Style_TeiseiAndSuu)
                                         {
                                             calc_Ten_G = null;
-                                            calc_Ten_G = (object)((NSDTextBox)data.Cls_TextList[ItemInfo.Int_AutoCalcSubItemIndex[0]]).SetTextBox.Text;
+                                            calc_Ten_G = ((NSDTextBox)data.Cls_TextList[ItemInfo.Int_AutoCalcSubItemIndex[0]]).SetTextBox.Text;
                                             if (!Mdl_Common.NSDIsNullOrEmpty(Conversions.ToString(calc_Ten_G)))
                                             {
                                                 Bln_Check = false;
@@ -1185,9 +1180,7 @@ namespace Uriage_EvriRix
                                             calc_Ten_G = 0;
                                         }
 
-                                        int index2 = 1;
-                                        var loopTo9 = loopTo7;
-                                        for (index = index2; index <= loopTo9; index++)
+                                        for (index = 1; index <= lastOperandIndex; index++)
                                         {
 
                                             object Calc_Ten_Ninzu = ItemInfo.Str_AutoCalcItemValue[index];
@@ -1197,7 +1190,7 @@ namespace Uriage_EvriRix
                                                 if (Mdl_Common.NSDIsNullOrEmpty(Conversions.ToString(Calc_Ten_Ninzu)) && ItemInfo.Bln_CheckTotalTeisei == true && this.Cls_CalcInfo.Int_TotalTeiseiCalcStyle == NSDSystemTable.NSDCustomerGroup_Info.NSD_CalcPrint_TotalTeiseiStyle.Style_TeiseiAndSuu)
                                                 {
                                                     Calc_Ten_Ninzu = null;
-                                                    Calc_Ten_Ninzu = (object)((NSDTextBox)data.Cls_TextList[ItemInfo.Int_AutoCalcSubItemIndex[index]]).SetTextBox.Text;
+                                                    Calc_Ten_Ninzu = ((NSDTextBox)data.Cls_TextList[ItemInfo.Int_AutoCalcSubItemIndex[index]]).SetTextBox.Text;
                                                 }
                                             }
                                             // Bln_Check becomes false once any operand has a
