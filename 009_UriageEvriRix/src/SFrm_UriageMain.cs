@@ -1099,7 +1099,7 @@ namespace Uriage_EvriRix
 
                                     bool Bln_Check = true;
                                     bool Bln_Skip = false;
-                                    object calc_Ten_G = null;
+                                    object Calc_Result = null;
                                     // For total-correction items, Bln_Check stays true only when
                                     // every operand is empty. In that case the calculation is
                                     // skipped, and the correction flag below is set to 0.
@@ -1150,9 +1150,9 @@ namespace Uriage_EvriRix
                                         // correction-kind item stops here. For total corrections
                                         // in "correction and quantity" mode, the sub-item at the
                                         // same position is used instead.
-                                        calc_Ten_G = ((NSDTextBox)data.Cls_TextList[ItemInfo.Int_AutoCalcItemIndex[0]]).SetTextBox.Text;
+                                        Calc_Result = ((NSDTextBox)data.Cls_TextList[ItemInfo.Int_AutoCalcItemIndex[0]]).SetTextBox.Text;
 
-                                        if (!Mdl_Common.NSDIsNullOrEmpty(Conversions.ToString(calc_Ten_G)))
+                                        if (!Mdl_Common.NSDIsNullOrEmpty(Conversions.ToString(Calc_Result)))
                                         {
                                             Bln_Check = false;
                                         }
@@ -1162,9 +1162,9 @@ namespace Uriage_EvriRix
                                         }
                                         else if (ItemInfo.Bln_CheckTotalTeisei == true && this.Cls_CalcInfo.Int_TotalTeiseiCalcStyle == NSDSystemTable.NSDCustomerGroup_Info.NSD_CalcPrint_TotalTeiseiStyle.Style_TeiseiAndSuu)
                                         {
-                                            calc_Ten_G = null;
-                                            calc_Ten_G = ((NSDTextBox)data.Cls_TextList[ItemInfo.Int_AutoCalcSubItemIndex[0]]).SetTextBox.Text;
-                                            if (!Mdl_Common.NSDIsNullOrEmpty(Conversions.ToString(calc_Ten_G)))
+                                            Calc_Result = null;
+                                            Calc_Result = ((NSDTextBox)data.Cls_TextList[ItemInfo.Int_AutoCalcSubItemIndex[0]]).SetTextBox.Text;
+                                            if (!Mdl_Common.NSDIsNullOrEmpty(Conversions.ToString(Calc_Result)))
                                             {
                                                 Bln_Check = false;
                                             }
@@ -1175,22 +1175,22 @@ namespace Uriage_EvriRix
                                     {
                                         // Text that is not a number starts the result at 0, so an
                                         // empty first operand still adds up the rest.
-                                        if (!Versioned.IsNumeric(RuntimeHelpers.GetObjectValue(calc_Ten_G)))
+                                        if (!Versioned.IsNumeric(RuntimeHelpers.GetObjectValue(Calc_Result)))
                                         {
-                                            calc_Ten_G = 0;
+                                            Calc_Result = 0;
                                         }
 
                                         for (index = 1; index <= lastOperandIndex; index++)
                                         {
 
-                                            object Calc_Ten_Ninzu = ItemInfo.Str_AutoCalcItemValue[index];
-                                            if (Calc_Ten_Ninzu == null)
+                                            object Calc_Operand = ItemInfo.Str_AutoCalcItemValue[index];
+                                            if (Calc_Operand == null)
                                             {
-                                                Calc_Ten_Ninzu = ((NSDTextBox)data.Cls_TextList[ItemInfo.Int_AutoCalcItemIndex[index]]).SetTextBox.Text;
-                                                if (Mdl_Common.NSDIsNullOrEmpty(Conversions.ToString(Calc_Ten_Ninzu)) && ItemInfo.Bln_CheckTotalTeisei == true && this.Cls_CalcInfo.Int_TotalTeiseiCalcStyle == NSDSystemTable.NSDCustomerGroup_Info.NSD_CalcPrint_TotalTeiseiStyle.Style_TeiseiAndSuu)
+                                                Calc_Operand = ((NSDTextBox)data.Cls_TextList[ItemInfo.Int_AutoCalcItemIndex[index]]).SetTextBox.Text;
+                                                if (Mdl_Common.NSDIsNullOrEmpty(Conversions.ToString(Calc_Operand)) && ItemInfo.Bln_CheckTotalTeisei == true && this.Cls_CalcInfo.Int_TotalTeiseiCalcStyle == NSDSystemTable.NSDCustomerGroup_Info.NSD_CalcPrint_TotalTeiseiStyle.Style_TeiseiAndSuu)
                                                 {
-                                                    Calc_Ten_Ninzu = null;
-                                                    Calc_Ten_Ninzu = ((NSDTextBox)data.Cls_TextList[ItemInfo.Int_AutoCalcSubItemIndex[index]]).SetTextBox.Text;
+                                                    Calc_Operand = null;
+                                                    Calc_Operand = ((NSDTextBox)data.Cls_TextList[ItemInfo.Int_AutoCalcSubItemIndex[index]]).SetTextBox.Text;
                                                 }
                                             }
                                             // Bln_Check becomes false once any operand has a
@@ -1198,7 +1198,7 @@ namespace Uriage_EvriRix
                                             // that, an empty operand before a multiply or divide
                                             // sets the result to null, so a missing factor gives
                                             // no amount rather than a wrong one.
-                                            if (!Mdl_Common.NSDIsNullOrEmpty(Conversions.ToString(Calc_Ten_Ninzu)))
+                                            if (!Mdl_Common.NSDIsNullOrEmpty(Conversions.ToString(Calc_Operand)))
                                             {
                                                 Bln_Check = false;
                                             }
@@ -1211,17 +1211,17 @@ namespace Uriage_EvriRix
                                                 switch (ItemInfo.Int_AutoCalcItemFormulaNo[index - 1])
                                                 {
                                                     case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_FormulaNo.Formula_Multiplication:
-                                                        calc_Ten_G = null;
+                                                        Calc_Result = null;
                                                         break;
                                                     case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_FormulaNo.Formula_Division:
-                                                        calc_Ten_G = null;
+                                                        Calc_Result = null;
                                                         break;
                                                 }
                                             }
 
                                             // Non-numeric operands are skipped without changing
                                             // the result.
-                                            if (!Versioned.IsNumeric(RuntimeHelpers.GetObjectValue(Calc_Ten_Ninzu)))
+                                            if (!Versioned.IsNumeric(RuntimeHelpers.GetObjectValue(Calc_Operand)))
                                                 continue;
 
                                             switch (ItemInfo.Int_AutoCalcItemFormulaNo[index - 1])
@@ -1233,22 +1233,22 @@ namespace Uriage_EvriRix
                                                 // catch leaves the field unchanged.
                                                 case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_FormulaNo.Formula_Plus:
                                                     {
-                                                        calc_Ten_G = decimal.Add(Conversions.ToDecimal(calc_Ten_G), Conversions.ToDecimal(Calc_Ten_Ninzu));
+                                                        Calc_Result = decimal.Add(Conversions.ToDecimal(Calc_Result), Conversions.ToDecimal(Calc_Operand));
                                                         break;
                                                     }
                                                 case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_FormulaNo.Formula_Minus:
                                                     {
-                                                        calc_Ten_G = decimal.Subtract(Conversions.ToDecimal(calc_Ten_G), Conversions.ToDecimal(Calc_Ten_Ninzu));
+                                                        Calc_Result = decimal.Subtract(Conversions.ToDecimal(Calc_Result), Conversions.ToDecimal(Calc_Operand));
                                                         break;
                                                     }
                                                 case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_FormulaNo.Formula_Multiplication:
                                                     {
-                                                        calc_Ten_G = decimal.Multiply(Conversions.ToDecimal(calc_Ten_G), Conversions.ToDecimal(Calc_Ten_Ninzu));
+                                                        Calc_Result = decimal.Multiply(Conversions.ToDecimal(Calc_Result), Conversions.ToDecimal(Calc_Operand));
                                                         break;
                                                     }
                                                 case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_FormulaNo.Formula_Division:
                                                     {
-                                                        calc_Ten_G = decimal.Divide(Conversions.ToDecimal(calc_Ten_G), Conversions.ToDecimal(Calc_Ten_Ninzu));
+                                                        Calc_Result = decimal.Divide(Conversions.ToDecimal(Calc_Result), Conversions.ToDecimal(Calc_Operand));
                                                         break;
                                                     }
                                             }
@@ -1272,9 +1272,9 @@ namespace Uriage_EvriRix
                                         // fraction (-2.7 → -2). 4Down5Up rounds half away from
                                         // zero through double (2.5 → 3, -2.5 → -3). Up rounds away
                                         // from zero (2.1 → 3, -2.1 → -3).
-                                        if (calc_Ten_G != null && Versioned.IsNumeric(RuntimeHelpers.GetObjectValue(calc_Ten_G)))
+                                        if (Calc_Result != null && Versioned.IsNumeric(RuntimeHelpers.GetObjectValue(Calc_Result)))
                                         {
-                                            decimal f = Conversions.ToDecimal(calc_Ten_G);
+                                            decimal f = Conversions.ToDecimal(Calc_Result);
                                             switch (Cls_CalcInfo.Int_HasuuStyle)
                                             {
 
@@ -1337,7 +1337,7 @@ namespace Uriage_EvriRix
                                         {
                                             // A null result, from a missing multiply or divide
                                             // factor, clears any old amount.
-                                            if (!string.IsNullOrEmpty(item.SetTextBox.Text) && calc_Ten_G == null)
+                                            if (!string.IsNullOrEmpty(item.SetTextBox.Text) && Calc_Result == null)
                                             {
                                                 item.SetTextBox.Text = null;
                                             }
@@ -1348,7 +1348,7 @@ namespace Uriage_EvriRix
                                         // With no rounding flag, the raw decimal text is written,
                                         // so a division can leave many decimal places before the
                                         // overflow check.
-                                        item.SetTextBox.Text = Conversions.ToString(calc_Ten_G);
+                                        item.SetTextBox.Text = Conversions.ToString(Calc_Result);
                                         if (Cls_CalcInfo.Bln_OverFlow)
                                         {
                                             //オーバーフローの判定を行う為再度文字列を取得する
