@@ -12,8 +12,7 @@ namespace Uriage_EvriRix
             catch (System.Exception e_Write_Err)
             {
                 Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError(e_Write_Err);
-                var Err = e_Write_Err;
-                System.Windows.Forms.MessageBox.Show(Err.Message, this.Text, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error);
+                System.Windows.Forms.MessageBox.Show(e_Write_Err.Message, this.Text, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error);
                 Microsoft.VisualBasic.CompilerServices.ProjectData.ClearProjectError();
             }
         }
