@@ -124,22 +124,22 @@ Partial Public Class SFrm_UriagesyuukeiMain
 
                 '20110426 追加 ラジオボタン
                 If Cls_RadioButton Is Nothing = True Then
-                    ' Two slots, matching cases 0 and 1 below. Slot 0 is bound to RB_Ornament01
+                    ' Two slots, one per CYRIBEX_PG_RadioButton_Index. Slot 0 is bound to RB_Ornament01
                     ' and slot 1 to RB_Ornament02.
-                    ReDim Cls_RadioButton(2 - 1)
+                    ReDim Cls_RadioButton(CYRIBEX_PG_RadioButton_Index.MaxIndex)
                 End If
                 For IntCls_CtrlCnt = 0 To Cls_RadioButton.Length - 1 Step 1
                     If Cls_RadioButton(IntCls_CtrlCnt) Is Nothing = True Then
                         Cls_RadioButton(IntCls_CtrlCnt) = New NSDRadioButton
                     End If
                     Select Case IntCls_CtrlCnt
-                        Case 0  'NULL排除
+                        Case CYRIBEX_PG_RadioButton_Index.Index_Not_Ornament  'NULL排除
                             With Cls_RadioButton(IntCls_CtrlCnt)
                                 .SetRadioButton = RB_Ornament01
                                 .CustomMsg = "集計は「集計なし」を指定しています。"
                                 .AddLabelCtrl(GB_Ornament)
                             End With
-                        Case 1  'NULL出力
+                        Case CYRIBEX_PG_RadioButton_Index.Index_Ornament  'NULL出力
                             With Cls_RadioButton(IntCls_CtrlCnt)
                                 .SetRadioButton = RB_Ornament02
                                 .CustomMsg = "集計は「集計あり」を指定しています。"
@@ -167,7 +167,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
                 If Cls_TextBox Is Nothing = True Then
                     ' Four slots, one per field handled below. An index without a Case gets only
                     ' the shared settings that follow.
-                    ReDim Cls_TextBox(4 - 1)
+                    ReDim Cls_TextBox(NSD_PG_TextBox_Index.Index_Max)
                 End If
                 IntLoc_LinkTableNo = NSDSystemTable.TableNo.Tbl_Unknown
                 IntLoc_LinkTableIndex = 0
@@ -251,8 +251,8 @@ Partial Public Class SFrm_UriagesyuukeiMain
                                 .AddLabelCtrl(GB_SeikyuDay, False)
                                 ' Input kind and IME mode for the customer field come from the
                                 ' system table entry instead of being fixed here.
-                                .InputString = ClsPub_SystemTableWrite(3, 0).Items(0).Txt_InputString
-                                .SetTextBox.ImeMode = ClsPub_SystemTableWrite(3, 0).Items(0).Txt_IMEMode
+                                .InputString = ClsPub_SystemTableWrite(NSDSystemTable.TableNo.Tbl_CustomerCommonInfo, 0).Items(0).Txt_InputString
+                                .SetTextBox.ImeMode = ClsPub_SystemTableWrite(NSDSystemTable.TableNo.Tbl_CustomerCommonInfo, 0).Items(0).Txt_IMEMode
                                 .InputCustomMsg = "取引先を入力します。"
                         End Select
                         ' Read-only fields get a light grey background of RGB 241,241,241,

@@ -45,19 +45,19 @@ Partial Public Class SFrm_UriagesyuukeiMain
                     Exit Sub
                 End If
 
-                IntCls_GetGroupNo = Mdl_LowLevelFunction.ConvertInt32(Cls_TextBox(2).SetTextBox.Text)
+                IntCls_GetGroupNo = Mdl_LowLevelFunction.ConvertInt32(Cls_TextBox(CYRIBEX_PG_TextBox_Index.Index_GroupNo).SetTextBox.Text)
 
                 ' The Tag holds the record number of a customer already chosen. With no Tag, the
                 ' typed text is looked up instead.
-                If Cls_TextBox(3).SetTextBox.Tag Is Nothing Then
+                If Cls_TextBox(CYRIBEX_PG_TextBox_Index.Index_Customer).SetTextBox.Tag Is Nothing Then
                     IntCls_CustomerID = 0
                 Else
-                    IntCls_CustomerID = Mdl_LowLevelFunction.ConvertInt64(Cls_TextBox(3).SetTextBox.Tag)
+                    IntCls_CustomerID = Mdl_LowLevelFunction.ConvertInt64(Cls_TextBox(CYRIBEX_PG_TextBox_Index.Index_Customer).SetTextBox.Tag)
                 End If
 
                 ' With no chosen customer, the typed text is searched by exact match for at most
                 ' one record.
-                If IntCls_CustomerID = 0 AndAlso Cls_TextBox(3).SetTextBox.Text IsNot Nothing Then
+                If IntCls_CustomerID = 0 AndAlso Cls_TextBox(CYRIBEX_PG_TextBox_Index.Index_Customer).SetTextBox.Text IsNot Nothing Then
                     Dim Cls_SearchArgInfo As New CYRIBEX_PG_SetSearchArgumentInfo
                     Dim IntLcl_StartDataCount As Integer = 0
 
@@ -66,7 +66,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
                         .Cls_FileInfo = Cls_CustomerFileInfo
                         IntLcl_StartDataCount = 1
                         ReDim .StrCls_StartData(IntLcl_StartDataCount - 1)
-                        .StrCls_StartData(0) = Mdl_LowLevelFunction.CloneStringValue(Cls_TextBox(3).SetTextBox.Text)
+                        .StrCls_StartData(0) = Mdl_LowLevelFunction.CloneStringValue(Cls_TextBox(CYRIBEX_PG_TextBox_Index.Index_Customer).SetTextBox.Text)
                     End With
 
                     SetSearchArgumentInfo(Cls_SearchArgInfo, True)
@@ -147,7 +147,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
                         BlnCls_HelpShow = True
                         Try
                             IntCls_HelpTextBoxIndex = IntVal_TextBoxIndex
-                            With Cls_HelpList(3)
+                            With Cls_HelpList(NSDSystemTable.TableNo.Tbl_CustomerCommonInfo)
                                 ' The Tag is cleared each time, so it holds nothing from an
                                 ' earlier showing.
                                 .Tag = Nothing
