@@ -82,12 +82,12 @@ Partial Public Class SFrm_UriagesyuukeiMain
                 ' The number of progress steps depends on the output style and on whether total
                 ' rows are added.
                 Select Case Cmb_OutStyle.SelectedIndex
-                    Case 0
+                    Case ClsSystemMain.NSD_PG_OutStyle.Style_Disp
                         IntProgressMax = 5
                         If RB_Ornament02.Checked Then
                             IntProgressMax = 6
                         End If
-                    Case 1
+                    Case ClsSystemMain.NSD_PG_OutStyle.Style_Excel
                         IntProgressMax = 8
                         If RB_Ornament02.Checked Then
                             IntProgressMax = 10
@@ -121,24 +121,24 @@ Partial Public Class SFrm_UriagesyuukeiMain
                         ReDim Cls_GroupTotalList(255)
 
                         '列に挿入するデータの列種別を設定
-                        ReDim IntCls_SetColDataNo(3)
+                        ReDim IntCls_SetColDataNo(NSDColumnsNo.MaxIndex)
                         ' Pattern 0 keeps each data kind in its own column. Pattern 1 swaps the
                         ' billing day and customer name columns, and AddGroupList writes each
                         ' value through this map.
-                        For IntColNo = NSDColumnsNo.Columns_GroupName To 3
+                        For IntColNo = NSDColumnsNo.Columns_GroupName To NSDColumnsNo.MaxIndex
                             IntSetColNo = IntColNo
                             Select Case IntColNo
                                 Case NSDColumnsNo.Columns_GroupName
                                 Case NSDColumnsNo.Columns_SeikyuDay
                                     Select Case Cmb_Pattern.SelectedIndex
-                                        Case 0
-                                        Case 1
+                                        Case NSD_PG_OutColNo.ColNo_Group_SeikyuDay_Customer
+                                        Case NSD_PG_OutColNo.ColNo_Group_Customer_SeikyuDay
                                             IntSetColNo = NSDColumnsNo.Columns_CustomerName
                                     End Select
                                 Case NSDColumnsNo.Columns_CustomerName
                                     Select Case Cmb_Pattern.SelectedIndex
-                                        Case 0
-                                        Case 1
+                                        Case NSD_PG_OutColNo.ColNo_Group_SeikyuDay_Customer
+                                        Case NSD_PG_OutColNo.ColNo_Group_Customer_SeikyuDay
                                             IntSetColNo = NSDColumnsNo.Columns_SeikyuDay
                                     End Select
                                 Case NSDColumnsNo.Columns_Money
@@ -397,7 +397,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
 
                         '出力
                         Select Case Cmb_OutStyle.SelectedIndex
-                            Case 0
+                            Case ClsSystemMain.NSD_PG_OutStyle.Style_Disp
                                 ' The wait animation stops before the modal dialog so it does not
                                 ' run behind it.
                                 SetWaiteAnime(False)
@@ -412,7 +412,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
                                         .ShowDialog()
                                     End With
                                 End Using
-                            Case 1
+                            Case ClsSystemMain.NSD_PG_OutStyle.Style_Excel
                                 If Not Mdl_ProgramRegKeyCheck.BlnPub_SampleProgram Then
                                     Mdl_Msg.NSDMsgBox("試用状態では、Excelに出力はできません。", MessageBoxButtons.OK, Nothing, MessageBoxIcon.None, MessageBoxDefaultButton.Button1, Nothing)
                                     Exit Try
@@ -481,7 +481,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
 
             '並び替えのキーを作成
             Select Case Cmb_Pattern.SelectedIndex
-                Case 0
+                Case NSD_PG_OutColNo.ColNo_Group_SeikyuDay_Customer
                     StrSortKey = Cls_Date.GetDay_DateFormat("yyyy/MM/dd", ClsVal_Syuukei.DateCls_EndDay)
                     StrSortKey &= Space(1)
                     ' An empty customer number becomes 11 spaces so the key keeps its length.
@@ -492,7 +492,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
                     Else
                         StrSortKey &= ClsVal_Syuukei.StrCls_CustomerNo.PadRight(11, CChar(Space(1)))
                     End If
-                Case 1
+                Case NSD_PG_OutColNo.ColNo_Group_Customer_SeikyuDay
                     If String.IsNullOrEmpty(ClsVal_Syuukei.StrCls_CustomerNo) Then
                         StrSortKey = Space(11)
                     Else
@@ -505,12 +505,12 @@ Partial Public Class SFrm_UriagesyuukeiMain
             If BlnVal_SetOutData Then
                 ' Four output cells, one per column kind, are created fresh each time, which
                 ' replaces any earlier cells.
-                ReDim ClsVal_Syuukei.Cls_OutData(3)
-                For IntColNo As NSDColumnsNo = NSDColumnsNo.Columns_GroupName To 3
+                ReDim ClsVal_Syuukei.Cls_OutData(NSDColumnsNo.MaxIndex)
+                For IntColNo As NSDColumnsNo = NSDColumnsNo.Columns_GroupName To NSDColumnsNo.MaxIndex
                     ClsVal_Syuukei.Cls_OutData(IntColNo) = New NSD_PG_UriageSyuukeiDataInfo
                 Next
 
-                For IntDataColNo As NSDColumnsNo = NSDColumnsNo.Columns_GroupName To 3
+                For IntDataColNo As NSDColumnsNo = NSDColumnsNo.Columns_GroupName To NSDColumnsNo.MaxIndex
                     ' No cell gets a left or right border.
                     ClsVal_Syuukei.Cls_OutData(IntDataColNo).Int_Boder_Left = NSDOutPg.NSD_Out_BorderStyle.Style_None
                     ClsVal_Syuukei.Cls_OutData(IntDataColNo).Int_Boder_Right = NSDOutPg.NSD_Out_BorderStyle.Style_None

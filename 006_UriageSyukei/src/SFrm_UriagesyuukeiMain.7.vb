@@ -236,10 +236,10 @@ Partial Public Class SFrm_UriagesyuukeiMain
             '== 日単位小計の場合==
             Select Case Me.Cmb_Pattern.SelectedIndex
                 '==請求年月日順==、'== 顧客別順==
-                Case 0
+                Case NSD_PG_OutColNo.ColNo_Group_SeikyuDay_Customer
                     '==請求年月日==
                     ClsRef_TotalInfo.Date_BeforeDay = ClsVal_OneInfo.DateCls_EndDay
-                Case 1
+                Case NSD_PG_OutColNo.ColNo_Group_Customer_SeikyuDay
                     '==得意先保存
                     ClsRef_TotalInfo.Int64_BeforeCustomerID = ClsVal_OneInfo.IntCls_CustomerID
             End Select
@@ -276,7 +276,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
 
             Select Case Me.Cmb_Pattern.SelectedIndex
                 '==請求年月日順==、'== 顧客別順==
-                Case 0
+                Case NSD_PG_OutColNo.ColNo_Group_SeikyuDay_Customer
                     '==請求年月日==
                     If Cls_Date.IsDateNothing(ClsRef_TotalInfo.Date_BeforeDay) = True Then
                         ClsRef_TotalInfo.Date_BeforeDay = ClsVal_OneInfo.DateCls_EndDay
@@ -303,7 +303,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
                     '== 得意先金額計==
                     ClsRef_TotalInfo.Int64_CustomerMoney = 0
 
-                Case 1
+                Case NSD_PG_OutColNo.ColNo_Group_Customer_SeikyuDay
                     '==得意先保存
                     If ClsRef_TotalInfo.Int64_BeforeCustomerID = -1 Then
                         ClsRef_TotalInfo.Int64_BeforeCustomerID = ClsVal_OneInfo.IntCls_CustomerID
@@ -389,7 +389,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
             End Select
 
             '==データを格納==
-            ReDim ClsLoop_TotalInfo.Cls_OutData(3)
+            ReDim ClsLoop_TotalInfo.Cls_OutData(NSDColumnsNo.MaxIndex)
 
             ' Cls_OutData always has four cells, indexes 0 to 3. CheckBeforeEqualItem indexes it
             ' by column number, so the column enum must stay inside that range.
@@ -407,7 +407,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
             ClsLoop_TotalInfo.Cls_OutData(IntColData).StrCls_OutData = StrLoop_Message
 
             '== 金額 ==
-            ClsLoop_TotalInfo.Cls_OutData(3).StrCls_OutData = IntLoop_Money.ToString("#,0")
+            ClsLoop_TotalInfo.Cls_OutData(NSDColumnsNo.Columns_Money).StrCls_OutData = IntLoop_Money.ToString("#,0")
 
             '== OR行と小計行が重複しないようにチェック(残す行は小計行とする(OR行を消す))
             If BlnVal_CheckBeforeEqualItem = True Then

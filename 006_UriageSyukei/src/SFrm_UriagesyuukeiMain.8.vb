@@ -258,14 +258,14 @@ Partial Public Class SFrm_UriagesyuukeiMain
                         ' pattern 1. The other column takes the customer-style title. With any
                         ' other index, both take the customer-style title.
                         Select Case Cmb_Pattern.SelectedIndex
-                            Case 0      '得意先集計
+                            Case NSD_PG_OutColNo.ColNo_Group_SeikyuDay_Customer      '得意先集計
                                 BlnWk_Result = True
-                            Case 1      '請求先集計
+                            Case NSD_PG_OutColNo.ColNo_Group_Customer_SeikyuDay      '請求先集計
                         End Select
                     Case Dialog_UriagesyuukeiOutData.NSDColumnsNo.Columns_CustomerName
                         Select Case Cmb_Pattern.SelectedIndex
-                            Case 0      '得意先集計
-                            Case 1      '請求先集計
+                            Case NSD_PG_OutColNo.ColNo_Group_SeikyuDay_Customer      '得意先集計
+                            Case NSD_PG_OutColNo.ColNo_Group_Customer_SeikyuDay      '請求先集計
                                 BlnWk_Result = True
                         End Select
                     Case Dialog_UriagesyuukeiOutData.NSDColumnsNo.Columns_Money
