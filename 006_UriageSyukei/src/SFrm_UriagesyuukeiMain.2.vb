@@ -328,12 +328,12 @@ Partial Public Class SFrm_UriagesyuukeiMain
           Cls_Graphics = Graphics.FromImage(Cls_Bitmap)
 
           Dim IntLoopCnt As Integer
-          Dim SngTextRate As SizeF
+          Dim ClsTextSize As SizeF
           For IntLoopCnt = 0 To SngCls_FontRate.Length - 1
             ' A Latin and a full-width character are measured together, so the ratio reflects
             ' mixed text rather than one script.
-            SngTextRate = Cls_Graphics.MeasureString("Aあ", New Font(Me.Font.FontFamily, GetTextFontSize(ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_DispSize.Int_DispSize, CType(IntLoopCnt, NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE))))
-            SngCls_FontRate(IntLoopCnt) = SngTextRate.Width
+            ClsTextSize = Cls_Graphics.MeasureString("Aあ", New Font(Me.Font.FontFamily, GetTextFontSize(ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_DispSize.Int_DispSize, CType(IntLoopCnt, NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE))))
+            SngCls_FontRate(IntLoopCnt) = ClsTextSize.Width
           Next IntLoopCnt
         Catch ex As Exception
         Finally

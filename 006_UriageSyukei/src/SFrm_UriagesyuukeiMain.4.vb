@@ -344,7 +344,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
     ''' </summary>
     Private Sub TextKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         Try
-            Dim ClsMoveMode As NSD_PG_TextBox_Index
+            Dim IntVal_NowIndex As NSD_PG_TextBox_Index
             Dim IntVal_MoveMode As Integer
             Dim IntVal_SetIndex As NSD_PG_TextBox_Index
 
@@ -377,7 +377,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
             End Select
 
             '   テキストボックスのインデックス番号を取得
-            ClsMoveMode = GetTextIndexNo(sender)
+            IntVal_NowIndex = GetTextIndexNo(sender)
 
             '   移動先テキストボックスをインデックスで指定
             IntVal_SetIndex = CType(-1, NSD_PG_TextBox_Index)
@@ -385,7 +385,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
             Select Case IntVal_MoveMode
                 Case 1
                     '   移動方向「左」
-                    Select Case ClsMoveMode
+                    Select Case IntVal_NowIndex
                         Case NSD_PG_TextBox_Index.Index_SeikyuDay1
                             '   処理なし
                         Case NSD_PG_TextBox_Index.Index_SeikyuDay2
@@ -397,7 +397,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
                     End Select
                 Case 2
                     '   移動方向「右」
-                    Select Case ClsMoveMode
+                    Select Case IntVal_NowIndex
                         Case NSD_PG_TextBox_Index.Index_SeikyuDay1
                             IntVal_SetIndex = NSD_PG_TextBox_Index.Index_SeikyuDay2
                         Case NSD_PG_TextBox_Index.Index_SeikyuDay2

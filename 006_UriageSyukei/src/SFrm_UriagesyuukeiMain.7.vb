@@ -660,10 +660,10 @@ Partial Public Class SFrm_UriagesyuukeiMain
     ''' <remarks></remarks>
     Private Sub SetSearchArgumentInfo(ByRef ClsRef_AInfo As CYRIBEX_PG_SetSearchArgumentInfo, Optional BlnVal_SetEnd As Boolean = True)
         Try
-            Dim IntPub_EndCount As Integer = 1
+            Dim IntWk_EndIndex As Integer = 1
 
             If BlnVal_SetEnd = False Then
-                IntPub_EndCount = 0
+                IntWk_EndIndex = 0
             End If
 
             Dim IntSearchFieldLen As Integer
@@ -711,17 +711,17 @@ Partial Public Class SFrm_UriagesyuukeiMain
                 End If
 
                 '== 利用区分(利用可能のコード(01)、利用可能のコード(02))をセット ==
-                ReDim StrLoop_UseKind(1 + IntPub_EndCount - 1)
+                ReDim StrLoop_UseKind(1 + IntWk_EndIndex - 1)
                 ' The code is padded to two digits, so 1 becomes "01" and the end prefix becomes
                 ' "02".
                 StrLoop_UseKind(0) = CStr(Cls_UseKindKeyCode).PadLeft(2, "0")
 
                 If BlnVal_SetEnd = True Then
-                    StrLoop_UseKind(IntPub_EndCount) = CStr(Cls_UseKindKeyCode + 1).PadLeft(2, "0")
+                    StrLoop_UseKind(IntWk_EndIndex) = CStr(Cls_UseKindKeyCode + 1).PadLeft(2, "0")
                 End If
 
                 '== データをセットする ==
-                ReDim ClsLoop_Data(IntPub_EndCount)
+                ReDim ClsLoop_Data(IntWk_EndIndex)
                 For IntLoopCnt = 0 To ClsLoop_Data.Length - 1
                     '== フィールド数分セット ==
                     ClsLoop_Data(IntLoopCnt) = New NSDDataFile.NSD_SEARCH_KEY_FIELDS_INFO
@@ -744,7 +744,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
                                     ' use-kind prefix.
                                     .SearchData(0) &= CloneStringValue(ClsRef_AInfo.StrCls_StartData(IntLoop_UseKind))
 
-                                Case IntPub_EndCount
+                                Case IntWk_EndIndex
                                     '== 終端データ  ==
                                     If ClsRef_AInfo.StrCls_EndData IsNot Nothing Then
                                         If String.IsNullOrEmpty(ClsRef_AInfo.StrCls_EndData(IntLoop_UseKind)) = False Then
@@ -766,18 +766,18 @@ Partial Public Class SFrm_UriagesyuukeiMain
                 Next
 
                 '== フィールド情報をセット ==
-                ReDim Ary_SetFSearch(IntPub_EndCount)
+                ReDim Ary_SetFSearch(IntWk_EndIndex)
                 '== データクラスから検索用データを設定 ==
                 Ary_SetFSearch(0) = ClsPub_DataFile.SetDataClassSearchKeyData(.Cls_FileInfo, ClsLoop_Data(0))
 
                 If BlnVal_SetEnd = True Then
-                    Ary_SetFSearch(IntPub_EndCount) = ClsPub_DataFile.SetDataClassSearchKeyData(.Cls_FileInfo, ClsLoop_Data(IntPub_EndCount))
+                    Ary_SetFSearch(IntWk_EndIndex) = ClsPub_DataFile.SetDataClassSearchKeyData(.Cls_FileInfo, ClsLoop_Data(IntWk_EndIndex))
                 End If
 
                 '== フィールド情報 ==
                 .Cls_SearchArgumentInfo = New NSDDataFile.NSD_SEARCH_ARGUMENT_INFO
                 If BlnVal_SetEnd = True Then
-                    .Cls_SearchArgumentInfo = ClsPub_DataFile.GetArgumentInfo(.Cls_FileInfo, .IntCls_SearchInfoNo, 0, Ary_SetFSearch(0), .Cls_FSearchInfo, Ary_SetFSearch(IntPub_EndCount), -1)
+                    .Cls_SearchArgumentInfo = ClsPub_DataFile.GetArgumentInfo(.Cls_FileInfo, .IntCls_SearchInfoNo, 0, Ary_SetFSearch(0), .Cls_FSearchInfo, Ary_SetFSearch(IntWk_EndIndex), -1)
                 Else
                     ' Without an end key, GetArgumentInfo is given Nothing as the upper bound.
                     .Cls_SearchArgumentInfo = ClsPub_DataFile.GetArgumentInfo(.Cls_FileInfo, .IntCls_SearchInfoNo, 0, Ary_SetFSearch(0), .Cls_FSearchInfo, Nothing, -1)

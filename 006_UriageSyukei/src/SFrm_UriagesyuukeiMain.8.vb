@@ -239,7 +239,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
             Dim StrWk_Title As String
             Dim BlnWk_Result As Boolean
             Dim StrWk_Type As String
-            Dim EnmWk_Coord As NSDExcel.XlHAlign
+            Dim EnmWk_HAlign As NSDExcel.XlHAlign
             Dim EnmWK_VAlign As NSDExcel.XlVAlign
             Dim StrWK_A1Coord As String
 
@@ -247,7 +247,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
                 StrWk_Title = Nothing
                 BlnWk_Result = False
                 StrWk_Type = Nothing
-                EnmWk_Coord = NSDExcel.XlHAlign.xlHAlignLeft
+                EnmWk_HAlign = NSDExcel.XlHAlign.xlHAlignLeft
                 EnmWK_VAlign = NSDExcel.XlVAlign.xlVAlignCenter
 
                 Select Case EnmWk_ColNo
@@ -273,7 +273,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
                         ' The "@" text format is set on the column before any data is pasted, so
                         ' the amount strings stay text and Excel does not convert them to numbers.
                         StrWk_Type = "@"
-                        EnmWk_Coord = NSDExcel.XlHAlign.xlHAlignRight
+                        EnmWk_HAlign = NSDExcel.XlHAlign.xlHAlignRight
                 End Select
 
                 ' BlnWk_Result is used here only as a flag meaning the column is titled 〆日.
@@ -303,7 +303,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
                     ObjRef_Sheet.Range(ClsRef_Excel.A1CoordString(EnmWk_ColNo + 1, 0, EnmWk_ColNo + 1, 0)).NumberFormatLocal = StrWk_Type
                 End If
 
-                ObjRef_Sheet.Range(ClsRef_Excel.A1CoordString(EnmWk_ColNo + 1, 0, EnmWk_ColNo + 1, 0)).HorizontalAlignment = EnmWk_Coord
+                ObjRef_Sheet.Range(ClsRef_Excel.A1CoordString(EnmWk_ColNo + 1, 0, EnmWk_ColNo + 1, 0)).HorizontalAlignment = EnmWk_HAlign
                 ObjRef_Sheet.Range(ClsRef_Excel.A1CoordString(EnmWk_ColNo + 1, 0, EnmWk_ColNo + 1, 0)).VerticalAlignment = EnmWK_VAlign
 
             Next EnmWk_ColNo
@@ -367,12 +367,12 @@ Partial Public Class SFrm_UriagesyuukeiMain
                     ' Exit For here leaves only the side loop. The remaining columns then exit at
                     ' once, and the row loop stops at its own check. A stopped run still returns
                     ' True.
-                    For BlnWk_Border As Integer = 0 To 3
+                    For IntWk_Side As Integer = 0 To 3
                         If IsStop() = True Then
                             Exit For
                         End If
 
-                        Select Case BlnWk_Border
+                        Select Case IntWk_Side
                             Case 0
                                 EnmWk_BorderPos = NSDExcel.XlBordersIndex.xlEdgeTop
                                 EnmWk_LineType = ClsWk_OutData.Cls_OutData(j).Int_Boder_Top
@@ -411,7 +411,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
                             Call ClsRefExcel.Line(ObjRef_Sheet, CShort(j + 1), CShort(IntWk_GridIdx + IntVal_StartLine), CShort(j + 1), CShort(IntWk_GridIdx + IntVal_StartLine), EnmWk_BorderPos, EnmWk_LineStyle, EnmWk_Border, IntWk_Color)
                         End If
 
-                    Next BlnWk_Border
+                    Next IntWk_Side
                 Next j
             Next IntWk_GridIdx
 

@@ -239,11 +239,11 @@ Partial Public Class SFrm_UriagesyuukeiMain
 
     Private Sub ChangeDispFontSize()
 
-        Dim Font As Single
+        Dim SngFontSize As Single
         Dim i As Integer
 
         Try
-            Font = GetTextFontSize
+            SngFontSize = GetTextFontSize
 
             ' If Cls_TextBox has not been set, Length throws, the catch ends the loop and no box
             ' changes.
@@ -252,7 +252,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
                 With Cls_TextBox(i)
 
                     ' Keeps each box's font family and replaces only the size.
-                    .SetInputFont = New System.Drawing.Font(.SetTextBox.Font.FontFamily, Font)
+                    .SetInputFont = New System.Drawing.Font(.SetTextBox.Font.FontFamily, SngFontSize)
                     .InputTextSize = ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_DispSize.Int_InputTextSize
 
                 End With
