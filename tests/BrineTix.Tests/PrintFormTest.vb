@@ -1,7 +1,7 @@
 Imports Xunit
 Imports BrineTix
 
-''' <summary>002 の読んだ伝票の印刷を本体の画面で行う（issue 13）。読込の手順は ReadImportFormTest のもの</summary>
+''' <summary>002 の読んだ伝票の印刷を本体の画面で行う。読込の手順は ReadImportFormTest のもの</summary>
 Partial Public Class ReadImportFormTest
 
     ''' <summary>Two slips read from a CSV of one's own and printed: one page image per slip, each with its own slip's fields.</summary>

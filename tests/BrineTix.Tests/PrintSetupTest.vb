@@ -1,11 +1,11 @@
 Imports Xunit
 Imports BrineTix
 
-''' <summary>002 の印刷レイアウトとプリンターの設定（issue 13）</summary>
+''' <summary>002 の印刷レイアウトとプリンターの設定</summary>
 Public Class PrintSetupTest
     Implements IDisposable
 
-    Private ReadOnly StrFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "h13_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly StrFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "PrintSetupTest_" & Guid.NewGuid().ToString("N"))
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If IO.Directory.Exists(StrFolder) Then IO.Directory.Delete(StrFolder, True)

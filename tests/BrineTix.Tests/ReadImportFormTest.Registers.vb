@@ -2,7 +2,7 @@ Imports Xunit
 Imports BrineTix
 Imports NSD_DenpyoDataInfo
 
-''' <summary>読んだ伝票の得意先・商品コードの欄と台帳登録画面（issue 18）</summary>
+''' <summary>読んだ伝票の得意先・商品コードの欄と台帳登録画面</summary>
 Partial Public Class ReadImportFormTest
 
     ''' <summary>百貨店コード（取込コード）で得意先を、A欄（取込コード）で商品を照合して読む</summary>

@@ -2,7 +2,7 @@ Imports Xunit
 Imports BrineTix
 Imports NSD_DenpyoDataInfo
 
-''' <summary>002 の読込・閲覧・取込を本体の画面（SFrm_UriageGetMain）で行う（issue 12）</summary>
+''' <summary>002 の読込・閲覧・取込を本体の画面（SFrm_UriageGetMain）で行う</summary>
 Public Class ReadImportFormTest
 
     Private Shared Function Member(ByVal ObjVal As Object, ByVal StrVal_Name As String) As Reflection.MemberInfo
@@ -104,7 +104,7 @@ Public Class ReadImportFormTest
     ''' 画面を開いて試す（データは出荷時の台帳の写し）。BlnVal_Command：一括実行として（読込でファイル選択・終了確認を出さない）
     ''' </summary>
     Private Shared Sub WithForm(ByVal ClsVal_Test As Action(Of SFrm_UriageGetMain, String), Optional ByVal BlnVal_Command As Boolean = True)
-        Dim StrFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "h12_" & Guid.NewGuid().ToString("N"))
+        Dim StrFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "ReadImportFormTest_" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(IO.Path.Combine(StrFolder, "data"))
         For Each StrFile As String In IO.Directory.GetFiles(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SystemData"))
             IO.File.Copy(StrFile, IO.Path.Combine(StrFolder, "data", IO.Path.GetFileName(StrFile)))

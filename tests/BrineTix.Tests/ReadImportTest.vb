@@ -4,11 +4,11 @@ Imports BrineTix
 ' The forms of these tests share one display: xunit must not run two test classes' forms at once (Mono's drawing crashed).
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-''' <summary>002 の読込・訂正・取込の仕事（issue 12）</summary>
+''' <summary>002 の読込・訂正・取込の仕事</summary>
 Public Class ReadImportTest
     Implements IDisposable
 
-    Private ReadOnly StrFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "h12_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly StrFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "ReadImportTest_" & Guid.NewGuid().ToString("N"))
 
     Private Function NewFolder() As String
         Return IO.Directory.CreateDirectory(StrFolder).FullName

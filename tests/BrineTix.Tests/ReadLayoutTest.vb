@@ -2,7 +2,7 @@ Imports Xunit
 Imports BrineTix
 Imports NSD_DenpyoDataInfo
 
-''' <summary>読込レイアウトの項目と伝票のボックス、レイアウトファイルの記憶（issue 19）</summary>
+''' <summary>読込レイアウトの項目と伝票のボックス、レイアウトファイルの記憶</summary>
 Partial Public Class ReadImportFormTest
 
     Private Shared Function Kind(ByVal Frm As SFrm_UriageGetMain, ByVal IntVal_Kind As NSD_DENPYOU_KIND) As NSD_DenpyouKindCtrlInfo

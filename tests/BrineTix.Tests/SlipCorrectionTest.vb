@@ -2,7 +2,7 @@ Imports Xunit
 Imports BrineTix
 Imports NSD_DenpyoDataInfo
 
-''' <summary>読み込んだ伝票の訂正：自動計算、Enter の移動、表示色（issue 18）</summary>
+''' <summary>読み込んだ伝票の訂正：自動計算、Enter の移動、表示色</summary>
 Partial Public Class ReadImportFormTest
 
     ''' <summary>2行の百貨店伝票（と2番目の伝票）を自分のレイアウトで読み、構造で明細の項目 IntFields（1行目）を自動計算にする</summary>

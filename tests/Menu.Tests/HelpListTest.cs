@@ -8,7 +8,7 @@ using Xunit;
 
 public class HelpListTest : IDisposable
 {
-    private readonly string folder = Path.Combine(Path.GetTempPath(), "h8_" + Guid.NewGuid().ToString("N"));
+    private readonly string folder = Path.Combine(Path.GetTempPath(), "HelpListTest_" + Guid.NewGuid().ToString("N"));
 
     public void Dispose()
     {

@@ -3,7 +3,7 @@ Imports Xunit
 Public Class DataFileTest
     Implements IDisposable
 
-    Private ReadOnly StrFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "h4_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly StrFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "DataFileTest_" & Guid.NewGuid().ToString("N"))
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If IO.Directory.Exists(StrFolder) Then IO.Directory.Delete(StrFolder, True)

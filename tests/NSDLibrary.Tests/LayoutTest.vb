@@ -4,7 +4,7 @@ Imports NSD_DenpyoDataInfo
 Public Class LayoutTest
     Implements IDisposable
 
-    Private ReadOnly StrFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "h7_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly StrFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "LayoutTest_" & Guid.NewGuid().ToString("N"))
 
     Private Function NewFolder() As String
         Return IO.Directory.CreateDirectory(StrFolder).FullName
