@@ -110,16 +110,16 @@ Partial Public Class NSDDataFile
                 If String.IsNullOrEmpty(StrLink) Then StrLink = CStr(.Int64_HeaderRecodeNo(IntRef_DataIndex))
                 Dim StrField As String = GetFileInfo(.Int_MeisaiFileNo(0)).SearchInfo(.Int_MeisaiHeaderID_SearchNo).FieldNames(0)
                 Dim ClsMeisai As New List(Of Object)
-                Dim Int64No As New List(Of Long)
-                Dim IntCount As New List(Of Int32)
+                Dim Int64RecodeNo As New List(Of Long)
+                Dim IntChangeCount As New List(Of Int32)
                 For Each ClsRec As NSD_Record In GetCache(.Int_MeisaiFileNo(0)).Find(StrField, StrLink)
                     ClsMeisai.Add(CopyRecord(ClsRec).Obj_Data)
-                    Int64No.Add(ClsRec.Int64_RecodeNo)
-                    IntCount.Add(ClsRec.Int32_ChangeCount)
+                    Int64RecodeNo.Add(ClsRec.Int64_RecodeNo)
+                    IntChangeCount.Add(ClsRec.Int32_ChangeCount)
                 Next
                 .Cls_MeisaiData = ClsMeisai.ToArray()
-                .Int64_MeisaiRecodeNo = Int64No.ToArray()
-                .Int32_MeisaiChangeCount = IntCount.ToArray()
+                .Int64_MeisaiRecodeNo = Int64RecodeNo.ToArray()
+                .Int32_MeisaiChangeCount = IntChangeCount.ToArray()
             End With
             Return True
         Catch ex As Exception

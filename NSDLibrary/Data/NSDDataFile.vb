@@ -59,9 +59,9 @@ Partial Public Class NSDDataFile
             Next
             Return Nothing
         End If
-        Dim ClsInfo2 As NSD_DataFileInfo = Nothing
-        ClsCls_FileInfo.TryGetValue(CInt(ObjVal_File), ClsInfo2)
-        Return ClsInfo2
+        Dim ClsFound As NSD_DataFileInfo = Nothing
+        ClsCls_FileInfo.TryGetValue(CInt(ObjVal_File), ClsFound)
+        Return ClsFound
     End Function
 
 #Region "レコードの読み書き"

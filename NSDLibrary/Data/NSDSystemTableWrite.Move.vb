@@ -14,7 +14,7 @@ Public Module Mdl_SystemTableWriteMove
     Public Function DenpyouMeisaiMoveInfo(ByVal ClsVal_Write As TblWrite.CYRIBEXSystemTableWrite, ByVal IntVal_LargeKind As Integer,
                                           ByVal IntVal_SaikenStyle As TblWrite.CYRIBEXSystemTableWrite.NSD_DENPYOU_SAIKEN_STYLE,
                                           ByVal IntVal_Index As Integer) As NSDControlMove.NSD_CM_MoveInfo_List
-        Dim IntKind As Integer = IntVal_LargeKind + If(IntVal_LargeKind = 1, IntVal_Index, 1)
+        Dim IntKind As Integer = IntVal_LargeKind + If(IntVal_LargeKind = NSD_DenpyoDataInfo.NSD_EXCLUSIVE_DENPYOU_LARGE_KIND_NO.D_Hyakaten, IntVal_Index, 1)
         Dim ClsList As New List(Of NSDControlMove.NSD_CM_MoveInfo)
         Dim IntLines As Integer = ClsVal_Write.GetMaxMeisaiCount(IntKind, 0)
         For Each IntTable As NSDSystemTable.TableNo In {NSDSystemTable.TableNo.Tbl_UriageDenpyou, NSDSystemTable.TableNo.Tbl_UriageMeisai}

@@ -1,12 +1,12 @@
 ''' <summary>売上伝票の変換</summary>
 Public Class NSDUriageDenpyou
 
-    ''' <summary>ObjVal_From の、ClsRef_To と同じ名前のフィールドの値を写す</summary>
-    Private Shared Sub CopyFields(ByVal ObjVal_From As Object, ByVal ObjRef_To As Object)
-        For Each ClsField As Reflection.FieldInfo In ObjRef_To.GetType().GetFields()
+    ''' <summary>ObjVal_From の、ObjVal_To と同じ名前のフィールドの値を写す</summary>
+    Private Shared Sub CopyFields(ByVal ObjVal_From As Object, ByVal ObjVal_To As Object)
+        For Each ClsField As Reflection.FieldInfo In ObjVal_To.GetType().GetFields()
             Dim ClsFrom As Reflection.FieldInfo = ObjVal_From.GetType().GetField(ClsField.Name)
             If ClsFrom IsNot Nothing AndAlso ClsField.FieldType.IsAssignableFrom(ClsFrom.FieldType) Then
-                ClsField.SetValue(ObjRef_To, ClsFrom.GetValue(ObjVal_From))
+                ClsField.SetValue(ObjVal_To, ClsFrom.GetValue(ObjVal_From))
             End If
         Next
     End Sub

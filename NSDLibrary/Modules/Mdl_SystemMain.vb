@@ -362,9 +362,9 @@ Partial Public Module Mdl_SystemMain
             Pg("Program\LastDataInputWrite") = .Bln_LastDataInputWrite.ToString
             Pg("Program\ChangeWriteNewPrintData") = .Bln_ChangeWriteNewPrintData.ToString
             With .Cls_SystemCliantInfo
-                Pg("Client\DispSize") = CInt(.Cls_DispSize.Int_DispSize).ToString
-                Pg("Client\InputTextSize") = CInt(.Cls_DispSize.Int_InputTextSize).ToString
-                Pg("Client\GetPrint_Csv_ColDispStyle") = CInt(.Int_GetPrint_Csv_ColDispStyle).ToString
+                Pg("Client\DispSize") = .Cls_DispSize.Int_DispSize.ToString
+                Pg("Client\InputTextSize") = .Cls_DispSize.Int_InputTextSize.ToString
+                Pg("Client\GetPrint_Csv_ColDispStyle") = .Int_GetPrint_Csv_ColDispStyle.ToString
                 Pg("Client\UriagesyuukeiOutStyle") = CInt(.Int_UriagesyuukeiOutStyle).ToString
                 Pg("Client\UriagesyuukeiOutExcel_Ornament") = CInt(.Int_UriagesyuukeiOutExcel_Ornament).ToString
                 Pg("Client\CommandLineBat_DataLayoutFileName") = .Str_CommandLineBat_DataLayoutFileName

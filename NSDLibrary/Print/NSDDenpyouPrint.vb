@@ -178,7 +178,7 @@ Public Class NSDDenpyouPrint
         ''' （訂正合計が有れば）、明細行の数量が 0 の行は Bln_Line_Teisei_Zero、それ以外は Bln_Line_Teisei_NotZero の
         ''' 項目に取消線を引く。取引先名は IntVal_CustomerNameStyle が読込データ（1）なら読んだ取引先名を使う。
         ''' </summary>
-        Public Sub SetReadDataToPrintData(ByVal ObjVal_Header As Object, ByVal ObjVal_Meisai As IList, ByVal ClsRef_PPI As CYRIBEXPrinterPrintInfo.CYRIBEX_P_LayoutInfo,
+        Public Sub SetReadDataToPrintData(ByVal ObjVal_Header As Object, ByVal ObjVal_Meisai As IList, ByVal ClsVal_PPI As CYRIBEXPrinterPrintInfo.CYRIBEX_P_LayoutInfo,
                                           ByVal BlnVal_Reprint As Boolean, ByVal BlnVal_Preview As Boolean, ByVal IntVal_CustomerNameStyle As Integer)
             Dim ClsRows As New ArrayList
             If ObjVal_Meisai IsNot Nothing Then
@@ -186,9 +186,9 @@ Public Class NSDDenpyouPrint
                     If ObjRow IsNot Nothing AndAlso (Not String.IsNullOrEmpty(CStr(ObjRow.Str_HinName)) OrElse Not String.IsNullOrEmpty(CStr(ObjRow.Str_Goods_ReadNo))) Then ClsRows.Add(ObjRow)
                 Next
             End If
-            ClsRef_PPI.SetData(ObjVal_Header, ClsRows)
-            ClsRef_PPI.Bln_Reprint = BlnVal_Reprint
-            For Each ClsItem As CYRIBEXPrinterPrintInfo.CYRIBEX_P_ItemInfo In ClsRef_PPI.Cls_Item
+            ClsVal_PPI.SetData(ObjVal_Header, ClsRows)
+            ClsVal_PPI.Bln_Reprint = BlnVal_Reprint
+            For Each ClsItem As CYRIBEXPrinterPrintInfo.CYRIBEX_P_ItemInfo In ClsVal_PPI.Cls_Item
                 If ClsItem.Str_FieldName = "Str_CustomerName" AndAlso IntVal_CustomerNameStyle = NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_CUSTOMERNAME_STYLE.STYLE_ReadData Then
                     ClsItem.StrCls_Value(0) = CStr(ObjVal_Header.Str_TorihikisakiName)
                 End If
@@ -196,8 +196,8 @@ Public Class NSDDenpyouPrint
             If ClsCls_Group Is Nothing OrElse ObjVal_Header Is Nothing Then Exit Sub
             If String.IsNullOrEmpty(CStr(ObjVal_Header.Str_TeiseiTotalGenka)) AndAlso String.IsNullOrEmpty(CStr(ObjVal_Header.Str_TeiseiTotalBaika)) Then Exit Sub
             With ClsCls_Group.Cls_PrintStrikethroughInfo
-                ClsRef_PPI.Int_StrikeLineStyle = CType(.Int_LineStyle, CYRIBEX_Strikethrough_LineStyle)
-                For Each ClsItem As CYRIBEXPrinterPrintInfo.CYRIBEX_P_ItemInfo In ClsRef_PPI.Cls_Item
+                ClsVal_PPI.Int_StrikeLineStyle = CType(.Int_LineStyle, CYRIBEX_Strikethrough_LineStyle)
+                For Each ClsItem As CYRIBEXPrinterPrintInfo.CYRIBEX_P_ItemInfo In ClsVal_PPI.Cls_Item
                     Dim IntField As Integer = Array.IndexOf(StrCls_StrikeField, ClsItem.Str_FieldName)
                     If Not ClsItem.Bln_Meisai OrElse IntField < 0 Then Continue For
                     For IntRow As Integer = 0 To ClsRows.Count - 1

@@ -114,8 +114,8 @@ Public Class Worksheet
         Return New Point(IntWk_Col, If(IntWk_Pos < StrVal_Cell.Length, CInt(StrVal_Cell.Substring(IntWk_Pos)), 0))
     End Function
 
-    Friend Sub WriteTo(ByVal StrRef_Out As Text.StringBuilder)
-        StrRef_Out.AppendLine("[" & Name & "]")
+    Friend Sub WriteTo(ByVal ClsVal_Out As Text.StringBuilder)
+        ClsVal_Out.AppendLine("[" & Name & "]")
         If Cells.Count = 0 Then Exit Sub
         For IntWk_Row As Integer = 1 To Cells.Keys.Max(Function(p) p.Y)
             Dim StrWk_Row As New List(Of String)
@@ -124,7 +124,7 @@ Public Class Worksheet
                 Cells.TryGetValue(New Point(IntWk_Col, IntWk_Row), ObjWk_Value)
                 StrWk_Row.Add(If(ObjWk_Value Is Nothing, "", ObjWk_Value.ToString))
             Next
-            StrRef_Out.AppendLine(String.Join(vbTab, StrWk_Row))
+            ClsVal_Out.AppendLine(String.Join(vbTab, StrWk_Row))
         Next
     End Sub
 End Class
