@@ -50,22 +50,22 @@ Partial Public Class ReadImportFormTest
     Public Sub EachColumnGoesToTheBoxItsItemNames()
         WithForm(Sub(Frm, StrFolder)
                      ' 百貨店1：取引先の取込コード（見出し7）、伝票日付（見出し5）、請求日（フッター）、商品コード・数量・原価単価（明細）
-                     Dim K As NSD_DenpyouKindCtrlInfo = Kind(Frm, NSD_DENPYOU_KIND.D_Hyakaten_01)
-                     Dim IntBoxes() As Integer = {K.Int_HeaderTextCtrlIndexList(7), K.Int_HeaderTextCtrlIndexList(5), K.Int_FooterTextCtrlIndexList(1),
-                                                  K.Int_MeisaiTextIndexList(0, 2), K.Int_MeisaiTextIndexList(0, 7), K.Int_MeisaiTextIndexList(0, 9)}
+                     Dim ClsKind As NSD_DenpyouKindCtrlInfo = Kind(Frm, NSD_DENPYOU_KIND.D_Hyakaten_01)
+                     Dim IntBoxes() As Integer = {ClsKind.Int_HeaderTextCtrlIndexList(7), ClsKind.Int_HeaderTextCtrlIndexList(5), ClsKind.Int_FooterTextCtrlIndexList(1),
+                                                  ClsKind.Int_MeisaiTextIndexList(0, 2), ClsKind.Int_MeisaiTextIndexList(0, 7), ClsKind.Int_MeisaiTextIndexList(0, 9)}
                      ' 入れる先のないボックス（自社伝票番号・得意先）は項目に出ない
-                     Dim ClsList() As NSD_DDI_DCI_Item = K.Cls_Read_FileInfo.Cls_Csv_Info.Cls_DataChangeInfo.Cls_ItemList
+                     Dim ClsList() As NSD_DDI_DCI_Item = ClsKind.Cls_Read_FileInfo.Cls_Csv_Info.Cls_DataChangeInfo.Cls_ItemList
                      Assert.Equal({NSD_D_DDI_ITEM_DISP_STYLE.Style_NotDispPerfect, NSD_D_DDI_ITEM_DISP_STYLE.Style_NotDispPerfect},
-                                  {ClsList(K.Cls_TextBoxList.IndexOf(K.Cls_TextBox(K.IntCls_JisyaDenpyouNo_TextBoxIndex))).DispStyle, ClsList(K.Cls_TextBoxList.IndexOf(K.Cls_TextBoxCustomer)).DispStyle})
+                                  {ClsList(ClsKind.Cls_TextBoxList.IndexOf(ClsKind.Cls_TextBox(ClsKind.IntCls_JisyaDenpyouNo_TextBoxIndex))).DispStyle, ClsList(ClsKind.Cls_TextBoxList.IndexOf(ClsKind.Cls_TextBoxCustomer)).DispStyle})
                      ReadByItems(Frm, StrFolder, IntBoxes, {"101,2026/12/15,2026/12/31,A001,2,100", "101,2026/12/15,2026/12/31,A002,3,50"},
                                  ClsVal_Change:=Sub(c)
                                                     c.Int_CustomerConvert_Hyakaten01 = NSD_CONVERT_CUSTOMER_Hyakaten01.Style_HyakatenCode_Torikomi
                                                     c.Int_CustomerGroupNo = 1
                                                 End Sub)
                      Assert.Equal({"101", "2026/12/15", "2026/12/31", "A001", "2", "100.00", "A002"},
-                                  IntBoxes.Select(Function(b) Box(Frm, b)).Concat({Box(Frm, K.Int_MeisaiTextIndexList(1, 2))}))
+                                  IntBoxes.Select(Function(b) Box(Frm, b)).Concat({Box(Frm, ClsKind.Int_MeisaiTextIndexList(1, 2))}))
                      ' 取引先は取込コードで照合され、得意先の欄に入る。伝票番号の欄には何も入らない
-                     Assert.Equal({"1001", ""}, {K.Cls_TextBoxCustomer.SetTextBox.Text, Box(Frm, K.IntCls_JisyaDenpyouNo_TextBoxIndex)})
+                     Assert.Equal({"1001", ""}, {ClsKind.Cls_TextBoxCustomer.SetTextBox.Text, Box(Frm, ClsKind.IntCls_JisyaDenpyouNo_TextBoxIndex)})
                  End Sub)
     End Sub
 
@@ -74,10 +74,10 @@ Partial Public Class ReadImportFormTest
         WithForm(Sub(Frm, StrFolder)
                      Dim Cmb As ComboBox = CType(GetValue(Frm, "Cmb_DenpyouKind"), ComboBox)
                      Cmb.SelectedItem = Kind(Frm, NSD_DENPYOU_KIND.D_Type_C)
-                     Dim K As NSD_DenpyouKindCtrlInfo = Kind(Frm, NSD_DENPYOU_KIND.D_Type_C)
-                     Assert.Contains(K.Cls_Read_FileInfo.Cls_Csv_Info.Cls_DataChangeInfo.Cls_ItemList, Function(it) it.HeaderStyle = NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai)
+                     Dim ClsKind As NSD_DenpyouKindCtrlInfo = Kind(Frm, NSD_DENPYOU_KIND.D_Type_C)
+                     Assert.Contains(ClsKind.Cls_Read_FileInfo.Cls_Csv_Info.Cls_DataChangeInfo.Cls_ItemList, Function(it) it.HeaderStyle = NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai)
                      ' 伝票日付（見出し）、数量・原価単価（明細）
-                     Dim IntBoxes() As Integer = {K.Int_HeaderTextIndexList(4), K.Int_MeisaiTextIndexList(0, 4), K.Int_MeisaiTextIndexList(0, 6), K.Int_MeisaiTextIndexList(1, 4)}
+                     Dim IntBoxes() As Integer = {ClsKind.Int_HeaderTextIndexList(4), ClsKind.Int_MeisaiTextIndexList(0, 4), ClsKind.Int_MeisaiTextIndexList(0, 6), ClsKind.Int_MeisaiTextIndexList(1, 4)}
                      ReadByItems(Frm, StrFolder, IntBoxes.Take(3).ToArray, {"2026/12/15,4,100", "2026/12/15,6,50"})
                      Assert.Equal({"2026/12/15", "4", "100", "6"}, IntBoxes.Select(Function(b) Box(Frm, b)))
                  End Sub)
@@ -142,10 +142,10 @@ Partial Public Class ReadImportFormTest
     Public Sub RecordLinesKeepTheFieldThatEndsTheLine()
         WithForm(Sub(Frm, StrFolder)
                      ' 改行区切りの固定長：伝票番号3桁、商品コード4桁、原価単価4桁（行末）
-                     Dim K As NSD_DenpyouKindCtrlInfo = Kind(Frm, NSD_DENPYOU_KIND.D_Hyakaten_01)
-                     ReadByItems(Frm, StrFolder, {K.Int_HeaderTextCtrlIndexList(7), K.Int_MeisaiTextIndexList(0, 2), K.Int_MeisaiTextIndexList(0, 9)}, {"201A0010300", "201B0018000"},
+                     Dim ClsKind As NSD_DenpyouKindCtrlInfo = Kind(Frm, NSD_DENPYOU_KIND.D_Hyakaten_01)
+                     ReadByItems(Frm, StrFolder, {ClsKind.Int_HeaderTextCtrlIndexList(7), ClsKind.Int_MeisaiTextIndexList(0, 2), ClsKind.Int_MeisaiTextIndexList(0, 9)}, {"201A0010300", "201B0018000"},
                                  {3, 4, 4})
-                     Assert.Equal({"300.00", "8,000.00"}, {Box(Frm, K.Int_MeisaiTextIndexList(0, 9)), Box(Frm, K.Int_MeisaiTextIndexList(1, 9))})
+                     Assert.Equal({"300.00", "8,000.00"}, {Box(Frm, ClsKind.Int_MeisaiTextIndexList(0, 9)), Box(Frm, ClsKind.Int_MeisaiTextIndexList(1, 9))})
                  End Sub)
     End Sub
 

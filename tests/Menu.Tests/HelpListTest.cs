@@ -24,8 +24,7 @@ public class HelpListTest : IDisposable
             "2\t1\tNSDTbl_CustomerCommonInfo\tInt_UseKind=2\tStr_No=1002\tStr_Name=丸越横浜\tInt_GroupNo=10",
             "3\t1\tNSDTbl_CustomerCommonInfo\tInt_UseKind=1\tStr_No=0999\tStr_Name=さくら\tInt_GroupNo=10" });
         Mdl_Common.ClsPub_DataFile = new NSDDataFile(folder);
-        var form = new SFrm_HelpList { Title = "取引先一覧", FileInfo = Mdl_Common.ClsPub_DataFile.GetFileInfo("Tbl_CustomerCommonInfo") };
-        return form;
+        return new SFrm_HelpList { Title = "取引先一覧", FileInfo = Mdl_Common.ClsPub_DataFile.GetFileInfo("Tbl_CustomerCommonInfo") };
     }
 
     private static T Find<T>(Control parent, Func<T, bool> match = null) where T : Control
