@@ -119,7 +119,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                                 BlnCls_DispTitleRowFlag = True  '行数を表示するフラグ
                                 ' Cleared to -1 so no earlier read type carries into
                                 ' Set_DispTitleCount after the counts are replaced.
-                                IntCls_BeforeReadDataType = -1
+                                IntCls_BeforeReadDataType = NSD_DenpyoDataInfo.NSDReadData_Type.None
                                 Set_DispTitleCount()
                             End With
                         End If

@@ -549,7 +549,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                         ' The main table comes from the calling textbox, unless the list reports a
                         ' link source table other than -1.
                         Cls_InpuCommon.MainTableNo = CType(CType(CType(.Caller, NSDTextBox).TableInfo, NSD_PG_CtrlInfo.NSD_PG_TableInfo).TableNo, NSDSystemTable.TableNo)
-                        If .LinkSourceTableNo <> -1 Then
+                        If .LinkSourceTableNo <> NSDSystemTable.TableNo.Tbl_Unknown Then
                             Cls_InpuCommon.MainTableNo = CType(.LinkSourceTableNo, NSDSystemTable.TableNo)
                         End If
                         ' Only the first search key is read. The lists are created with

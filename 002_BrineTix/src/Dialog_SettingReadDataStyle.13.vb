@@ -102,7 +102,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                     Exit Sub
             End Select
 
-            DGV = GetSelectDGV(CType(-1, NSD_DenpyoDataInfo.NSDReadData_Type))
+            DGV = GetSelectDGV(NSD_DenpyoDataInfo.NSDReadData_Type.None)
             BlnSet_Disp = Chk_DummyDisp.Checked
             ' Each column is judged by its Tag alone, so the result does not depend on column
             ' order or header text.

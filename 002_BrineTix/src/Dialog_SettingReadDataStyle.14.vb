@@ -31,7 +31,7 @@ Partial Class Dialog_SettingReadDataStyle
     '         選ばずに始め、選んだ表示文字を Boolean として読めずに確定できない（DataError）
     '----------------------------------------------------------------------------
     Private Sub DGV_2_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles DGV_2.CellFormatting
-        If e.ColumnIndex <> 2 OrElse Not TypeOf e.Value Is Boolean Then Exit Sub
+        If e.ColumnIndex <> CYRIBEXColumnsNo_2.Columns_AutoCalc OrElse Not TypeOf e.Value Is Boolean Then Exit Sub
         For Each RowLoc As System.Data.DataRow In Cls_AutoCalc_ItemData.Rows
             If RowLoc("Value").Equals(e.Value) Then
                 e.Value = RowLoc("Display")
@@ -41,7 +41,7 @@ Partial Class Dialog_SettingReadDataStyle
     End Sub
 
     Private Sub DGV_2_EditingControlShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs) Handles DGV_2.EditingControlShowing
-        If DGV_2.CurrentCell.ColumnIndex = 2 AndAlso TypeOf e.Control Is ComboBox Then
+        If DGV_2.CurrentCell.ColumnIndex = CYRIBEXColumnsNo_2.Columns_AutoCalc AndAlso TypeOf e.Control Is ComboBox Then
             With DirectCast(e.Control, ComboBox)
                 ' 一覧の行の高さは主画面のコンボボックスと同じく文字の高さの２倍（Mono は行より高い日本語の文字を描かない）
                 .ItemHeight = .Font.Height * 2
@@ -51,9 +51,9 @@ Partial Class Dialog_SettingReadDataStyle
     End Sub
 
     Private Sub DGV_2_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles DGV_2.DataError
-        If e.ColumnIndex <> 2 OrElse Not TypeOf DGV_2.EditingControl Is ComboBox Then Exit Sub
+        If e.ColumnIndex <> CYRIBEXColumnsNo_2.Columns_AutoCalc OrElse Not TypeOf DGV_2.EditingControl Is ComboBox Then Exit Sub
         ' 選んだ項目の値を入れて編集を終える
-        DGV_2.Rows(e.RowIndex).Cells(2).Value = DirectCast(DGV_2.EditingControl, ComboBox).SelectedValue
+        DGV_2.Rows(e.RowIndex).Cells(CYRIBEXColumnsNo_2.Columns_AutoCalc).Value = DirectCast(DGV_2.EditingControl, ComboBox).SelectedValue
         DGV_2.CancelEdit()
     End Sub
 

@@ -56,40 +56,40 @@ Partial Public Class Dialog_SettingReadDataStyle
                         ' Cells are added in column order: 0 style, 1 fixed value, 2 auto-calc, 3
                         ' conditions. Get_ReadChangeData reads them back by these indexes.
                         DGV_Row.Cells.Add(New DataGridViewTextBoxCell)
-                        DGV_Row.Cells(0).ReadOnly = True
+                        DGV_Row.Cells(CYRIBEXColumnsNo_2.Columns_HeaderStyle).ReadOnly = True
                         Select Case Cls_DenpyouData_ItemInfo(ia).HeaderStyle
                             Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_HEADER_STYLE.Style_Header
-                                DGV_Row.Cells(0).Value = "ヘッダー"
-                                DGV_Row.Cells(0).Style.BackColor = ClsPub_BackColor_Header
+                                DGV_Row.Cells(CYRIBEXColumnsNo_2.Columns_HeaderStyle).Value = "ヘッダー"
+                                DGV_Row.Cells(CYRIBEXColumnsNo_2.Columns_HeaderStyle).Style.BackColor = ClsPub_BackColor_Header
                             Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai
-                                DGV_Row.Cells(0).Value = "明細"
-                                DGV_Row.Cells(0).Style.BackColor = ClsPub_BackColor_Meisai
+                                DGV_Row.Cells(CYRIBEXColumnsNo_2.Columns_HeaderStyle).Value = "明細"
+                                DGV_Row.Cells(CYRIBEXColumnsNo_2.Columns_HeaderStyle).Style.BackColor = ClsPub_BackColor_Meisai
                             Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_HEADER_STYLE.Style_Footer
-                                DGV_Row.Cells(0).Value = "フッター"
-                                DGV_Row.Cells(0).Style.BackColor = ClsPub_BackColor_Footer
+                                DGV_Row.Cells(CYRIBEXColumnsNo_2.Columns_HeaderStyle).Value = "フッター"
+                                DGV_Row.Cells(CYRIBEXColumnsNo_2.Columns_HeaderStyle).Style.BackColor = ClsPub_BackColor_Footer
                         End Select
                         '固定値
                         DGV_Row.Cells.Add(New DataGridViewTextBoxCell)
-                        DGV_Row.Cells(1).Value = .Str_FixValue
-                        DGV_Row.Cells(1).Style.WrapMode = DataGridViewTriState.True
+                        DGV_Row.Cells(CYRIBEXColumnsNo_2.Columns_FixValue).Value = .Str_FixValue
+                        DGV_Row.Cells(CYRIBEXColumnsNo_2.Columns_FixValue).Style.WrapMode = DataGridViewTriState.True
                         '自動計算
                         If (.Int_AutoCalcItemIndex Is Nothing) = False Then
                             DGV_Row.Cells.Add(New DataGridViewComboBoxCell)
-                            With DirectCast(DGV_Row.Cells(2), DataGridViewComboBoxCell)
+                            With DirectCast(DGV_Row.Cells(CYRIBEXColumnsNo_2.Columns_AutoCalc), DataGridViewComboBoxCell)
                                 .DataSource = Cls_AutoCalc_ItemData
                                 .ValueMember = "Value"
                                 .DisplayMember = "Display"
                             End With
-                            DGV_Row.Cells.Item(2).Value = .Bln_AutoCalc
+                            DGV_Row.Cells.Item(CYRIBEXColumnsNo_2.Columns_AutoCalc).Value = .Bln_AutoCalc
                         Else
                             DGV_Row.Cells.Add(New DataGridViewTextBoxCell)
-                            DGV_Row.Cells(2).ReadOnly = True
-                            DGV_Row.Cells(2).Style.BackColor = Color.LightGray
+                            DGV_Row.Cells(CYRIBEXColumnsNo_2.Columns_AutoCalc).ReadOnly = True
+                            DGV_Row.Cells(CYRIBEXColumnsNo_2.Columns_AutoCalc).Style.BackColor = Color.LightGray
                         End If
                         '条件設定
                         If .Bln_SetConditions = True Then
                             DGV_Row.Cells.Add(New DataGridViewButtonCell)
-                            With DirectCast(DGV_Row.Cells(3), DataGridViewButtonCell)
+                            With DirectCast(DGV_Row.Cells(CYRIBEXColumnsNo_2.Columns_Conditions), DataGridViewButtonCell)
                                 .Value = "詳細"
                             End With
 
@@ -98,15 +98,15 @@ Partial Public Class Dialog_SettingReadDataStyle
                             If ClsVal_DDI_ChangeInfo.Cls_ItemList(IntLoopIndex).Cls_Conditions Is Nothing Then
                                 ' The button style shows whether conditions are already set: the
                                 ' default style when none are set, the changed font when some are.
-                                DGV_Row.Cells(3).Style = Cls_DefaultCellStyle
+                                DGV_Row.Cells(CYRIBEXColumnsNo_2.Columns_Conditions).Style = Cls_DefaultCellStyle
                             Else
-                                DGV_Row.Cells(3).Style = Cls_ChangeFontStyle
+                                DGV_Row.Cells(CYRIBEXColumnsNo_2.Columns_Conditions).Style = Cls_ChangeFontStyle
                             End If
 
                         Else
                             DGV_Row.Cells.Add(New DataGridViewTextBoxCell)
-                            DGV_Row.Cells(3).ReadOnly = True
-                            DGV_Row.Cells(3).Style.BackColor = Color.LightGray
+                            DGV_Row.Cells(CYRIBEXColumnsNo_2.Columns_Conditions).ReadOnly = True
+                            DGV_Row.Cells(CYRIBEXColumnsNo_2.Columns_Conditions).Style.BackColor = Color.LightGray
                         End If
                     End With
                     Dim Row_Index As Integer = DGV_2.Rows.Add(DGV_Row)
@@ -143,11 +143,11 @@ Partial Public Class Dialog_SettingReadDataStyle
                     Dim ItemInfo As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = DGV_Row.Tag
                     With ItemInfo
                         '固定値
-                        .Str_FixValue = DGV_Row.Cells(1).Value
+                        .Str_FixValue = DGV_Row.Cells(CYRIBEXColumnsNo_2.Columns_FixValue).Value
                         '自動計算
                         If (.Int_AutoCalcItemIndex Is Nothing) = False Then
                             ' A value that cannot be read as a Boolean becomes False.
-                            .Bln_AutoCalc = CBool2(DGV_Row.Cells(2).Value, False)
+                            .Bln_AutoCalc = CBool2(DGV_Row.Cells(CYRIBEXColumnsNo_2.Columns_AutoCalc).Value, False)
                         End If
                     End With
 
@@ -298,7 +298,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                     If Me.Cls_HelpList.Length - 1 >= 1001 Then
 
                         .SetDialogForm = Cls_HelpList(1001)
-                        DirectCast(.SetDialogForm, SFrm_HelpList).LinkSourceTableNo = 3
+                        DirectCast(.SetDialogForm, SFrm_HelpList).LinkSourceTableNo = NSDSystemTable.TableNo.Tbl_CustomerCommonInfo
 
                     End If
                     .SetButton = Btn_CustomerGroupNo_Help

@@ -114,7 +114,7 @@ Partial Public Class Dialog_SettingReadDataStyle
         Try
             '' データのクリア
             '' 選択された伝票ごとの情報をクリアする
-            DenpyouData_SelectedItemAll_Disposed(CType(-1, NSD_DenpyoDataInfo.NSDReadData_Type))
+            DenpyouData_SelectedItemAll_Disposed(NSD_DenpyoDataInfo.NSDReadData_Type.None)
 
             '' 選択された伝票ごとの情報を再設定する
             Set_All_DenpyouData_SelectedItem()
@@ -384,13 +384,13 @@ Partial Public Class Dialog_SettingReadDataStyle
 
     '' <summary>選択されたデータを破棄する(用途に応じて、全て・項目別と使い分ける)</summary>
     '' <param name="IntVal_ReadDataType"></param>
-    Private Sub DenpyouData_SelectedItemAll_Disposed(Optional ByVal IntVal_ReadDataType As NSD_DenpyoDataInfo.NSDReadData_Type = CType(-1, NSD_DenpyoDataInfo.NSDReadData_Type))
+    Private Sub DenpyouData_SelectedItemAll_Disposed(Optional ByVal IntVal_ReadDataType As NSD_DenpyoDataInfo.NSDReadData_Type = NSD_DenpyoDataInfo.NSDReadData_Type.None)
 
         '' IntVal_ReadDataType に -1 を指定した場合はすべての情報をクリアする.
 
         Try
             '' リストのクリア
-            If IntVal_ReadDataType = CType(-1, NSD_DenpyoDataInfo.NSDReadData_Type) Then
+            If IntVal_ReadDataType = NSD_DenpyoDataInfo.NSDReadData_Type.None Then
                 If Me.Cls_DenpyouDataList IsNot Nothing Then
                     Me.Cls_DenpyouDataList.Clear()
                     Me.Cls_DenpyouDataList = Nothing
@@ -406,7 +406,7 @@ Partial Public Class Dialog_SettingReadDataStyle
 
             ' -1 falls into every branch below, so all five selected arrays are cleared. A single
             ' type clears only its own array.
-            If IntVal_ReadDataType = CType(-1, NSD_DenpyoDataInfo.NSDReadData_Type) OrElse _
+            If IntVal_ReadDataType = NSD_DenpyoDataInfo.NSDReadData_Type.None OrElse _
                IntVal_ReadDataType = NSD_DenpyoDataInfo.NSDReadData_Type.Type_HeaderMeisaiEqual Then
                 ''--- 1レイアウト内の情報の破棄
                 '' 選択されたラベル１件ずつの情報をクリアする
@@ -415,28 +415,28 @@ Partial Public Class Dialog_SettingReadDataStyle
             End If
 
             '' ヘッダーフッダー共通が選択されれば
-            If IntVal_ReadDataType = CType(-1, NSD_DenpyoDataInfo.NSDReadData_Type) OrElse _
+            If IntVal_ReadDataType = NSD_DenpyoDataInfo.NSDReadData_Type.None OrElse _
                IntVal_ReadDataType = NSD_DenpyoDataInfo.NSDReadData_Type.Type_HeaderFooter Then
                 '' 選択されたラベル１件ずつの情報をクリアする
                 Call Me.DenpyouData_SelectedHeaderFooterItemInfo_Disposed()
 
             End If
 
-            If IntVal_ReadDataType = CType(-1, NSD_DenpyoDataInfo.NSDReadData_Type) OrElse _
+            If IntVal_ReadDataType = NSD_DenpyoDataInfo.NSDReadData_Type.None OrElse _
                IntVal_ReadDataType = NSD_DenpyoDataInfo.NSDReadData_Type.Type_Header Then
                 '' 選択されたラベル１件ずつの情報をクリアする
                 Call Me.DenpyouData_SelectedHeaderItemInfo_Disposed()
 
             End If
 
-            If IntVal_ReadDataType = CType(-1, NSD_DenpyoDataInfo.NSDReadData_Type) OrElse _
+            If IntVal_ReadDataType = NSD_DenpyoDataInfo.NSDReadData_Type.None OrElse _
                IntVal_ReadDataType = NSD_DenpyoDataInfo.NSDReadData_Type.Type_Meisai Then
                 '' 選択されたラベル１件ずつの情報をクリアする
                 Call Me.DenpyouData_SelectedMeisaiItemInfo_Disposed()
 
             End If
 
-            If IntVal_ReadDataType = CType(-1, NSD_DenpyoDataInfo.NSDReadData_Type) OrElse _
+            If IntVal_ReadDataType = NSD_DenpyoDataInfo.NSDReadData_Type.None OrElse _
                IntVal_ReadDataType = NSD_DenpyoDataInfo.NSDReadData_Type.Type_Fotter Then
                 '' 選択されたラベル１件ずつの情報をクリアする
                 Call Me.DenpyouData_SelectedFooterItemInfo_Disposed()

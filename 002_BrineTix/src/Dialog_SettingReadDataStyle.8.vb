@@ -269,7 +269,7 @@ GotoEnd:
 
                     Case Is = NSD_D_CSV_FILE_STD_STYLE.Style_Setting_Columns
 
-                        Dim commandDataGridView1 As DataGridView = GetSelectDGV(CType(-1, NSD_DenpyoDataInfo.NSDReadData_Type))
+                        Dim commandDataGridView1 As DataGridView = GetSelectDGV(NSD_DenpyoDataInfo.NSDReadData_Type.None)
                         With commandDataGridView1
                             .SelectionMode = DataGridViewSelectionMode.CellSelect
                             '標準が手動のみ
@@ -390,7 +390,7 @@ GotoEnd:
 
             ' The grid used is the one GetSelectDGV returns, not the one that raised the event.
             ' Its Tag must hold the grid info that Read_CSVFile set.
-            Dim DGV As DataGridView = GetSelectDGV(CType(-1, NSD_DenpyoDataInfo.NSDReadData_Type))
+            Dim DGV As DataGridView = GetSelectDGV(NSD_DenpyoDataInfo.NSDReadData_Type.None)
             Dim ClsNSDPG As CYRIBEX_PG_GridInfo
             ClsNSDPG = DGV.Tag
 
@@ -506,7 +506,7 @@ GotoEnd:
             Dim Bln_MoveRight As Boolean
             Dim commandDataGridViewColumn As DataGridViewColumn
 
-            commandDataGridView = GetSelectDGV(CType(-1, NSD_DenpyoDataInfo.NSDReadData_Type))
+            commandDataGridView = GetSelectDGV(NSD_DenpyoDataInfo.NSDReadData_Type.None)
             With commandDataGridView
                 If .SelectedColumns Is Nothing OrElse .SelectedColumns.Count = 0 Then
                     '列選択を解除した場合
@@ -772,7 +772,7 @@ GotoEnd:
     Private Sub DGV_2_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles DGV_2.CellEndEdit
         Try
             Select Case e.ColumnIndex
-                Case 1
+                Case CYRIBEXColumnsNo_2.Columns_FixValue
                     ' Rows of DGV_2 must line up with Cls_ItemList by index for the fixed value to
                     ' land on the right item.
                     Cls_DDI_ChangeInfo.Cls_ItemList(e.RowIndex).Str_FixValue = CType(sender, DataGridView).Rows(e.RowIndex).Cells(e.ColumnIndex).Value
@@ -786,7 +786,7 @@ GotoEnd:
 
         Try
             Select Case e.ColumnIndex
-                Case 3
+                Case CYRIBEXColumnsNo_2.Columns_Conditions
                     Using DisposableObj_DialogSettingReadDataConditionsList As New Dialog_SettingReadDataConditionsList
 
                         With DisposableObj_DialogSettingReadDataConditionsList
@@ -800,9 +800,9 @@ GotoEnd:
                                 CloneConditionsList(.ItemConditionList, Cls_DDI_ChangeInfo.Cls_ItemList(e.RowIndex).Cls_Conditions)
                                 ' The cell style shows whether the item has any conditions.
                                 If .ItemConditionList Is Nothing Then
-                                    DGV_2.Rows(e.RowIndex).Cells(3).Style = Cls_DefaultCellStyle
+                                    DGV_2.Rows(e.RowIndex).Cells(CYRIBEXColumnsNo_2.Columns_Conditions).Style = Cls_DefaultCellStyle
                                 Else
-                                    DGV_2.Rows(e.RowIndex).Cells(3).Style = Cls_ChangeFontStyle
+                                    DGV_2.Rows(e.RowIndex).Cells(CYRIBEXColumnsNo_2.Columns_Conditions).Style = Cls_ChangeFontStyle
                                 End If
                             End If
 

@@ -411,12 +411,12 @@ Partial Public Class Dialog_SettingReadDataStyle
     ''' -1 is a sentinel meaning "use the current selection". Type_HeaderFooter and Type_Header
     ''' share the header grid. Any other value returns Nothing.
     ''' </summary>
-    Private Function GetSelectDGV(Optional ByVal IntVal_ReadDataType As NSD_DenpyoDataInfo.NSDReadData_Type = CType(-1, NSD_DenpyoDataInfo.NSDReadData_Type)) As DataGridView
+    Private Function GetSelectDGV(Optional ByVal IntVal_ReadDataType As NSD_DenpyoDataInfo.NSDReadData_Type = NSD_DenpyoDataInfo.NSDReadData_Type.None) As DataGridView
         Dim DGVLoc_CSV As DataGridView = Nothing
         Try
             Dim InEnmLoc_ReadDataType As NSD_DenpyoDataInfo.NSDReadData_Type
 
-            If IntVal_ReadDataType = CType(-1, NSD_DenpyoDataInfo.NSDReadData_Type) Then
+            If IntVal_ReadDataType = NSD_DenpyoDataInfo.NSDReadData_Type.None Then
                 InEnmLoc_ReadDataType = GetSelectReadDataType()
             Else
                 InEnmLoc_ReadDataType = IntVal_ReadDataType
@@ -478,13 +478,13 @@ Partial Public Class Dialog_SettingReadDataStyle
     ''' throws inside and Nothing is returned.
     ''' </summary>
     Private Function GetDenpyouDataItemInfo(ByVal IntVal_GetStyle As CYRIBEX_GetDenpyouData_Style, _
-                                            Optional ByVal IntVal_ReadDataType As NSD_DenpyoDataInfo.NSDReadData_Type = CType(-1, NSD_DenpyoDataInfo.NSDReadData_Type)) As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item()
+                                            Optional ByVal IntVal_ReadDataType As NSD_DenpyoDataInfo.NSDReadData_Type = NSD_DenpyoDataInfo.NSDReadData_Type.None) As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item()
         Dim ClsLoc_DenpyoDataItemInfo() As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = Nothing
 
         Try
             Dim InEnmLoc_ReadDataType As NSD_DenpyoDataInfo.NSDReadData_Type
 
-            If IntVal_ReadDataType = CType(-1, NSD_DenpyoDataInfo.NSDReadData_Type) Then
+            If IntVal_ReadDataType = NSD_DenpyoDataInfo.NSDReadData_Type.None Then
                 InEnmLoc_ReadDataType = GetSelectReadDataType()
             Else
                 InEnmLoc_ReadDataType = IntVal_ReadDataType

@@ -87,7 +87,7 @@ Partial Public Class Dialog_SettingReadDataStyle
     Private BlnCls_DispTitleRowFlag As Boolean = False
 
     ''' <summary>直前に選択された読込みデータの形式情報</summary>
-    Private IntCls_BeforeReadDataType As NSD_DenpyoDataInfo.NSDReadData_Type = CType(-1, NSD_DenpyoDataInfo.NSDReadData_Type)
+    Private IntCls_BeforeReadDataType As NSD_DenpyoDataInfo.NSDReadData_Type = NSD_DenpyoDataInfo.NSDReadData_Type.None
 
     ''' <summary>読み込んだ伝票CSVの情報一覧</summary>
     Private Cls_DenpyouDataList As System.Collections.ArrayList = Nothing

@@ -180,7 +180,7 @@ Public Class Dialog_StrikethroughInfo
                             Case Else
                                 ' Cell 0 is the check box on flag rows, and CBool turns Nothing
                                 ' into False.
-                                Cls_GroupItem.Cls_PrintStrikethroughInfo.Bln_Line_Teisei_NotZero(IntWk2) = CBool(DGVR.Cells(0).Value)
+                                Cls_GroupItem.Cls_PrintStrikethroughInfo.Bln_Line_Teisei_NotZero(IntWk2) = CBool(DGVR.Cells(CYRIBEXColumnsNo.Columns_OutOnOff).Value)
 
                         End Select
 
@@ -198,7 +198,7 @@ Public Class Dialog_StrikethroughInfo
                             Case -1
                                 '空行
                             Case Else
-                                Cls_GroupItem.Cls_PrintStrikethroughInfo.Bln_Line_Teisei_Zero(IntWk2) = CBool(DGVR.Cells(0).Value)
+                                Cls_GroupItem.Cls_PrintStrikethroughInfo.Bln_Line_Teisei_Zero(IntWk2) = CBool(DGVR.Cells(CYRIBEXColumnsNo.Columns_OutOnOff).Value)
 
                         End Select
 

@@ -357,8 +357,8 @@ Partial Public Class SFrm_UriageGetMain
                         ReDim .Str_Aitesaki_DenpyouNo_Field(1)
 
                         ' Kashi writes two counterpart number fields. Which field goes first
-                        ' depends on whether Int_SeikyuTaisyouDay of entry 4 is 0.
-                        Dim IntSeikyuTaisyouDay As Integer = ClsPub_PgInfo.Cls_SystemInfo.Cls_DayPcDateInfo(4).Int_SeikyuTaisyouDay
+                        ' depends on whether Int_SeikyuTaisyouDay of the D_Kashi entry is 0.
+                        Dim IntSeikyuTaisyouDay As Integer = ClsPub_PgInfo.Cls_SystemInfo.Cls_DayPcDateInfo(NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Kashi).Int_SeikyuTaisyouDay
                         If IntSeikyuTaisyouDay = 0 Then
                             .Str_Aitesaki_DenpyouNo_Field(0) = "Str_ShiireDenpyouNo"
                         Else

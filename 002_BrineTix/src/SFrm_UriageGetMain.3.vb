@@ -277,8 +277,8 @@ Partial Public Class SFrm_UriageGetMain
     '**********************************************************************************
     Private Sub SetCustomerTableNo()
         Try
-            ' An upper bound of 10 gives 11 slots, numbered 0 to 10.
-            Int_CustomerTableNo = New NSDSystemTable.TableNo(10) {}
+            ' An upper bound of MaxIndex (10) gives 11 slots, numbered 0 to 10.
+            Int_CustomerTableNo = New NSDSystemTable.TableNo(NSD_PG_Customer_CtrlTableInfo.MaxIndex) {}
             Int_CustomerTableNo(0) = NSDSystemTable.TableNo.Tbl_CustomerCommonInfo
             Int_CustomerTableNo(1) = NSDSystemTable.TableNo.Tbl_CustomerHyakaten1Info
             Int_CustomerTableNo(2) = NSDSystemTable.TableNo.Tbl_CustomerHyakaten02Info
@@ -303,8 +303,8 @@ Partial Public Class SFrm_UriageGetMain
     '**********************************************************************************
     Private Sub SetGoodsTableNo()
         Try
-            ' An upper bound of 13 gives 14 slots, numbered 0 to 13.
-            Int_GoodsTableNo = New NSDSystemTable.TableNo(13) {}
+            ' An upper bound of MaxIndex (13) gives 14 slots, numbered 0 to 13.
+            Int_GoodsTableNo = New NSDSystemTable.TableNo(NSD_PG_Goods_CtrlTableInfo.MaxIndex) {}
             Int_GoodsTableNo(0) = NSDSystemTable.TableNo.Tbl_GoodsCommonInfo
             Int_GoodsTableNo(1) = NSDSystemTable.TableNo.Tbl_GoodsHyakaten1Info
             'BL用は無し

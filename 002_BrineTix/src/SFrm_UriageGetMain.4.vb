@@ -440,8 +440,8 @@ Partial Public Class SFrm_UriageGetMain
                                 ' Every panel is put at the same spot, 12 from the left and 194
                                 ' from the top, so they lie on top of one another, each with its
                                 ' caption cleared.
-                                .Top = 194
-                                .Left = 12
+                                .Top = NSD_PG_Denpyou_Location.Y
+                                .Left = NSD_PG_Denpyou_Location.X
                                 .Text = Nothing
 
                             End With

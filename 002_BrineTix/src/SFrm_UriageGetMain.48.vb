@@ -98,7 +98,7 @@ Partial Public Class SFrm_UriageGetMain
             Dim BlnBara As Boolean = (IntStyle = NSDSystemTable.NSDTbl_CustomerKashiInfo.NSD_CALC_STYLE.STYLE_BARA)
             ' The administrator's slip-entry setting lets the user enter quantity and price, and
             ' turns the automatic calculation of both off.
-            Dim BlnAutoCalc As Boolean = Not ClsPub_PgInfo.Cls_SystemInfo.Cls_DayPcDateInfo(4).Bln_KashiDenpyouTankaChange
+            Dim BlnAutoCalc As Boolean = Not ClsPub_PgInfo.Cls_SystemInfo.Cls_DayPcDateInfo(NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Kashi).Bln_KashiDenpyouTankaChange
             Dim BlnCalc As Boolean = True
             Dim DecInput As Decimal = Mdl_LowLevelFunction.ConvertDecial(ClsRef_TxtBox.SetTextBox.Text)
             Dim DecValue As Decimal
