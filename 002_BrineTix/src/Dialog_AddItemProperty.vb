@@ -562,7 +562,7 @@ Public Class Dialog_AddItemProperty
             Dim Blnif As Boolean
             ' Index 0 is the "get all" item, so the digit count is disabled only for it. This
             ' depends on the list order in SetCtrl.
-            Blnif = Not CBool(Cmb_GetNoStyle.SelectedIndex = 0)
+            Blnif = Not (Cmb_GetNoStyle.SelectedIndex = 0)
             With Lbl_GetNo
                 .Enabled = Blnif
             End With

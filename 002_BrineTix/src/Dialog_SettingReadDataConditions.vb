@@ -153,7 +153,7 @@ Public Class Dialog_SettingReadDataConditions
             With Cmb_ChangeItem
                 '初期化
                 .Items.Clear()
-                .DisplayMember = CType("Name", String)
+                .DisplayMember = "Name"
                 ' With no item array, the change-target list stays empty and OK can never pass its
                 ' check.
                 If Cls_DenpyouData_ItemInfo IsNot Nothing Then
@@ -224,7 +224,7 @@ Public Class Dialog_SettingReadDataConditions
                     If Me.Cls_Item_Conditions IsNot Nothing Then
                         With Me.Cls_Item_Conditions
                             ' If several entries shared a style, the last match would win.
-                            If .IntCls_SettingStyle = CType(DDI_DataSettingStyle, NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_SETTING_STYLE) Then
+                            If .IntCls_SettingStyle = DDI_DataSettingStyle Then
                                 Int_Net3 = Int_Net2
                             End If
                         End With

@@ -548,7 +548,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                         local_tableNo = .TableNo
                         ' The main table comes from the calling textbox, unless the list reports a
                         ' link source table other than -1.
-                        Cls_InpuCommon.MainTableNo = CType(CType(CType(.Caller, NSDTextBox).TableInfo, NSD_PG_CtrlInfo.NSD_PG_TableInfo).TableNo, NSDSystemTable.TableNo)
+                        Cls_InpuCommon.MainTableNo = CType(CType(.Caller, NSDTextBox).TableInfo, NSD_PG_CtrlInfo.NSD_PG_TableInfo).TableNo
                         If .LinkSourceTableNo <> NSDSystemTable.TableNo.Tbl_Unknown Then
                             Cls_InpuCommon.MainTableNo = CType(.LinkSourceTableNo, NSDSystemTable.TableNo)
                         End If
@@ -660,7 +660,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                     If blnVal_Link_Ok = False Then
                         ' Without TableInfo, MainTableNo keeps whatever value it was last given.
                         If NSDTextBox_Info.TableInfo IsNot Nothing Then
-                            Cls_InpuCommon.MainTableNo = CType(CType(NSDTextBox_Info.TableInfo, NSD_PG_CtrlInfo.NSD_PG_TableInfo).TableNo, NSDSystemTable.TableNo)
+                            Cls_InpuCommon.MainTableNo = CType(NSDTextBox_Info.TableInfo, NSD_PG_CtrlInfo.NSD_PG_TableInfo).TableNo
                         End If
                         Cls_InpuCommon.OneCtrlInfo = CType(CType(sender, NSDTextBox).ParentInfo, NSD_DenpyoDataInfo.NSD_OneTableCtrlInfo)
                         Cls_InpuCommon.SearchLinkData(CType(sender, NSDTextBox), -1)

@@ -5,7 +5,6 @@ Partial Public Class Dialog_SettingReadDataStyle
 
     Private Sub Set_ReadChangeData(ByVal ClsVal_DDI_ChangeInfo As NSD_DenpyoDataInfo.NSD_DDI_DataChangeInfo)
         Try
-            Dim Int_ia As Integer
             With DGV_2
                 .Columns.Clear()
                 .Rows.Clear()
@@ -47,12 +46,11 @@ Partial Public Class Dialog_SettingReadDataStyle
                 Dim IntLoopIndex As Integer = 0
                 For ia As Integer = 0 To Cls_DenpyouData_ItemInfo.Length - 1
                     Dim DGV_Row As New DataGridViewRow
-                    Int_ia = ia
                     ' The loop bound is Cls_DenpyouData_ItemInfo.Length, but items are read from
                     ' ClsVal_DDI_ChangeInfo.Cls_ItemList, so that list needs at least as many
                     ' entries. A shorter list throws, and the empty Catch leaves the grid only
                     ' partly filled.
-                    With ClsVal_DDI_ChangeInfo.Cls_ItemList(Int_ia)
+                    With ClsVal_DDI_ChangeInfo.Cls_ItemList(ia)
                         ' Cells are added in column order: 0 style, 1 fixed value, 2 auto-calc, 3
                         ' conditions. Get_ReadChangeData reads them back by these indexes.
                         DGV_Row.Cells.Add(New DataGridViewTextBoxCell)
@@ -114,7 +112,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                     DGV_2.Rows(Row_Index).HeaderCell.Value = Cls_DenpyouData_ItemInfo(ia).Name
                     ' The Tag holds the item object itself, so Get_ReadChangeData writes edits
                     ' straight into the objects of the list passed in here.
-                    DGV_2.Rows(Row_Index).Tag = ClsVal_DDI_ChangeInfo.Cls_ItemList(Int_ia)
+                    DGV_2.Rows(Row_Index).Tag = ClsVal_DDI_ChangeInfo.Cls_ItemList(ia)
 
                     Select Case Cls_DenpyouData_ItemInfo(ia).DispStyle
                         Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DISP_STYLE.Style_NotDispPerfect

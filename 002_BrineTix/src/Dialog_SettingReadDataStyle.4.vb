@@ -14,7 +14,6 @@ Partial Public Class Dialog_SettingReadDataStyle
         ' With False, the item arrays are read back from the CSV grids into the Selected fields.
         ' With True, grid columns are built from Cls_DenpyouDataList. Each direction returns early
         ' when the other file style is checked.
-        Dim ls = True
 
         Try
 
@@ -181,7 +180,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                     End Select
                 Next
 
-            ElseIf BlnVal_Set = ls Then
+            ElseIf BlnVal_Set = True Then
                 'コントロールから設定
 
                 If RB_FileStyle1.Checked = False Then
@@ -291,7 +290,6 @@ Partial Public Class Dialog_SettingReadDataStyle
         ' With False, the combo and spinner values are written into Cls_Csv_Info. This happens
         ' only for the fixed-length style. With True, the controls are rebuilt from Cls_Csv_Info.
         ' Both paths then hand over to SetCtrl_Recode_Grid.
-        Dim ls = True
 
         Try
 
@@ -319,7 +317,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                 Cls_CYRIBEX_CII = CType(Cmb_Recode_CRLF.SelectedItem, NSDClass.NSD_CommonItemDataInfo)
                 Cls_Denpyo_ReadData_Info.Cls_Csv_Info.Int_CrlfCode = Cls_CYRIBEX_CII.Data
 
-            ElseIf BlnVal_Set = ls Then
+            ElseIf BlnVal_Set = True Then
                 'コントロールから設定
 
                 Dim int_RecodeSize As Integer
@@ -551,7 +549,6 @@ Partial Public Class Dialog_SettingReadDataStyle
         ' With False, the item arrays are read back from the rows of the record grids. With True,
         ' the rows are rebuilt from Cls_DenpyouDataList. Each direction returns early when the CSV
         ' style is checked.
-        Dim ls As Boolean = True
 
         Try
 
@@ -613,7 +610,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                     End Select
                 Next
 
-            ElseIf BlnVal_Set = ls Then
+            ElseIf BlnVal_Set = True Then
                 'コントロールから設定
 
                 'ファイルからまとめて読込の時は以下不要

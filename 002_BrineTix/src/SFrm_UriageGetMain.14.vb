@@ -348,7 +348,7 @@ Partial Public Class SFrm_UriageGetMain
                                                     ' The linked button is enabled only while
                                                     ' Int64_DataRecodeNo is 0, and it is disabled once a
                                                     ' record number is set.
-                                                    ClsVal_SetOtherFormObject.Cls_Button.Enabled = CBool(DirectCast(.GeneralStyleNo, SFrm_UriageGetMain.NSD_PG_TextBoxGeneralStyleNo).Int64_DataRecodeNo = 0)
+                                                    ClsVal_SetOtherFormObject.Cls_Button.Enabled = (DirectCast(.GeneralStyleNo, SFrm_UriageGetMain.NSD_PG_TextBoxGeneralStyleNo).Int64_DataRecodeNo = 0)
                                                 End If
 
                                             End If

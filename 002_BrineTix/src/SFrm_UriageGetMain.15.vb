@@ -549,7 +549,7 @@ Partial Public Class SFrm_UriageGetMain
                                             If Not ClsLoc_TextData Is Nothing Then
                                                 If IsDate(ClsLoc_TextData) = True Then
                                                     '日付型データの場合、日付文字列に変換
-                                                    ClsLoc_TextData = CStr(Format(CType(ClsLoc_TextData, DateTime), "yyyy/MM/dd"))
+                                                    ClsLoc_TextData = Format(CType(ClsLoc_TextData, DateTime), "yyyy/MM/dd")
                                                 Else
                                                     ClsLoc_TextData = Nothing
                                                 End If
@@ -638,7 +638,7 @@ Partial Public Class SFrm_UriageGetMain
                                                     If Not ClsLoc_TextData Is Nothing Then
                                                         If IsDate(ClsLoc_TextData) = True Then
                                                             '日付型データの場合、日付文字列に変換
-                                                            ClsLoc_TextData = CStr(Format(CType(ClsLoc_TextData, DateTime), "yyyy/MM/dd"))
+                                                            ClsLoc_TextData = Format(CType(ClsLoc_TextData, DateTime), "yyyy/MM/dd")
                                                         Else
                                                             ClsLoc_TextData = Nothing
                                                         End If

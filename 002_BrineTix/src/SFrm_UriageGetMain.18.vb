@@ -100,7 +100,7 @@ Partial Public Class SFrm_UriageGetMain
 
                                     i = 0
 
-                                    Select Case CType(ClsItemConditions.Int_FormulaNo, NSD_DenpyoDataInfo.NSD_D_DDI_FORMULA_NO)
+                                    Select Case ClsItemConditions.Int_FormulaNo
 
                                         ' Equal fires when any comma-separated value matches the
                                         ' checked state. For example, "True" fires when the box is
@@ -431,7 +431,7 @@ Partial Public Class SFrm_UriageGetMain
 
                     ' The server and client management tables and Tbl_UriageDenpyou are accepted
                     ' here but open nothing.
-                    Select Case CType(IntTableNo, NSDSystemTable.TableNo)
+                    Select Case IntTableNo
 
                         Case NSDSystemTable.TableNo.Tbl_ServerKanri, NSDSystemTable.TableNo.Tbl_ClientKanri
 

@@ -14,7 +14,7 @@ Partial Public Class SFrm_UriageGetMain
         Try
             ' Printing needs at least one read record; at 0 both the function key and the menu
             ' item are disabled together so they never disagree.
-            Dim BlnLocalVal_SetVal As Boolean = CBool(NUD_ReadData.Value >= 1)   ' 印刷必要
+            Dim BlnLocalVal_SetVal As Boolean = NUD_ReadData.Value >= 1   ' 印刷必要
             Cls_KeyInfo.Key_Enabled(Cls_FKey.Int_Key_Print) = BlnLocalVal_SetVal
             TSMI_Print.Enabled = BlnLocalVal_SetVal
         Catch ex As Exception

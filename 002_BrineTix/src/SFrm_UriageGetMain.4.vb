@@ -433,7 +433,7 @@ Partial Public Class SFrm_UriageGetMain
                             ClsDKindCtrlInfo = CType(.Items.Item(IntLoopCnt), NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo)
 
                             'グループボックスのセット
-                            Cls_GB_Denpyou(IntLoopCnt) = CType(ClsDKindCtrlInfo.Cls_GB, NSDCtrl.NSDGroupBox)
+                            Cls_GB_Denpyou(IntLoopCnt) = ClsDKindCtrlInfo.Cls_GB
 
                             'グループボックス座標
                             With Cls_GB_Denpyou(IntLoopCnt)

@@ -38,7 +38,7 @@ Partial Public Class SFrm_UriageGetMain
                             For Each StrLoc_Value As String In If(ClsLoc_Cond.Str_Value, "").Split(","c)
                                 If StrLoc_Value.Trim = StrLoc_Text Then BlnLoc_Found = True : Exit For
                             Next
-                            Select Case CType(ClsLoc_Cond.Int_FormulaNo, NSD_DenpyoDataInfo.NSD_D_DDI_FORMULA_NO)
+                            Select Case ClsLoc_Cond.Int_FormulaNo
                                 Case NSD_DenpyoDataInfo.NSD_D_DDI_FORMULA_NO.NO_Equal
                                     If BlnLoc_Found Then ChangeCtrlConditions(ClsLoc_Info, ClsLoc_Cond)
                                 Case NSD_DenpyoDataInfo.NSD_D_DDI_FORMULA_NO.NO_NotEqual

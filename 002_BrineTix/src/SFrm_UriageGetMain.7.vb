@@ -226,7 +226,7 @@ Partial Public Class SFrm_UriageGetMain
                                     BlnCls_DiffCust = True
 
                                 Case 1
-                                    Dim ObjInfoTmp As NSDTextBox = CType(ClsRef_DKind.Cls_TextBox(ItemSetIndex), NSDTextBox)
+                                    Dim ObjInfoTmp As NSDTextBox = ClsRef_DKind.Cls_TextBox(ItemSetIndex)
 
                                     With ObjInfoTmp
                                         .SetTextBox = Txt_Customer
@@ -265,7 +265,7 @@ Partial Public Class SFrm_UriageGetMain
                                     BlnCls_DiffCust = True
 
                                 Case 2
-                                    Dim ObjInfoTmp As NSDTextBox = CType(ClsRef_DKind.Cls_TextBox(ItemSetIndex), NSDTextBox)
+                                    Dim ObjInfoTmp As NSDTextBox = ClsRef_DKind.Cls_TextBox(ItemSetIndex)
 
                                     With ObjInfoTmp
                                         .SetTextBox = Txt_CustomerName
@@ -344,14 +344,14 @@ Partial Public Class SFrm_UriageGetMain
                                         Dim otherCtrl As TextBox() = New TextBox(0) {}
                                         ' The name box Ctrl_EngNm is passed as a linked box of the
                                         ' code box.
-                                        otherCtrl(0) = IntCls_NsdDHead.Ctrl_Txt(CType(NSDD_Ctrl.NSDD_Head_Kagu.NSDCtrlIndex.Ctrl_EngNm, NSDD_Ctrl.NSDD_Head_Kagu.NSDCtrlIndex))
+                                        otherCtrl(0) = IntCls_NsdDHead.Ctrl_Txt(NSDD_Ctrl.NSDD_Head_Kagu.NSDCtrlIndex.Ctrl_EngNm)
                                         .SetOtherTextBoxs = otherCtrl
 
                                         'ダイアログフォーム成果装置の指定
                                         .SetDialogForm = Cls_KaguEigyousyoList
 
                                         'ヘルプ情報の設定 
-                                        .SetButton = IntCls_NsdDHead.Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.Btn_HelpLIst, CType(NSDD_Ctrl.NSDD_Head_Kagu.NSDCtrlIndex.Ctrl_EngCode, NSDD_Ctrl.NSDD_Head_Kagu.NSDCtrlIndex))
+                                        .SetButton = IntCls_NsdDHead.Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.Btn_HelpLIst, NSDD_Ctrl.NSDD_Head_Kagu.NSDCtrlIndex.Ctrl_EngCode)
 
                                         'テキストボックスのヘルプ取得スタイルの設定
                                         .HelpStyle = NSDTextBox.NSD_TEXT_HELP_STYLE.Style_HelpList
@@ -741,7 +741,7 @@ Partial Public Class SFrm_UriageGetMain
 
                                     Int_ChgBoxIndex = NSDD_Ctrl.NSDD_Meisai_Kagu.NSDCtrlIndex.Ctrl_Label1
 
-                                    ClsInputMeisai = CType(ClsRef_DKind.Cls_TextBox(ItemSetIndex), NSDTextBox)
+                                    ClsInputMeisai = ClsRef_DKind.Cls_TextBox(ItemSetIndex)
                                     With ClsInputMeisai
                                         .SetTextBox = IntCls_InputMeisai(LoopIndex_GyouNo).Ctrl_Txt(Int_ChgBoxIndex)
                                     End With
@@ -752,7 +752,7 @@ Partial Public Class SFrm_UriageGetMain
 
                                 Case 1
                                     Int_ChgBoxIndex = NSDD_Ctrl.NSDD_Meisai_Kagu.NSDCtrlIndex.Ctrl_GyouNo
-                                    ClsInputMeisai = CType(ClsRef_DKind.Cls_TextBox(ItemSetIndex), NSDTextBox)
+                                    ClsInputMeisai = ClsRef_DKind.Cls_TextBox(ItemSetIndex)
                                     With ClsInputMeisai
                                         .SetTextBox = IntCls_InputMeisai(LoopIndex_GyouNo).Ctrl_Txt(Int_ChgBoxIndex)
                                     End With
@@ -766,7 +766,7 @@ Partial Public Class SFrm_UriageGetMain
                                     ' column 0 or the line-number column.
                                     Int_ChgBoxIndex = NSDD_Ctrl.NSDD_Meisai_Kagu.NSDCtrlIndex.Ctrl_GoodsNo
 
-                                    ClsInputMeisai = CType(ClsRef_DKind.Cls_TextBox(ItemSetIndex), NSDTextBox)
+                                    ClsInputMeisai = ClsRef_DKind.Cls_TextBox(ItemSetIndex)
                                     With ClsInputMeisai
                                         .SetTextBox = IntCls_InputMeisai(LoopIndex_GyouNo).Ctrl_Txt(Int_ChgBoxIndex)
 
@@ -781,7 +781,7 @@ Partial Public Class SFrm_UriageGetMain
                                     ClsRef_DKind.Cls_MeisaiInfo.SetInputStartText(LoopIndex_GyouNo, ClsRef_DKind.Cls_TextBox(ItemSetIndex))
 
                                     '商品ID用のヘルプセット
-                                    Call Set_HelpList(ClsRef_DKind, ItemSetIndex, NSDSystemTable.TableNo.Tbl_GoodsCommonInfo, NSDSystemTable.TableNo.Tbl_Tanka, Nothing, IntCls_InputMeisai(LoopIndex_GyouNo).Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.Btn_MeisaiHelpList, CType(NSDD_Ctrl.NSDD_Meisai_Kagu.NSDCtrlIndex.Ctrl_GoodsNo, NSDD_Ctrl.NSDD_Meisai_Kagu.NSDCtrlIndex)), True, True, NSDSystemTable.TableNo.Tbl_Unknown, False)
+                                    Call Set_HelpList(ClsRef_DKind, ItemSetIndex, NSDSystemTable.TableNo.Tbl_GoodsCommonInfo, NSDSystemTable.TableNo.Tbl_Tanka, Nothing, IntCls_InputMeisai(LoopIndex_GyouNo).Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.Btn_MeisaiHelpList, NSDD_Ctrl.NSDD_Meisai_Kagu.NSDCtrlIndex.Ctrl_GoodsNo), True, True, NSDSystemTable.TableNo.Tbl_Unknown, False)
 
                                     'ファンクションキー用に値をセット
                                     Call SetFKey(ClsRef_DKind.Cls_TextBox(ItemSetIndex), Cls_FKey.Int_Key_HELPList)
@@ -794,7 +794,7 @@ Partial Public Class SFrm_UriageGetMain
                                 Case 3
                                     Int_ChgBoxIndex = NSDD_Ctrl.NSDD_Meisai_Kagu.NSDCtrlIndex.Ctrl_HinName
 
-                                    ClsInputMeisai = CType(ClsRef_DKind.Cls_TextBox(ItemSetIndex), NSDTextBox)
+                                    ClsInputMeisai = ClsRef_DKind.Cls_TextBox(ItemSetIndex)
                                     With ClsInputMeisai
                                         .SetTextBox = IntCls_InputMeisai(LoopIndex_GyouNo).Ctrl_Txt(Int_ChgBoxIndex)
 
@@ -808,7 +808,7 @@ Partial Public Class SFrm_UriageGetMain
                                 Case 4
                                     Int_ChgBoxIndex = NSDD_Ctrl.NSDD_Meisai_Kagu.NSDCtrlIndex.Ctrl_Kikaku
 
-                                    ClsInputMeisai = CType(ClsRef_DKind.Cls_TextBox(ItemSetIndex), NSDTextBox)
+                                    ClsInputMeisai = ClsRef_DKind.Cls_TextBox(ItemSetIndex)
                                     With ClsInputMeisai
                                         .SetTextBox = IntCls_InputMeisai(LoopIndex_GyouNo).Ctrl_Txt(Int_ChgBoxIndex)
 
@@ -822,7 +822,7 @@ Partial Public Class SFrm_UriageGetMain
                                 Case 5
                                     Int_ChgBoxIndex = NSDD_Ctrl.NSDD_Meisai_Kagu.NSDCtrlIndex.Ctrl_TeiseiSuu
 
-                                    ClsInputMeisai = CType(ClsRef_DKind.Cls_TextBox(ItemSetIndex), NSDTextBox)
+                                    ClsInputMeisai = ClsRef_DKind.Cls_TextBox(ItemSetIndex)
                                     With ClsInputMeisai
                                         .SetTextBox = IntCls_InputMeisai(LoopIndex_GyouNo).Ctrl_Txt(Int_ChgBoxIndex)
 
@@ -839,7 +839,7 @@ Partial Public Class SFrm_UriageGetMain
                                 Case 6
                                     Int_ChgBoxIndex = NSDD_Ctrl.NSDD_Meisai_Kagu.NSDCtrlIndex.Ctrl_Suu
 
-                                    ClsInputMeisai = CType(ClsRef_DKind.Cls_TextBox(ItemSetIndex), NSDTextBox)
+                                    ClsInputMeisai = ClsRef_DKind.Cls_TextBox(ItemSetIndex)
                                     With ClsInputMeisai
                                         .SetTextBox = IntCls_InputMeisai(LoopIndex_GyouNo).Ctrl_Txt(Int_ChgBoxIndex)
 
@@ -856,7 +856,7 @@ Partial Public Class SFrm_UriageGetMain
                                 Case 7
                                     Int_ChgBoxIndex = NSDD_Ctrl.NSDD_Meisai_Kagu.NSDCtrlIndex.Ctrl_Hikiai
 
-                                    ClsInputMeisai = CType(ClsRef_DKind.Cls_TextBox(ItemSetIndex), NSDTextBox)
+                                    ClsInputMeisai = ClsRef_DKind.Cls_TextBox(ItemSetIndex)
                                     With ClsInputMeisai
                                         .SetTextBox = IntCls_InputMeisai(LoopIndex_GyouNo).Ctrl_Txt(Int_ChgBoxIndex)
 
@@ -872,7 +872,7 @@ Partial Public Class SFrm_UriageGetMain
                                     ' displays as 1,234.50. The amount columns after it use "#,0".
                                     Int_ChgBoxIndex = NSDD_Ctrl.NSDD_Meisai_Kagu.NSDCtrlIndex.Ctrl_GenkaTanka
 
-                                    ClsInputMeisai = CType(ClsRef_DKind.Cls_TextBox(ItemSetIndex), NSDTextBox)
+                                    ClsInputMeisai = ClsRef_DKind.Cls_TextBox(ItemSetIndex)
                                     With ClsInputMeisai
                                         .SetTextBox = IntCls_InputMeisai(LoopIndex_GyouNo).Ctrl_Txt(Int_ChgBoxIndex)
 
@@ -895,7 +895,7 @@ Partial Public Class SFrm_UriageGetMain
                                 Case 9
                                     Int_ChgBoxIndex = NSDD_Ctrl.NSDD_Meisai_Kagu.NSDCtrlIndex.Ctrl_TeiseiGenkaKin
 
-                                    ClsInputMeisai = CType(ClsRef_DKind.Cls_TextBox(ItemSetIndex), NSDTextBox)
+                                    ClsInputMeisai = ClsRef_DKind.Cls_TextBox(ItemSetIndex)
                                     With ClsInputMeisai
                                         .SetTextBox = IntCls_InputMeisai(LoopIndex_GyouNo).Ctrl_Txt(Int_ChgBoxIndex)
 
@@ -921,7 +921,7 @@ Partial Public Class SFrm_UriageGetMain
                                 Case 10
                                     Int_ChgBoxIndex = NSDD_Ctrl.NSDD_Meisai_Kagu.NSDCtrlIndex.Ctrl_GenkaKin
 
-                                    ClsInputMeisai = CType(ClsRef_DKind.Cls_TextBox(ItemSetIndex), NSDTextBox)
+                                    ClsInputMeisai = ClsRef_DKind.Cls_TextBox(ItemSetIndex)
                                     With ClsInputMeisai
                                         .SetTextBox = IntCls_InputMeisai(LoopIndex_GyouNo).Ctrl_Txt(Int_ChgBoxIndex)
 
@@ -947,7 +947,7 @@ Partial Public Class SFrm_UriageGetMain
                                 Case 11
                                     Int_ChgBoxIndex = NSDD_Ctrl.NSDD_Meisai_Kagu.NSDCtrlIndex.Ctrl_BaikaTanka
 
-                                    ClsInputMeisai = CType(ClsRef_DKind.Cls_TextBox(ItemSetIndex), NSDTextBox)
+                                    ClsInputMeisai = ClsRef_DKind.Cls_TextBox(ItemSetIndex)
                                     With ClsInputMeisai
                                         .SetTextBox = IntCls_InputMeisai(LoopIndex_GyouNo).Ctrl_Txt(Int_ChgBoxIndex)
 
@@ -970,7 +970,7 @@ Partial Public Class SFrm_UriageGetMain
                                 Case 12
                                     Int_ChgBoxIndex = NSDD_Ctrl.NSDD_Meisai_Kagu.NSDCtrlIndex.Ctrl_TeiseiBaikaKin
 
-                                    ClsInputMeisai = CType(ClsRef_DKind.Cls_TextBox(ItemSetIndex), NSDTextBox)
+                                    ClsInputMeisai = ClsRef_DKind.Cls_TextBox(ItemSetIndex)
                                     With ClsInputMeisai
                                         .SetTextBox = IntCls_InputMeisai(LoopIndex_GyouNo).Ctrl_Txt(Int_ChgBoxIndex)
 
@@ -996,7 +996,7 @@ Partial Public Class SFrm_UriageGetMain
                                 Case 13
                                     Int_ChgBoxIndex = NSDD_Ctrl.NSDD_Meisai_Kagu.NSDCtrlIndex.Ctrl_BaikaKingaku
 
-                                    ClsInputMeisai = CType(ClsRef_DKind.Cls_TextBox(ItemSetIndex), NSDTextBox)
+                                    ClsInputMeisai = ClsRef_DKind.Cls_TextBox(ItemSetIndex)
                                     With ClsInputMeisai
                                         .SetTextBox = IntCls_InputMeisai(LoopIndex_GyouNo).Ctrl_Txt(Int_ChgBoxIndex)
 
@@ -1022,7 +1022,7 @@ Partial Public Class SFrm_UriageGetMain
                                 Case 14
                                     Int_ChgBoxIndex = NSDD_Ctrl.NSDD_Meisai_Kagu.NSDCtrlIndex.Ctrl_Bikou
 
-                                    ClsInputMeisai = CType(ClsRef_DKind.Cls_TextBox(ItemSetIndex), NSDTextBox)
+                                    ClsInputMeisai = ClsRef_DKind.Cls_TextBox(ItemSetIndex)
                                     With ClsInputMeisai
                                         .SetTextBox = IntCls_InputMeisai(LoopIndex_GyouNo).Ctrl_Txt(Int_ChgBoxIndex)
 
@@ -1036,7 +1036,7 @@ Partial Public Class SFrm_UriageGetMain
                                 Case 15
                                     Int_ChgBoxIndex = NSDD_Ctrl.NSDD_Meisai_Kagu.NSDCtrlIndex.Ctrl_GoodsKubun
 
-                                    ClsInputMeisai = CType(ClsRef_DKind.Cls_TextBox(ItemSetIndex), NSDTextBox)
+                                    ClsInputMeisai = ClsRef_DKind.Cls_TextBox(ItemSetIndex)
                                     With ClsInputMeisai
                                         .SetTextBox = IntCls_InputMeisai(LoopIndex_GyouNo).Ctrl_Txt(Int_ChgBoxIndex)
                                     End With
@@ -1044,7 +1044,7 @@ Partial Public Class SFrm_UriageGetMain
                                 Case 16
                                     Int_ChgBoxIndex = NSDD_Ctrl.NSDD_Meisai_Kagu.NSDCtrlIndex.Ctrl_Label2
 
-                                    ClsInputMeisai = CType(ClsRef_DKind.Cls_TextBox(ItemSetIndex), NSDTextBox)
+                                    ClsInputMeisai = ClsRef_DKind.Cls_TextBox(ItemSetIndex)
                                     With ClsInputMeisai
                                         .SetTextBox = IntCls_InputMeisai(LoopIndex_GyouNo).Ctrl_Txt(Int_ChgBoxIndex)
                                     End With
@@ -1052,7 +1052,7 @@ Partial Public Class SFrm_UriageGetMain
                                 Case 17
                                     Int_ChgBoxIndex = NSDD_Ctrl.NSDD_Meisai_Kagu.NSDCtrlIndex.Ctrl_Label3
 
-                                    ClsInputMeisai = CType(ClsRef_DKind.Cls_TextBox(ItemSetIndex), NSDTextBox)
+                                    ClsInputMeisai = ClsRef_DKind.Cls_TextBox(ItemSetIndex)
                                     With ClsInputMeisai
                                         .SetTextBox = IntCls_InputMeisai(LoopIndex_GyouNo).Ctrl_Txt(Int_ChgBoxIndex)
                                     End With
@@ -1061,7 +1061,7 @@ Partial Public Class SFrm_UriageGetMain
                                 Case 18
                                     Int_ChgBoxIndex = NSDD_Ctrl.NSDD_Meisai_Kagu.NSDCtrlIndex.Ctrl_Label4
 
-                                    ClsInputMeisai = CType(ClsRef_DKind.Cls_TextBox(ItemSetIndex), NSDTextBox)
+                                    ClsInputMeisai = ClsRef_DKind.Cls_TextBox(ItemSetIndex)
                                     With ClsInputMeisai
                                         .SetTextBox = IntCls_InputMeisai(LoopIndex_GyouNo).Ctrl_Txt(Int_ChgBoxIndex)
                                     End With
@@ -1070,7 +1070,7 @@ Partial Public Class SFrm_UriageGetMain
                                 Case 19
                                     Int_ChgBoxIndex = NSDD_Ctrl.NSDD_Meisai_Kagu.NSDCtrlIndex.Ctrl_Label5
 
-                                    ClsInputMeisai = CType(ClsRef_DKind.Cls_TextBox(ItemSetIndex), NSDTextBox)
+                                    ClsInputMeisai = ClsRef_DKind.Cls_TextBox(ItemSetIndex)
                                     With ClsInputMeisai
                                         .SetTextBox = IntCls_InputMeisai(LoopIndex_GyouNo).Ctrl_Txt(Int_ChgBoxIndex)
                                     End With
@@ -1079,7 +1079,7 @@ Partial Public Class SFrm_UriageGetMain
                                 Case 20
                                     Int_ChgBoxIndex = NSDD_Ctrl.NSDD_Meisai_Kagu.NSDCtrlIndex.Ctrl_Label6
 
-                                    ClsInputMeisai = CType(ClsRef_DKind.Cls_TextBox(ItemSetIndex), NSDTextBox)
+                                    ClsInputMeisai = ClsRef_DKind.Cls_TextBox(ItemSetIndex)
                                     With ClsInputMeisai
                                         .SetTextBox = IntCls_InputMeisai(LoopIndex_GyouNo).Ctrl_Txt(Int_ChgBoxIndex)
                                     End With
@@ -1088,7 +1088,7 @@ Partial Public Class SFrm_UriageGetMain
                                 Case 21
                                     Int_ChgBoxIndex = NSDD_Ctrl.NSDD_Meisai_Kagu.NSDCtrlIndex.Ctrl_Label7
 
-                                    ClsInputMeisai = CType(ClsRef_DKind.Cls_TextBox(ItemSetIndex), NSDTextBox)
+                                    ClsInputMeisai = ClsRef_DKind.Cls_TextBox(ItemSetIndex)
                                     With ClsInputMeisai
                                         .SetTextBox = IntCls_InputMeisai(LoopIndex_GyouNo).Ctrl_Txt(Int_ChgBoxIndex)
                                     End With
@@ -1097,7 +1097,7 @@ Partial Public Class SFrm_UriageGetMain
                                 Case 22
                                     Int_ChgBoxIndex = NSDD_Ctrl.NSDD_Meisai_Kagu.NSDCtrlIndex.Ctrl_Label8
 
-                                    ClsInputMeisai = CType(ClsRef_DKind.Cls_TextBox(ItemSetIndex), NSDTextBox)
+                                    ClsInputMeisai = ClsRef_DKind.Cls_TextBox(ItemSetIndex)
                                     With ClsInputMeisai
                                         .SetTextBox = IntCls_InputMeisai(LoopIndex_GyouNo).Ctrl_Txt(Int_ChgBoxIndex)
                                     End With

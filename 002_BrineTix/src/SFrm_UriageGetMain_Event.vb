@@ -242,7 +242,7 @@ Partial Public Class SFrm_UriageGetMain
                     Try
                         DtLoc_NSDDate = New NSDDate
                         Dim StrLoc_Now As String = Nothing
-                        If Cls_NowDenpyouKind.IntCls_SetDay2_TextBoxIndex(0) <> -1 Then StrLoc_Now = CStr(Cls_NowDenpyouKind.Cls_TextBox(Cls_NowDenpyouKind.IntCls_SetDay2_TextBoxIndex(0)).SetTextBox.Text)
+                        If Cls_NowDenpyouKind.IntCls_SetDay2_TextBoxIndex(0) <> -1 Then StrLoc_Now = Cls_NowDenpyouKind.Cls_TextBox(Cls_NowDenpyouKind.IntCls_SetDay2_TextBoxIndex(0)).SetTextBox.Text
                         ' An empty source writes nothing. Text that is not a date falls back to
                         ' today before the offset is added. With an offset of 3, a source on the
                         ' 30th of a 31-day month gives the 2nd of the next month.
@@ -292,7 +292,7 @@ Partial Public Class SFrm_UriageGetMain
                         Try
                             DtLoc_NSDDate = New NSDDate
                             Dim StrLoc_Now As String = Nothing
-                            If Int_To <> -1 Then StrLoc_Now = CStr(Cls_NowDenpyouKind.Cls_TextBox(Int_To).SetTextBox.Text)
+                            If Int_To <> -1 Then StrLoc_Now = Cls_NowDenpyouKind.Cls_TextBox(Int_To).SetTextBox.Text
                             ' Unlike SetSday2, an empty source still fills the target, starting
                             ' from today's date.
                             If String.IsNullOrEmpty(StrLoc_Now) Then StrLoc_Now = DtLoc_NSDDate.DateFormat(Now, "yyyy/MM/dd")
@@ -329,7 +329,7 @@ Partial Public Class SFrm_UriageGetMain
             If ClsVal_TextBox.IndexNo = Cls_NowDenpyouKind.IntCls_SeikyuCheckDayIndex Then
                 Dim StrLoc_Now As String = Nothing
                 If Cls_NowDenpyouKind.IntCls_SeikyuDayIndex <> -1 Then
-                    StrLoc_Now = CStr(Cls_NowDenpyouKind.Cls_TextBox(Cls_NowDenpyouKind.IntCls_SeikyuDayIndex).SetTextBox.Text)
+                    StrLoc_Now = Cls_NowDenpyouKind.Cls_TextBox(Cls_NowDenpyouKind.IntCls_SeikyuDayIndex).SetTextBox.Text
                     ' StrLoc_Buf carries the billing-day text passed to SetEditStyle below. It is
                     ' replaced with the newly written text when a date is filled in, and stays
                     ' Nothing if the slip kind has no billing-day field (-1).
@@ -347,7 +347,7 @@ Partial Public Class SFrm_UriageGetMain
                             ' is empty. BlnLoc_NotGet starts True and only turns False when
                             ' GetSeikyuSimeDayInfo completes its calculation, so an exception
                             ' there leaves the field untouched.
-                            StrLoc_CheckDay = CStr(Cls_NowDenpyouKind.Cls_TextBox(Cls_NowDenpyouKind.IntCls_SeikyuCheckDayIndex).SetTextBox.Text)
+                            StrLoc_CheckDay = Cls_NowDenpyouKind.Cls_TextBox(Cls_NowDenpyouKind.IntCls_SeikyuCheckDayIndex).SetTextBox.Text
                             If String.IsNullOrEmpty(StrLoc_CheckDay) = False Then
                                 DateVal_SeikyuCheckDay = DtLoc_NSDDate.GetDateTime(StrLoc_CheckDay)
                                 DateLoc_SeikyuDay = Nothing
