@@ -147,7 +147,7 @@ Public Class Dialog_SettingReadDataConditions
             End With
 
             ' Reused as the loop counter in the item, setting-style and reselection loops below.
-            Dim Int_Net As Integer = 0 'LOOP
+            Dim Int_Loop As Integer = 0 'LOOP
 
             '項目情報読み込み　展開する時は、ブレークポイントに設定しながら検索
             With Cmb_ChangeItem
@@ -159,43 +159,43 @@ Public Class Dialog_SettingReadDataConditions
                 If Cls_DenpyouData_ItemInfo IsNot Nothing Then
 
                     '項目 検索
-                    For Int_Net = 0 To Cls_DenpyouData_ItemInfo.Length - 1
+                    For Int_Loop = 0 To Cls_DenpyouData_ItemInfo.Length - 1
 
                         '非表示なら次と比較
-                        Select Case Cls_DenpyouData_ItemInfo(Int_Net).DispStyle()
+                        Select Case Cls_DenpyouData_ItemInfo(Int_Loop).DispStyle()
                             ' Fully hidden items are left out of the list, but their array
                             ' positions still count toward Index.
                             Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DISP_STYLE.Style_NotDispPerfect
                                 Continue For
                             Case Else
-                                .Items.Add(New CYRIBEX_PG_CMB_CHANGE_INFO(Cls_DenpyouData_ItemInfo(Int_Net).Name(), Int_Net, Cls_DenpyouData_ItemInfo(Int_Net)))
+                                .Items.Add(New CYRIBEX_PG_CMB_CHANGE_INFO(Cls_DenpyouData_ItemInfo(Int_Loop).Name(), Int_Loop, Cls_DenpyouData_ItemInfo(Int_Loop)))
 
                         End Select
 
-                    Next Int_Net
+                    Next Int_Loop
                 End If
             End With
 
             '************************
             'データ処理　データ設定
             '***********************
-            Dim Int_Net2 As Integer = 0 'LOOP
-            Dim Int_Net3 As Integer = 0 'LOOP
+            Dim Int_AddIndex As Integer = 0
+            Dim Int_SelectIndex As Integer = 0
 
             With Cmb_DataSetting
                 '初期化
                 .Items.Clear()
 
-                ' Int_Net3 stays 0 unless a stored style matches. A new rule, or an unmatched
+                ' Int_SelectIndex stays 0 unless a stored style matches. A new rule, or an unmatched
                 ' style, therefore selects the first entry, set data as is.
-                Int_Net2 = 0
-                Int_Net3 = 0
-                For Int_Net = 0 To 4
+                Int_AddIndex = 0
+                Int_SelectIndex = 0
+                For Int_Loop = 0 To 4
 
                     Dim Str_DataSetting As String = Nothing
                     Dim DDI_DataSettingStyle As NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_DATA_SETTING_STYLE
 
-                    Select Case Int_Net
+                    Select Case Int_Loop
 
                         Case 0
                             Str_DataSetting = "そのままのデータをセット"
@@ -220,18 +220,18 @@ Public Class Dialog_SettingReadDataConditions
                             Exit For
                     End Select
 
-                    Int_Net2 = .Items.Add(New NSDClass.NSD_CommonItemDataInfo(Str_DataSetting, DDI_DataSettingStyle))
+                    Int_AddIndex = .Items.Add(New NSDClass.NSD_CommonItemDataInfo(Str_DataSetting, DDI_DataSettingStyle))
                     If Me.Cls_Item_Conditions IsNot Nothing Then
                         With Me.Cls_Item_Conditions
                             ' If several entries shared a style, the last match would win.
                             If .IntCls_SettingStyle = DDI_DataSettingStyle Then
-                                Int_Net3 = Int_Net2
+                                Int_SelectIndex = Int_AddIndex
                             End If
                         End With
                     End If
 
-                Next Int_Net
-                .SelectedIndex = Int_Net3
+                Next Int_Loop
+                .SelectedIndex = Int_SelectIndex
             End With
 
 
@@ -257,19 +257,19 @@ Public Class Dialog_SettingReadDataConditions
                     End Select
 
                     With Cmb_ChangeItem
-                        For Int_Net = 0 To .Items.Count - 1
+                        For Int_Loop = 0 To .Items.Count - 1
                             ' Matches on the stored array index. If that item is now hidden,
                             ' nothing is selected, and the user must pick again before OK.
-                            If CType(.Items(Int_Net), CYRIBEX_PG_CMB_CHANGE_INFO).Index = Cls_Item_Conditions.Int_Change_No Then
-                                .SelectedIndex = Int_Net
+                            If CType(.Items(Int_Loop), CYRIBEX_PG_CMB_CHANGE_INFO).Index = Cls_Item_Conditions.Int_Change_No Then
+                                .SelectedIndex = Int_Loop
                                 Exit For
                             End If
-                        Next Int_Net
+                        Next Int_Loop
 
                     End With
 
                     Txt_ChangeValue.Text = .Str_ChangeValue
-                    Cmb_DataSetting.SelectedIndex = Int_Net3
+                    Cmb_DataSetting.SelectedIndex = Int_SelectIndex
                 End With
 
             End If
@@ -290,9 +290,9 @@ Public Class Dialog_SettingReadDataConditions
 
             '項目情報
             If Cls_DenpyouData_ItemInfo IsNot Nothing Then
-                For Int_Net As Integer = 0 To Cls_DenpyouData_ItemInfo.Length - 1
-                    Cls_DenpyouData_ItemInfo(Int_Net) = Nothing
-                Next Int_Net
+                For Int_Loop As Integer = 0 To Cls_DenpyouData_ItemInfo.Length - 1
+                    Cls_DenpyouData_ItemInfo(Int_Loop) = Nothing
+                Next Int_Loop
                 Cls_DenpyouData_ItemInfo = Nothing
             End If
 

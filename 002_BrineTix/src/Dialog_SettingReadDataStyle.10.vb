@@ -181,38 +181,38 @@ Partial Public Class Dialog_SettingReadDataStyle
                 cCsv.Path = FilePath
                 cCsv.CsvFileOpen("")
                 'エディター選択中の取込単位(ヘッダー/ヘッダーフッター合同,ヘッダー,明細,フッター)毎に内容は異なる
-                Dim GetStUpType As CYRIBEX_PG_EditGridInfo = Nothing
-                Call GetEditGridInfo(GetStUpType)
+                Dim Cls_EGInfo As CYRIBEX_PG_EditGridInfo = Nothing
+                Call GetEditGridInfo(Cls_EGInfo)
 
                 ' One title row is written per grid in the edit info.
-                Dim Getint_StUpType As Integer = GetStUpType.Int_SetIndex.Length
+                Dim Int_GridCount As Integer = Cls_EGInfo.Int_SetIndex.Length
 
 
-                Dim selectedColumnIndex As Integer = 0
+                Dim Int_MaxColumnCount As Integer = 0
                 ' The array width is the widest grid's column count, so all sections share one row
                 ' width. With a 3-column header and a 5-column detail, every row is 5 wide and the
                 ' header's last 2 fields stay Nothing.
-                For Lp As Integer = 0 To (GetStUpType.Int_SetIndex.Length - 1)
-                    If selectedColumnIndex < GetStUpType.Cls_DGV(Lp).Columns.Count Then
-                        selectedColumnIndex = GetStUpType.Cls_DGV(Lp).Columns.Count
+                For Lp As Integer = 0 To (Cls_EGInfo.Int_SetIndex.Length - 1)
+                    If Int_MaxColumnCount < Cls_EGInfo.Cls_DGV(Lp).Columns.Count Then
+                        Int_MaxColumnCount = Cls_EGInfo.Cls_DGV(Lp).Columns.Count
                     End If
                 Next
                 Dim DisplayIndex As Integer = 0
-                Dim Aid As Integer = 0
+                Dim Int_DummyNo As Integer = 0
 
                 Dim Sample(,) As String = Nothing              'タイトル初期化
-                Sample = New String(Getint_StUpType - 1, selectedColumnIndex - 1) {}
-                For Lp As Integer = 0 To (GetStUpType.Int_SetIndex.Length - 1)
-                    Aid = 0
-                    For lp2 As Integer = 0 To (GetStUpType.Cls_DGV(Lp).Columns.Count - 1)
+                Sample = New String(Int_GridCount - 1, Int_MaxColumnCount - 1) {}
+                For Lp As Integer = 0 To (Cls_EGInfo.Int_SetIndex.Length - 1)
+                    Int_DummyNo = 0
+                    For lp2 As Integer = 0 To (Cls_EGInfo.Cls_DGV(Lp).Columns.Count - 1)
                         ' Titles are placed by DisplayIndex so they line up with the data rows,
                         ' which Get_OneLineSampleData also places by DisplayIndex.
-                        DisplayIndex = GetStUpType.Cls_DGV(Lp).Columns(lp2).DisplayIndex
-                        If GetStUpType.Cls_DGV(Lp).Columns(lp2).HeaderText = "ダミー" Then
-                            Aid += 1
-                            Sample(Lp, DisplayIndex) = GetStUpType.Cls_DGV(Lp).Columns(lp2).HeaderText & Aid.ToString
+                        DisplayIndex = Cls_EGInfo.Cls_DGV(Lp).Columns(lp2).DisplayIndex
+                        If Cls_EGInfo.Cls_DGV(Lp).Columns(lp2).HeaderText = "ダミー" Then
+                            Int_DummyNo += 1
+                            Sample(Lp, DisplayIndex) = Cls_EGInfo.Cls_DGV(Lp).Columns(lp2).HeaderText & Int_DummyNo.ToString
                         Else
-                            Sample(Lp, DisplayIndex) = GetStUpType.Cls_DGV(Lp).Columns(lp2).HeaderText
+                            Sample(Lp, DisplayIndex) = Cls_EGInfo.Cls_DGV(Lp).Columns(lp2).HeaderText
                         End If
                     Next
                 Next
@@ -225,21 +225,21 @@ Partial Public Class Dialog_SettingReadDataStyle
                 Dim strBuffer() As String = Nothing       'データ初期化
                 ' In the single-grid case the buffer width equals that grid's column count. Every
                 ' field is therefore overwritten on each row, and the buffer is not reallocated.
-                ReDim strBuffer(selectedColumnIndex - 1)
+                ReDim strBuffer(Int_MaxColumnCount - 1)
                 Dim OutDay As Date = Now
                 Using mDate As New NSDDate()
-                    Dim ItemCnt As Integer = GetStUpType.Int_SetIndex.Length
+                    Dim ItemCnt As Integer = Cls_EGInfo.Int_SetIndex.Length
                     Select Case ItemCnt
                         Case 1
                             'ヘッダー/明細/フッター単位の場合
-                            With GetStUpType.Cls_DGV(0)
+                            With Cls_EGInfo.Cls_DGV(0)
                                 For Lp As Integer = 0 To (.RowCount - 1)
                                     ' At most CstInt_MaxRowCount rows, indexes 0 to 9, are
                                     ' written.
                                     If Lp = CstInt_MaxRowCount Then ' 一定数以上書き込むのは無駄
                                         Exit For
                                     End If
-                                    Call Get_OneLineSampleData(GetStUpType.Cls_DGV(0), Lp, strBuffer)
+                                    Call Get_OneLineSampleData(Cls_EGInfo.Cls_DGV(0), Lp, strBuffer)
                                     Call cCsv.WriteData(Nothing, strBuffer, Nothing, 0)
                                 Next
                             End With
@@ -247,18 +247,18 @@ Partial Public Class Dialog_SettingReadDataStyle
                             '一定数以上書き込むのは無駄
                             For Lp2 As Integer = 0 To 4
                                 '1行分作成処理
-                                strBuffer = New String(selectedColumnIndex - 1) {}
+                                strBuffer = New String(Int_MaxColumnCount - 1) {}
 
                                 Dim lp3 As Integer = 0
                                 ' The second-grid loop reads rows 0 to 4, so each grid needs at
                                 ' least five rows. When a row is missing, the out-of-range access
                                 ' is caught inside Get_OneLineSampleData and the buffer is written
                                 ' as freshly allocated.
-                                Call Get_OneLineSampleData(GetStUpType.Cls_DGV(lp3), Lp2, strBuffer)
+                                Call Get_OneLineSampleData(Cls_EGInfo.Cls_DGV(lp3), Lp2, strBuffer)
                                 Call cCsv.WriteData(Nothing, strBuffer, Nothing, 0)
 
                                 '1行分作成処理
-                                strBuffer = New String(selectedColumnIndex - 1) {}
+                                strBuffer = New String(Int_MaxColumnCount - 1) {}
 
                                 lp3 = 1
                                 ' Each of the five sample slips writes one row from the first
@@ -267,15 +267,15 @@ Partial Public Class Dialog_SettingReadDataStyle
                                 ' is first-grid row 2, second-grid rows 0 to 2 and third-grid row
                                 ' 2, so the slips carry 1 to 5 second-grid rows, 15 in total.
                                 For lp2_2 As Integer = 0 To Lp2
-                                    Call Get_OneLineSampleData(GetStUpType.Cls_DGV(lp3), lp2_2, strBuffer)
+                                    Call Get_OneLineSampleData(Cls_EGInfo.Cls_DGV(lp3), lp2_2, strBuffer)
                                     Call cCsv.WriteData(Nothing, strBuffer, Nothing, 0)
                                 Next
-                                If GetStUpType.Int_SetIndex.Length = 3 Then
+                                If Cls_EGInfo.Int_SetIndex.Length = 3 Then
                                     '1行分作成処理
-                                    strBuffer = New String(selectedColumnIndex - 1) {}
+                                    strBuffer = New String(Int_MaxColumnCount - 1) {}
 
                                     lp3 = 2
-                                    Call Get_OneLineSampleData(GetStUpType.Cls_DGV(lp3), Lp2, strBuffer)
+                                    Call Get_OneLineSampleData(Cls_EGInfo.Cls_DGV(lp3), Lp2, strBuffer)
                                     Call cCsv.WriteData(Nothing, strBuffer, Nothing, 0)
                                 End If
                             Next

@@ -235,24 +235,24 @@ ExitGoto:
                 ReDim ClsArray_SelectedInfos(NSD_DenpyoDataInfo.NSDReadData_Type.Type_Fotter)
                 ' ArrayIntCls_DataCurrentIndex holds, for each group, the index of its first data
                 ' check item, or -1 when the group is Nothing or has none.
-                For igame As NSD_DenpyoDataInfo.NSDReadData_Type = NSD_DenpyoDataInfo.NSDReadData_Type.Type_HeaderMeisaiEqual To NSD_DenpyoDataInfo.NSDReadData_Type.Type_Fotter Step 1
-                    Select Case igame
+                For iReadDataType As NSD_DenpyoDataInfo.NSDReadData_Type = NSD_DenpyoDataInfo.NSDReadData_Type.Type_HeaderMeisaiEqual To NSD_DenpyoDataInfo.NSDReadData_Type.Type_Fotter Step 1
+                    Select Case iReadDataType
                         Case NSD_DenpyoDataInfo.NSDReadData_Type.Type_HeaderFooter
-                            ClsArray_SelectedInfos(igame) = Cls_DenpyouData_SelectedHeaderFooterItemInfo
+                            ClsArray_SelectedInfos(iReadDataType) = Cls_DenpyouData_SelectedHeaderFooterItemInfo
                         Case NSD_DenpyoDataInfo.NSDReadData_Type.Type_Header
-                            ClsArray_SelectedInfos(igame) = Cls_DenpyouData_SelectedHeaderItemInfo
+                            ClsArray_SelectedInfos(iReadDataType) = Cls_DenpyouData_SelectedHeaderItemInfo
                         Case NSD_DenpyoDataInfo.NSDReadData_Type.Type_Meisai
-                            ClsArray_SelectedInfos(igame) = Cls_DenpyouData_SelectedMeisaiItemInfo
+                            ClsArray_SelectedInfos(iReadDataType) = Cls_DenpyouData_SelectedMeisaiItemInfo
                         Case NSD_DenpyoDataInfo.NSDReadData_Type.Type_Fotter
-                            ClsArray_SelectedInfos(igame) = Cls_DenpyouData_SelectedFooterItemInfo
+                            ClsArray_SelectedInfos(iReadDataType) = Cls_DenpyouData_SelectedFooterItemInfo
                     End Select
-                    If ClsArray_SelectedInfos(igame) IsNot Nothing Then
+                    If ClsArray_SelectedInfos(iReadDataType) IsNot Nothing Then
                         '探す'
-                        ArrayIntCls_DataCurrentIndex(igame) = GetDatCheckIndex(ClsArray_SelectedInfos(igame))
+                        ArrayIntCls_DataCurrentIndex(iReadDataType) = GetDatCheckIndex(ClsArray_SelectedInfos(iReadDataType))
                     Else
-                        ArrayIntCls_DataCurrentIndex(igame) = -1
+                        ArrayIntCls_DataCurrentIndex(iReadDataType) = -1
                     End If
-                Next igame
+                Next iReadDataType
                 ' Each group that still has an index compares its data check item with the one in
                 ' every other group. On the first match, ChangeDataCheckItem runs on this group's
                 ' item. Every visited group is then set to -1, so the second pass finds none left

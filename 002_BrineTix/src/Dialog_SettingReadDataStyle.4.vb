@@ -59,10 +59,10 @@ Partial Public Class Dialog_SettingReadDataStyle
                                 ' The bound is the upper index, so the array holds
                                 ' intLoopCnt_RowCol + 1 items, one per kept column.
                                 Dim New_ItemInfoArray(intLoopCnt_RowCol) As NSD_DDI_DCI_Item
-                                Dim Blnf_Ran As Boolean = False
+                                Dim Bln_ItemFound As Boolean = False
 
                                 For intLoopCnt_CellCol = 0 To intLoopCnt_RowCol
-                                    Blnf_Ran = False
+                                    Bln_ItemFound = False
 
                                     Dim strVal_ColName As String = .Rows(0).Cells(intLoopCnt_CellCol).Value
 
@@ -72,14 +72,14 @@ Partial Public Class Dialog_SettingReadDataStyle
                                         ' it always takes Cls_DataCheckItem with DataCheck set.
                                         New_ItemInfoArray(intLoopCnt_CellCol) = Cls_DataCheckItem
                                         New_ItemInfoArray(intLoopCnt_CellCol).DataCheck = True
-                                        Blnf_Ran = True
+                                        Bln_ItemFound = True
                                     Else
                                         ' Matching is by Name only and stops at the first hit, so
                                         ' with duplicate names in the list the earlier item wins.
                                         For intLoopCnt_Item As Integer = 0 To Cls_EGInfo.Cls_DItemList(intLoopCnt_EG).Length - 1
                                             If Cls_EGInfo.Cls_DItemList(intLoopCnt_EG)(intLoopCnt_Item).Name = .Rows(0).Cells(intLoopCnt_CellCol).Value Then
                                                 New_ItemInfoArray(intLoopCnt_CellCol) = Cls_EGInfo.Cls_DItemList(intLoopCnt_EG)(intLoopCnt_Item)
-                                                Blnf_Ran = True
+                                                Bln_ItemFound = True
                                                 Exit For
                                             End If
                                         Next
@@ -87,7 +87,7 @@ Partial Public Class Dialog_SettingReadDataStyle
 
                                     ' Empty or unknown names still get a dummy item, so element n
                                     ' always stays aligned with column n.
-                                    If Blnf_Ran = False Then
+                                    If Bln_ItemFound = False Then
                                         New_ItemInfoArray(intLoopCnt_CellCol) = New NSD_DDI_DCI_Item
                                         With New_ItemInfoArray(intLoopCnt_CellCol)
                                             .Name = "ダミー"

@@ -324,7 +324,7 @@ Partial Public Class SFrm_UriageGetMain
                                 NUD_ReadData.Value = Index + 1
 
                                 '商品がない場合
-                                Dim BufCustomerErr As Boolean = False
+                                Dim BufGoodsErr As Boolean = False
 
                                 '伝票の日付 の格納用
                                 Dim BufDenpyouDate As Boolean = False
@@ -423,7 +423,7 @@ Partial Public Class SFrm_UriageGetMain
                                             'ロック中の場合
                                             InterVal07 += 1
                                         Case Else
-                                            Dim CheckSeikyu As Boolean = False
+                                            Dim BufGoodsErrCounted As Boolean = False
                                             '商品マスタ
                                             For Index01 As Integer = 0 To GoodsCount - 1
 
@@ -442,10 +442,10 @@ Partial Public Class SFrm_UriageGetMain
                                                         ' InterVal05 counts slips once, while
                                                         ' IntCnt_NotResistData counts rows; a slip with 3
                                                         ' unmatched rows adds 1 and 3.
-                                                        If CheckSeikyu = False Then
+                                                        If BufGoodsErrCounted = False Then
                                                             '商品がない場合
                                                             InterVal05 += 1
-                                                            CheckSeikyu = True
+                                                            BufGoodsErrCounted = True
                                                         End If
 
                                                         IntCnt_NotResistData += 1
@@ -453,12 +453,12 @@ Partial Public Class SFrm_UriageGetMain
                                                         ' The loop does not stop at the first miss, so every
                                                         ' row gets a matching attempt before the slip is
                                                         ' skipped.
-                                                        BufCustomerErr = True
+                                                        BufGoodsErr = True
                                                     End If
                                                 End If
                                             Next
 
-                                            If BufCustomerErr = True Then
+                                            If BufGoodsErr = True Then
                                                 '商品がない場合
                                                 Continue For
                                             End If

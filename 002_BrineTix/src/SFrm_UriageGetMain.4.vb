@@ -704,12 +704,12 @@ Partial Public Class SFrm_UriageGetMain
     Private Sub RestTextStdFont(ByRef ClsRef_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo)
         Try
             With ClsRef_DKind
-                Dim intcntttx As Integer
+                Dim IntLoop As Integer
                 ' Nothing entries are skipped. If Cls_TextBox itself is Nothing, the exception is
                 ' caught and no font of that kind is reset.
-                For intcntttx = 0 To .Cls_TextBox.Length - 1
-                    If Not .Cls_TextBox(intcntttx) Is Nothing Then
-                        Call .Cls_TextBox(intcntttx).ResetStdFont()
+                For IntLoop = 0 To .Cls_TextBox.Length - 1
+                    If Not .Cls_TextBox(IntLoop) Is Nothing Then
+                        Call .Cls_TextBox(IntLoop).ResetStdFont()
                     End If
                 Next
             End With

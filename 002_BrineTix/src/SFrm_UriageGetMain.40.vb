@@ -35,7 +35,7 @@ Partial Public Class SFrm_UriageGetMain
         Dim StrWork_MacroString() As String
         Dim ClsWork_DenpyouControlInfo As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo
         Dim ClsWork_NowDayPcInfo As ClsSystemMain.NSDPgSystemInfo_DenpyouStyle
-        Dim ClsWork_DenpyouHeaderKing As NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND
+        Dim ClsWork_DenpyouHeaderKind As NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND
         Dim IntWork_DayStyleNo As Integer
         Dim StrWork_Day As String
         Dim ClsWork_Valulable As NSDClass.NSDMacro.NSDVariableInfo
@@ -366,34 +366,34 @@ Label_SignCheckEnd:
 
                         ' Slip kinds not listed below stay D_Unknown, and that value is still used
                         ' as the index into Cls_DayPcDateInfo.
-                        ClsWork_DenpyouHeaderKing = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Unknown
+                        ClsWork_DenpyouHeaderKind = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Unknown
 
                         Select Case .Int_Kind
                             Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Hyakaten_01
-                                ClsWork_DenpyouHeaderKing = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Hyakaten01
+                                ClsWork_DenpyouHeaderKind = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Hyakaten01
                             Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Hyakaten_02
-                                ClsWork_DenpyouHeaderKing = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Hyakaten02
+                                ClsWork_DenpyouHeaderKind = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Hyakaten02
                             Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Kagu
-                                ClsWork_DenpyouHeaderKing = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Kagu
+                                ClsWork_DenpyouHeaderKind = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Kagu
                             Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Kashi
-                                ClsWork_DenpyouHeaderKing = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Kashi
+                                ClsWork_DenpyouHeaderKind = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Kashi
                             Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Gyousai
-                                ClsWork_DenpyouHeaderKing = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Gyousai
+                                ClsWork_DenpyouHeaderKind = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Gyousai
                             Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Type_C
-                                ClsWork_DenpyouHeaderKing = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Type_C
+                                ClsWork_DenpyouHeaderKind = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Type_C
                             Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Type_E
-                                ClsWork_DenpyouHeaderKing = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Type_E
+                                ClsWork_DenpyouHeaderKind = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Type_E
                             Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Sports
-                                ClsWork_DenpyouHeaderKing = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Sports
+                                ClsWork_DenpyouHeaderKind = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Sports
                             Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Turnaround
-                                ClsWork_DenpyouHeaderKing = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Turnaround
+                                ClsWork_DenpyouHeaderKind = NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Turnaround
                         End Select
 
                         ClsWork_NowDayPcInfo = New ClsSystemMain.NSDPgSystemInfo_DenpyouStyle
 
                         ' The slip date comes from the text box whose index is configured for this
                         ' header kind. Its text is passed to the macro unchanged.
-                        IntWork_DayStyleNo = ClsPub_PgInfo.Cls_SystemInfo.Cls_DayPcDateInfo(ClsWork_DenpyouHeaderKing).IntCls_SetDay_TextBoxIndex
+                        IntWork_DayStyleNo = ClsPub_PgInfo.Cls_SystemInfo.Cls_DayPcDateInfo(ClsWork_DenpyouHeaderKind).IntCls_SetDay_TextBoxIndex
                         StrWork_Day = .Cls_TextBox(IntWork_DayStyleNo).SetTextBox.Text
 
                         BlnWork_Find = False

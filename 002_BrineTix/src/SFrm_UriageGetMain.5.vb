@@ -61,7 +61,7 @@ Partial Public Class SFrm_UriageGetMain
             ' Taken from the form's detail control array, not from MaxMeisaiCount.
             ClsRef_DKind.Int_MaxMeisaiCount = MeisaiCtrl.Length
 
-            Dim JCstmInfo As NSDSystemTable.NSDMyCompany_Info.NSDMyInfo_MyName
+            Dim ClsLoc_DenpyouName As NSDSystemTable.NSDMyCompany_Info.NSDMyInfo_MyName
 
             Dim HeaderDayPCStyle As NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND = ClsRef_DKind.Get_DenpyouHeaderKind
             ' With an unknown header kind, M_PgDayPc stays the fresh instance created above, and
@@ -81,11 +81,11 @@ Partial Public Class SFrm_UriageGetMain
             ' Only entries with the Hyakaten01 header style are listed. Each item keeps lc, its
             ' position in the full list, not its position in the combo box.
             For lc As Integer = 0 To Cls_LargeDenpyouKind(Large).Count - 1
-                JCstmInfo = Cls_LargeDenpyouKind(Large).Item(lc)
-                If JCstmInfo.UriageDenpyouHeaderStyle = NSD_DenpyoDataInfo.NSD_URIAGE_DENPYOU_HEADER_KIND.D_Hyakaten01 Then
-                    HeaderCtrl.Ctrl_Cmb(NSDD_Head_Hyakaten01.NSDCtrlIndex.C_00_DenpyouStyle).Items.Add(New NSD_PG_CtrlInfo.NSD_PG_Denpyou_StyleInfo(JCstmInfo.DenpyouName, lc))
+                ClsLoc_DenpyouName = Cls_LargeDenpyouKind(Large).Item(lc)
+                If ClsLoc_DenpyouName.UriageDenpyouHeaderStyle = NSD_DenpyoDataInfo.NSD_URIAGE_DENPYOU_HEADER_KIND.D_Hyakaten01 Then
+                    HeaderCtrl.Ctrl_Cmb(NSDD_Head_Hyakaten01.NSDCtrlIndex.C_00_DenpyouStyle).Items.Add(New NSD_PG_CtrlInfo.NSD_PG_Denpyou_StyleInfo(ClsLoc_DenpyouName.DenpyouName, lc))
                 End If
-                JCstmInfo = Nothing
+                ClsLoc_DenpyouName = Nothing
             Next
             ' At least one entry must match, because selecting index 0 of an empty list throws.
             YosoComboB.SelectedIndex = 0
@@ -141,7 +141,7 @@ Partial Public Class SFrm_UriageGetMain
             Dim StdIndex As Integer = 0
             Dim ItemIndex As Integer
             Dim IsMainHeaderCtrl As Boolean
-            Dim ItikiSei As Boolean
+            Dim BlnButtonImageSkip As Boolean
 
             ' HeaderFieldCount + 1 entries, because the loop below runs to HeaderFieldCount
             ' inclusive.
@@ -157,7 +157,7 @@ Partial Public Class SFrm_UriageGetMain
             Init_Calc_HeaderInfo(ClsRef_DKind, 0)
 
 
-            Dim Blank() As Keys
+            Dim SelectKeys() As Keys
             Dim ControlKeyDown As Boolean
             Dim ControlInputStyle As NSDTextBox.NSD_TEXT_INPUT_STYLE
             Dim MoneyChangeFormat As String
@@ -189,7 +189,7 @@ Partial Public Class SFrm_UriageGetMain
                     Dim TextCtrlIndex As Integer = HeaderItemIndex.Items(TableFieldC)
                     ItemIndex = 0
                     ControlInputStyle = NSDTextBox.NSD_TEXT_INPUT_STYLE.INPUT_NORMAL
-                    ItikiSei = False
+                    BlnButtonImageSkip = False
                     ClsRef_DKind.Cls_TextBox(TextCtrlIndex) = New NSDTextBox
                     Call InitControl_OneTextBox(ClsRef_DKind, TextCtrlIndex, TableFieldC, MaxMeisaiCount, NSDSystemTable.TableNo.Tbl_UriageDenpyou)
                     Dim PgCtrl As New NSD_PG_CtrlInfo.NSD_PG_TableInfo
@@ -205,7 +205,7 @@ Partial Public Class SFrm_UriageGetMain
                     'ヘッダ
                     TableFooterD = NSDD_Ctrl.NSDD_Footer_Hyakaten01.NSDCtrlIndex.C_Non
                     TableItemComboIndex = -1
-                    Blank = Nothing
+                    SelectKeys = Nothing
                     ControlKeyDown = False
                     MoneyChangeFormat = Nothing
                     BlnKeisan = False
@@ -265,7 +265,7 @@ Partial Public Class SFrm_UriageGetMain
                             TableItemComboIndex = TableItemI
                             ' Digit keys 0 to 8, nine keys, passed as SelectKeyCodes for the slip
                             ' style combo box.
-                            Blank = New Keys() {Keys.D0, Keys.D1, Keys.D2, Keys.D3, Keys.D4, Keys.D5, Keys.D6, Keys.D7,
+                            SelectKeys = New Keys() {Keys.D0, Keys.D1, Keys.D2, Keys.D3, Keys.D4, Keys.D5, Keys.D6, Keys.D7,
                                 Keys.D8}
 
                             Call SetFKey(ClsRef_DKind.Cls_TextBox(TextCtrlIndex), Cls_FKey.Int_Key_HELPList)
@@ -445,7 +445,7 @@ Partial Public Class SFrm_UriageGetMain
                         If TableItemComboIndex <> -1 Then
                             YosoTxt.SetComboBox = HeaderCtrl.Ctrl_Cmb(TableItemComboIndex)
 
-                            YosoTxt.SelectKeyCodes = Blank
+                            YosoTxt.SelectKeyCodes = SelectKeys
                         End If
 
                         YosoTxt.SetLabel = HeaderCtrl.Ctrl_Label(TableItemI)
@@ -476,7 +476,7 @@ Partial Public Class SFrm_UriageGetMain
                         If TableItemComboIndex <> -1 Then
                             YosoTxt.SetComboBox = FooterCtrl.Ctrl_Cmb(TableItemComboIndex)
 
-                            YosoTxt.SelectKeyCodes = Blank
+                            YosoTxt.SelectKeyCodes = SelectKeys
                         End If
 
                         YosoTxt.SetLabel = FooterCtrl.Ctrl_Label(TableFooterD)
@@ -503,7 +503,7 @@ Partial Public Class SFrm_UriageGetMain
                         ClsRef_DKind.Cls_TextBox(TextCtrlIndex).AddLabelCtrl(YosoCtrlCategoryArray2, False)
                     End If
 
-                    Call InitControl_OneTextBoxItem(ClsRef_DKind, TextCtrlIndex, TableFieldC, HeaderWriteInfo, ItikiSei)
+                    Call InitControl_OneTextBoxItem(ClsRef_DKind, TextCtrlIndex, TableFieldC, HeaderWriteInfo, BlnButtonImageSkip)
                     ClsRef_DKind.Cls_TextBoxList.Add(ClsRef_DKind.Cls_TextBox(TextCtrlIndex))
                     Call InitControl_TextBox_SetStdInfo(ClsRef_DKind.Cls_TextBox(TextCtrlIndex))
                     Call InitControl_SetCommonTextBoxInfo(ClsRef_DKind, IsMainHeaderCtrl, TextCtrlIndex)
@@ -584,7 +584,7 @@ Partial Public Class SFrm_UriageGetMain
                     TextIndex3 = TextIndex3 + (MainHeaderFieldCount + HeaderMeisaiFieldCount * RowC)
                     ItemIndex = 0
                     ControlInputStyle = NSDTextBox.NSD_TEXT_INPUT_STYLE.INPUT_NORMAL
-                    ItikiSei = False
+                    BlnButtonImageSkip = False
                     ClsRef_DKind.Cls_TextBox(TextIndex3) = New NSDTextBox
                     Call InitControl_OneTextBox(ClsRef_DKind, TextIndex3, TableFieldC2, MaxMeisaiCount, NSDSystemTable.TableNo.Tbl_UriageMeisai)
 
@@ -824,7 +824,7 @@ Partial Public Class SFrm_UriageGetMain
                         ClsRef_DKind.Cls_TextBox(TextIndex3).AddLabelCtrl(YosoCtrlCategoryArray2, False)
                     End If
 
-                    Call InitControl_OneTextBoxItem(ClsRef_DKind, TextIndex3, TableFieldC2, MeisaiWriteInfo, ItikiSei)
+                    Call InitControl_OneTextBoxItem(ClsRef_DKind, TextIndex3, TableFieldC2, MeisaiWriteInfo, BlnButtonImageSkip)
                     ClsRef_DKind.Cls_TextBoxList.Add(ClsRef_DKind.Cls_TextBox(TextIndex3))
                     Call InitControl_TextBox_SetStdInfo(ClsRef_DKind.Cls_TextBox(TextIndex3))
                     '定修数の設定

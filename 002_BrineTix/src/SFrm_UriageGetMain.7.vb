@@ -24,10 +24,10 @@ Partial Public Class SFrm_UriageGetMain
         ' This is passed unchanged to DenpyouMeisaiMoveInfo and is not changed in this method.
         Dim InitCalcControlKind As Integer              '事前計算用コントロール初期化区分(0=初期化、1=初期化後)
         Dim MainHeaderTableNo As NSDSystemTable.TableNo 'メインヘッダーのテーブル番号
-        Dim IntCls_NsdDHead As NSDD_Ctrl.NSDD_Head_Kagu             'ヘッダー項目
+        Dim Cls_NsdDHead As NSDD_Ctrl.NSDD_Head_Kagu             'ヘッダー項目
         Dim IntCls_InputMeisai() As NSDD_Ctrl.NSDD_Meisai_Kagu      '明細項目
         Dim IntCls_NsdDFoot As NSDD_Ctrl.NSDD_Footer_Kagu           'フッダ項目
-        Dim IntCls_SystemPcDate As ClsSystemMain.NSDPgSystemInfo_DenpyouStyle   '日付情報
+        Dim Cls_SystemPcDate As ClsSystemMain.NSDPgSystemInfo_DenpyouStyle   '日付情報
         Dim OneMeisaiInfo As SFrm_UriageGetMain.NSD_PG_DenpyouCtrlSettingInfo   'CTRL設定用１明細情報（移動コントロールリスト作成用）
         Dim Int_NowMeisaiCount() As Integer             '明細の現在の行数
         ' The setup runs in three passes that must keep this order. The first pass does the header
@@ -51,7 +51,7 @@ Partial Public Class SFrm_UriageGetMain
                 MainHeaderTableNo = IntCls_MainHeaderTableNo
 
                 'ヘッダー項目
-                IntCls_NsdDHead = NsdD_Head_Kagu1
+                Cls_NsdDHead = NsdD_Head_Kagu1
 
                 '明細項目
                 IntCls_InputMeisai = Cls_InputMeisai_Kagu
@@ -63,14 +63,14 @@ Partial Public Class SFrm_UriageGetMain
                 IntCls_NsdDFoot = NsdD_Footer_Kagu1
 
                 '日付情報
-                IntCls_SystemPcDate = New ClsSystemMain.NSDPgSystemInfo_DenpyouStyle
+                Cls_SystemPcDate = New ClsSystemMain.NSDPgSystemInfo_DenpyouStyle
                 Dim Denpyou_Header_Kind As NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND = CType(.Get_DenpyouHeaderKind(), NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND)
 
                 ' For D_Unknown the newly created date info stays in use. Otherwise the entry for
                 ' this header kind from Cls_DayPcDateInfo replaces it, and the date box indexes
                 ' recorded below are written to that object.
                 If Denpyou_Header_Kind <> NSD_DenpyoDataInfo.NSD_DENPYOU_HEADER_KIND.D_Unknown Then
-                    IntCls_SystemPcDate = Mdl_Common.ClsPub_PgInfo.Cls_SystemInfo.Cls_DayPcDateInfo(Denpyou_Header_Kind)
+                    Cls_SystemPcDate = Mdl_Common.ClsPub_PgInfo.Cls_SystemInfo.Cls_DayPcDateInfo(Denpyou_Header_Kind)
                 End If
 
                 'グループコントロールの文字色をセット
@@ -291,26 +291,26 @@ Partial Public Class SFrm_UriageGetMain
                                     IntCls_HeaderCtrlIndex = NSDD_Ctrl.NSDD_Head_Kagu.NSDCtrlIndex.Ctrl_Day
 
                                     '日付区分選択ボタンのハンドル指定
-                                    Call Set_DateButton(ClsRef_DKind, ItemSetIndex, IntCls_NsdDHead.Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.Btn_ctrl, NSDD_Ctrl.NSDD_Head_Kagu.NSDCtrlIndex.Ctrl_Day))
+                                    Call Set_DateButton(ClsRef_DKind, ItemSetIndex, Cls_NsdDHead.Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.Btn_ctrl, NSDD_Ctrl.NSDD_Head_Kagu.NSDCtrlIndex.Ctrl_Day))
 
                                     '日付の詳細情報をセット
-                                    IntCls_SystemPcDate.IntCls_SetDay_TextBoxIndex = ItemSetIndex
+                                    Cls_SystemPcDate.IntCls_SetDay_TextBoxIndex = ItemSetIndex
 
                                     '日付情報をセット
-                                    IntCls_SystemPcDate.IntCls_SetDay2_TextBoxIndex(0) = ItemSetIndex
+                                    Cls_SystemPcDate.IntCls_SetDay2_TextBoxIndex(0) = ItemSetIndex
 
                                     '日付の詳細情報をセット 
-                                    Dim CheckDay As Integer = IntCls_SystemPcDate.Int_SeikyuTaisyouDay
+                                    Dim CheckDay As Integer = Cls_SystemPcDate.Int_SeikyuTaisyouDay
                                     ' Int_SeikyuTaisyouDay picks the check date box: 0 is this
                                     ' header date and 1 is the footer Ctrl_G_CheckList6 box.
                                     ' Int_TaxTaisyouDay works the same way, and its 2 means
                                     ' Ctrl_G_CheckList3_1. Any other value leaves the index unset.
                                     If CheckDay = 0 Then
-                                        IntCls_SystemPcDate.Int_SeikyuCheckDayIndex = ItemSetIndex
+                                        Cls_SystemPcDate.Int_SeikyuCheckDayIndex = ItemSetIndex
                                     End If
-                                    Dim CheckDay2 As Integer = IntCls_SystemPcDate.Int_TaxTaisyouDay
+                                    Dim CheckDay2 As Integer = Cls_SystemPcDate.Int_TaxTaisyouDay
                                     If CheckDay2 = 0 Then
-                                        IntCls_SystemPcDate.Int_TaxCheckDayIndex = ItemSetIndex
+                                        Cls_SystemPcDate.Int_TaxCheckDayIndex = ItemSetIndex
                                     End If
                                     Call SetFKey(ClsRef_DKind.Cls_TextBox(ItemSetIndex), Cls_FKey.Int_Key_HELPList)
 
@@ -328,11 +328,11 @@ Partial Public Class SFrm_UriageGetMain
                                     ' MoneyChangeFormat to Nothing.
                                     With ClsRef_DKind.Cls_TextBox(ItemSetIndex)
 
-                                        .SetTextBox = IntCls_NsdDHead.Ctrl_Txt(IntCls_HeaderCtrlIndex)
+                                        .SetTextBox = Cls_NsdDHead.Ctrl_Txt(IntCls_HeaderCtrlIndex)
 
                                         'コンボボックス（ヘッダー部分）
                                         If IntCmBoxIndex <> -1 Then
-                                            .SetComboBox = IntCls_NsdDHead.Ctrl_Cmb(CType(IntCmBoxIndex, NSDD_Ctrl.NSDD_Head_Kagu.NSDCtrlIndex))
+                                            .SetComboBox = Cls_NsdDHead.Ctrl_Cmb(CType(IntCmBoxIndex, NSDD_Ctrl.NSDD_Head_Kagu.NSDCtrlIndex))
                                             '選択キータイプ取得
                                             .SelectKeyCodes = Cls_CmSelectKeyCodes
                                         End If
@@ -344,19 +344,19 @@ Partial Public Class SFrm_UriageGetMain
                                         Dim otherCtrl As TextBox() = New TextBox(0) {}
                                         ' The name box Ctrl_EngNm is passed as a linked box of the
                                         ' code box.
-                                        otherCtrl(0) = IntCls_NsdDHead.Ctrl_Txt(NSDD_Ctrl.NSDD_Head_Kagu.NSDCtrlIndex.Ctrl_EngNm)
+                                        otherCtrl(0) = Cls_NsdDHead.Ctrl_Txt(NSDD_Ctrl.NSDD_Head_Kagu.NSDCtrlIndex.Ctrl_EngNm)
                                         .SetOtherTextBoxs = otherCtrl
 
                                         'ダイアログフォーム成果装置の指定
                                         .SetDialogForm = Cls_KaguEigyousyoList
 
                                         'ヘルプ情報の設定 
-                                        .SetButton = IntCls_NsdDHead.Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.Btn_HelpLIst, NSDD_Ctrl.NSDD_Head_Kagu.NSDCtrlIndex.Ctrl_EngCode)
+                                        .SetButton = Cls_NsdDHead.Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.Btn_HelpLIst, NSDD_Ctrl.NSDD_Head_Kagu.NSDCtrlIndex.Ctrl_EngCode)
 
                                         'テキストボックスのヘルプ取得スタイルの設定
                                         .HelpStyle = NSDTextBox.NSD_TEXT_HELP_STYLE.Style_HelpList
 
-                                        .SetLabel = IntCls_NsdDHead.Ctrl_Label(IntCls_HeaderCtrlIndex)
+                                        .SetLabel = Cls_NsdDHead.Ctrl_Label(IntCls_HeaderCtrlIndex)
 
                                         'グループボックスに値を設定
                                         SetObjCtrol(MeisaiStartObject, GB_Head_Kagu)
@@ -454,16 +454,16 @@ Partial Public Class SFrm_UriageGetMain
                                     Call Set_DateButton(ClsRef_DKind, ItemSetIndex, IntCls_NsdDFoot.Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.Btn_ctrl, NSDD_Ctrl.NSDD_Footer_Kagu.NSDCtrlIndex.Ctrl_G_CheckList6))
 
                                     '日付の詳細情報をセット
-                                    IntCls_SystemPcDate.IntCls_SetDay2_TextBoxIndex(1) = ItemSetIndex
+                                    Cls_SystemPcDate.IntCls_SetDay2_TextBoxIndex(1) = ItemSetIndex
 
                                     '日付情報をセット
-                                    Dim CheckDay As Integer = IntCls_SystemPcDate.Int_SeikyuTaisyouDay
+                                    Dim CheckDay As Integer = Cls_SystemPcDate.Int_SeikyuTaisyouDay
                                     If CheckDay = 1 Then
-                                        IntCls_SystemPcDate.Int_SeikyuCheckDayIndex = ItemSetIndex
+                                        Cls_SystemPcDate.Int_SeikyuCheckDayIndex = ItemSetIndex
                                     End If
-                                    Dim CheckDay2 As Integer = IntCls_SystemPcDate.Int_TaxTaisyouDay
+                                    Dim CheckDay2 As Integer = Cls_SystemPcDate.Int_TaxTaisyouDay
                                     If CheckDay2 = 1 Then
-                                        IntCls_SystemPcDate.Int_TaxCheckDayIndex = ItemSetIndex
+                                        Cls_SystemPcDate.Int_TaxCheckDayIndex = ItemSetIndex
                                     End If
                                     Call SetFKey(ClsRef_DKind.Cls_TextBox(ItemSetIndex), Cls_FKey.Int_Key_HELPList)
 
@@ -471,12 +471,12 @@ Partial Public Class SFrm_UriageGetMain
                                     IntCls_FooterCtrlIndex = NSDD_Ctrl.NSDD_Footer_Kagu.NSDCtrlIndex.Ctrl_G_CheckList3_1
                                     Call Set_DateButton(ClsRef_DKind, ItemSetIndex, IntCls_NsdDFoot.Ctrl_Button(NSDD_Ctrl.NSDD_Ctrl.NSDButtonKind.Btn_ctrl, NSDD_Ctrl.NSDD_Footer_Kagu.NSDCtrlIndex.Ctrl_G_CheckList3_1))
 
-                                    IntCls_SystemPcDate.Int_SeikyuDayIndex = ItemSetIndex
+                                    Cls_SystemPcDate.Int_SeikyuDayIndex = ItemSetIndex
 
                                     '日付の詳細情報をセット 
-                                    Dim CheckDay As Integer = IntCls_SystemPcDate.Int_TaxTaisyouDay
+                                    Dim CheckDay As Integer = Cls_SystemPcDate.Int_TaxTaisyouDay
                                     If CheckDay = 2 Then
-                                        IntCls_SystemPcDate.Int_TaxCheckDayIndex = ItemSetIndex
+                                        Cls_SystemPcDate.Int_TaxCheckDayIndex = ItemSetIndex
 
                                     End If
 
@@ -524,16 +524,16 @@ Partial Public Class SFrm_UriageGetMain
                             If IntCls_HeaderCtrlIndex <> -1 Then
                                 '■ヘッダー項目数のテキストボックス、またはコンボボックスを取得
                                 With ClsRef_DKind.Cls_TextBox(ItemSetIndex)
-                                    .SetTextBox = IntCls_NsdDHead.Ctrl_Txt(IntCls_HeaderCtrlIndex)
+                                    .SetTextBox = Cls_NsdDHead.Ctrl_Txt(IntCls_HeaderCtrlIndex)
 
                                     'コンボボックス（ヘッダー部分）
                                     If IntCmBoxIndex <> -1 Then
-                                        .SetComboBox = IntCls_NsdDHead.Ctrl_Cmb(CType(IntCmBoxIndex, NSDD_Ctrl.NSDD_Head_Kagu.NSDCtrlIndex))
+                                        .SetComboBox = Cls_NsdDHead.Ctrl_Cmb(CType(IntCmBoxIndex, NSDD_Ctrl.NSDD_Head_Kagu.NSDCtrlIndex))
                                         '選択キータイプ取得
                                         .SelectKeyCodes = Cls_CmSelectKeyCodes
                                     End If
 
-                                    .SetLabel = IntCls_NsdDHead.Ctrl_Label(IntCls_HeaderCtrlIndex)
+                                    .SetLabel = Cls_NsdDHead.Ctrl_Label(IntCls_HeaderCtrlIndex)
 
                                     '桁数設定フラグONならVB上で処理
                                     .MoneySetKanma = BlnCls_KetaOpen
@@ -650,7 +650,7 @@ Partial Public Class SFrm_UriageGetMain
                 Call Set_AddChangeGetTextBox(ClsRef_DKind, Ctrl_InfoHeader, ComboIndexs1)
 
                 'PCの日付情報をセット
-                Call InitControl_SetDayPcDateInfo(ClsRef_DKind, IntCls_SystemPcDate)
+                Call InitControl_SetDayPcDateInfo(ClsRef_DKind, Cls_SystemPcDate)
 
                 '修正数、個数の項目インデックス
                 Dim IntCls_ItemIndex_TeiseiSuu As Integer = -1

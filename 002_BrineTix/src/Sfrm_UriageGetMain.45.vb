@@ -18,8 +18,8 @@ Partial Public Class SFrm_UriageGetMain
             Dim int64_CustomerID As Long                                'データベースの顧客ID
             Dim int64_GoodsID() As Long                                   'データベースの商品ID
             Dim i_Kind As Integer
-            Dim str_J As String
-            Dim str_K As String
+            Dim str_CustomerLinkNo As String
+            Dim str_CustomerName As String
             Dim i_CodeF As Integer
             Dim i_CodeE As Integer
             Dim Cls_NSDataFile_Goods As NSDDataFile.NSD_DataFileInfo
@@ -27,9 +27,9 @@ Partial Public Class SFrm_UriageGetMain
             Dim i_GoodsFileIndex As Integer                             '商品情報取得用
             Dim int64_Goods_ReadDataID As Long                                          '商品情報取得用
             Dim obj_ReadData As Object
-            Dim itemobjectstr As Object
+            Dim obj_PartnerData As Object
             Dim Cls_NSDataFile_Customer As NSDDataFile.NSD_DataFileInfo
-            Dim btanText As NSDTextBox
+            Dim Cls_PartnerTextBox As NSDTextBox
             Dim str_linkLabelDispCode As String
             Dim str_linkLabelDispName As String
             Dim i_Cnt As Integer
@@ -192,16 +192,16 @@ Partial Public Class SFrm_UriageGetMain
 
             dt_NowDate = Nothing
             int64_CustomerID = 0
-            str_J = Nothing
-            str_K = Nothing
+            str_CustomerLinkNo = Nothing
+            str_CustomerName = Nothing
             ' Every kind takes the customer link number, customer name and billing day from header
             ' 0, then collects each line's goods link ID. The DirectCast fails if a line is not
             ' that kind's line type.
             Select Case Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Int_DenpyouKind
                 Case NSD_DenpyoDataInfo.NSD_URIAGE_DENPYOU_HEADER_KIND.D_Hyakaten01
                     'D百貨店
-                    str_J = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerLinkNo
-                    str_K = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerName
+                    str_CustomerLinkNo = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerLinkNo
+                    str_CustomerName = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerName
                     dt_NowDate = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Date_SeikyuDay
                     Dim obj_Meisai As NSDSystemTable.NSDTbl_Uriage_Meisai_Hyakaten01_Info
                     For i_CodeE = 0 To Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_MeisaiData.Length - 1
@@ -213,8 +213,8 @@ Partial Public Class SFrm_UriageGetMain
                     Next
                 Case NSD_DenpyoDataInfo.NSD_URIAGE_DENPYOU_HEADER_KIND.D_Hyakaten02
                     'D百貨店元
-                    str_J = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerLinkNo
-                    str_K = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerName
+                    str_CustomerLinkNo = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerLinkNo
+                    str_CustomerName = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerName
                     dt_NowDate = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Date_SeikyuDay
                     Dim obj_Meisai As NSDSystemTable.NSDTbl_Uriage_Meisai_Hyakaten02_Info
                     For i_CodeF = 0 To Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_MeisaiData.Length - 1
@@ -227,8 +227,8 @@ Partial Public Class SFrm_UriageGetMain
 
                 Case NSD_DenpyoDataInfo.NSD_URIAGE_DENPYOU_HEADER_KIND.D_Kagu
                     'D家具
-                    str_J = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerLinkNo
-                    str_K = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerName
+                    str_CustomerLinkNo = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerLinkNo
+                    str_CustomerName = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerName
                     dt_NowDate = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Date_SeikyuDay
                     Dim obj_Meisai As NSDSystemTable.NSDTbl_Uriage_Meisai_Kagu_Info
                     For i_Cnt1 = 0 To Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_MeisaiData.Length - 1
@@ -249,7 +249,7 @@ Partial Public Class SFrm_UriageGetMain
                         ' other-form button.
                         For i_Cnt = 0 To 3
                             '貸主１，３，業者、チェーン
-                            btanText = Nothing
+                            Cls_PartnerTextBox = Nothing
                             str_linkLabelDispCode = Nothing
                             str_linkLabelDispName = Nothing
                             bln_EnabledCheck = False
@@ -258,7 +258,7 @@ Partial Public Class SFrm_UriageGetMain
                                 Case 0
                                     '貸主１
                                     int64_DispCode = ConvertInt64(.Str_1Code)
-                                    btanText = Cls_DKind.Cls_TextBox(NSDClass.NSD_PG_TextBoxStyle.TakusoukakeToOtherCompany_1)
+                                    Cls_PartnerTextBox = Cls_DKind.Cls_TextBox(NSDClass.NSD_PG_TextBoxStyle.TakusoukakeToOtherCompany_1)
                                     ' With no master code, the code and name stored on the slip
                                     ' are shown as entered.
                                     If int64_DispCode = 0 Then
@@ -272,7 +272,7 @@ Partial Public Class SFrm_UriageGetMain
                                 Case 1
                                     '貸主３
                                     int64_DispCode = ConvertInt64(.Str_3Code)
-                                    btanText = Cls_DKind.Cls_TextBox(NSDClass.NSD_PG_TextBoxStyle.TakusoukakeToOtherCompany_3)
+                                    Cls_PartnerTextBox = Cls_DKind.Cls_TextBox(NSDClass.NSD_PG_TextBoxStyle.TakusoukakeToOtherCompany_3)
                                     If int64_DispCode = 0 Then
                                         If String.IsNullOrEmpty(.Str_3CodeECode) = False Then
                                             str_linkLabelDispCode = .Str_3CodeECode
@@ -284,7 +284,7 @@ Partial Public Class SFrm_UriageGetMain
                                 Case 2
                                     '業者
                                     int64_DispCode = ConvertInt64(.Str_OtodokeCode)
-                                    btanText = Cls_DKind.Cls_TextBox(NSDClass.NSD_PG_TextBoxStyle.Gyousha)
+                                    Cls_PartnerTextBox = Cls_DKind.Cls_TextBox(NSDClass.NSD_PG_TextBoxStyle.Gyousha)
                                     If int64_DispCode = 0 Then
                                         If String.IsNullOrEmpty(.Str_OtodokeCodeECode) = False Then
                                             str_linkLabelDispCode = .Str_OtodokeCodeECode
@@ -296,7 +296,7 @@ Partial Public Class SFrm_UriageGetMain
                                 Case 3
                                     'チェーン
                                     int64_DispCode = ConvertInt64(.Str_ChainCode)
-                                    btanText = Cls_DKind.Cls_TextBox(NSDClass.NSD_PG_TextBoxStyle.ChainCode)
+                                    Cls_PartnerTextBox = Cls_DKind.Cls_TextBox(NSDClass.NSD_PG_TextBoxStyle.ChainCode)
                                     If int64_DispCode = 0 Then
                                         If String.IsNullOrEmpty(.Str_ChainCodeECode) = False Then
                                             str_linkLabelDispCode = .Str_ChainCodeECode
@@ -307,7 +307,7 @@ Partial Public Class SFrm_UriageGetMain
                                     End If
                             End Select
 
-                            itemobjectstr = Nothing
+                            obj_PartnerData = Nothing
 
                             ' Under Option Strict Off the Long is tested as a Boolean: any nonzero
                             ' code counts as set.
@@ -318,16 +318,16 @@ Partial Public Class SFrm_UriageGetMain
 
                                 i_FileIndex = 0    'ファイルインデックス番号
 
-                                If ClsPub_DataFile.Read_DataFile(itemobjectstr, _
+                                If ClsPub_DataFile.Read_DataFile(obj_PartnerData, _
                                                                 i_FileIndex, _
                                                                 Cls_NSDataFile_Customer.FileNo, _
                                                                 int64_DispCode, _
                                                                 Nothing) = True Then
                                     '読込データ表示
-                                    Dim itemstr As NSDSystemTable.NSDTbl_CustomerCommonInfo = DirectCast(itemobjectstr, NSDSystemTable.NSDTbl_CustomerCommonInfo)
-                                    str_linkLabelDispCode = itemstr.Str_No
-                                    str_linkLabelDispName = itemstr.Str_RName
-                                    itemstr = Nothing
+                                    Dim Cls_PartnerData As NSDSystemTable.NSDTbl_CustomerCommonInfo = DirectCast(obj_PartnerData, NSDSystemTable.NSDTbl_CustomerCommonInfo)
+                                    str_linkLabelDispCode = Cls_PartnerData.Str_No
+                                    str_linkLabelDispName = Cls_PartnerData.Str_RName
+                                    Cls_PartnerData = Nothing
                                 Else
                                     ' On a failed master read the record number is stored as 0.
                                     ' The code and name stay empty, because stored values are only
@@ -336,13 +336,13 @@ Partial Public Class SFrm_UriageGetMain
                                 End If
                             End If
 
-                            btanText.SetTextBox.Text = str_linkLabelDispCode
-                            With DirectCast(DirectCast(btanText.SetLinkInfoObject, NSD_PG_CtrlInfo.NSD_PG_Text_LinkInfo).Cls_LinkLabelList(0), NSD_PG_CtrlInfo.NSD_PG_LINK_LABEL_INFO)
+                            Cls_PartnerTextBox.SetTextBox.Text = str_linkLabelDispCode
+                            With DirectCast(DirectCast(Cls_PartnerTextBox.SetLinkInfoObject, NSD_PG_CtrlInfo.NSD_PG_Text_LinkInfo).Cls_LinkLabelList(0), NSD_PG_CtrlInfo.NSD_PG_LINK_LABEL_INFO)
                                 .Cls_Label.Text = str_linkLabelDispName
                             End With
 
                             ' 0 here means the box is not linked to a customer master record.
-                            DirectCast(btanText.GeneralStyleNo, NSD_PG_TextBoxGeneralStyleNo).Int64_DataRecodeNo = int64_DispCode
+                            DirectCast(Cls_PartnerTextBox.GeneralStyleNo, NSD_PG_TextBoxGeneralStyleNo).Int64_DataRecodeNo = int64_DispCode
 
                             ' The button is enabled only for a partner with no master link that
                             ' has both a stored code and a stored name. A master-linked partner or
@@ -353,17 +353,17 @@ Partial Public Class SFrm_UriageGetMain
                                 bln_EnabledCheck = True
                             End If
 
-                            If btanText.SetOtherFormObject IsNot Nothing AndAlso _
-                               DirectCast(btanText.SetOtherFormObject, NSD_PG_CtrlInfo.NSD_PG_OtherFormRunInfo).Cls_Button IsNot Nothing Then
+                            If Cls_PartnerTextBox.SetOtherFormObject IsNot Nothing AndAlso _
+                               DirectCast(Cls_PartnerTextBox.SetOtherFormObject, NSD_PG_CtrlInfo.NSD_PG_OtherFormRunInfo).Cls_Button IsNot Nothing Then
                                 'ボタン押下可能フラグ
-                                DirectCast(btanText.SetOtherFormObject, NSD_PG_CtrlInfo.NSD_PG_OtherFormRunInfo).Cls_Button.Enabled = bln_EnabledCheck
+                                DirectCast(Cls_PartnerTextBox.SetOtherFormObject, NSD_PG_CtrlInfo.NSD_PG_OtherFormRunInfo).Cls_Button.Enabled = bln_EnabledCheck
                             End If
 
                         Next
                     End With
 
-                    str_J = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerLinkNo
-                    str_K = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerName
+                    str_CustomerLinkNo = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerLinkNo
+                    str_CustomerName = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerName
                     dt_NowDate = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Date_SeikyuDay
                     Dim obj_Meisai As NSDSystemTable.NSDTbl_Uriage_Meisai_Kashi_Info
                     For i_Cnt1 = 0 To Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_MeisaiData.Length - 1
@@ -376,8 +376,8 @@ Partial Public Class SFrm_UriageGetMain
 
                 Case NSD_DenpyoDataInfo.NSD_URIAGE_DENPYOU_HEADER_KIND.D_Gyousai
                     'D行厚
-                    str_J = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerLinkNo
-                    str_K = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerName
+                    str_CustomerLinkNo = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerLinkNo
+                    str_CustomerName = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerName
                     dt_NowDate = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Date_SeikyuDay
                     Dim obj_Meisai As NSDSystemTable.NSDTbl_Uriage_Meisai_Gyousai_Info
                     For i_CodeE = 0 To Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_MeisaiData.Length - 1
@@ -390,8 +390,8 @@ Partial Public Class SFrm_UriageGetMain
 
                 Case NSD_DenpyoDataInfo.NSD_URIAGE_DENPYOU_HEADER_KIND.D_Type_C
                     'Cタイプ
-                    str_J = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerLinkNo
-                    str_K = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerName
+                    str_CustomerLinkNo = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerLinkNo
+                    str_CustomerName = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerName
                     dt_NowDate = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Date_SeikyuDay
                     Dim obj_Meisai As NSDSystemTable.NSDTbl_Uriage_Meisai_TypeC_Info
                     For i_CodeF = 0 To Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_MeisaiData.Length - 1
@@ -404,8 +404,8 @@ Partial Public Class SFrm_UriageGetMain
 
                 Case NSD_DenpyoDataInfo.NSD_URIAGE_DENPYOU_HEADER_KIND.D_Type_E
                     'Eタイプ
-                    str_J = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerLinkNo
-                    str_K = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerName
+                    str_CustomerLinkNo = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerLinkNo
+                    str_CustomerName = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerName
                     dt_NowDate = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Date_SeikyuDay
                     Dim obj_Meisai As NSDSystemTable.NSDTbl_Uriage_Meisai_TypeE_Info
                     For i_CodeE = 0 To Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_MeisaiData.Length - 1
@@ -418,8 +418,8 @@ Partial Public Class SFrm_UriageGetMain
 
                 Case NSD_DenpyoDataInfo.NSD_URIAGE_DENPYOU_HEADER_KIND.D_Sports
                     'Sportsタイプ
-                    str_J = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerLinkNo
-                    str_K = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerName
+                    str_CustomerLinkNo = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerLinkNo
+                    str_CustomerName = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerName
                     dt_NowDate = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Date_SeikyuDay
                     Dim obj_Meisai As NSDSystemTable.NSDTbl_Uriage_Meisai_Sports_Info
                     For i_CodeE = 0 To Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_MeisaiData.Length - 1
@@ -432,8 +432,8 @@ Partial Public Class SFrm_UriageGetMain
 
                 Case NSD_DenpyoDataInfo.NSD_URIAGE_DENPYOU_HEADER_KIND.D_Turnaround
                     'D転がしタイプ
-                    str_J = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerLinkNo
-                    str_K = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerName
+                    str_CustomerLinkNo = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerLinkNo
+                    str_CustomerName = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Str_CustomerName
                     dt_NowDate = Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_HeaerData(0).Date_SeikyuDay
                     Dim obj_Meisai As NSDSystemTable.NSDTbl_Uriage_Meisai_Turnaround_Info
                     For i_CodeE = 0 To Cls_DenpyouInfo.Cls_DenpyouDataInfo.Cls_MeisaiData.Length - 1
@@ -483,7 +483,7 @@ Partial Public Class SFrm_UriageGetMain
             'FileAttr
             Cls_NSDataFile_Customer = ClsPub_DataFile.GetFileInfo(NSDDataFile.NSD_FILE_NO.Customer_CustomerCommon)
 
-            int64_CustomerID = ConvertInt64(str_J)
+            int64_CustomerID = ConvertInt64(str_CustomerLinkNo)
             Int64Prv_CustomerID = int64_CustomerID
             i_FileIndex = 0    'ファイルインデックス番号
             obj_CustomerData = Nothing
@@ -596,7 +596,7 @@ Partial Public Class SFrm_UriageGetMain
             ' the stored data.
             IntCls32_MeisaiChangeCount = CloneInt32s(Cls_DenpyouInfo.Cls_DenpyouDataInfo.Int32_MeisaiChangeCount)
             '顧客名
-            Cls_DKind.Cls_TextBoxCustomerName.SetTextBox.Text = str_K
+            Cls_DKind.Cls_TextBoxCustomerName.SetTextBox.Text = str_CustomerName
             Cls_ClsTextBox_ReadFileName.SetTextBox.Text = CloneStringValue(Cls_DenpyouInfo.Str_DataFileName)
 
             'ステータスバーの書込ラベルに文言をセットする。
