@@ -139,15 +139,15 @@ Partial Public Class SFrm_UriagesyuukeiMain
         Dim TmpClassStyleInfo As NSDClass.NSD_ControlStateInfo.NSD_CONTROL_STATE_STYLE
         Dim TmpInputTextSize As NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE
 
-        Dim StyleMax As Integer
-        Dim StyleMax2 As Integer
+        Dim IntDispSize As Integer
+        Dim IntTextSize As Integer
 
         Dim i As Integer
         Dim j As Integer
 
         Dim BlnStyle(0 To 3) As Boolean
 
-        Dim Bln(0 To 5) As Boolean
+        Dim BlnTextSize(0 To 5) As Boolean
 
         Try
 
@@ -163,7 +163,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
             'セット
             '--------------------------------------------------------------------
             '画面表示種別
-            StyleMax = TmpClassStyleInfo
+            IntDispSize = TmpClassStyleInfo
             ' ReDim resets every slot to False before the loop, so a check mark from an earlier
             ' call never survives.
             ReDim BlnStyle(0 To 3)
@@ -173,7 +173,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
                 ' A slot is True only when its index equals the saved size. BlnStyle has four
                 ' slots, but only three are shown as menu items, so a saved value of 3 or above
                 ' leaves no screen size checked.
-                BlnStyle(i) = (StyleMax = i)
+                BlnStyle(i) = (IntDispSize = i)
 
             Next i
 
@@ -182,14 +182,14 @@ Partial Public Class SFrm_UriagesyuukeiMain
             TSMI_Size_Large.Checked = BlnStyle(2)
 
             '入力テキストサイズ
-            StyleMax2 = TmpInputTextSize
-            ReDim Bln(0 To 5)
+            IntTextSize = TmpInputTextSize
+            ReDim BlnTextSize(0 To 5)
 
-            For j = 0 To Bln.Length - 1
+            For j = 0 To BlnTextSize.Length - 1
 
                 ' The six slots map one-to-one onto the six input-size items. A value outside 0 to
                 ' 5 leaves every item unchecked.
-                Bln(j) = (StyleMax2 = j)
+                BlnTextSize(j) = (IntTextSize = j)
 
             Next j
 
@@ -205,12 +205,12 @@ Partial Public Class SFrm_UriagesyuukeiMain
             TSMI_InputTxtSize_05.Text = GetTextFontSize(TmpClassStyleInfo, NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE.SIZE_04).ToString & "Point"
             TSMI_InputTxtSize_06.Text = GetTextFontSize(TmpClassStyleInfo, NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE.SIZE_05).ToString & "Point"
 
-            TSMI_InputTxtSize_01.Checked = Bln(0)
-            TSMI_InputTxtSize_02.Checked = Bln(1)
-            TSMI_InputTxtSize_03.Checked = Bln(2)
-            TSMI_InputTxtSize_04.Checked = Bln(3)
-            TSMI_InputTxtSize_05.Checked = Bln(4)
-            TSMI_InputTxtSize_06.Checked = Bln(5)
+            TSMI_InputTxtSize_01.Checked = BlnTextSize(0)
+            TSMI_InputTxtSize_02.Checked = BlnTextSize(1)
+            TSMI_InputTxtSize_03.Checked = BlnTextSize(2)
+            TSMI_InputTxtSize_04.Checked = BlnTextSize(3)
+            TSMI_InputTxtSize_05.Checked = BlnTextSize(4)
+            TSMI_InputTxtSize_06.Checked = BlnTextSize(5)
 
         Catch ex As Exception
 
