@@ -248,20 +248,25 @@ Public Class ReadImportFormTest
                  End Sub)
     End Sub
 
+    ''' <summary>固定長の StrVal_File を読み、取引先は百貨店コードを取込コードで照合し、取り込んだ伝票のレコードの64桁目に「*」を書く設定にする</summary>
+    Private Shared Sub ReadToImportWithMark(ByVal Frm As SFrm_UriageGetMain, ByVal StrVal_Folder As String, ByVal StrVal_File As String)
+        ReadWithMyLayout(Frm, StrVal_Folder, True, {StrVal_File}, BlnVal_Match:=True)
+        With CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyouKindCtrlInfo).Cls_Read_FileInfo.Cls_Csv_Info
+            .Int_CustomerConvert_Hyakaten01 = NSD_CONVERT_CUSTOMER_Hyakaten01.Style_HyakatenCode_Torikomi
+            .Int_CustomerGroupNo = 1
+            .Int_DataGetCheckMarkStyle = NSD_CONVERT_DATAGET_CHECKMARK_STYLE.Style_Check
+            .Int_DataGetCheckMark_Recode_State = 64
+            .Str_DataGetCheckMark_Recode = "*"
+        End With
+    End Sub
+
     <Fact>
     Public Sub ImportBehindTheGateWritesTheSlipsAndMarksTheSource()
         WithForm(Sub(Frm, StrFolder)
                      ' 固定長の2伝票（2番目は伝票日付が空）。商品は読込で、取引先（百貨店コードを取込コードで）は取込で照合する
                      Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.dat")
                      IO.File.WriteAllText(StrFile, String.Concat({"101900102001002026/12/15", "10290020100050"}.Select(Function(s) s.PadRight(64) & vbCrLf)))
-                     ReadWithMyLayout(Frm, StrFolder, True, {StrFile}, BlnVal_Match:=True)
-                     With CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyouKindCtrlInfo).Cls_Read_FileInfo.Cls_Csv_Info
-                         .Int_CustomerConvert_Hyakaten01 = NSD_CONVERT_CUSTOMER_Hyakaten01.Style_HyakatenCode_Torikomi
-                         .Int_CustomerGroupNo = 1
-                         .Int_DataGetCheckMarkStyle = NSD_CONVERT_DATAGET_CHECKMARK_STYLE.Style_Check
-                         .Int_DataGetCheckMark_Recode_State = 64
-                         .Str_DataGetCheckMark_Recode = "*"
-                     End With
+                     ReadToImportWithMark(Frm, StrFolder, StrFile)
                      Mdl_ProgramRegKeyCheck.ClsPub_PG_RUN_INFO.Int32_Priority01 = 2
                      Try
                          Dim StrShown As List(Of String) = Answering(Frm, DialogResult.Yes, Sub() Run(Frm, "WriteData"))
@@ -290,14 +295,7 @@ Public Class ReadImportFormTest
                      ' 取り込んだ伝票に印を付ける読込ファイルが、読込の後になくなった
                      Dim StrFile As String = IO.Path.Combine(StrFolder, "slips.dat")
                      IO.File.WriteAllText(StrFile, "101900102001002026/12/15".PadRight(64) & vbCrLf)
-                     ReadWithMyLayout(Frm, StrFolder, True, {StrFile}, BlnVal_Match:=True)
-                     With CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyouKindCtrlInfo).Cls_Read_FileInfo.Cls_Csv_Info
-                         .Int_CustomerConvert_Hyakaten01 = NSD_CONVERT_CUSTOMER_Hyakaten01.Style_HyakatenCode_Torikomi
-                         .Int_CustomerGroupNo = 1
-                         .Int_DataGetCheckMarkStyle = NSD_CONVERT_DATAGET_CHECKMARK_STYLE.Style_Check
-                         .Int_DataGetCheckMark_Recode_State = 64
-                         .Str_DataGetCheckMark_Recode = "*"
-                     End With
+                     ReadToImportWithMark(Frm, StrFolder, StrFile)
                      IO.File.Delete(StrFile)
                      Mdl_ProgramRegKeyCheck.ClsPub_PG_RUN_INFO.Int32_Priority01 = 2
                      Try
