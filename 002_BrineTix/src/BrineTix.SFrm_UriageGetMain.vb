@@ -37,7 +37,7 @@ Partial Public Class SFrm_UriageGetMain
         Dim Str_Item As String
         Dim Val_TableIndex As Integer
 
-        ' The Catch is empty, so any error ends the loop silently and the boxes already written
+        ' Any error ends the loop and is passed on to the caller; the boxes already written
         ' keep their new values.
         Try
 
@@ -130,9 +130,12 @@ Partial Public Class SFrm_UriageGetMain
                         TextIndex = NSDSystemTableWrite.NSD_Uriage_Meisai_Sports_Info_TextIndex.Txt_Tanka
                         ' The unit price comes from the common record, not the sports record.
                         ' ClsVal_GoodsCommonInfo is not checked for Nothing. If it is Nothing, the
-                        ' exception is caught and only the boxes before this last item are filled.
+                        ' exception ends the loop and only the boxes before this last item are filled.
                         Str_Item = ClsVal_GoodsCommonInfo.Str_Tanka1
 
+                    Case Else
+                        IntVal_ItemIndex = IntVal_ItemIndex + 1
+                        Continue Do
                 End Select
 
                 ' The box number is the item's position within a row, plus all header boxes, plus
@@ -156,7 +159,7 @@ Partial Public Class SFrm_UriageGetMain
             Loop
 
         Catch ex As Exception
-
+            Throw
         Finally
 
         End Try
@@ -270,7 +273,7 @@ Partial Public Class SFrm_UriageGetMain
 
                     ' Quantity per pack, cost price and selling price come from the common record,
                     ' which is not checked for Nothing. A Nothing there throws on the first of
-                    ' these items, and the empty Catch leaves the remaining boxes unset.
+                    ' these items, and the remaining boxes stay unset.
                     Case CInt(NSDSystemTableWrite.NSD_Uriage_Meisai_Turnaround_Info_TextIndex.Txt_IriSuu)
                         '入数
                         TextIndex = NSDSystemTableWrite.NSD_Uriage_Meisai_Turnaround_Info_TextIndex.Txt_IriSuu
@@ -286,6 +289,9 @@ Partial Public Class SFrm_UriageGetMain
                         TextIndex = NSDSystemTableWrite.NSD_Uriage_Meisai_Turnaround_Info_TextIndex.Txt_BaikaTanka
                         Str_Item = ClsVal_GoodsCommonInfo.Str_Tanka1
 
+                    Case Else
+                        IntVal_ItemIndex = IntVal_ItemIndex + 1
+                        Continue Do
                 End Select
 
 
@@ -308,7 +314,7 @@ Partial Public Class SFrm_UriageGetMain
             Loop
 
         Catch ex As Exception
-
+            Throw
         Finally
 
         End Try
@@ -451,7 +457,7 @@ Partial Public Class SFrm_UriageGetMain
 
 
                 ' Each cast must match the type that the layout routine stored in slot 1. A
-                ' mismatch throws, the empty Catch swallows it, and both the name and the memo
+                ' mismatch is shown in a message, and both the name and the memo
                 ' stay unset.
                 Select Case ClsVal_DKind.Int_Kind
                     Case NSD_DenpyoDataInfo.NSD_DENPYOU_KIND.D_Hyakaten_01
@@ -499,7 +505,7 @@ Partial Public Class SFrm_UriageGetMain
                 .Str_Memo = "外部データから取り込んだデータ"
             End With
         Catch ex As Exception
-
+            NSDMsgBox(ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Me)
         Finally
             ' Runs on success and on error, so the string helper is always disposed once it has
             ' been created.
@@ -607,12 +613,12 @@ Partial Public Class SFrm_UriageGetMain
                 End Select
 
 
-                ' The Catch is empty, so an error leaves only the fields read before it filled in.
+                ' An error leaves only the fields read before it filled in.
                 IntVal_ItemIndex = IntVal_ItemIndex + 1
             End While
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
