@@ -18,9 +18,9 @@ Public Class Dialog_ItemProperty
 
     ''' <summary>
     ''' SetCtrl(False) is the only step that writes the controls into the caller's item. Cancel
-    ''' skips it, so none of those field writes reach the item. SetCtrl catches its own errors, so
-    ''' OK is returned even if writing stops part way, and the fields written before the error keep
-    ''' their new values.
+    ''' skips it, so none of those field writes reach the item. A write error is shown, and
+    ''' OK is not returned if writing stops part way, though the fields written before the error
+    ''' keep their new values.
     ''' </summary>
     Private Sub OK_Button_Click_Sub()
 
@@ -32,7 +32,7 @@ Public Class Dialog_ItemProperty
             Me.Close()
 
         Catch ex As Exception
-
+            NSDMsgBox(ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Me)
         End Try
 
     End Sub
@@ -337,8 +337,8 @@ Public Class Dialog_ItemProperty
 
     ''' <summary>
     ''' With True, this fills the controls from the clone and lays out the panels. With False, it
-    ''' writes the controls back into Cls_SelectedItemInfo. Both directions catch and swallow their
-    ''' own errors.
+    ''' writes the controls back into Cls_SelectedItemInfo. A load error is shown and disables
+    ''' OK, and a write error is passed on to the caller.
     ''' </summary>
     Private Sub SetCtrl(ByVal BlnVal_Set As Boolean)
 
@@ -1315,6 +1315,13 @@ Public Class Dialog_ItemProperty
             End If
 
         Catch ex As Exception
+
+            If BlnVal_Set = True Then
+                OK_Button.Enabled = False
+                NSDMsgBox(ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Me)
+            Else
+                Throw
+            End If
 
         End Try
 
