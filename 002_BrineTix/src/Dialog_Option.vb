@@ -13,8 +13,8 @@ Public Class Dialog_Option
         End Try
     End Sub
     ''' <summary>
-    ''' The dialog returns OK and closes even when SetCtrl's read or write fails, because SetCtrl
-    ''' swallows those errors.
+    ''' When SetCtrl's read or write fails, the error is shown and the dialog stays open without
+    ''' returning OK.
     ''' </summary>
     Private Sub OK_Button_Click_Sub()
         '********************************
@@ -33,6 +33,7 @@ Public Class Dialog_Option
             '**************************
             'オプション　OKボタンクリック　エラー
             '**************************
+            NSDMsgBox(ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Me)
         End Try
     End Sub
 
@@ -86,7 +87,7 @@ Public Class Dialog_Option
     End Sub
     ''' <summary>
     ''' True copies the stored column style into the radio buttons and False saves the buttons'
-    ''' choice. Both paths catch and discard their own exceptions.
+    ''' choice. The load path discards its own exceptions; the save path passes them to the caller.
     ''' </summary>
     Private Sub SetCtrl(ByVal BlnVal_Set As Boolean)
         '****************************
@@ -125,6 +126,7 @@ Public Class Dialog_Option
             '****************************
             'オプション　情報設定　エラー
             '****************************
+            If BlnVal_Set = C_SET_SAVE Then Throw
         Finally
         End Try
 
