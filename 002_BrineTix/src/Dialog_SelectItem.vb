@@ -293,6 +293,7 @@ Public Class Dialog_SelectItem
     ''' ＯＫボタンクリック時処理(呼び出し処理)
     ''' </summary>
     Private Sub OK_Button_Click_Sub()
+        Dim BlnSelectOk As Boolean = False
         Try
             Dim SelIdx As Integer = 0
             Dim SelCnt As Integer = 0
@@ -312,6 +313,7 @@ Public Class Dialog_SelectItem
                     SelCnt += 1
                 Next
             End With
+            BlnSelectOk = (SelCnt > 0)
             If BlnCls_OkShowItemProperty Then
                 ' The property editor opens only when exactly one item was picked in this call and
                 ' its name differs from the placeholder name. SelIdx still holds the slot that
@@ -347,11 +349,12 @@ Public Class Dialog_SelectItem
 
         End Try
 
-        ' This point is reached even when nothing is selected or a step above threw. A
-        ' double-click with no selection does this, since it skips the disabled OK button. The
-        ' caller then gets OK with the array unchanged or only partly extended.
-        Me.DialogResult = DialogResult.OK
-        Me.Close()
+        ' The dialog closes with OK only when at least one item was appended. Otherwise it stays
+        ' open.
+        If BlnSelectOk Then
+            Me.DialogResult = DialogResult.OK
+            Me.Close()
+        End If
     End Sub
 
     ''' <summary>
