@@ -159,6 +159,9 @@ Partial Public Class Dialog_SettingReadDataStyle
                             FilePath = fNm.FullName
                             Exit Do
                         End If
+                    Else
+                        FilePath = fNm.FullName
+                        Exit Do
                     End If
                 Else
                     ' After the user declines overwriting, numbers count up from 1 to the first
@@ -291,7 +294,7 @@ Partial Public Class Dialog_SettingReadDataStyle
             End Using
 
         Catch ex As Exception
-
+            NSDMsgBox(ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Me)
         End Try
     End Sub
     ''' <summary>
@@ -305,7 +308,7 @@ Partial Public Class Dialog_SettingReadDataStyle
         Dim OutDay As Date = Now
         Try
 
-            Dim mDate As New NSDDate()
+            Using mDate As New NSDDate()
             Dim DateFormat As Boolean
             Dim GetCounter As Integer = 0
 
@@ -336,6 +339,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                     Next
                 End With
             End With
+            End Using
 
         Catch ex As Exception
 
@@ -361,7 +365,15 @@ Partial Public Class Dialog_SettingReadDataStyle
                         array.Add(c)
                     Next
 
+                    Using NSDSortInfo As New NSDSort.NSDArrayListDataSort
+                        NSDSortInfo.List = array
+                        NSDSortInfo.ShellSort_ItemInt32Sort()
+                    End Using
                     Dim MoveEnable As Boolean = True
+                    If CType(CType(array(0), NSDSort.Item_Int32Sort).Data, DataGridViewColumn).DisplayIndex = 0 Then
+                        Btn_MoveLeftCol.Enabled = False
+                        Exit Sub
+                    End If
 
                     For Lp As Integer = 0 To (array.Count - 1)
                         Dim c As NSDSort.Item_Int32Sort = CType(array(Lp), NSDSort.Item_Int32Sort)
@@ -403,7 +415,15 @@ Partial Public Class Dialog_SettingReadDataStyle
                         array.Add(c)
                     Next
 
+                    Using NSDSortInfo As New NSDSort.NSDArrayListDataSort
+                        NSDSortInfo.List = array
+                        NSDSortInfo.ShellSort_ItemInt32Sort()
+                    End Using
                     Dim MoveEnable As Boolean = True
+                    If CType(CType(array(array.Count - 1), NSDSort.Item_Int32Sort).Data, DataGridViewColumn).DisplayIndex = (dgv.Columns.Count - 1) Then
+                        Btn_MoveRightCol.Enabled = False
+                        Exit Sub
+                    End If
 
                     ' Columns are moved in reverse order of the list, and the right button is
                     ' disabled once one reaches the last position.

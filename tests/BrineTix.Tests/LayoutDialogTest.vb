@@ -124,6 +124,17 @@ Public Class LayoutDialogTest
     End Sub
 
     <Fact>
+    Public Sub MoveLeft_TwoColumnsPickedRightFirst_KeepTheirOrder()
+        For Each StrItem As String In {"伝票番号", "商品コード", "数量"}
+            AddColumn(StrItem)
+        Next
+        SelectColumn("数量")
+        Grid.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.HeaderText = "商品コード").Selected = True
+        Click("Btn_MoveLeftCol")
+        Assert.Equal("商品コード,数量,伝票番号", Headers())
+    End Sub
+
+    <Fact>
     Public Sub Condition_QuantityZeroSetsThePrice()
         Ctl(Of TabControl)("TabControl1").SelectedIndex = 2
         Dim StrListed As String = Nothing, StrName As String = Nothing
