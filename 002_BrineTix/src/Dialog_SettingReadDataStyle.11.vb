@@ -85,13 +85,13 @@ Partial Public Class Dialog_SettingReadDataStyle
                                                 Item = Nothing
                                             Next
                                             For j As Integer = 0 To Cls_DenpyoData_SelectedItemInfo.Length - 1
-                                                ' The value goes to the cell at column j's
-                                                ' DisplayIndex, not at index j, so a saved item
+                                                ' The value goes to column j's own cell, whatever
+                                                ' its DisplayIndex, so a saved item
                                                 ' lands where column j is shown. A saved list longer
                                                 ' than the grid's columns throws here; the inner
                                                 ' Catch ends filling for this grid, and Finally
                                                 ' still clears the name list.
-                                                Itemindex = EditGridInfo.Cls_DGV(i).Columns(j).DisplayIndex
+                                                Itemindex = EditGridInfo.Cls_DGV(i).Columns(j).Index
                                                 Dim cls_DDI_Item As NSD_DenpyoDataInfo.NSD_DDI_DCI_Item = Cls_DenpyoData_SelectedItemInfo(j)
                                                 ' Only names already offered by the combo cell are
                                                 ' written, since a DataGridViewComboBoxCell value
@@ -129,6 +129,7 @@ Partial Public Class Dialog_SettingReadDataStyle
                 End With
             End Using
         Catch ex As Exception
+            NSDMsgBox("データレイアウトファイル情報の取込に失敗しました。" & vbNewLine & ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.None, MessageBoxDefaultButton.Button1, Me)
         End Try
     End Sub
 
