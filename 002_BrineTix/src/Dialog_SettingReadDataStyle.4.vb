@@ -468,9 +468,9 @@ Partial Public Class Dialog_SettingReadDataStyle
                 .Columns.Clear()
 
                 For int_Count As Integer = 0 To 4
-                    ' These columns have no cell template. Rows get their cells from SetOneRow
-                    ' before they are added.
-                    Using New_DGVC As New DataGridViewColumn
+                    ' These columns take a text cell template. Rows get their cells from
+                    ' SetOneRow before they are added.
+                    Dim New_DGVC As New DataGridViewColumn(New DataGridViewTextBoxCell)
                         With New_DGVC
                             Select Case int_Count
                                 Case 0
@@ -498,7 +498,6 @@ Partial Public Class Dialog_SettingReadDataStyle
                             End Select
                         End With
                         .Columns.Add(New_DGVC)
-                    End Using
                 Next
 
                 .ColumnHeadersVisible = True
@@ -592,8 +591,11 @@ Partial Public Class Dialog_SettingReadDataStyle
 
                     '↓他と展開先は同じだけど､配列を削除していまうので最後で設定
                     Select Case Cls_EGInfo.Int_SetIndex(intLoopCnt_EG)
-                        ' Int_SetIndex values 1 to 4 pick the target field. Value 0, detail only,
-                        ' is not assigned here.
+                        ' Int_SetIndex values 0 to 4 pick the target field. Value 0 is detail
+                        ' only.
+                        Case 0
+                            Call DenpyouData_SelectedItemInfo_Disposed()
+                            Cls_DenpyouData_SelectedItemInfo = Cls_EGInfo.Cls_ItemList(intLoopCnt_EG)
                         Case 1
                             Call DenpyouData_SelectedHeaderFooterItemInfo_Disposed()
                             Cls_DenpyouData_SelectedHeaderFooterItemInfo = Cls_EGInfo.Cls_ItemList(intLoopCnt_EG)
