@@ -365,7 +365,7 @@ JMP_SetCtrl_All_Cts_Hyakaten01:
                                         NSD_CONVERT_CUSTOMER_Hyakaten02 = NSD_DenpyoDataInfo.NSD_CONVERT_CUSTOMER_Hyakaten02.Style_HyakatenCode
                                     Case 3
                                         strNAMAE = "伝票の店 = 取引先台帳の店コード"
-                                        NSD_CONVERT_CUSTOMER_Hyakaten02 = NSD_DenpyoDataInfo.NSD_CONVERT_CUSTOMER_Hyakaten02.Style_HyakatenCode
+                                        NSD_CONVERT_CUSTOMER_Hyakaten02 = NSD_DenpyoDataInfo.NSD_CONVERT_CUSTOMER_Hyakaten02.Style_MiseCode
 
                                         '20090204
                                     Case 4

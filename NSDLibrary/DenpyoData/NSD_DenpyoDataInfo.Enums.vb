@@ -251,13 +251,15 @@ Partial Public Class NSD_DenpyoDataInfo
         Style_MiseBetu_Torikomi
     End Enum
 
+    '値は Connect_Customer の分岐に合わせる(3,4:店コード 5:IDコードの取込コード)
     Public Enum NSD_CONVERT_CUSTOMER_Hyakaten02
         Style_NotGet = 0
         Style_HyakatenCode
         Style_HyakatenCode_Torikomi
+        Style_MiseCode
         Style_MiseCode_Torikomi
-        Style_IDCode
         Style_IDCode_Torikomi
+        Style_IDCode
     End Enum
 
     Public Enum NSD_CONVERT_CUSTOMER_Kagu
