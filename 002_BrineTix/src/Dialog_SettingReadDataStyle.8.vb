@@ -398,6 +398,12 @@ GotoEnd:
             If CommandComboBoxEditingControl.SelectedIndex <> -1 Then
 
                 Dim IntVal_NowIndex As Integer = ClsNSDPG.Int_SelectedIndex(CommandComboBoxEditingControl.SelectedIndex)
+                ' The entry this column held before no longer belongs to it.
+                For IntVal_LoopCnt1 As Integer = 0 To ClsNSDPG.Int_SelectedIndex.Length - 1
+                    If ClsNSDPG.Int_SelectedIndex(IntVal_LoopCnt1) = CType(CommandComboBoxEditingControl.Tag, Integer) Then
+                        ClsNSDPG.Int_SelectedIndex(IntVal_LoopCnt1) = -1
+                    End If
+                Next
                 ' Each drop-down entry may sit on one column only. The column that held this entry
                 ' before has its row 0 cell blanked. For example, if entry 4 was on column 2 and
                 ' is now chosen on column 5, column 2 is cleared and slot 4 becomes 5.
@@ -521,14 +527,14 @@ GotoEnd:
                     For Each commandDataGridViewColumn In .SelectedColumns
                         ' DisplayIndex is used, not Index, so the limits follow the columns as
                         ' displayed.
-                        Select Case commandDataGridViewColumn.DisplayIndex
-                            Case 0
-                                '先頭の列の場合
-                                Bln_MoveLeft = False
-                            Case .Columns.Count - 1
-                                '末尾の列の場合
-                                Bln_MoveRight = False
-                        End Select
+                        If commandDataGridViewColumn.DisplayIndex = 0 Then
+                            '先頭の列の場合
+                            Bln_MoveLeft = False
+                        End If
+                        If commandDataGridViewColumn.DisplayIndex = .Columns.Count - 1 Then
+                            '末尾の列の場合
+                            Bln_MoveRight = False
+                        End If
 
                     Next
 
@@ -596,7 +602,7 @@ GotoEnd:
             ' Nothing.
             If String.IsNullOrEmpty(StrVal_SampleData) = False Then
                 Dim IntVal_Number As Integer = 0
-                For IntLoopCnt1 As Integer = 1 To 20
+                For IntLoopCnt1 As Integer = 20 To 1 Step -1
 
                     ' \CHK0-n cycles 0..n and \CHK1-n cycles 1..n with 0 shown as 1. For example,
                     ' with Loop1 = 5 and n = 2, \CHK0-2 gives 4 Mod 3 = 1 and \CHK1-2 gives 5 Mod
