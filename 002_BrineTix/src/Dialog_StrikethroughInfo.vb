@@ -52,6 +52,7 @@ Public Class Dialog_StrikethroughInfo
             Me.Close()
 
         Catch ex As Exception
+            NSDMsgBox(ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Me)
         End Try
 
     End Sub
@@ -251,8 +252,8 @@ Public Class Dialog_StrikethroughInfo
                     '--------------------------------------------------
                     'グリッドの外観色々
                     '--------------------------------------------------
-                    Using ClsSub_Column As New DataGridViewColumn
-                        ' The columns have no cell template. Each row brings its own cells, so
+                    Using ClsSub_Column As New DataGridViewColumn(New DataGridViewTextBoxCell)
+                        ' The columns take a text cell template. Each row brings its own cells, so
                         ' header rows can hold text cells where flag rows hold check boxes.
                         With ClsSub_Column
                             .Width = 40
@@ -261,7 +262,7 @@ Public Class Dialog_StrikethroughInfo
                         .Columns.Add(ClsSub_Column)
                     End Using
 
-                    Using ClsSub_Column As New DataGridViewColumn
+                    Using ClsSub_Column As New DataGridViewColumn(New DataGridViewTextBoxCell)
                         With ClsSub_Column
                             .Width = 210
                             .SortMode = DataGridViewColumnSortMode.NotSortable
@@ -372,6 +373,7 @@ Public Class Dialog_StrikethroughInfo
             End If
 
         Catch ex As Exception
+            If BlnVal_CtrlSet = False Then Throw
         End Try
 
     End Sub
