@@ -14,8 +14,8 @@ Partial Public Class SFrm_UriageGetMain
     ''' </summary>
     Private Sub InitControl_TypeE(ByRef ClsRef_DKind As NSD_DenpyoDataInfo.NSD_DenpyouKindCtrlInfo)
 
-        ' Any exception ends setup at that point without a message, and the controls set up so far
-        ' stay as they are.
+        ' Any exception ends setup at that point and is shown in a message, and the controls
+        ' set up so far stay as they are.
         Try
 
             Dim EnumDenpyouStyle As NSD_DenpyoDataInfo.NSD_EXCLUSIVE_DENPYOU_LARGE_KIND_NO = NSD_DenpyoDataInfo.NSD_EXCLUSIVE_DENPYOU_LARGE_KIND_NO.D_Type_E
@@ -87,8 +87,9 @@ Partial Public Class SFrm_UriageGetMain
                 Dim IntCount_MaxControl As Integer = MaxInputHeaderCount + (MaxInputMeisaiCount * IntCls_MaxMeisaiGyouCount(IntDenpyouStyleIndex)) + MaxInputFooterCount
                 ' ReDim without Preserve drops any boxes left from an earlier setup.
                 ReDim .Cls_TextBox(IntCount_MaxControl - 1)
-                ' An existing list is kept, and the new boxes are appended to it.
+                ' An existing list is kept and emptied, and the new boxes are added to it.
                 If .Cls_TextBoxList Is Nothing Then .Cls_TextBoxList = New ArrayList
+                .Cls_TextBoxList.Clear()
 
                 Dim IntCount_Header As Integer = 0
                 Dim CtrlVal As Object = Nothing
@@ -533,6 +534,7 @@ Partial Public Class SFrm_UriageGetMain
                 ClsRef_DKind.Cls_MeisaiInfo = New NSD_DenpyoDataInfo.NSD_DenpyouMeisaiCtrlInfo(IntCls_MaxMeisaiGyouCount(IntDenpyouStyleIndex))
 
                 If ClsRef_DKind.Cls_GoodsIDTextBoxList Is Nothing Then ClsRef_DKind.Cls_GoodsIDTextBoxList = New ArrayList
+                ClsRef_DKind.Cls_GoodsIDTextBoxList.Clear()
                 While True
                     ' Field numbers continue on from the header. With a last header field of 32, a
                     ' last line-item field of 19 and 10 rows, this loop covers fields 33 to 232,
@@ -591,6 +593,7 @@ Partial Public Class SFrm_UriageGetMain
                     'ヘッダーテキストのインデックス
                     Dim IntNo_TxtBox As Integer = -1
                     Dim blnGrid As Boolean = False
+                    Call SetObjCtrol(CtrlVal, GB_Meisai_TypeE)
                     Select Case IntCount_MeisaiHorizon
 
                         Case 0
@@ -897,7 +900,7 @@ Partial Public Class SFrm_UriageGetMain
                             IntCtlIndex_Meisai(IntIndex) = IntCtlIndex_Meisai(IntIndex) + 1
                             IntControlStandHorizonIndex = IntCtlIndex_Meisai(IntIndex)
                             '商品繰り返しよこ配列インデックスの値を計算(ヘッダーの数)
-                            IntIndex = IntIndex + (CumHeaderTextCount + ((IntCtlIndex_Meisai(IntIndex) - 1) * (MaxFieldMeisaiCount + 1)))
+                            IntIndex = IntIndex + (MaxInputHeaderCount + (IntCtlIndex_Meisai(IntIndex) - 1) * MaxInputMeisaiCount)
                     End Select
 
                     With ClsCtrlItem
@@ -934,6 +937,7 @@ Partial Public Class SFrm_UriageGetMain
 
             End With
         Catch ex As Exception
+            If Not Mdl_NSDSystemCommonInformation.BlnPub_Command_Run Then NSDMsgBox(ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Me)
         End Try
     End Sub
 
