@@ -1057,12 +1057,12 @@ Partial Public Class SFrm_UriageGetMain
                             Int_ZeroCtrl = Int_KakuninCount(IntCls_ColIndex)
                             ' Meisai move entries carry only the column, so each repeat of the
                             ' same column is taken as the next row. The slot is the column
-                            ' index, plus the header textbox count, plus one stride of
-                            ' (TableFieldMaxCount2_All + 1) for each earlier occurrence. For
-                            ' example, column 5 seen for the third time, with 40 header
-                            ' textboxes and a highest per-row index of 29, gives 5 + 40 + 2 ×
+                            ' index, plus TableFieldMaxCount1, plus one stride of
+                            ' TableFieldMaxCount2 for each earlier occurrence, as in the
+                            ' meisai loop. For example, column 5 seen for the third time, with
+                            ' 40 header and 30 per-row textboxes, gives 5 + 40 + 2 ×
                             ' 30 = 105.
-                            IntCls_ColIndex = IntCls_ColIndex + (IntCls_MaxCount2 + (Int_KakuninCount(IntCls_ColIndex) - 1) * (IntCls_TableFieldMaxCount2_All + 1))
+                            IntCls_ColIndex = IntCls_ColIndex + (IntCls_TableFieldMaxCount1 + (Int_KakuninCount(IntCls_ColIndex) - 1) * IntCls_TableFieldMaxCount2)
 
                     End Select
 
