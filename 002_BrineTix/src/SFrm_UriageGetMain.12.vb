@@ -89,7 +89,7 @@ Partial Public Class SFrm_UriageGetMain
 
 
                 'IndexTextBoxへの値設定
-                ClsRef_AddChangeGetTextBoxList(IntVal_Index).Add(ClsVal_TableCtrlIndexInfo.Items(IntVal_Index))
+                ClsRef_AddChangeGetTextBoxList(IntVal_Index).Add(IntVal_Index)
 
                 ' The caller passes this flag to InitControl_OneTextBoxItem so the drop-down image
                 ' is not drawn over the zip button. It is set last, so any earlier failure leaves
