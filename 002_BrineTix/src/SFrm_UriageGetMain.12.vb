@@ -631,7 +631,7 @@ Partial Public Class SFrm_UriageGetMain
             Call ClsPub_DenpyouPrint.PrintPage_End(sender, e, ClsLoc_DKind, BlnLoc_PrintSkip, False)
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
@@ -665,7 +665,7 @@ Partial Public Class SFrm_UriageGetMain
             Call ClsPub_DenpyouPrint.PrintPage_End(sender, e, ClsLoc_DKind, BlnLoc_PrintSkip, False)
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub

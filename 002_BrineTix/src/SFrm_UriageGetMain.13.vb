@@ -96,7 +96,7 @@ Partial Public Class SFrm_UriageGetMain
 
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
@@ -167,7 +167,7 @@ Partial Public Class SFrm_UriageGetMain
 
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
@@ -236,7 +236,7 @@ Partial Public Class SFrm_UriageGetMain
 
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
@@ -305,7 +305,7 @@ Partial Public Class SFrm_UriageGetMain
 
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
@@ -374,7 +374,7 @@ Partial Public Class SFrm_UriageGetMain
 
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
@@ -443,7 +443,7 @@ Partial Public Class SFrm_UriageGetMain
 
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
@@ -531,7 +531,7 @@ Partial Public Class SFrm_UriageGetMain
 
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
@@ -637,7 +637,7 @@ Partial Public Class SFrm_UriageGetMain
 
 
         Catch ex As Exception
-
+            Throw
         Finally
 
         End Try
@@ -702,7 +702,7 @@ Partial Public Class SFrm_UriageGetMain
             '------------------------------------------------------------------
 
         Catch ex As Exception
-
+            Throw
         Finally
 
         End Try
@@ -767,7 +767,7 @@ Partial Public Class SFrm_UriageGetMain
             '------------------------------------------------------------------
 
         Catch ex As Exception
-
+            Throw
         Finally
 
         End Try
@@ -830,7 +830,7 @@ Partial Public Class SFrm_UriageGetMain
             '------------------------------------------------------------------
 
         Catch ex As Exception
-
+            Throw
         Finally
 
         End Try

@@ -69,7 +69,7 @@ Partial Public Class SFrm_UriageGetMain
             SetControlToBuff_DenpyouHeaderMesai(NSD_PG_SetCtrlBuffStyle.CtrlToBuffer, ClsRef_Header, ClsRef_Meisai, ClsVal_DKind, 5)
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -101,7 +101,7 @@ Partial Public Class SFrm_UriageGetMain
             SetControlToBuff_DenpyouHeaderMesai(NSD_PG_SetCtrlBuffStyle.CtrlToBuffer, ClsRef_Header, ClsRef_Meisai, ClsVal_DKind, 6)
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -133,7 +133,7 @@ Partial Public Class SFrm_UriageGetMain
             SetControlToBuff_DenpyouHeaderMesai(NSD_PG_SetCtrlBuffStyle.CtrlToBuffer, ClsRef_Header, ClsRef_Meisai, ClsVal_DKind, 7)
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -165,7 +165,7 @@ Partial Public Class SFrm_UriageGetMain
             SetControlToBuff_DenpyouHeaderMesai(NSD_PG_SetCtrlBuffStyle.CtrlToBuffer, ClsRef_Header, ClsRef_Meisai, ClsVal_DKind, 8)
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -197,7 +197,7 @@ Partial Public Class SFrm_UriageGetMain
             SetControlToBuff_DenpyouHeaderMesai(NSD_PG_SetCtrlBuffStyle.CtrlToBuffer, ClsRef_Header, ClsRef_Meisai, ClsVal_DKind, 9)
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
