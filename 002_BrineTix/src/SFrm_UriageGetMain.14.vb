@@ -449,6 +449,7 @@ Partial Public Class SFrm_UriageGetMain
             ClsVal_CYRIBEXStrcInfo = Nothing
 
         Catch ex As Exception
+            Throw
         Finally
             ' This runs in Finally so the thread culture is restored even when a conversion or
             ' reflection call throws.
