@@ -237,7 +237,11 @@ Partial Public Class SFrm_UriageGetMain
 
                                                 '読み込んだIDで表示するデータの取得を行う
                                                 Dim ClsLoc_FieldName_CustomerCode As String = ClsPub_SystemTableWrite.GetTableFieldName(ClsLoc_GetTableInfo.Int_LinkTableNo, CInt(ClsLoc_GetTableInfo.Str_LinkFieldNo), -1)
-                                                ClsVal_DKind.Cls_TextBox(ClsLoc_CtrlItemIndex).SetTextBox.Text = CStr(ClsLoc_GetID_Buff.GetType().GetField(ClsLoc_FieldName_CustomerCode).GetValue(ClsLoc_GetID_Buff))
+                                                If ClsLoc_GetID_Buff Is Nothing = False Then
+                                                    ClsVal_DKind.Cls_TextBox(ClsLoc_CtrlItemIndex).SetTextBox.Text = CStr(ClsLoc_GetID_Buff.GetType().GetField(ClsLoc_FieldName_CustomerCode).GetValue(ClsLoc_GetID_Buff))
+                                                Else
+                                                    ClsVal_DKind.Cls_TextBox(ClsLoc_CtrlItemIndex).SetTextBox.Text = ""
+                                                End If
                                             End If
                                         End If
 
