@@ -84,6 +84,7 @@ Partial Public Class SFrm_UriageGetMain
                                 For Intmain = 0 To Cls_DenpyoKintInfo.Cls_Conditions.Length - 1
 
                                     ClsItemConditions = Cls_DenpyoKintInfo.Cls_Conditions(Intmain)
+                                    If ClsItemConditions Is Nothing Then Continue For
 
                                     ' Reset for each condition, so a match on an earlier condition
                                     ' does not carry over. A formula number other than Equal or
@@ -575,6 +576,7 @@ Partial Public Class SFrm_UriageGetMain
                                     End If
 
                                 Catch ex As Exception
+                                    Call Mdl_Msg.NSDMsgBox("得意先情報の反映中にエラーが発生しました。" & vbNewLine & ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Me)
                                 Finally
                                     ' The list is cleared in Finally, so it is emptied even when
                                     ' copying the IDs back throws.
@@ -634,6 +636,7 @@ Partial Public Class SFrm_UriageGetMain
                                     End If
 
                                 Catch ex As Exception
+                                    Call Mdl_Msg.NSDMsgBox("商品情報の反映中にエラーが発生しました。" & vbNewLine & ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Me)
                                 Finally
                                     If Not Cls_ArrListReadID Is Nothing Then
                                         Cls_ArrListReadID.Clear()

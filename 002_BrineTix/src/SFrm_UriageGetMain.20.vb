@@ -694,6 +694,7 @@ Partial Public Class SFrm_UriageGetMain
             End With
 
         Catch ex As Exception
+            Throw
         Finally
             ' The early exits at the top happen before the list is created, and Finally still runs
             ' when Exit Sub is taken inside Try, so the list may be Nothing here. Clearing it

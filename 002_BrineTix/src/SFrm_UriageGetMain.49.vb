@@ -374,6 +374,7 @@ Partial Public Class SFrm_UriageGetMain
             ClsPrv_CustomerCommonInfo = CType(ObjData(0), NSDSystemTable.NSDTbl_CustomerCommonInfo).Clone
             TextBox_LostFocus_Sub(ClsVal_DKind.Cls_TextBoxCustomer)
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
