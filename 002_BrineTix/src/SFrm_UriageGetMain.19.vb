@@ -21,7 +21,7 @@ Partial Public Class SFrm_UriageGetMain
 
     Dim ClsLoc_CustomerBuff As ArrayList = Nothing
 
-    ' Any exception is swallowed. Slips written before the failure keep their new values, and
+    ' Any exception is passed on to the caller. Slips written before the failure keep their new values, and
     ' later slips stay unprocessed.
     Try
       ' A null or empty ID list leaves every slip unchanged.
@@ -284,7 +284,7 @@ Next_KashiRoop:
       Exit Try
 
     Catch ex As Exception
-
+      Throw
     Finally
       ' The buffer exists only if customer loading began, so it is released only in that case.
       If ClsLoc_CustomerBuff Is Nothing Then
