@@ -394,6 +394,7 @@ Partial Public Class SFrm_UriageGetMain
                                                      NSD_DenpyoDataInfo.NSD_CONVERT_GOODS_Hyakaten01.Style_Love, _
                                                      NSD_DenpyoDataInfo.NSD_CONVERT_GOODS_Hyakaten01.Style_Yama_Mitumori
 
+                                                    Obj_Val = Mdl_LowLevelFunction.CloneStringValue(.Str_GoodsCode)
                                                     Dim Str_Splits() As String = Nothing
                                                     Using Cls_Str As New NSDClass.NSD_StringInfo()
                                                         Str_Splits = Cls_Str.NSDSplit(Obj_Val & vbCrLf & vbCrLf, vbCrLf)
@@ -642,7 +643,7 @@ Partial Public Class SFrm_UriageGetMain
                                     End Select
 
                                     '一致した場合(商品マスタ読み込みnoがセットされているデータ上書き)
-                                    If Obj_Val = TgtVal Then
+                                    If String.IsNullOrEmpty(CStr(Obj_Val)) = False AndAlso Obj_Val = TgtVal Then
 
                                         ' The master loop keeps going after a match. When several
                                         ' master records match the same line, each one overwrites
