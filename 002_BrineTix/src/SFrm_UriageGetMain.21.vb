@@ -89,7 +89,7 @@ Partial Public Class SFrm_UriageGetMain
             End If
             If TypeOf ObjCtrl Is NSDCheckBox Then
                 ClsCalc = New NSDClass.NSD_CalcInfo
-                ClsCheckBox = CType(ClsRef_DInfo.Cls_CtrlList(IntVal_ChangeNo), NSDCheckBox)
+                ClsCheckBox = CType(ObjCtrl, NSDCheckBox)
                 ClsCheckBox.SetCheckBox.Checked = ClsCalc.CBoolean(StrVal_ChangeValue)
                 Exit Sub
             End If
@@ -248,7 +248,7 @@ Partial Public Class SFrm_UriageGetMain
                 If DecTaxMoney(0, 0) <> 0 Then
                     ' Example: 12345 at rate 8 gives 987.6. Rounding then gives 987 for cut
                     ' and 988 for half-up or round-up.
-                    DecTaxMoney(0, 0) = CDec(CSng(DecTaxMoney(0, 0)) * (ClsTaxItem.Sng_Ritu1 / 100))
+                    DecTaxMoney(0, 0) = CDec(DecTaxMoney(0, 0) * CDec(ClsTaxItem.Sng_Ritu1) / 100)
                 End If
             End If
             ' Rounding is applied to every slot, including those left untouched by the rate
@@ -259,7 +259,7 @@ Partial Public Class SFrm_UriageGetMain
 
             If ClsTaxItem.Sng_Ritu2 <> 0 Then
                 If DecTaxMoney(0, 1) <> 0 Then
-                    DecTaxMoney(0, 1) = CDec(CSng(DecTaxMoney(0, 1)) * (ClsTaxItem.Sng_Ritu2 / 100))
+                    DecTaxMoney(0, 1) = CDec(DecTaxMoney(0, 1) * CDec(ClsTaxItem.Sng_Ritu2) / 100)
                 End If
             End If
             DecTaxMoney(0, 1) = GetTaxHasuuCheckValue(IntTaxHasuu, DecTaxMoney(0, 1))
@@ -268,7 +268,7 @@ Partial Public Class SFrm_UriageGetMain
 
             If ClsTaxItem.Sng_Ritu3 <> 0 Then
                 If DecTaxMoney(0, 2) <> 0 Then
-                    DecTaxMoney(0, 2) = CDec(CSng(DecTaxMoney(0, 2)) * (ClsTaxItem.Sng_Ritu3 / 100))
+                    DecTaxMoney(0, 2) = CDec(DecTaxMoney(0, 2) * CDec(ClsTaxItem.Sng_Ritu3) / 100)
                 End If
             End If
             DecTaxMoney(0, 2) = GetTaxHasuuCheckValue(IntTaxHasuu, DecTaxMoney(0, 2))
@@ -277,7 +277,7 @@ Partial Public Class SFrm_UriageGetMain
 
             If ClsTaxItem.Sng_Ritu1 <> 0 Then
                 If DecTaxMoney(1, 0) <> 0 Then
-                    DecTaxMoney(1, 0) = CDec(CSng(DecTaxMoney(1, 0)) * (ClsTaxItem.Sng_Ritu1 / 100))
+                    DecTaxMoney(1, 0) = CDec(DecTaxMoney(1, 0) * CDec(ClsTaxItem.Sng_Ritu1) / 100)
                 End If
             End If
             DecTaxMoney(1, 0) = GetTaxHasuuCheckValue(IntTaxHasuu, DecTaxMoney(1, 0))
@@ -286,7 +286,7 @@ Partial Public Class SFrm_UriageGetMain
 
             If ClsTaxItem.Sng_Ritu2 <> 0 Then
                 If DecTaxMoney(1, 1) <> 0 Then
-                    DecTaxMoney(1, 1) = CDec(CSng(DecTaxMoney(1, 1)) * (ClsTaxItem.Sng_Ritu2 / 100))
+                    DecTaxMoney(1, 1) = CDec(DecTaxMoney(1, 1) * CDec(ClsTaxItem.Sng_Ritu2) / 100)
                 End If
             End If
             DecTaxMoney(1, 1) = GetTaxHasuuCheckValue(IntTaxHasuu, DecTaxMoney(1, 1))
@@ -295,7 +295,7 @@ Partial Public Class SFrm_UriageGetMain
 
             If ClsTaxItem.Sng_Ritu3 <> 0 Then
                 If DecTaxMoney(1, 2) <> 0 Then
-                    DecTaxMoney(1, 2) = CDec(CSng(DecTaxMoney(1, 2)) * (ClsTaxItem.Sng_Ritu3 / 100))
+                    DecTaxMoney(1, 2) = CDec(DecTaxMoney(1, 2) * CDec(ClsTaxItem.Sng_Ritu3) / 100)
                 End If
             End If
             DecTaxMoney(1, 2) = GetTaxHasuuCheckValue(IntTaxHasuu, DecTaxMoney(1, 2))
@@ -511,6 +511,7 @@ Partial Public Class SFrm_UriageGetMain
                     Try
                         Mdl_SystemMain.ClsPub_DenpyouPrint.DispDenpyou_Print(ClsDKind, Cmb_PrintPattern.SelectedIndex)
                     Catch exPrint As Exception
+                        Throw
                     Finally
                         RemoveHandler Mdl_SystemMain.ClsPub_DenpyouPrint.Event_PrintReadData, AddressOf Event_PrintReadData
                     End Try
@@ -530,6 +531,7 @@ Partial Public Class SFrm_UriageGetMain
                 End If
             End With
         Catch ex As Exception
+            If Not Mdl_NSDSystemCommonInformation.BlnPub_Command_Run Then NSDMsgBox(ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Me)
         Finally
             ClsDenpyoDataInfo = Nothing
         End Try
