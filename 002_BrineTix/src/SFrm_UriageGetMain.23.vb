@@ -183,7 +183,7 @@ Partial Public Class SFrm_UriageGetMain
                         ' copied.
                         Cls_DenpyouInfo.Cls_TextBox(IntTextLoopCounter).SetTextBox.Text = Cls_DenpyouInfo.Cls_TextBox(IntTextLoopCounter + IntMeisaiFieldCount).SetTextBox.Text
                     Next
-                    For IntTextLoopCounter = IntLoopCounter + 1 To IntMeisaiRowCount - 2
+                    For IntTextLoopCounter = IntLoopCounter To BlnExistMeisaiLine.Length - 2
                         BlnExistMeisaiLine(IntTextLoopCounter) = BlnExistMeisaiLine(IntTextLoopCounter + 1)
                     Next
                     ' The vacated last row is flagged empty, and its controls are reset through
@@ -192,6 +192,8 @@ Partial Public Class SFrm_UriageGetMain
                     '最終行クリア
                     Call Me.ClearAllDenpyouCtrl(Cls_DenpyouInfo, BlnExistMeisaiLine.Length - 1)
                     Call Me.SetFixData(Cls_DenpyouInfo, BlnExistMeisaiLine.Length - 1, False, True)
+                    '同じ行を再チェック
+                    IntLoopCounter -= 1
                 End If
 
             Next
