@@ -351,7 +351,7 @@ Partial Public Class SFrm_UriageGetMain
             End Using
 
         Catch ex As Exception
-
+            NSDMsgBox(ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Me)
         End Try
     End Sub
 

@@ -19,8 +19,8 @@ Partial Public Class SFrm_UriageGetMain
     Private Sub TSMI_SettingFileList_Click(ByVal sender As Object, ByVal e As EventArgs) _
     Handles TSMI_SettingFileList.Click
 
-        ' Any exception here, including a failed write, is swallowed and the method returns with
-        ' no message to the operator.
+        ' A failed write of the list is shown to the operator; any other exception here is
+        ' swallowed and the method returns with no message.
         Try
             Using MyDialogSettingFileList As New Dialog_SettingFileList
                 With MyDialogSettingFileList
@@ -58,14 +58,15 @@ Partial Public Class SFrm_UriageGetMain
                                     DirectCast(.SettingFileList.Clone, NSD_DenpyoDataInfo.NSD_DenpyouSettingFileListInfo)
                             End If
                             ' The file is written before the combo is refreshed. If the write
-                            ' throws, the shared list has already changed but the combo is not
-                            ' rebuilt.
+                            ' throws, the shared list has already changed, so the combo is
+                            ' rebuilt in Catch.
                             MyDataInfo.WriteInfo_DenpyouSettingFileList(Mdl_SystemMain.StrPub_DenpyouReadDataSettingPath, _
                                                                         Mdl_SystemMain.ClsPub_DenpyouSettingFileList)
 
                             Set_SettingFileList()
                         Catch ex As Exception
-
+                            Set_SettingFileList()
+                            NSDMsgBox(ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Me)
                         Finally
                             MyDataInfo = Nothing
                         End Try
@@ -215,7 +216,7 @@ Partial Public Class SFrm_UriageGetMain
                 End With
 
             Catch ex As Exception
-
+                NSDMsgBox(ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Me)
             Finally
                 MyDataInfo = Nothing
             End Try
@@ -403,7 +404,7 @@ Partial Public Class SFrm_UriageGetMain
             End If
             ClsPub_Table.MyCustomerGroupInfo.Cls_NoGroupItem(IntLocalLoopCount_A).Cls_CalcPrintInfo = Nothing
 
-            ClsPub_Table.MyCustomerGroupInfo.Cls_NoGroupItem(IntLocalLoopCount_A).Cls_CalcPrintInfo = CalcPrintInfo.Clone()
+            ClsPub_Table.MyCustomerGroupInfo.Cls_NoGroupItem(IntLocalLoopCount_A).Cls_CalcPrintInfo = CalcPrintInfo
 
         Catch ex As Exception
 
@@ -549,7 +550,7 @@ Partial Public Class SFrm_UriageGetMain
             End With
 
         Catch ex As Exception
-
+            NSDMsgBox(ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Me)
         Finally
             MyDataInfo = Nothing
             BlnCls_NotSetDenpyouExclusiveNo = False
@@ -671,7 +672,7 @@ Partial Public Class SFrm_UriageGetMain
             End With
 
         Catch ex As Exception
-
+            NSDMsgBox(ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Me)
         Finally
             MyDataInfo = Nothing
             BlnCls_NotSetDenpyouExclusiveNo = False

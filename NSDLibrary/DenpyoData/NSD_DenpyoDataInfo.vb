@@ -135,9 +135,9 @@ Partial Public Class NSD_DenpyoDataInfo
         Return True
     End Function
 
-    ''' <summary>読込設定の一覧を設定フォルダに書く</summary>
+    ''' <summary>読込設定の一覧を設定フォルダに書く（Nothing は空の一覧として書く）</summary>
     Public Function WriteInfo_DenpyouSettingFileList(ByVal StrVal_Folder As String, ByVal ClsVal_List As NSD_DenpyouSettingFileListInfo) As Boolean
-        Return NSD_DenpyoLayoutFile.Write(IO.Path.Combine(StrVal_Folder, StrCls_SettingFileListName), ClsVal_List)
+        Return NSD_DenpyoLayoutFile.Write(IO.Path.Combine(StrVal_Folder, StrCls_SettingFileListName), If(ClsVal_List, New NSD_DenpyouSettingFileListInfo))
     End Function
 
     ''' <summary>読込設定の一覧を設定フォルダから読む（無ければ ClsRef_List はそのままで False）</summary>
