@@ -348,15 +348,14 @@ Partial Public Class SFrm_UriageGetMain
                         ' 50x50 bitmap only supplies a Graphics to measure with. If measuring
                         ' fails, the remaining entries stay 0, and Single division by 0 gives NaN
                         ' or Infinity rather than an error.
-                        Cls_SzF = Cls_Graph.MeasureString( _
-                                                    "Aあ", _
-                                                    New Font(Me.Font.FontFamily, _
+                        Using Cls_Font As New Font(Me.Font.FontFamily, _
                                                     GetTextFontSize( _
                                                         Mdl_Common.ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_DispSize.Int_DispSize, _
                                                         CType(Loopi, NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE) _
                                                     ) _
-                                                ) _
-                                           )
+                                                )
+                            Cls_SzF = Cls_Graph.MeasureString("Aあ", Cls_Font)
+                        End Using
                         SngCls_FontRate(Loopi) = Cls_SzF.Width
                     Next
                 Catch ex As Exception

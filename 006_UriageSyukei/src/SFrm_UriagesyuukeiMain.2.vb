@@ -332,7 +332,9 @@ Partial Public Class SFrm_UriagesyuukeiMain
           For IntLoopCnt = 0 To SngCls_FontRate.Length - 1
             ' A Latin and a full-width character are measured together, so the ratio reflects
             ' mixed text rather than one script.
-            ClsTextSize = Cls_Graphics.MeasureString("Aあ", New Font(Me.Font.FontFamily, GetTextFontSize(ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_DispSize.Int_DispSize, CType(IntLoopCnt, NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE))))
+            Using ClsFont As New Font(Me.Font.FontFamily, GetTextFontSize(ClsPub_PgInfo.Cls_SystemInfo.Cls_SystemCliantInfo.Cls_DispSize.Int_DispSize, CType(IntLoopCnt, NSDTextBox.NSD_TEXT_INPUT_TEXT_SIZE)))
+              ClsTextSize = Cls_Graphics.MeasureString("Aあ", ClsFont)
+            End Using
             SngCls_FontRate(IntLoopCnt) = ClsTextSize.Width
           Next IntLoopCnt
         Catch ex As Exception
