@@ -103,16 +103,15 @@ Partial Public Class SFrm_UriageGetMain
                         ' Obj_Data. If the read fails, the box keeps its previous text and Tag.
                         If Mdl_Common.ClsPub_DataFile.Read_DataFile(Obj_Data, Int_Cnt, ENu_File_No, Int_ID, Nothing) = True Then
                             ' Tag keeps the numeric ID while Text shows the name. Tag is set
-                            ' first, so if the field lookup below throws, Tag holds the new ID but
-                            ' Text keeps the old value.
-                            Cls_TextBox.SetTextBox.Tag = Int_ID
-
+                            ' after Text, so if the field lookup below throws, both keep their
+                            ' old values.
                             Str_Value = Mdl_Common.ClsPub_SystemTableWrite.GetTableFieldName(Cls_FieldInfo.Int_LinkTableNo, Cls_FieldInfo.Str_LinkFieldNo, -1)
                             ' The field name comes from the system table for Int_LinkTableNo and
                             ' Str_LinkFieldNo and is read by reflection. If the record type has no
                             ' public field of that name, GetField gives Nothing, the call throws
                             ' and the labels are not updated.
                             Cls_TextBox.SetTextBox.Text = CStr(Obj_Data.GetType.GetField(Str_Value).GetValue(Obj_Data))
+                            Cls_TextBox.SetTextBox.Tag = Int_ID
 
                             '----------------------------------------------------------------------
                             '   リンク結果を表示
