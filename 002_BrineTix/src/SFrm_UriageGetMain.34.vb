@@ -380,7 +380,7 @@ Partial Public Class SFrm_UriageGetMain
                                     If String.IsNullOrEmpty(ClsLc_Denpyou.Cls_Read_FileInfo.StrCls_DenpyouName) = False Then .Title = "[" & ClsLc_Denpyou.Cls_Read_FileInfo.StrCls_DenpyouName & "] 用データファイルを選択してください。"
 
                                     '複数選択の設定をする
-                                    Select Case Cls_NowSettingInfo.Int_DataFileStyle
+                                    Select Case IntLc_DataFileStyle
 
                                         Case NSD_DenpyoDataInfo.NSD_DenpyouSettingFileInfo.NSD_DENPYOU_READ_DATA_FILE_STYLE.Style_Read_OneFile
                                             .Multiselect = False
@@ -444,21 +444,23 @@ Partial Public Class SFrm_UriageGetMain
             End If
 
             '読込処理を実行する
+            Dim BlnLc_ReadOk As Boolean = True
             Try
 
                 ' Only the CSV and record styles are read; any other style reads nothing, and the
-                ' method still goes on and returns True.
+                ' method still goes on and returns True. A failed read returns False.
                 Select Case ClsLc_Denpyou.Cls_Read_FileInfo.Int_ReadFileStyle
 
                     Case NSD_Denpyo_ReadData_Info.NSD_Denpyo_ReadFile_Style.Style_Csv
-                        Me.DataRead_Csv(ClsLc_Denpyou, StrLc_BufferFile)
+                        BlnLc_ReadOk = Me.DataRead_Csv(ClsLc_Denpyou, StrLc_BufferFile)
 
                     Case NSD_Denpyo_ReadData_Info.NSD_Denpyo_ReadFile_Style.Style_RecodeType
-                        Me.DataRead_Recode(ClsLc_Denpyou, StrLc_BufferFile)
+                        BlnLc_ReadOk = Me.DataRead_Recode(ClsLc_Denpyou, StrLc_BufferFile)
 
                 End Select
 
             Catch ex As Exception
+                BlnLc_ReadOk = False
             Finally
 
                 Me.SetPanelLayOut(ClsLc_Denpyou, False)
@@ -475,7 +477,7 @@ Partial Public Class SFrm_UriageGetMain
             Me.IntCls_BeforeNUDReadDataNo = -1
             Me.NUD_ReadData_ValueChanged_Sub()
 
-            DataRead = True
+            DataRead = BlnLc_ReadOk
             Exit Function
 
 
