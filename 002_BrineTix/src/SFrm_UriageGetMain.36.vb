@@ -115,7 +115,7 @@ Partial Public Class SFrm_UriageGetMain
                     ObjVal_CsvParam(1) = ClsLoc_CsvFileInfo.Cls_DenpyouData_SelectedMeisaiItemInfo
                     Int_ColumIndexOfParamLenth(1) = 1
                     ObjVal_CsvParam(2) = ClsLoc_CsvFileInfo.Cls_DenpyouData_SelectedFooterItemInfo
-                    Int_ColumIndexOfParamLenth(2) = 1
+                    Int_ColumIndexOfParamLenth(2) = 2
             End Select
 
             If Int_ColumIndexOfParamLenth Is Nothing Then Exit Function
@@ -426,9 +426,9 @@ Partial Public Class SFrm_UriageGetMain
                                             If Int_ColumIndexOfTorihikisakiCodeHeader(Int_ColumIndexOfParamLenth(0)) <> -1 Then
                                                 If StrVal_DataRow(Int_ColumIndexOfTorihikisakiCodeHeader(Int_ColumIndexOfParamLenth(0))) = ClsLoc_ReadItem_DataHeader.DataCheckData Then
                                                     Int_DataHeaderColum = 0
-                                                ElseIf StrVal_DataRow(Int_ColumIndexOfTorihikisakiCodeHeader(Int_ColumIndexOfParamLenth(1))) = ClsLoc_ReadItem_DataHeader_2.DataCheckData Then
+                                                ElseIf Int_ColumIndexOfTorihikisakiCodeHeader(Int_ColumIndexOfParamLenth(1)) <> -1 AndAlso StrVal_DataRow(Int_ColumIndexOfTorihikisakiCodeHeader(Int_ColumIndexOfParamLenth(1))) = ClsLoc_ReadItem_DataHeader_2.DataCheckData Then
                                                     Int_DataHeaderColum = 1
-                                                ElseIf StrVal_DataRow(Int_ColumIndexOfTorihikisakiCodeHeader(Int_ColumIndexOfParamLenth(2))) = ClsLoc_ReadItem_DataHeader_3.DataCheckData Then
+                                                ElseIf Int_ColumIndexOfTorihikisakiCodeHeader(Int_ColumIndexOfParamLenth(2)) <> -1 AndAlso StrVal_DataRow(Int_ColumIndexOfTorihikisakiCodeHeader(Int_ColumIndexOfParamLenth(2))) = ClsLoc_ReadItem_DataHeader_3.DataCheckData Then
                                                     If ClsLoc_CsvFileInfo.Int_DataStructure = NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiFooterData Then
                                                         Int_DataHeaderColum = 2
                                                     End If
