@@ -74,7 +74,7 @@ Partial Public Class SFrm_UriageGetMain
                     Obj_ItemInfo(1) = Cls_CsvInfo.Cls_DenpyouData_SelectedMeisaiItemInfo
                     Int_ItemKind(1) = 1
                     Obj_ItemInfo(2) = Cls_CsvInfo.Cls_DenpyouData_SelectedFooterItemInfo
-                    Int_ItemKind(2) = 1
+                    Int_ItemKind(2) = 2
             End Select
 
             ' An unrecognised data structure leaves the count at 0 and reads no files.
@@ -241,13 +241,13 @@ Partial Public Class SFrm_UriageGetMain
                                                 ' matching no check value are ignored. Only detail
                                                 ' lines fill a page.
                                                 If Str_LineData(Int_CheckIndex(Int_ItemKind(0))) = Cls_HeaderItem.DataCheckData Then
-                                                ElseIf Str_LineData(Int_CheckIndex(Int_ItemKind(1))) = Cls_MeisaiItem.DataCheckData Then
+                                                ElseIf Int_CheckIndex(Int_ItemKind(1)) <> -1 AndAlso Str_LineData(Int_CheckIndex(Int_ItemKind(1))) = Cls_MeisaiItem.DataCheckData Then
                                                     If Int_MeisaiMaxGyou = Int_GyouCount Then
                                                         Int_PageCount += 1
                                                         Bln_PageCounted = True
                                                     End If
                                                     Int_GyouCount += 1
-                                                ElseIf Str_LineData(Int_CheckIndex(Int_ItemKind(2))) = Cls_FooterItem.DataCheckData Then
+                                                ElseIf Int_CheckIndex(Int_ItemKind(2)) <> -1 AndAlso Str_LineData(Int_CheckIndex(Int_ItemKind(2))) = Cls_FooterItem.DataCheckData Then
                                                 End If
                                             End If
                                     End Select
@@ -261,7 +261,7 @@ Partial Public Class SFrm_UriageGetMain
                     If Bln_PageCounted Then
                         Cls_ReadInfoLast = New NSD_PG_ReadDataInfo()
                         Cls_ReadInfoLast.Int64_StartPoint = Lng_StartPoint
-                        Cls_ReadInfoLast.Int64_EndPoint = Lng_LineNo
+                        Cls_ReadInfoLast.Int64_EndPoint = Lng_LineNo - 1
                         Cls_ReadInfoList.Add(Cls_ReadInfoLast)
                     End If
 
