@@ -347,6 +347,8 @@ Partial Public Class SFrm_UriageGetMain
                             '[10:終了]===============================================================
                             Case 10
                                 'ループを抜ける
+                                Call ClsDenpyouKindCtrlInfo.Dispose()
+                                ClsDenpyouKindCtrlInfo = Nothing
                                 Exit Do
 
                             '[11～14]================================================================
