@@ -100,7 +100,7 @@ Partial Public Class SFrm_UriageGetMain
                         Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_CenterDot
 
                             '・（中点）
-                            StrData_AddBeforeTemp = "."
+                            StrData_AddBeforeTemp = "･"
 
                         Case NSD_DenpyoDataInfo.NSD_D_DDI_ITEM_ADD_DATA_BEFORESTYLE.Style_BeforeAdd_UnderBar
 
