@@ -587,6 +587,8 @@ Partial Public Class SFrm_UriageGetMain
                     TextBox_LostFocus_Sub(ClsRef_DKind.Cls_TextBoxCustomerName)
 
             End Select
+            ' Only a customer found in the master is reported as taken.
+            Connect_Customer_Kashi = True
 
 
 ' Reached on Style_NotGet, on no match, and after a successful fill. The unmatched search text is
