@@ -38,8 +38,8 @@ Partial Public Class SFrm_UriageGetMain
 
             With ClsRef_DKind
 
-                ' Any exception from here to the Add at the end is caught and dropped with no
-                ' message. The slip is then simply not queued. The Add is the last step, so a
+                ' Any exception from here to the Add at the end is caught and its message is
+                ' shown outside a command-line run. The slip is then simply not queued. The Add is the last step, so a
                 ' failure part way never leaves a half-built entry in Cls_ReadData.
                 Try
 
@@ -346,7 +346,7 @@ Partial Public Class SFrm_UriageGetMain
                                 With ClsPub_UriageDenpyou_Header_Kashi_FileData
                                     .Str_CustomerName = ClsRef_DKind.Cls_TextBoxCustomerName.SetTextBox.Text
 
-                                    If String.IsNullOrEmpty(.Str_1Code) Then
+                                    If Not String.IsNullOrEmpty(.Str_1Code) Then
                                         .Str_Customer_LinkNo2 = .Str_1Code
                                     Else
                                         .Str_Customer_LinkNo2 = .Str_CustomerLinkNo
@@ -688,6 +688,7 @@ Partial Public Class SFrm_UriageGetMain
                     End If
 
                 Catch ex As Exception
+                    If Not Mdl_NSDSystemCommonInformation.BlnPub_Command_Run Then NSDMsgBox(ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Me)
                 Finally
                 End Try
 
