@@ -615,6 +615,7 @@ Partial Public Class SFrm_UriageGetMain
             TSMI_New_Click(Nothing, Nothing)
             BlnCls_Cmb_SettingFile_SelectedIndexChanged = False
         Catch ex As Exception
+            BlnCls_Cmb_SettingFile_SelectedIndexChanged = False
         End Try
     End Sub
 
@@ -629,7 +630,7 @@ Partial Public Class SFrm_UriageGetMain
         If BlnCls_ReadDispOk Then
             ' BlnCls_ReadDispOk keeps the step buttons inert until slips are displayed.
             ' NumericUpDown raises ArgumentOutOfRangeException for a value below Minimum.
-            NUD_ReadData.Value -= 1
+            If NUD_ReadData.Value > NUD_ReadData.Minimum Then NUD_ReadData.Value -= 1
         End If
     End Sub
 
@@ -643,7 +644,7 @@ Partial Public Class SFrm_UriageGetMain
 
         If BlnCls_ReadDispOk Then
             ' NumericUpDown raises ArgumentOutOfRangeException for a value above Maximum.
-            NUD_ReadData.Value += 1
+            If NUD_ReadData.Value < NUD_ReadData.Maximum Then NUD_ReadData.Value += 1
         End If
     End Sub
 #End Region
