@@ -41,8 +41,8 @@ Partial Public Class SFrm_UriageGetMain
         Dim FooterTableNo As NSDSystemTable.TableNo = NSDSystemTable.TableNo.Tbl_Unknown
         Dim MainHeaderTableNo As NSDSystemTable.TableNo = IntCls_MainHeaderTableNo
 
-        ' Any exception below is caught and dropped without a message. Setup then stops wherever
-        ' it failed, and everything bound up to that point stays as it is.
+        ' Any exception below is shown in a message. Setup then stops wherever it failed,
+        ' and everything bound up to that point stays as it is.
         Try
 
             Dim YosoCtrl As Control
@@ -354,9 +354,9 @@ Partial Public Class SFrm_UriageGetMain
                         Case 26 '訂正納品数
                             TableFooterD = NSDD_Footer_Hyakaten01.NSDCtrlIndex.C_401_TeiseiNohinSu
                             BlnKeisan = True
-                            ' One decimal here, so 1234.56 becomes "1,234.6". The detail corrected
-                            ' quantity uses "#,0.##".
-                            MoneyChangeFormat = "#,0.#"
+                            ' Up to two decimals here, matching the detail corrected quantity,
+                            ' which uses "#,0.##".
+                            MoneyChangeFormat = "#,0.##"
                             Call SetObjCtrol(YosoCtrlCategoryArray2, Lbl_Hyakaten01_TeiseiNouhinSuu)
                         Case 27 '原価金
                             TableFooterD = NSDD_Footer_Hyakaten01.NSDCtrlIndex.C_402_GenkaKin
@@ -915,10 +915,10 @@ Partial Public Class SFrm_UriageGetMain
                             MeisaiRowCount(TableIndex) += 1
                             RowSIndex = MeisaiRowCount(TableIndex)
                             ' Detail slot for the move list: the column offset, plus FstTextIndex,
-                            ' plus a stride of MeisaiFieldCount + 1 for each earlier row. For
-                            ' example, offset 5, FstTextIndex 30, MeisaiFieldCount 24 and the
-                            ' third occurrence give 5 + 30 + 2 * 25 = 85.
-                            TableIndex = TableIndex + (FstTextIndex + (RowSIndex - 1) * (MeisaiFieldCount + 1))
+                            ' plus a stride of HeaderMeisaiFieldCount, the text boxes added per row,
+                            ' for each earlier row. For example, offset 5, FstTextIndex 30,
+                            ' HeaderMeisaiFieldCount 20 and the third occurrence give 5 + 30 + 2 * 20 = 75.
+                            TableIndex = TableIndex + (FstTextIndex + (RowSIndex - 1) * HeaderMeisaiFieldCount)
                     End Select
                     ' For a kind other than text box or check box, Int_CStyle and both indexes
                     ' keep the previous entry's values.
@@ -957,6 +957,7 @@ Partial Public Class SFrm_UriageGetMain
             YosoNSDCtrl.Cls_DKind.Cls_CtrlMoveInfo.SetSkipList()
 
         Catch ex As Exception
+            If Not Mdl_NSDSystemCommonInformation.BlnPub_Command_Run Then NSDMsgBox(ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Me)
 
         End Try
 
