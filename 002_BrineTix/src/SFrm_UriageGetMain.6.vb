@@ -546,7 +546,7 @@ Partial Public Class SFrm_UriageGetMain
             Int_PidNo = Int_Header_C + 1
             Int_LoopCount_C = 0
             Int_LoopCount_R = 0
-            MaxTxtIndex = ClsRef_DKind.Cls_TextBoxList.Count
+            MaxTxtIndex = Int_Header_MaxGyou_C
 
             ' This runs before the loop writes Int_MeisaiTextIndexList and the per-row tax index
             ' arrays.
@@ -611,6 +611,7 @@ Partial Public Class SFrm_UriageGetMain
 
                 IntCtrlIndex = -1
                 ReadOnlyMode = False
+                SetObjCtrol(Ctrl_SetObj, Me.GB_Meisai_Hyakaten02)
 
                 Select Case Int_LoopCount_C
                     Case 0 '明細No
@@ -961,7 +962,7 @@ Partial Public Class SFrm_UriageGetMain
                             ' must be at most Int_Meisai_C.
                             IntArray(Int_SetIndex) += 1
                             Num = IntArray(Int_SetIndex)
-                            Int_SetIndex = Int_SetIndex + (MaxTxtIndex + (IntArray(Int_SetIndex) - 1) * (Int_Meisai_C + 1))
+                            Int_SetIndex = Int_SetIndex + (MaxTxtIndex + (IntArray(Int_SetIndex) - 1) * Int_Meisai_MaxGyou_C)
                     End Select
                     ' MoveCtrlInfo is one object reused for every entry. A control kind other than
                     ' text box or check box keeps Int_CStyle and the box indexes from the previous
