@@ -33,8 +33,8 @@ Partial Public Class SFrm_UriageGetMain
         ' The setup runs in three passes that must keep this order. The first pass does the header
         ' and footer items, which share one table. The second does the detail rows. The third
         ' builds the cursor move list, which reads the slots and list positions the first two
-        ' passes produced. An exception anywhere ends the setup at that point, and the empty Catch
-        ' block discards it, so the slip is left partly built and no error reaches the caller.
+        ' passes produced. An exception anywhere ends the setup at that point, and the Catch
+        ' block shows it in a message.
         Try
             '排他処理分類コード
             ENUM_ExprCtrl = NSD_DenpyoDataInfo.NSD_EXCLUSIVE_DENPYOU_LARGE_KIND_NO.D_Kagu
@@ -125,8 +125,8 @@ Partial Public Class SFrm_UriageGetMain
                 'テキストボックスコントロールリストの確保
                 If ClsRef_DKind.Cls_TextBoxList Is Nothing = True Then
                     ' An existing list is kept and not cleared, so a repeated call appends after
-                    ' the entries already in it. Int_FirstTextIndex and the move-list positions
-                    ' are counted from the list length.
+                    ' the entries already in it. Int_FirstTextIndex is counted from the list
+                    ' length.
                     ClsRef_DKind.Cls_TextBoxList = New ArrayList
                 End If
 
@@ -661,7 +661,7 @@ Partial Public Class SFrm_UriageGetMain
                 Dim LoopIndex_Meisai As Integer = 0
                 Dim LoopIndex_GyouNo As Integer = 0
                 ' This is captured after the header loop. It is the number of entries already in
-                ' Cls_TextBoxList and is used as the base for detail positions in the move list.
+                ' Cls_TextBoxList.
                 Dim Int_FirstTextIndex As Integer = ClsRef_DKind.Cls_TextBoxList.Count
 
 
@@ -1156,8 +1156,7 @@ Partial Public Class SFrm_UriageGetMain
                             'テキストボックスの初期化
                             Call InitControl_OneTextBoxItem(ClsRef_DKind, ItemSetIndex, LoopIndex_Meisai, ComboItems2, BlnCls_LostFocus)
                             ' Detail wrappers are appended row by row and column by column after
-                            ' the header entries. The move-list position formula relies on this
-                            ' order.
+                            ' the header entries.
                             ClsRef_DKind.Cls_TextBoxList.Add(ClsRef_DKind.Cls_TextBox(ItemSetIndex))
 
                             '初期化したテキストボックスの標準情報をセット
@@ -1265,7 +1264,7 @@ Partial Public Class SFrm_UriageGetMain
                                 RowIndex = Int_NowMeisaiCount(WkTextBoxIndex)
 
                                 '明細部インデックス計算
-                                WkTextBoxIndex += Int_FirstTextIndex + (Int_NowMeisaiCount(WkTextBoxIndex) - 1) * (MaxItemCount2_2 + 1)
+                                WkTextBoxIndex += MaxItemCount1 + (Int_NowMeisaiCount(WkTextBoxIndex) - 1) * MaxItemCount2
 
                         End Select
 
@@ -1312,6 +1311,7 @@ Partial Public Class SFrm_UriageGetMain
 
             End With
         Catch ex As Exception
+            If Not Mdl_NSDSystemCommonInformation.BlnPub_Command_Run Then NSDMsgBox(ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Me)
         End Try
     End Sub
 #End Region
