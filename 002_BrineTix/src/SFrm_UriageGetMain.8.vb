@@ -1332,11 +1332,11 @@ Partial Public Class SFrm_UriageGetMain
                         Int_py_MeisaiGyouNoNowIndex(int_setvalue) = Int_py_MeisaiGyouNoNowIndex(int_setvalue) + 1
                         Int_Meisai_Point = Int_py_MeisaiGyouNoNowIndex(int_setvalue)
                         ' The slot is the field's place within a row, plus the header text box
-                        ' count, plus a stride of (detail field count + 1) for each earlier
+                        ' count, plus a stride of one row's text boxes for each earlier
                         ' occurrence. For example, field 5 on its third occurrence, with 40 header
-                        ' boxes and Int_MaxHeaderCount_All_py_mei = 40, gives 5 + 40 + 2 × 41 =
-                        ' 127.
-                        int_setvalue = int_setvalue + (Int_HeaderTextBoxCount + (Int_py_MeisaiGyouNoNowIndex(int_setvalue) - 1) * (Int_MaxHeaderCount_All_py_mei + 1))
+                        ' boxes and 30 boxes per row, gives 5 + 40 + 2 × 30 =
+                        ' 105.
+                        int_setvalue = int_setvalue + (Int_HeaderTextBoxCount + (Int_py_MeisaiGyouNoNowIndex(int_setvalue) - 1) * Int_MaxNyuryokuCount_py_mei)
 
                 End Select
 
@@ -1385,7 +1385,7 @@ Partial Public Class SFrm_UriageGetMain
             SetTextBoxCtl.Cls_DKind.Cls_CtrlMoveInfo.SetSkipList()
 
         Catch ex As Exception
-
+            If Not Mdl_NSDSystemCommonInformation.BlnPub_Command_Run Then NSDMsgBox(ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Me)
         End Try
     End Sub
 End Class
