@@ -28,7 +28,7 @@ Partial Public Class SFrm_UriageGetMain
             Dim MeisaiCtrl() As NSDD_Ctrl.NSDD_Meisai_Gyousai = Cls_InputMeisai_Gyousai               '明細部のコントロールの配列
             ' The loops below index MeisaiCtrl by row up to IntCls_MaxMeisaiGyouCount(5), so
             ' that count must not exceed the number of detail row controls.
-            ClsRef_DKind.Int_MaxMeisaiCount = MeisaiCtrl.Length
+            ClsRef_DKind.Int_MaxMeisaiCount = IntCls_MaxMeisaiGyouCount(IntThisTableIndex)
             Dim FooterCtrl As NSDD_Ctrl.NSDD_Footer_Gyousai = NsdD_Footer_Gyousai1                    'フッター部のコントロール
 
             Dim HeadItemArray() As System.Collections.ArrayList             'ヘッダー部項目のコントロールリストの配列
@@ -792,7 +792,7 @@ Partial Public Class SFrm_UriageGetMain
                         MCnt(FCtrlIndex) += 1
                         CindexStartNo = MCnt(FCtrlIndex)
                         '行はコントロールのindex分ずらす
-                        FCtrlIndex = FCtrlIndex + (LastTextIndex + (MCnt(FCtrlIndex) - 1) * (MeisaiItemCount + 1))
+                        FCtrlIndex = FCtrlIndex + (MaxHeaderNotVariableCount + (MCnt(FCtrlIndex) - 1) * MeisaiItemVariableCount)
                 End Select
 
                 Select Case fieldInfo.Int_ControlKind
@@ -826,6 +826,7 @@ Partial Public Class SFrm_UriageGetMain
             CtrlStyleInfo.Cls_DKind.Cls_CtrlMoveInfo.SetSkipList()
 
         Catch ExceptionInfo As Exception
+            If Not Mdl_NSDSystemCommonInformation.BlnPub_Command_Run Then NSDMsgBox(ExceptionInfo.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Me)
         End Try
     End Sub
 #End Region
