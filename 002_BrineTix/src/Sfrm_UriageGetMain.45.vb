@@ -603,8 +603,9 @@ Partial Public Class SFrm_UriageGetMain
             SetLbl_EditKind()
 
         Catch ex As Exception
-            ' Any exception ends the handler without a message. Controls already filled keep what
-            ' they were given.
+            ' Any exception ends the handler, with its message outside a command-line run. Controls
+            ' already filled keep what they were given.
+            If Not Mdl_NSDSystemCommonInformation.BlnPub_Command_Run Then NSDMsgBox(ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Me)
             Exit Sub
         Finally
 
