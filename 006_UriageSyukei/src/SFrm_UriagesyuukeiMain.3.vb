@@ -662,6 +662,8 @@ Partial Public Class SFrm_UriagesyuukeiMain
 
             Me.Lbl_CustomerTotalStyle.ForeColor = Cls_LostFocus_LabelColor
             Me.GB_SeikyuDay.ForeColor = Cls_LostFocus_LabelColor
+            Me.GB_SeikyuDay.BorderColor = Color.White
+            Me.GB_SeikyuDay.Update()
             CType(sender, Windows.Forms.ComboBox).BackColor = Cls_ComboboxLostFocusColor
 
         Catch ex As Exception
