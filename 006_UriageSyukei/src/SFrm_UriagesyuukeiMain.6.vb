@@ -421,6 +421,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
                         End Select
 
                     Catch ex As Exception
+                        Mdl_Msg.NSDMsgBox(ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Nothing)
                     Finally
                         ' This label is hidden on every exit path, including no hits and
                         ' exceptions.
