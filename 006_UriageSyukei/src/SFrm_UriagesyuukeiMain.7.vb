@@ -555,10 +555,11 @@ Partial Public Class SFrm_UriagesyuukeiMain
             End If
 
             '== データ取得(SEARCH) ==
-            Call GetOneSearchList(ClsRef_DenpyouAInfo, 0)
+            If GetOneSearchList(ClsRef_DenpyouAInfo, 0) = False Then
+                Exit Function
+            End If
 
-            ' True means the search call returned without an exception, whatever that call itself
-            ' returned.
+            ' True means the search call returned True without an exception.
             Search_Denpyou = True
 
         Catch ex As Exception
