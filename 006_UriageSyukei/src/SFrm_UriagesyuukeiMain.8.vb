@@ -404,11 +404,8 @@ Partial Public Class SFrm_UriagesyuukeiMain
                         ' Sides marked Style_None draw nothing, so any border already on that side
                         ' stays. A half line sets no colour, so it uses the last colour set.
                         If EnmWk_LineStyle <> NSDExcel.XlLineStyle.xlLineStyleNone Then
-                            ' Rows and columns go through CShort, so any cell past row 32767
-                            ' raises OverflowException; the catch then returns False with that
-                            ' group's borders only partly drawn. For example, a group that starts
-                            ' at row 32760 with 10 rows fails at row 32768.
-                            Call ClsRefExcel.Line(ObjRef_Sheet, CShort(j + 1), CShort(IntWk_GridIdx + IntVal_StartLine), CShort(j + 1), CShort(IntWk_GridIdx + IntVal_StartLine), EnmWk_BorderPos, EnmWk_LineStyle, EnmWk_Border, IntWk_Color)
+                            ' Rows and columns stay Integer, so rows past 32767 are drawn as well.
+                            Call ClsRefExcel.Line(ObjRef_Sheet, j + 1, IntWk_GridIdx + IntVal_StartLine, j + 1, IntWk_GridIdx + IntVal_StartLine, EnmWk_BorderPos, EnmWk_LineStyle, EnmWk_Border, IntWk_Color)
                         End If
 
                     Next IntWk_Side

@@ -140,9 +140,9 @@ Partial Public Class NSDExcel
     End Sub
 
     ''' <summary>セル範囲の一辺に罫線を引く（列・行は 1 から）</summary>
-    Public Sub Line(ByRef ObjRef_WorkSheet As Object, ByVal ShtVal_Col1 As Short, ByVal ShtVal_Row1 As Short, ByVal ShtVal_Col2 As Short, ByVal ShtVal_Row2 As Short,
+    Public Sub Line(ByRef ObjRef_WorkSheet As Object, ByVal IntVal_Col1 As Integer, ByVal IntVal_Row1 As Integer, ByVal IntVal_Col2 As Integer, ByVal IntVal_Row2 As Integer,
                     ByVal EnmVal_Index As XlBordersIndex, ByVal EnmVal_LineStyle As XlLineStyle, ByVal EnmVal_Weight As XlBorderWeight, ByVal IntVal_Color As Integer)
-        Dim ObjWk_Border As Object = ObjRef_WorkSheet.Range(A1CoordString(ShtVal_Col1, ShtVal_Row1, ShtVal_Col2, ShtVal_Row2)).Borders(EnmVal_Index)
+        Dim ObjWk_Border As Object = ObjRef_WorkSheet.Range(A1CoordString(IntVal_Col1, IntVal_Row1, IntVal_Col2, IntVal_Row2)).Borders(EnmVal_Index)
         ObjWk_Border.LineStyle = EnmVal_LineStyle
         ObjWk_Border.Weight = EnmVal_Weight
         ObjWk_Border.Color = IntVal_Color
