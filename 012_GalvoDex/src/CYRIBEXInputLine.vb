@@ -292,7 +292,7 @@ Public Class CYRIBEXInputLine
         Try
             If sender Is Btn_Help Then
                 ' Me is passed as sender so one host handler can tell which row was clicked.
-                ' Exceptions thrown by host handlers are caught and discarded here.
+                ' Exceptions thrown by host handlers are caught here and shown to the user.
                 RaiseEvent Control_Help_ButtonClick(Me, e)
             ElseIf sender Is Btn_Write Then
                 RaiseEvent Control_Write_ButtonClick(Me, e)
@@ -302,7 +302,7 @@ Public Class CYRIBEXInputLine
             End If
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 End Class
