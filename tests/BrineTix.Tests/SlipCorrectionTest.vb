@@ -61,6 +61,46 @@ Partial Public Class ReadImportFormTest
     End Sub
 
     <Fact>
+    Public Sub TaxOfALargeAmountIsNotRoundedToSingle()
+        WithForm(Sub(Frm, StrFolder)
+                     Dim ClsKind As NSD_DenpyouKindCtrlInfo = ReadTwoLinesWithAutoCalc(Frm, StrFolder, 11)
+                     ' 12,345,678 × 10 = 123,456,780 の 10% は 12,345,678（単精度では 12,345,680）
+                     Box(ClsKind, 0, 9).Text = "12345678"
+                     Box(ClsKind, 0, 7).Text = "10"
+                     Assert.Equal("12345678", ClsKind.Cls_TextBox(ClsKind.IntCls_Header_TaxGenkaKin1_Index).SetTextBox.Text.Replace(",", ""))
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CorrectedQuantityTotalKeepsTwoDecimals()
+        WithForm(Sub(Frm, StrFolder)
+                     Dim ClsKind As NSD_DenpyouKindCtrlInfo = CType(GetValue(Frm, "Cls_NowDenpyouKind"), NSD_DenpyouKindCtrlInfo)
+                     ' 訂正納品数の合計は明細の訂正数と同じく小数2桁まで
+                     With ClsKind.Cls_TextBox(ClsKind.Int_FooterTextCtrlIndexList(NSDD_Ctrl.NSDD_Footer_Hyakaten01.NSDCtrlIndex.C_401_TeiseiNohinSu))
+                         .SetTextBox.Text = "1234.56"
+                         .SetText_LostFocus()
+                         Assert.Equal("1,234.56", .SetTextBox.Text)
+                     End With
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TwoEmptyLinesBetweenLinesAreClosedUpBeforeWriting()
+        WithForm(Sub(Frm, StrFolder)
+                     Dim ClsKind As NSD_DenpyouKindCtrlInfo = ReadTwoLinesWithAutoCalc(Frm, StrFolder)
+                     ' 2行目を4行目に移す（2・3行目が空く）
+                     Dim IntFields() As Integer = Enumerable.Range(0, ClsKind.Int_MeisaiTextIndexList.GetLength(1)).ToArray
+                     Dim StrLine() As String = IntFields.Select(Function(c) Box(ClsKind, 1, c).Text).ToArray
+                     For Each IntField As Integer In IntFields
+                         Box(ClsKind, 3, IntField).Text = Box(ClsKind, 1, IntField).Text
+                         Box(ClsKind, 1, IntField).Text = ""
+                     Next
+                     Run(Frm, "WriteData_Check", 0, False)
+                     Assert.Equal(StrLine, IntFields.Select(Function(c) Box(ClsKind, 1, c).Text).ToArray)
+                 End Sub)
+    End Sub
+
+    <Fact>
     Public Sub BrowsedSlipKeepsItsTaxAsReadAndItsEditTakesItsOwnTaxKinds()
         WithForm(Sub(Frm, StrFolder)
                      Dim ClsKind As NSD_DenpyouKindCtrlInfo = ReadTwoLinesWithAutoCalc(Frm, StrFolder, 11)
