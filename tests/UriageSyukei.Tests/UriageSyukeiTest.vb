@@ -70,6 +70,14 @@ Public Class UriageSyukeiTest
     End Sub
 
     <Fact>
+    Public Sub Output_SlipOfAMissingCustomer_SaysWhy()
+        Using ClsRun As New UriageForm(True, False, New Object() {99, "2024/05/31", 1000, ""})
+            ClsRun.Output("2024/05/01", "2024/05/31", 0, False)
+            Assert.StartsWith("売上集計表出力: ", Assert.Single(ClsRun.Shown))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Output_OneCustomer_OneGroup_CustomerBeforeDay()
         Using ClsRun As New UriageForm(True, False, ObjSlips)
             ClsRun.Picks.Enqueue(UriageForm.PickRow("1002"))
