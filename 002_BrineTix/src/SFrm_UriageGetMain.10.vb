@@ -524,9 +524,6 @@ Partial Public Class SFrm_UriageGetMain
                 Dim IntCount_Meisai As Integer = MaxFieldHeaderCount + 1
                 Dim IntCount_MeisaiHorizon As Integer = 0
                 Dim IntCount_MeisaiGyou As Integer = 0
-                ' Taken once after the header loop and used below to place line-item boxes after
-                ' the header boxes.
-                Dim CumHeaderTextCount As Integer = .Cls_TextBoxList.Count  'ヘッダーのコントロールカウント
 
                 ' Sized before the loop, because the loop writes Int_MeisaiTextIndexList by row
                 ' and field number.

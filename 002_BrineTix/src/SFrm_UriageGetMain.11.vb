@@ -586,9 +586,6 @@ Partial Public Class SFrm_UriageGetMain
             Dim int_gyo As Integer = 0
             Dim IntCls_MeisaiCount As Integer = 0
 
-            'ヘッダー最大
-            Dim IntCls_MaxCount2 As Integer = ClsRef_DKind.Cls_TextBoxList.Count
-
             ' The meisai index arrays must be sized before the loop writes
             ' Int_MeisaiTextIndexList and the per-row tax money indices.
             InitControl_MeisaiReDim(ClsRef_DKind, IntCls_MaxMeisaiGyouCount(IntCls_DenpyouSubKind), IntCls_TableFieldMaxCount2_All)

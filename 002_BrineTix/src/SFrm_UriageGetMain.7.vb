@@ -125,8 +125,7 @@ Partial Public Class SFrm_UriageGetMain
                 'テキストボックスコントロールリストの確保
                 If ClsRef_DKind.Cls_TextBoxList Is Nothing = True Then
                     ' An existing list is kept and not cleared, so a repeated call appends after
-                    ' the entries already in it. Int_FirstTextIndex is counted from the list
-                    ' length.
+                    ' the entries already in it.
                     ClsRef_DKind.Cls_TextBoxList = New ArrayList
                 End If
 
@@ -660,9 +659,6 @@ Partial Public Class SFrm_UriageGetMain
                 Item_Index = MaxItemCount1_1 + 1
                 Dim LoopIndex_Meisai As Integer = 0
                 Dim LoopIndex_GyouNo As Integer = 0
-                ' This is captured after the header loop. It is the number of entries already in
-                ' Cls_TextBoxList.
-                Dim Int_FirstTextIndex As Integer = ClsRef_DKind.Cls_TextBoxList.Count
 
 
                 '明細項目インデックスの初期化

@@ -465,7 +465,6 @@ Partial Public Class SFrm_UriageGetMain
             Dim LastMinusIndex As Integer                                   '訂正数量のマイナス側の添字番号
             Dim LastPlusIndex As Integer                                    '訂正数量のプラス側の添字番号
             Dim LastMeisaiIndex As Integer                                  '明細の行番号
-            Dim LastTextIndex As Integer                                    'ヘッダー部のテキストボックスの数
             Dim LastMeisaiVariableIndex As Integer                          '明細の項目の添え字
 
             LastMinusIndex = -1
@@ -475,7 +474,6 @@ Partial Public Class SFrm_UriageGetMain
             LastTBoxIndex = MaxHeaderItemCount + 1
             LastMeisaiVariableIndex = 0
             LastMeisaiIndex = 0
-            LastTextIndex = ClsRef_DKind.Cls_TextBoxList.Count
 
             '明細行数分のコントロールを準備する
             InitControl_MeisaiReDim(ClsRef_DKind, IntCls_MaxMeisaiGyouCount(IntThisTableIndex), MeisaiItemCount)
