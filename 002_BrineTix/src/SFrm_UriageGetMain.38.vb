@@ -240,7 +240,6 @@ Partial Public Class SFrm_UriageGetMain
                         Dim LngLo_ReadStartPoint As Integer = 0
                         Dim IntLo_CrlfLastPoint As Integer = -1
                         Do Until LngLo_ReadStartPoint >= strLo_FileCapacity.Length - 1
-                            Dim strLo_CopyBuf As String = Nothing
                             Dim strLo_ByteBuf() As Byte = Nothing
                             Dim IntLo_CopyByte As Integer = 0
                             Select Case ClsLo_Csv.Int_RecodeSize
@@ -268,7 +267,7 @@ Partial Public Class SFrm_UriageGetMain
                                     LngLo_ReadStartPoint = LngLo_ReadStartPoint + NSDCopyBytes(strLo_FileCapacity, LngLo_ReadStartPoint, strLo_ByteBuf, IntLo_ValidByteForMeisai)
                                     ClsLo_Data.Int64_EndPoint = LngLo_ReadStartPoint - 1
                                     ClsLo_Data.Str_Data = ClsRef_DKind.Cls_Read_FileInfo.Cls_Encode.GetString(strLo_ByteBuf)
-                                    If Not ClsLo_CheckObjectH Is Nothing AndAlso Get_DataRead_Recode(strLo_CopyBuf, ClsLo_CheckObjectH) = ClsLo_CheckObjectH.DataCheckData Then
+                                    If Not ClsLo_CheckObjectH Is Nothing AndAlso Get_DataRead_Recode(ClsLo_Data.Str_Data, ClsLo_CheckObjectH) = ClsLo_CheckObjectH.DataCheckData Then
                                         LngLo_ReadStartPoint = LngLo_Buf
                                         ClsLo_Data.Int64_StartPoint = LngLo_ReadStartPoint
                                         LngLo_ReadStartPoint = LngLo_ReadStartPoint + NSDCopyBytes(strLo_FileCapacity, LngLo_ReadStartPoint, strLo_ByteBuf, IntLo_ValidByteForHead)

@@ -425,8 +425,6 @@ Partial Public Class SFrm_UriageGetMain
 
                                 Do While intLocal_BytesCount < btLocal_file.Length - 1
 
-                                    Dim strLocal_DataCheck_Recode As String = Nothing
-
                                     Dim btLocal_TempDataBytes() As Byte = Nothing
 
                                     Dim intLocal_StartPoint As Integer = 0
@@ -474,7 +472,7 @@ Partial Public Class SFrm_UriageGetMain
                                             clsLocal_Data.Str_Data = ClsRef_DKind.Cls_Read_FileInfo.Cls_Encode.GetString(btLocal_TempDataBytes)
 
                                             If LocalCls_ReadHeader IsNot Nothing AndAlso _
-                                               Get_DataRead_Recode(strLocal_DataCheck_Recode, LocalCls_ReadHeader) = LocalCls_ReadHeader.DataCheckData Then
+                                               Get_DataRead_Recode(clsLocal_Data.Str_Data, LocalCls_ReadHeader) = LocalCls_ReadHeader.DataCheckData Then
                                                 intLocal_BytesCount = intLocal_StartPoint
 
                                                 clsLocal_Data.Int64_StartPoint = intLocal_BytesCount

@@ -123,6 +123,34 @@ Partial Public Class ReadImportFormTest
     End Sub
 
     <Fact>
+    Public Sub HeaderRecordsLongerThanTheOthersAreReadAtTheirSize()
+        WithForm(Sub(Frm, StrFolder)
+                     ' 見出しは128バイト（H・伝票番号）、明細は64バイト（D・商品コード・数量・原価単価）、レコードの種類は1桁目で見分ける
+                     Dim ClsKind As NSD_DenpyouKindCtrlInfo = Kind(Frm, NSD_DENPYOU_KIND.D_Hyakaten_01)
+                     Dim Check As Func(Of NSD_D_DDI_ITEM_HEADER_STYLE, Integer, String, NSD_DDI_DCI_Item) =
+                         Function(s, i, v)
+                             Dim ClsItem As NSD_DDI_DCI_Item = Item(s, i, 0, 1)
+                             ClsItem.DataCheck = True
+                             ClsItem.DataCheckData = v
+                             Return ClsItem
+                         End Function
+                     ReadByItems(Frm, StrFolder, {ClsKind.Int_HeaderTextCtrlIndexList(7)},
+                                 {"H201".PadRight(128), "DA001050300".PadRight(64), "DB001018000".PadRight(64), "H202".PadRight(128), "DC001021200".PadRight(64)}, {3},
+                                 Sub(c)
+                                     c.Int_DataStructure = NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_STRUCTURE_STYLE.STYLE_HeaderMeisaiData
+                                     c.Int_RecodeSize = NSD_Denpyou_CSV_Info.NSD_D_CSV_FILE_DATA_RECODE_SIZE_STYLE.STYLE_Header128_Other64
+                                     c.Cls_DenpyouData_SelectedHeaderFooterItemInfo = {Check(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Header, 7, "H"), Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Header, 7, 1, 3)}
+                                     c.Cls_DenpyouData_SelectedMeisaiItemInfo = {Check(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai, 2, "D"), Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai, 2, 1, 4),
+                                                                                 Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai, 7, 5, 2), Item(NSD_D_DDI_ITEM_HEADER_STYLE.Style_Meisai, 9, 7, 4)}
+                                     c.Cls_DenpyouData_SelectedMeisaiItemInfo(2).ZeroStyle = NSD_D_DDI_ITEM_ZERO_STYLE.Style_ZeroSuppress
+                                     c.Cls_DenpyouData_SelectedMeisaiItemInfo(3).ZeroStyle = NSD_D_DDI_ITEM_ZERO_STYLE.Style_ZeroSuppress
+                                 End Sub)
+                     Assert.Equal(2D, CType(GetValue(Frm, "NUD_ReadData"), NumericUpDown).Maximum)
+                     Assert.Equal("201|A001 5 300.00|B001 1 8,000.00", Shown(Frm))
+                 End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TakenInMarkEndingTheFileIsSeen()
         WithForm(Sub(Frm, StrFolder)
                      ' 64バイトのレコード（改行なし）の64桁目が取込済みの印：2番目の伝票の印はファイルの最後のバイト
