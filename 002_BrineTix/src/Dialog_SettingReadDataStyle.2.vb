@@ -633,7 +633,7 @@ ExitGoto:
             BlnCls_StartRun = True
 
         Catch ex As Exception
-
+            NSDMsgBox(ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Me)
         Finally
             Me.ResumeLayout()
         End Try

@@ -604,7 +604,7 @@ Partial Public Class SFrm_UriageGetMain
             '伝票の排他制御に用いる番号をMDI,印刷時に取得済みであれば‘0’に設定し取得されている物として扱う
             Call SetDenpyouExclusiveNo(False)
             ' ClsLoc_DKind starts as Nothing and is expected to be filled here. If it stays
-            ' Nothing, the accesses below throw, the Catch swallows it, and PrintPage_End is not
+            ' Nothing, the accesses below throw, the Catch passes it on, and PrintPage_End is not
             ' reached. With HasMorePages left at its default False, printing then stops after this
             ' page.
             Call ClsPub_DenpyouPrint.PrintPage_Start(sender, e, ClsLoc_DKind, BlnLoc_PrintSkip, BlnLoc_Reprint, IntCls_DenpyouExclusiveNo)

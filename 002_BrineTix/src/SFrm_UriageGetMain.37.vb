@@ -151,7 +151,7 @@ Partial Public Class SFrm_UriageGetMain
                     Lng_StartPoint = 0
                     Lng_EndPoint = 0
                     ' Cls_ReadDataInfo_List must hold one ArrayList per file index. Otherwise the
-                    ' cast or index throws, and the count reached so far is returned.
+                    ' cast or index throws, and the exception is passed to the caller.
                     Cls_ReadInfoList = CType(Cls_ReadDataInfo_List(Int_FileIdx), ArrayList)
 
                     Do
@@ -269,9 +269,8 @@ Partial Public Class SFrm_UriageGetMain
                 End Using
             Next
         Catch ex As Exception
+            Throw
         End Try
-        ' Any exception ends reading silently, and the pages counted up to that point are
-        ' returned.
         Return Int_PageCount
     End Function
 End Class

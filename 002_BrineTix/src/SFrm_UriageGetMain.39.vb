@@ -703,7 +703,7 @@ Partial Public Class SFrm_UriageGetMain
                                               ByRef StrRef_ValueString() As String, _
                                               ByRef ClsRef_ValueList() As ArrayList) As String
 
-        ' If the call throws, the read data is returned unchanged.
+        ' If the call throws, the exception is passed to the caller.
         Get_DataRead_SettingData = StrVal_ReadData
         Try
 
@@ -720,7 +720,7 @@ Partial Public Class SFrm_UriageGetMain
                                                                 ClsRef_ValueList)
 
         Catch ex As Exception
-            Exit Function
+            Throw
         End Try
         Exit Function
 

@@ -45,7 +45,7 @@ Partial Public Class SFrm_UriageGetMain
         Dim IntLoop1 As Integer
 
         ' Steps run in a fixed order: base value, each add-style appended, sign, macro, then
-        ' leading line breaks. Any exception is swallowed and the value built so far is returned.
+        ' leading line breaks. Any exception is passed to the caller.
         Get_DataRead_SettingData = StrVal_ReadData
         Try
 
@@ -443,7 +443,7 @@ Label_SignCheckEnd:
             Next IntLoop_ReadItem_Cnt
 
         Catch ex As Exception
-
+            Throw
         Finally
             '後処理
         End Try

@@ -188,6 +188,7 @@ Partial Public Class SFrm_UriageGetMain
                 .SetSkipList()
             End With
         Catch ex As Exception
+            If Not Mdl_NSDSystemCommonInformation.BlnPub_Command_Run Then NSDMsgBox(ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Me)
         End Try
     End Sub
 

@@ -997,6 +997,7 @@ Partial Public Class SFrm_UriageGetMain
             '*****************************************************************
             '移動用データの作成　ここまで***********************************************************************
         Catch ex As Exception
+            If Not Mdl_NSDSystemCommonInformation.BlnPub_Command_Run Then NSDMsgBox(ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Me)
         End Try
     End Sub
 

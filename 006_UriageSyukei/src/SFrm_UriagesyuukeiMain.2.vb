@@ -301,7 +301,7 @@ Partial Public Class SFrm_UriagesyuukeiMain
       End If
 
     Catch ex As Exception
-      '処理なし
+      Call NSDMsgBox(ex.Message, MessageBoxButtons.OK, Nothing, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, Nothing)
 
     Finally
       ' This is in Finally so layout resumes on every path, including the Exit Sub returns inside
